@@ -1,0 +1,44 @@
+Imports System.Reflection
+Imports Autodesk.Revit.Attributes
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.UI
+Imports Autodesk.Revit.UI.Selection
+
+<Transaction(TransactionMode.Manual)> _
+<Regeneration(RegenerationOption.Manual)> _
+<Journaling(JournalingMode.UsingCommandData)> _
+Public Class UpdateCADLineWeightFile
+    Implements IExternalCommand
+    Public Function Execute(revit As Autodesk.Revit.UI.ExternalCommandData, ByRef message As String, elements As Autodesk.Revit.DB.ElementSet) As Autodesk.Revit.UI.Result Implements Autodesk.Revit.UI.IExternalCommand.Execute
+
+        Dim realInq As Integer = GetInquiry()
+        ' Status 3 has already shown the licence form, so the tool is skipped and the result keeps
+        ' its default value, 0.
+        If realInq = 3 Then Exit Function
+
+
+        Dim NameSpaceAndCommand As String = "Revit.GARRILOR.CADLineWeightFile"
+        ' Replace is case-sensitive: if the assembly file name does not contain 2021Bridge.dll,
+        ' the path is left unchanged.
+        Dim AddinsPath As String = GetType(UpdateOtherTool2).Assembly.Location.Replace("2021Bridge.dll", "2021Addins.dll")
+        Dim NetworkPath As String
+        Dim XCR As New CommonRoutines
+        NetworkPath = XCR.GetNetworkPathForDll("2021Addins.dll")
+
+        GetFileUpdates(AddinsPath, NetworkPath)
+
+        ' Create the assembly instance
+        Dim pAssembly As Assembly = Assembly.LoadFrom(AddinsPath)
+        ' If the library lacks this type name, CreateInstance returns Nothing and the InvokeMember
+        ' call below throws.
+        Dim commandName As Object = pAssembly.CreateInstance(NameSpaceAndCommand)
+
+        ' Execute the command
+        Dim args(2) As Object
+        args(0) = revit
+        args(1) = message
+        args(2) = elements
+
+        Execute = CInt(commandName.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, commandName, args))
+    End Function
+End Class

@@ -1,0 +1,44 @@
+Imports System.Reflection
+Imports Autodesk.Revit.Attributes
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.UI
+Imports Autodesk.Revit.UI.Selection
+
+<Transaction(TransactionMode.Manual)> _
+<Regeneration(RegenerationOption.Manual)> _
+<Journaling(JournalingMode.UsingCommandData)> _
+Public Class UpdateElecFixtureCktTagger
+    Implements IExternalCommand
+    Public Function Execute(revit As Autodesk.Revit.UI.ExternalCommandData, ByRef message As String, elements As Autodesk.Revit.DB.ElementSet) As Autodesk.Revit.UI.Result Implements Autodesk.Revit.UI.IExternalCommand.Execute
+
+        Dim realInq As Integer = GetInquiry()
+        ' On status 3 the licence form has already closed; returning here leaves the result at 0
+        ' and never loads the library.
+        If realInq = 3 Then Exit Function
+
+
+        Dim NameSpaceAndCommand As String = "Revit.GARRILOR.ElecFixtureCktTagger"
+        ' The path is built from the folder of the assembly that holds that type, with only the
+        ' file name swapped.
+        Dim AddinsPath As String = GetType(UpdateOtherTool2).Assembly.Location.Replace("2021Bridge.dll", "2021Addins.dll")
+        Dim NetworkPath As String
+        Dim XCR As New CommonRoutines
+        NetworkPath = XCR.GetNetworkPathForDll("2021Addins.dll")
+
+        GetFileUpdates(AddinsPath, NetworkPath)
+
+        ' Create the assembly instance
+        Dim pAssembly As Assembly = Assembly.LoadFrom(AddinsPath)
+        Dim commandName As Object = pAssembly.CreateInstance(NameSpaceAndCommand)
+
+        ' Execute the command
+        Dim args(2) As Object
+        args(0) = revit
+        args(1) = message
+        args(2) = elements
+
+        ' The callee gets a copy of message in args(1); anything it writes there is not copied
+        ' back into message.
+        Execute = CInt(commandName.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, commandName, args))
+    End Function
+End Class

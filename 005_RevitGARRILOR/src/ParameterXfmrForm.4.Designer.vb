@@ -1,0 +1,56 @@
+Partial Class ParameterXfmrForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ParamListSearchTextBox As TextBox
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents PurgeButton As Button
+    Friend WithEvents PurgeItemsListBox As CheckedListBox
+    Friend WithEvents SelectNoneButton As Button
+    Friend WithEvents SelectAllButton As Button
+    Friend WithEvents UseProjectPathCheckBox As CheckBox
+    Friend WithEvents SaveAsPresetButton As Button
+    Friend WithEvents ManagePresetsButton As Button
+    Friend WithEvents LanguageOptionsButton As Button
+    Friend WithEvents TabPage5 As TabPage
+    Friend WithEvents GroupBoxPlacementOptions As GroupBox
+    Friend WithEvents RadioButtonClosestWall As RadioButton
+    Friend WithEvents RadioButtonPerimeter As RadioButton
+    Friend WithEvents RadioButtonDirection As RadioButton
+    Friend WithEvents Z_DnCheckBox As CheckBox
+    Friend WithEvents Z_UpCheckBox As CheckBox
+    Friend WithEvents RightCheckBox As CheckBox
+    Friend WithEvents LeftCheckBox As CheckBox
+    Friend WithEvents DownCheckBox As CheckBox
+    Friend WithEvents UpCheckBox As CheckBox
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents RadioButtonRayCast As RadioButton
+    Friend WithEvents RadioButtonSamePlace As RadioButton
+    Friend WithEvents GroupBoxPerimeter As GroupBox
+    Friend WithEvents TextBoxMinDistanceFromCorners As TextBox
+    Friend WithEvents TextBoxDeviceSpacing As TextBox
+    Friend WithEvents LabelAlongPath1 As Label
+    Friend WithEvents LabelAlongPath2 As Label
+    Friend WithEvents ComboBoxGeometryToUse As ComboBox
+    Friend WithEvents LabelGeometryToUse As Label
+    Friend WithEvents CheckBoxAtPatheEnd As CheckBox
+    Friend WithEvents CheckBoxAtPathStart As CheckBox
+    Friend WithEvents CheckBoxAlongPath As CheckBox
+    Friend WithEvents GroupBoxLocationOffset As GroupBox
+    Friend WithEvents ComboBoxOffsetUnits As ComboBox
+    Friend WithEvents Label11 As Label
+    Friend WithEvents TextBoxZOffset As TextBox
+    Friend WithEvents TextBoxYOffset As TextBox
+    Friend WithEvents TextBoxXOffset As TextBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents CheckBoxRelativeOffset As CheckBox
+    Friend WithEvents ButtonExportLocations As Button
+    Friend WithEvents ButtonImportLocations As Button
+    Friend WithEvents ComboBoxFromCornerUnits As ComboBox
+    Friend WithEvents ComboBoxIntervalUnits As ComboBox
+    Friend WithEvents GroupBox8 As GroupBox
+    Friend WithEvents ButtonRemoveFamilyTypes As Button
+    Friend WithEvents ButtonManagePresetCreate As Button
+    Friend WithEvents ListBoxFamilyTypesToCreate As ListBox
+End Class

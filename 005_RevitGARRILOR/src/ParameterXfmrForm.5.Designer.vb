@@ -1,0 +1,53 @@
+Partial Class ParameterXfmrForm
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ButtonAddToCreate As Button
+    Friend WithEvents ComboBoxPresetCreate As ComboBox
+    Friend WithEvents LabelFamilyType As Label
+    Friend WithEvents ComboBoxFamilyType As ComboBox
+    Friend WithEvents ComboBoxCategory As ComboBox
+    Friend WithEvents RadioButtonPresetCreate As RadioButton
+    Friend WithEvents RadioButtonCategorySelect As RadioButton
+    Friend WithEvents ButtonCreateAtLocations As Button
+    Friend WithEvents ButtonSaveAsPresetCreate As Button
+    Friend WithEvents ButtonRecalcLocations As Button
+    Friend WithEvents CheckBoxDeleteSourceElements As CheckBox
+    Friend WithEvents DataGridViewLocations As DataGridView
+    Friend WithEvents LabelLocations As Label
+    Friend WithEvents TreeViewFamilyAndTypes As TreeView
+    Friend WithEvents ButtonCheckAll As Button
+    Friend WithEvents ButtonCheckNone As Button
+    Friend WithEvents CheckedListBoxLinks As CheckedListBox
+    Friend WithEvents CheckBoxExcludeCurrentModel As CheckBox
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents RadioButtonHorizontal As RadioButton
+    Friend WithEvents RadioButtonVertical As RadioButton
+    Friend WithEvents LocationType As DataGridViewComboBoxColumn
+    Friend WithEvents SourceElement As DataGridViewTextBoxColumn
+    Friend WithEvents StartPoint As DataGridViewTextBoxColumn
+    Friend WithEvents EndPoint As DataGridViewTextBoxColumn
+    Friend WithEvents Rotation As DataGridViewTextBoxColumn
+    Friend WithEvents CenterPoint As DataGridViewTextBoxColumn
+    Friend WithEvents StartTangent As DataGridViewTextBoxColumn
+    Friend WithEvents EndTangent As DataGridViewTextBoxColumn
+    Friend WithEvents CurvePointsList As DataGridViewTextBoxColumn
+    Friend WithEvents Radius As DataGridViewTextBoxColumn
+    Friend WithEvents EllipseRadiusX As DataGridViewTextBoxColumn
+    Friend WithEvents EllipseRadiusY As DataGridViewTextBoxColumn
+    Friend WithEvents SourceDocument As DataGridViewTextBoxColumn
+    Friend WithEvents ComboBox_CopyFromParameter As ComboBox
+    Friend WithEvents CheckBoxCopyFromParameter As CheckBox
+    Friend WithEvents TextBoxAngleOffset As TextBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents ImportHTMLElementsButton As Button
+    Friend WithEvents GroupBox7 As GroupBox
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Label9 As Label
+    Friend WithEvents ComboBoxTransfer2Parameter As ComboBox
+    Friend WithEvents ComboBoxTransferFromParameter As ComboBox
+    Friend WithEvents WatchVideoButton As Button
+    Friend WithEvents ButtonColorTimer As Timer
+    Friend WithEvents ButtonCoordintateIn3D As Button
+    Friend WithEvents CheckBoxUseElementTypes As CheckBox
+    Friend WithEvents GroupBox9 As GroupBox
+End Class

@@ -1,0 +1,28 @@
+Imports Autodesk.Revit.UI
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.DB.Electrical
+Imports Autodesk.Revit.Attributes
+
+<Transaction(TransactionMode.Manual)>
+<Regeneration(RegenerationOption.Manual)>
+<Journaling(JournalingMode.NoCommandData)>
+Public Class ElecFixtureCktTagger
+    Implements IExternalCommand
+    ''' <summary>
+    ''' Opens the circuit tag dialog with the command data. Any exception from the dialog is
+    ''' swallowed and Succeeded is still returned.
+    ''' </summary>
+    Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
+
+        Dim Settings As CircuitTagPlacer = New CircuitTagPlacer(revit)
+        Try
+            Settings.ShowDialog()
+        Catch ex As Exception
+
+        End Try
+
+        Return Result.Succeeded
+    End Function
+
+
+End Class

@@ -1,0 +1,53 @@
+Partial Public Class ElementTagger
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ListBoxPresets As ListBox
+    Friend WithEvents CheckedListBoxTags As CheckedListBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents CurrentTemplateFileBox As ComboBox
+    Friend WithEvents TemplateBrowseButton As Button
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents RadioButtonAllInView As RadioButton
+    Friend WithEvents RadioButtonCurrentSelection As RadioButton
+    Friend WithEvents CheckBoxOnlyUntagged As CheckBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents ButtonCheckNone As Button
+    Friend WithEvents ButtonCheckAll As Button
+    Friend WithEvents ToolTip1 As ToolTip
+    Friend WithEvents ButtonApplyTags As Button
+    Friend WithEvents ComboBoxCategory As ComboBox
+    Friend WithEvents ComboBoxTagType As ComboBox
+    Friend WithEvents ComboBoxOffsetFrom As ComboBox
+    Friend WithEvents ComboBoxUnits As ComboBox
+    Friend WithEvents ButtonSelectSample As Button
+    Friend WithEvents TextBoxOffsetX As TextBox
+    Friend WithEvents ComboBoxOffsetXOperation As ComboBox
+    Friend WithEvents TextBoxOffsetXParameter As TextBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents TextBoxOffsetY As TextBox
+    Friend WithEvents ComboBoxOffsetYOperation As ComboBox
+    Friend WithEvents TextBoxOffsetYParameter As TextBox
+    Friend WithEvents CheckBoxRelativeRotation As CheckBox
+    Friend WithEvents ButtonSaveToPreset As Button
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label11 As Label
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Label9 As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents RadioButtonSelectMultipleViews As RadioButton
+    Friend WithEvents Label13 As Label
+    Friend WithEvents ComboBoxOrientation As ComboBox
+    Friend WithEvents RadioButtonFreeEnd As RadioButton
+    Friend WithEvents RadioButtonAttachedEnd As RadioButton
+    Friend WithEvents CheckBoxLeader As CheckBox
+    Friend WithEvents CheckBoxOnlyTagIf As CheckBox
+    Friend WithEvents LabelParam1 As Label
+    Friend WithEvents TextBoxParam1 As TextBox
+    Friend WithEvents ComboBoxCompareOperator1 As ComboBox
+    Friend WithEvents TextBoxValueToCheck1 As TextBox
+End Class

@@ -1,0 +1,54 @@
+Partial Class ProjectSetup
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ManageViewsLockTemplateButton As System.Windows.Forms.Button
+    Friend WithEvents ManageViewsApplyTemplateButton As System.Windows.Forms.Button
+    Friend WithEvents ManageViewsTagRoomsButton As System.Windows.Forms.Button
+    Friend WithEvents ManageViewsDuplicateButton As System.Windows.Forms.Button
+    Friend WithEvents LinkedViewportsDataGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents DataGridViewTextBoxColumn18 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn19 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn20 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DataGridViewTextBoxColumn21 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ViewportColumnY As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ManageviewspasteLabel As System.Windows.Forms.Label
+    Friend WithEvents ManageViewsPasteXYButton As System.Windows.Forms.Button
+    Friend WithEvents LinkedViewportsLabel As System.Windows.Forms.Label
+    Friend WithEvents ResetViewportButton As System.Windows.Forms.Button
+    Friend WithEvents GroupBox19 As System.Windows.Forms.GroupBox
+    Friend WithEvents ManageSheetsEditInExcelButton As System.Windows.Forms.Button
+    Friend WithEvents GroupBox20 As System.Windows.Forms.GroupBox
+    Friend WithEvents ManageSheetsReplaceButton As System.Windows.Forms.Button
+    Friend WithEvents ManageSheetsReplaceTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ManageSheetsFindTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents ManageSheetsReloadExcelButton As System.Windows.Forms.Button
+    Friend WithEvents ManageSheetsApplyChangesButton As System.Windows.Forms.Button
+    Friend WithEvents GroupBox21 As System.Windows.Forms.GroupBox
+    Friend WithEvents ManageSheetsConvertPlaceholderButton As System.Windows.Forms.Button
+    Friend WithEvents ManageSheetsDeleteButton As System.Windows.Forms.Button
+    Friend WithEvents Button15 As System.Windows.Forms.Button
+    Friend WithEvents ManageSheetsDiscardButton As System.Windows.Forms.Button
+    Friend WithEvents ManageSheetsDataGridView As System.Windows.Forms.DataGridView
+    Friend WithEvents ManageViewportLocationsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents SeeLinkedViewsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents GroupBox14 As System.Windows.Forms.GroupBox
+    Friend WithEvents BuildSheetListRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents InputSheetListRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents ShowLinkedSheetsCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents CreateDependentsFromLinkRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents CreateDependentsFromScopeRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents ProgressBottomLabel As System.Windows.Forms.Label
+    Friend WithEvents ProgressBarBottom As System.Windows.Forms.ProgressBar
+    Friend WithEvents ParentViewName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ParentViewScale As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ParentViewLevel As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ParentViewHasDependents As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents ParentElemIDColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents ManageViewsSearchTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents RevisionToManageComboBox As System.Windows.Forms.ComboBox
+End Class

@@ -1,0 +1,57 @@
+Partial Class ProjectSetup
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ComputeSelectedButton As System.Windows.Forms.Button
+    Friend WithEvents ResetOnViewTabButton As System.Windows.Forms.Button
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents BrowseOnViewTabButton As System.Windows.Forms.Button
+    Friend WithEvents SelectedTemplateOnViewTabComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents DataGridViewTextBoxColumn2 As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents DependentViewExtentsColumn As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents WatchVideoButton As System.Windows.Forms.Button
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents SearchTimer1 As System.Windows.Forms.Timer
+    Friend WithEvents ProgressCancelButton As System.Windows.Forms.Button
+    Friend WithEvents LanguageOptionsButton As System.Windows.Forms.Button
+    Friend WithEvents ButtonSaveAsPrintSheetSet As System.Windows.Forms.Button
+    Friend WithEvents ManageSheetsSearchBox As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents SheetsSearchTimer As System.Windows.Forms.Timer
+    Friend WithEvents WebBrowser1 As System.Windows.Forms.WebBrowser
+    Friend WithEvents LabelNumSelectedViews As System.Windows.Forms.Label
+    Friend WithEvents LabelNumSelectedSheets As System.Windows.Forms.Label
+    Friend WithEvents ButtonMinAnnotationCrop As System.Windows.Forms.Button
+    Friend WithEvents CheckBoxAnnotationsOff As System.Windows.Forms.CheckBox
+    Friend WithEvents CheckBoxUseCurrentModelForLink As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Friend WithEvents ListBoxInsertViewsPresets As System.Windows.Forms.ListBox
+    Friend WithEvents GroupBox7 As System.Windows.Forms.GroupBox
+    Friend WithEvents ButtonSelectRVTFile As System.Windows.Forms.Button
+    Friend WithEvents TextBoxRVTFilePath As System.Windows.Forms.TextBox
+    Friend WithEvents RadioButtonRVTFile As System.Windows.Forms.RadioButton
+    Friend WithEvents RadioButtonPresets As System.Windows.Forms.RadioButton
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents InsertViewsSearchBox As System.Windows.Forms.TextBox
+    Friend WithEvents DataGridInsertViewList As System.Windows.Forms.DataGridView
+    Friend WithEvents Label18 As Label
+    Friend WithEvents Label20 As Label
+    Friend WithEvents DeletePresetButton As Button
+    Friend WithEvents RenameButton As Button
+    Friend WithEvents PresetsFileBrowseButton As Button
+    Friend WithEvents CurrentPresetsFileBox As ComboBox
+    Friend WithEvents DeleteFromSourceButton As Button
+    Friend WithEvents RemoveFromListButton As Button
+    Friend WithEvents ClearSelectedSPListBox As Button
+    Friend WithEvents AddToListButton As Button
+    Friend WithEvents Label22 As Label
+    Friend WithEvents WebBrowser2 As WebBrowser
+    Friend WithEvents Label26 As Label
+    Friend WithEvents DGV1ViewName As DataGridViewTextBoxColumn
+    Friend WithEvents DGV1ViewType As DataGridViewTextBoxColumn
+    Friend WithEvents DGV1RVTFilePath As DataGridViewTextBoxColumn
+    Friend WithEvents InsertViewsSearchTimer As Timer
+    Friend WithEvents CheckBoxConvertPathAndVersion As CheckBox
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Panel6 As Panel
+    Friend WithEvents Panel5 As Panel
+End Class

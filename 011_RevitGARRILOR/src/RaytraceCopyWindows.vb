@@ -1,0 +1,30 @@
+Imports System
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.UI
+Imports Autodesk.Revit.Attributes
+
+<Transaction(TransactionMode.Manual)>
+<Regeneration(RegenerationOption.Manual)>
+<Journaling(JournalingMode.NoCommandData)>
+Public Class RaytraceCopyWindows
+    Implements IExternalCommand
+
+    ''' <summary>
+    ''' Opens the element copy dialog in "RaytraceCopyWindows" mode. Any exception from the dialog
+    ''' is swallowed and Succeeded is always returned.
+    ''' </summary>
+    Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
+
+
+        Dim RTCWINnDOOR As RaytraceElementCopy = New RaytraceElementCopy(revit, "RaytraceCopyWindows")
+
+        Try
+            RTCWINnDOOR.ShowDialog()
+        Catch ex As Exception
+
+        End Try
+
+        Return Result.Succeeded
+    End Function
+
+End Class

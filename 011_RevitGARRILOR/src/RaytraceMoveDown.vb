@@ -1,0 +1,30 @@
+Imports System
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.UI
+Imports Autodesk.Revit.Attributes
+
+
+<Transaction(TransactionMode.Manual)>
+<Regeneration(RegenerationOption.Manual)>
+<Journaling(JournalingMode.NoCommandData)>
+Public Class RaytraceMoveDown
+    Implements IExternalCommand
+    ''' <summary>
+    ''' Opens the document dialog in "Down" mode. Any exception from the dialog is swallowed and
+    ''' Succeeded is always returned.
+    ''' </summary>
+    Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
+
+        Dim SelectDirectionToMove As SelectOpenDocument = New SelectOpenDocument(revit, "Down")
+
+        Try
+            SelectDirectionToMove.ShowDialog()
+        Catch ex As Exception
+
+        End Try
+
+
+        Return Result.Succeeded
+    End Function
+
+End Class

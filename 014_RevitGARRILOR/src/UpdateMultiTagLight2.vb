@@ -1,0 +1,48 @@
+Imports System
+Imports System.Data.OleDb
+Imports System.Environment
+Imports System.Runtime.CompilerServices
+Imports System.Runtime.InteropServices
+Imports System.Windows.Forms
+Imports Autodesk.Revit
+Imports Autodesk.Revit.Attributes
+Imports Autodesk.Revit.DB
+Imports Autodesk.Revit.DB.Mechanical
+Imports Autodesk.Revit.UI
+Imports Autodesk.Revit.UI.Selection
+
+
+<Autodesk.Revit.Attributes.Transaction(Autodesk.Revit.Attributes.TransactionMode.Manual)> _
+<Autodesk.Revit.Attributes.Regeneration(Autodesk.Revit.Attributes.RegenerationOption.Manual)> _
+<Autodesk.Revit.Attributes.Journaling(Autodesk.Revit.Attributes.JournalingMode.NoCommandData)> _
+Public Class UpdateMultiTagLight2 : Implements Autodesk.Revit.UI.IExternalCommand
+    Public Function Execute(ByVal revit As Autodesk.Revit.UI.ExternalCommandData, ByRef message As String, ByVal elements As Autodesk.Revit.DB.ElementSet) As Autodesk.Revit.UI.Result Implements Autodesk.Revit.UI.IExternalCommand.Execute
+        Dim intInquiry As Integer = GetInquiry()
+        If intInquiry = 3 Then
+            Return Autodesk.Revit.UI.Result.Succeeded
+        End If
+
+        Dim strClassName As String = "Revit.GARRILOR.MultiTag"
+        Dim strSourceFileName As String = GetType(UpdateMultiTagLight2).Assembly.Location
+        strSourceFileName = strSourceFileName.Replace("2024Bridge.dll", "2024AddIns.dll")
+
+        Dim oReportServerFileName As String
+        Dim oCommonRoutines As New CommonRoutines
+        oReportServerFileName = oCommonRoutines.GetNetworkPathForDll("2024AddIns.dll")
+        GetFileUpdates(strSourceFileName, oReportServerFileName)
+
+        Dim objAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(strSourceFileName)
+
+        Dim obj As Object = objAssembly.CreateInstance(strClassName)
+
+        Dim objArgs(2) As Object
+
+        objArgs(0) = revit
+        objArgs(1) = "Light2"
+        objArgs(2) = elements
+
+        Dim result As Autodesk.Revit.UI.Result = obj.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, obj, objArgs)
+
+        Return result
+    End Function
+End Class
