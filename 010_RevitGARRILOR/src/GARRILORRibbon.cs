@@ -248,9 +248,9 @@ namespace Revit.GARRILOR
                         string ProjectCode = "";
                         string ContainerCode = "";
                         string Region = "";
-                        string UserID = UIDoc.Application.LoginUserId.ToString();
+                        string UserID = UIDoc.Application.Application.LoginUserId.ToString();
                         string UserCacheFolderPath = Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData);
-                        UserCacheFolderPath = UserCacheFolderPath + @"\Autodesk\Revit\Autodesk Revit " + UIDoc.Application.VersionNumber + @"\CollaborationCache\" + UserID + @"\";
+                        UserCacheFolderPath = UserCacheFolderPath + @"\Autodesk\Revit\Autodesk Revit " + UIDoc.Application.Application.VersionNumber + @"\CollaborationCache\" + UserID + @"\";
                         bool RevitModelIsCloud = false;
 
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Reflection
 Imports Microsoft.VisualBasic.FileIO.FileSystem
 
-Friend Module FileRoutines
+Public Module FileRoutines
 
     Const VersionYear = 2025
     Const Yearnum = 25
@@ -27,6 +27,24 @@ Friend Module FileRoutines
         Return GetValueFromUpdateIni
     End Function
 
+
+    ''' <summary>
+    ''' Sets "[ParameterName]=ValueToWrite" in the ini: an existing key's line is replaced in place, a
+    ''' new key is appended, a missing file is created. The file is written as UTF-16 (Unicode).
+    ''' </summary>
+    Public Function WriteorCreateValueAndIni(ByVal IniFilePath As String, ByVal ParameterName As String,
+                                             ByVal ValueToWrite As String) As Boolean
+        Dim MyAddinLines As New List(Of String)
+        If System.IO.File.Exists(IniFilePath) Then MyAddinLines.AddRange(System.IO.File.ReadAllLines(IniFilePath))
+        Dim c As Integer
+        For c = 0 To MyAddinLines.Count - 1
+            If InStr(MyAddinLines(c), "[" & ParameterName & "]=", CompareMethod.Text) Then Exit For
+        Next
+        If c = MyAddinLines.Count Then MyAddinLines.Add("") ' key not found: append it
+        MyAddinLines(c) = "[" & ParameterName & "]=" & ValueToWrite
+        System.IO.File.WriteAllLines(IniFilePath, MyAddinLines, System.Text.Encoding.Unicode)
+        Return True
+    End Function
 
     Public Function FileInUse(ByVal sFile As String) As Boolean
         If System.IO.File.Exists(sFile) Then

@@ -5,7 +5,7 @@ namespace Revit.GARRILOR
 {
     internal static class FileRoutines
     {
-        private const string VersionYear = "2024";
+        private const string VersionYear = "2025";
 
 
         /// <summary>
@@ -21,11 +21,11 @@ namespace Revit.GARRILOR
             var path = folderPath2 + "Updates" + VersionYear + ".ini";
             var fileStream = new FileStream(path, FileMode.Create, FileAccess.Write);
             var streamWriter = new StreamWriter(fileStream);
-            streamWriter.WriteLine("[2024ParameterXfmr]=1.0.0.04");
-            streamWriter.WriteLine("[2024AddIns]=1.0.0.05");
-            streamWriter.WriteLine("[2024Bridge]=1.0.0.01");
-            streamWriter.WriteLine("[2024FormGraph]=1.0.0.00");
-            streamWriter.WriteLine("[2024Ribbon]=1.0.0.01");
+            streamWriter.WriteLine("[2025ParameterXfmr]=1.0.0.04");
+            streamWriter.WriteLine("[2025AddIns]=1.0.0.05");
+            streamWriter.WriteLine("[2025Bridge]=1.0.0.01");
+            streamWriter.WriteLine("[2025FormGraph]=1.0.0.00");
+            streamWriter.WriteLine("[2025Ribbon]=1.0.0.01");
             streamWriter.Close();
         }
 

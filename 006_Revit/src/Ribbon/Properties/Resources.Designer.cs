@@ -54,9 +54,9 @@ namespace Ribbon.Properties {
         /// <summary>
         ///   Looks up a localized resource of type System.Byte[].
         /// </summary>
-        internal static byte[] _2024DaltaZa {
+        internal static byte[] _2025DaltaZa {
             get {
-                object obj = ResourceManager.GetObject("_2024DaltaZa", resourceCulture);
+                object obj = ResourceManager.GetObject("_2025DaltaZa", resourceCulture);
                 return ((byte[])(obj));
             }
         }

@@ -1,0 +1,10 @@
+' Stand-in for the host API's Autodesk.Revit.DB.Architecture: rooms.
+Namespace Autodesk.Revit.DB.Architecture
+
+    Public Class Room
+        Inherits Element
+        Friend Sub New()
+        End Sub
+    End Class
+
+End Namespace

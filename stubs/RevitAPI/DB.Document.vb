@@ -1,0 +1,446 @@
+' Stand-in for the host API's Document and transactions (Autodesk.Revit.DB): a model kept in memory,
+' elements by id; Transaction, SubTransaction and TransactionGroup put the model back as it was at
+' their start when rolled back. A committed transaction raises DocumentChanged.
+Imports Autodesk.Revit.ApplicationServices
+
+Namespace Autodesk.Revit.DB
+
+    Public Class Document
+        Friend ReadOnly Elements As New SortedDictionary(Of Long, Element)
+        Friend NextId As Long = 1
+        Friend ReadOnly SelectedIds As New List(Of ElementId)
+        Private ReadOnly mCategories As New Dictionary(Of BuiltInCategory, Category)
+        ''' <summary>True while the model is read from its file: changes need no transaction then.</summary>
+        Friend Loading As Boolean
+        Friend ActiveViewId As ElementId = ElementId.InvalidElementId
+        Friend CentralPath As ModelPath
+        Friend CloudPath As ModelPath
+        Friend mPathName As String = ""
+        Friend mTitle As String = ""
+        Friend mIsFamily As Boolean
+        Friend OpenTransaction As Transaction
+        Friend OpenSubTransactions As Integer
+        Friend OpenGroups As Integer
+        ''' <summary>Ids of elements changed in the open transaction.</summary>
+        Friend ReadOnly Touched As New HashSet(Of ElementId)
+
+        Friend Sub New(app As Application)
+            Application = app
+        End Sub
+
+        Public ReadOnly Property Application As Application
+        Public ReadOnly Property PathName As String
+            Get
+                Return mPathName
+            End Get
+        End Property
+        Public ReadOnly Property Title As String
+            Get
+                Return mTitle
+            End Get
+        End Property
+        Public ReadOnly Property IsFamilyDocument As Boolean
+            Get
+                Return mIsFamily
+            End Get
+        End Property
+        Public ReadOnly Property IsWorkshared As Boolean
+            Get
+                Return CentralPath IsNot Nothing
+            End Get
+        End Property
+        Public ReadOnly Property IsModelInCloud As Boolean
+            Get
+                Return CloudPath IsNot Nothing
+            End Get
+        End Property
+        Public ReadOnly Property IsLinked As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+        Public ReadOnly Property IsReadOnly As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+        Public ReadOnly Property IsModifiable As Boolean
+            Get
+                Return OpenTransaction IsNot Nothing
+            End Get
+        End Property
+        Public Property IsModified As Boolean
+
+        Public Function GetWorksharingCentralModelPath() As ModelPath
+            Return CentralPath
+        End Function
+        Public Function GetCloudModelPath() As ModelPath
+            Return CloudPath
+        End Function
+
+        Public ReadOnly Property ProjectInformation As ProjectInfo
+            Get
+                Return Elements.Values.OfType(Of ProjectInfo)().FirstOrDefault()
+            End Get
+        End Property
+
+        Public ReadOnly Property ActiveView As View
+            Get
+                Return TryCast(GetElement(ActiveViewId), View)
+            End Get
+        End Property
+
+        Public Function GetElement(id As ElementId) As Element
+            If id Is Nothing Then Return Nothing
+            Dim el As Element = Nothing
+            Elements.TryGetValue(id.Value, el)
+            Return el
+        End Function
+
+        Public Function GetElement(uniqueId As String) As Element
+            Return Elements.Values.FirstOrDefault(Function(e) e.mUniqueId = uniqueId)
+        End Function
+
+        Public Function Delete(elementId As ElementId) As ICollection(Of ElementId)
+            Return Delete(New List(Of ElementId) From {elementId})
+        End Function
+
+        ''' <summary>Deletes the elements and those that depend on them (owned by a deleted view, or of a deleted type).</summary>
+        Public Function Delete(elementIds As ICollection(Of ElementId)) As ICollection(Of ElementId)
+            CheckModifiable()
+            Dim gone As New List(Of ElementId)
+            Dim queue As New Queue(Of ElementId)(elementIds)
+            While queue.Count > 0
+                Dim id = queue.Dequeue()
+                If Not Elements.ContainsKey(id.Value) Then Continue While
+                Elements.Remove(id.Value)
+                gone.Add(id)
+                For Each dependent In Elements.Values.Where(Function(e) e.mOwnerViewId = id OrElse e.mTypeId = id).ToList()
+                    queue.Enqueue(dependent.Id)
+                Next
+            End While
+            Return gone
+        End Function
+
+        ''' <summary>Writes the model back to its file.</summary>
+        Public Sub Save()
+            ModelFile.Save(Me, mPathName)
+            IsModified = False
+        End Sub
+
+        Public Sub SaveAs(filepath As String)
+            mPathName = filepath
+            mTitle = IO.Path.GetFileNameWithoutExtension(filepath)
+            Save()
+        End Sub
+
+        Public Function Close() As Boolean
+            Return Close(True)
+        End Function
+
+        Public Function Close(saveModified As Boolean) As Boolean
+            If OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The document has an open transaction.")
+            If saveModified AndAlso IsModified AndAlso mPathName <> "" Then Save()
+            Application.CloseDocument(Me)
+            Return True
+        End Function
+
+        Friend Function GetCategory(bic As BuiltInCategory) As Category
+            If bic = BuiltInCategory.INVALID Then Return Nothing
+            Dim c As Category = Nothing
+            If Not mCategories.TryGetValue(bic, c) Then
+                c = New Category(bic, Category.ShownName(bic))
+                mCategories(bic) = c
+            End If
+            Return c
+        End Function
+
+        ''' <summary>Puts a new element into the model (with the given id, or the next free one).</summary>
+        Friend Function AddElement(el As Element, Optional id As Long = 0) As Element
+            CheckModifiable()
+            If id <= 0 Then id = NextId
+            If Elements.ContainsKey(id) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("Element id " & id & " is already used.")
+            el.mDoc = Me
+            el.mId = New ElementId(id)
+            If TypeOf el.mLocation Is LocationPoint Then DirectCast(el.mLocation, LocationPoint).Owner = el
+            Elements(id) = el
+            NextId = Math.Max(NextId, id + 1)
+            Return el
+        End Function
+
+        Friend Sub CheckModifiable()
+            If Loading Then Return
+            If OpenTransaction Is Nothing Then Throw New Autodesk.Revit.Exceptions.ModificationOutsideTransactionException()
+        End Sub
+
+        ''' <summary>Called before an element changes: needs an open transaction, and notes the element as modified.</summary>
+        Friend Sub Touch(el As Element)
+            CheckModifiable()
+            If Not Loading Then Touched.Add(el.Id)
+        End Sub
+    End Class
+
+    ''' <summary>The model as it was at a transaction's start.</summary>
+    Friend Class ModelState
+        Private ReadOnly mElements As List(Of KeyValuePair(Of Long, Element))
+        Private ReadOnly mStates As New List(Of ElementState)
+        Private ReadOnly mNextId As Long
+
+        Friend Sub New(doc As Document)
+            mElements = doc.Elements.ToList()
+            For Each kv In mElements
+                mStates.Add(kv.Value.Capture())
+            Next
+            mNextId = doc.NextId
+        End Sub
+
+        Friend ReadOnly Property Ids As HashSet(Of ElementId)
+            Get
+                Return New HashSet(Of ElementId)(mElements.Select(Function(kv) kv.Value.Id))
+            End Get
+        End Property
+
+        Friend Sub Restore(doc As Document)
+            doc.Elements.Clear()
+            For i = 0 To mElements.Count - 1
+                doc.Elements(mElements(i).Key) = mElements(i).Value
+                mElements(i).Value.Restore(mStates(i))
+            Next
+            doc.NextId = mNextId
+        End Sub
+
+        Friend Shared Function ShallowCopy(o As Object) As Object
+            Return GetType(Object).GetMethod("MemberwiseClone", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(o, Nothing)
+        End Function
+
+        ''' <summary>Copies every instance field (of the class and its bases) from one object to another of the same class.</summary>
+        Friend Shared Sub CopyFields(source As Object, target As Object)
+            Dim t = target.GetType()
+            While t IsNot Nothing AndAlso t IsNot GetType(Object)
+                For Each f In t.GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.DeclaredOnly)
+                    f.SetValue(target, f.GetValue(source))
+                Next
+                t = t.BaseType
+            End While
+        End Sub
+    End Class
+
+    Public Enum TransactionStatus
+        Uninitialized = 0
+        Started = 1
+        RolledBack = 2
+        Committed = 3
+        Pending = 4
+        [Error] = 5
+        Proceed = 6
+    End Enum
+
+    Public Class Transaction
+        Implements IDisposable
+        Private ReadOnly mDoc As Document
+        Private mName As String
+        Private mStatus As TransactionStatus = TransactionStatus.Uninitialized
+        Private mState As ModelState
+
+        Public Sub New(document As Document)
+            Me.New(document, "")
+        End Sub
+        Public Sub New(document As Document, name As String)
+            mDoc = document
+            mName = name
+        End Sub
+
+        Public Function GetName() As String
+            Return mName
+        End Function
+        Public Sub SetName(name As String)
+            mName = name
+        End Sub
+        Public Function GetStatus() As TransactionStatus
+            Return mStatus
+        End Function
+        Public Function HasStarted() As Boolean
+            Return mStatus <> TransactionStatus.Uninitialized
+        End Function
+        Public Function HasEnded() As Boolean
+            Return mStatus = TransactionStatus.Committed OrElse mStatus = TransactionStatus.RolledBack
+        End Function
+        Public ReadOnly Property IsValidObject As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+
+        Public Function Start(name As String) As TransactionStatus
+            mName = name
+            Return Start()
+        End Function
+
+        Public Function Start() As TransactionStatus
+            If String.IsNullOrEmpty(mName) Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A transaction needs a name to start.")
+            If mStatus = TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The transaction has already started.")
+            If mDoc.OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("Another transaction is already open in the document.")
+            mState = New ModelState(mDoc)
+            mDoc.OpenTransaction = Me
+            mDoc.Touched.Clear()
+            mStatus = TransactionStatus.Started
+            Return mStatus
+        End Function
+
+        Private Sub CheckOpen()
+            If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The transaction has not been started.")
+            If mDoc.OpenSubTransactions > 0 Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A sub-transaction is still open.")
+        End Sub
+
+        Public Function Commit() As TransactionStatus
+            CheckOpen()
+            Dim before = mState.Ids
+            Dim now = New HashSet(Of ElementId)(mDoc.Elements.Values.Select(Function(e) e.Id))
+            Dim added = now.Where(Function(i) Not before.Contains(i)).ToList()
+            Dim deleted = before.Where(Function(i) Not now.Contains(i)).ToList()
+            Dim modified = mDoc.Touched.Where(Function(i) now.Contains(i) AndAlso before.Contains(i)).ToList()
+            mDoc.OpenTransaction = Nothing
+            mDoc.Touched.Clear()
+            mState = Nothing
+            mStatus = TransactionStatus.Committed
+            If added.Count + deleted.Count + modified.Count > 0 Then
+                mDoc.IsModified = True
+                mDoc.Application.RaiseDocumentChanged(New Autodesk.Revit.DB.Events.DocumentChangedEventArgs(mDoc, New List(Of String) From {mName}, added, deleted, modified))
+            End If
+            Return mStatus
+        End Function
+
+        Public Function RollBack() As TransactionStatus
+            CheckOpen()
+            mState.Restore(mDoc)
+            mDoc.OpenTransaction = Nothing
+            mDoc.Touched.Clear()
+            mState = Nothing
+            mStatus = TransactionStatus.RolledBack
+            Return mStatus
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If mStatus = TransactionStatus.Started Then
+                mDoc.OpenSubTransactions = 0
+                RollBack()
+            End If
+        End Sub
+    End Class
+
+    ''' <summary>A part of an open transaction that can be rolled back alone.</summary>
+    Public Class SubTransaction
+        Implements IDisposable
+        Private ReadOnly mDoc As Document
+        Private mStatus As TransactionStatus = TransactionStatus.Uninitialized
+        Private mState As ModelState
+
+        Public Sub New(document As Document)
+            mDoc = document
+        End Sub
+
+        Public Function GetStatus() As TransactionStatus
+            Return mStatus
+        End Function
+        Public Function HasStarted() As Boolean
+            Return mStatus <> TransactionStatus.Uninitialized
+        End Function
+        Public Function HasEnded() As Boolean
+            Return mStatus = TransactionStatus.Committed OrElse mStatus = TransactionStatus.RolledBack
+        End Function
+
+        Public Function Start() As TransactionStatus
+            If mDoc.OpenTransaction Is Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A sub-transaction needs an open transaction.")
+            mState = New ModelState(mDoc)
+            mDoc.OpenSubTransactions += 1
+            mStatus = TransactionStatus.Started
+            Return mStatus
+        End Function
+
+        Public Function Commit() As TransactionStatus
+            If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The sub-transaction has not been started.")
+            mDoc.OpenSubTransactions -= 1
+            mState = Nothing
+            mStatus = TransactionStatus.Committed
+            Return mStatus
+        End Function
+
+        Public Function RollBack() As TransactionStatus
+            If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The sub-transaction has not been started.")
+            mState.Restore(mDoc)
+            mDoc.OpenSubTransactions -= 1
+            mState = Nothing
+            mStatus = TransactionStatus.RolledBack
+            Return mStatus
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If mStatus = TransactionStatus.Started Then RollBack()
+        End Sub
+    End Class
+
+    ''' <summary>Several transactions that are kept or rolled back together.</summary>
+    Public Class TransactionGroup
+        Implements IDisposable
+        Private ReadOnly mDoc As Document
+        Private mName As String
+        Private mStatus As TransactionStatus = TransactionStatus.Uninitialized
+        Private mState As ModelState
+
+        Public Sub New(document As Document)
+            Me.New(document, "")
+        End Sub
+        Public Sub New(document As Document, name As String)
+            mDoc = document
+            mName = name
+        End Sub
+
+        Public Function GetStatus() As TransactionStatus
+            Return mStatus
+        End Function
+        Public Function HasStarted() As Boolean
+            Return mStatus <> TransactionStatus.Uninitialized
+        End Function
+        Public Function HasEnded() As Boolean
+            Return mStatus = TransactionStatus.Committed OrElse mStatus = TransactionStatus.RolledBack
+        End Function
+
+        Public Function Start(name As String) As TransactionStatus
+            mName = name
+            Return Start()
+        End Function
+
+        Public Function Start() As TransactionStatus
+            If mDoc.OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A transaction group can't start inside an open transaction.")
+            mState = New ModelState(mDoc)
+            mDoc.OpenGroups += 1
+            mStatus = TransactionStatus.Started
+            Return mStatus
+        End Function
+
+        Private Function Finish(status As TransactionStatus) As TransactionStatus
+            If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The transaction group has not been started.")
+            If mDoc.OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A transaction is still open.")
+            If status = TransactionStatus.RolledBack Then mState.Restore(mDoc)
+            mDoc.OpenGroups -= 1
+            mState = Nothing
+            mStatus = status
+            Return mStatus
+        End Function
+
+        Public Function Commit() As TransactionStatus
+            Return Finish(TransactionStatus.Committed)
+        End Function
+        Public Function Assimilate() As TransactionStatus
+            Return Finish(TransactionStatus.Committed)
+        End Function
+        Public Function RollBack() As TransactionStatus
+            Return Finish(TransactionStatus.RolledBack)
+        End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If mStatus = TransactionStatus.Started AndAlso mDoc.OpenTransaction Is Nothing Then RollBack()
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,422 @@
+' Stand-in for the host API's elements (Autodesk.Revit.DB): Element and its parameters, location and
+' bounding box, and the element classes the model holds. Every change goes through the document's
+' open transaction (see DB.Document.vb), which can roll it back.
+Imports Autodesk.Revit.DB.ExtensibleStorage
+
+Namespace Autodesk.Revit.DB
+
+    Public Enum StorageType
+        None = 0
+        [Integer] = 1
+        [Double] = 2
+        [String] = 3
+        ElementId = 4
+    End Enum
+
+    Public Class Definition
+        Friend Sub New(name As String)
+            Me.Name = name
+        End Sub
+        Public ReadOnly Property Name As String
+    End Class
+
+    Public Class InternalDefinition
+        Inherits Definition
+        Friend Sub New(name As String, bip As BuiltInParameter)
+            MyBase.New(name)
+            BuiltInParameter = bip
+        End Sub
+        Public ReadOnly Property BuiltInParameter As BuiltInParameter
+    End Class
+
+    ''' <summary>A value of an element: built-in ones are found by their BuiltInParameter, the others by name.</summary>
+    Public Class Parameter
+        Friend mValue As Object
+
+        Friend Sub New(element As Element, name As String, bip As BuiltInParameter, storage As StorageType, value As Object, isReadOnly As Boolean)
+            Me.Element = element
+            Definition = New InternalDefinition(name, bip)
+            StorageType = storage
+            mValue = value
+            Me.IsReadOnly = isReadOnly
+        End Sub
+
+        Public ReadOnly Property Element As Element
+        Public ReadOnly Property Definition As Definition
+        Public ReadOnly Property StorageType As StorageType
+        Public ReadOnly Property IsReadOnly As Boolean
+        Public Property IsShared As Boolean
+        Public ReadOnly Property HasValue As Boolean
+            Get
+                Return mValue IsNot Nothing
+            End Get
+        End Property
+        Public ReadOnly Property Id As ElementId
+            Get
+                Dim bip = DirectCast(Definition, InternalDefinition).BuiltInParameter
+                Return If(bip <> BuiltInParameter.INVALID, New ElementId(bip), New ElementId(-1L))
+            End Get
+        End Property
+
+        Public Function AsString() As String
+            Return If(StorageType = StorageType.String, CStr(mValue), Nothing)
+        End Function
+        Public Function AsInteger() As Integer
+            Return If(StorageType = StorageType.Integer AndAlso mValue IsNot Nothing, CInt(mValue), 0)
+        End Function
+        Public Function AsDouble() As Double
+            Return If(StorageType = StorageType.Double AndAlso mValue IsNot Nothing, CDbl(mValue), 0.0)
+        End Function
+        Public Function AsElementId() As ElementId
+            Return If(StorageType = StorageType.ElementId AndAlso mValue IsNot Nothing, DirectCast(mValue, ElementId), ElementId.InvalidElementId)
+        End Function
+        ''' <summary>The value as shown to the user: numbers plainly, element ids as the element's name.</summary>
+        Public Function AsValueString() As String
+            If mValue Is Nothing Then Return Nothing
+            Select Case StorageType
+                Case StorageType.Double : Return CDbl(mValue).ToString("0.###", Globalization.CultureInfo.CurrentCulture)
+                Case StorageType.ElementId
+                    Dim el = Element.Document.GetElement(DirectCast(mValue, ElementId))
+                    Return If(el Is Nothing, "", el.Name)
+                Case Else : Return CStr(mValue)
+            End Select
+        End Function
+
+        Private Function SetValue(storage As StorageType, value As Object) As Boolean
+            If IsReadOnly Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The parameter is read-only.")
+            If storage <> StorageType Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The parameter's storage type is " & StorageType.ToString() & ".")
+            Element.Document.Touch(Element)
+            mValue = value
+            Return True
+        End Function
+        Public Function [Set](value As String) As Boolean
+            Return SetValue(StorageType.String, value)
+        End Function
+        Public Function [Set](value As Integer) As Boolean
+            If StorageType = StorageType.Double Then Return SetValue(StorageType.Double, CDbl(value))
+            Return SetValue(StorageType.Integer, value)
+        End Function
+        Public Function [Set](value As Double) As Boolean
+            Return SetValue(StorageType.Double, value)
+        End Function
+        Public Function [Set](value As ElementId) As Boolean
+            Return SetValue(StorageType.ElementId, value)
+        End Function
+        ''' <summary>Sets the value from its shown text.</summary>
+        Public Function SetValueString(text As String) As Boolean
+            Select Case StorageType
+                Case StorageType.Double
+                    Dim d As Double
+                    If Not Double.TryParse(text, Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, d) Then Return False
+                    Return SetValue(StorageType.Double, d)
+                Case StorageType.Integer
+                    Dim i As Integer
+                    If Not Integer.TryParse(text, i) Then Return False
+                    Return SetValue(StorageType.Integer, i)
+                Case StorageType.String
+                    Return SetValue(StorageType.String, text)
+            End Select
+            Return False
+        End Function
+    End Class
+
+    Public Class ParameterSet
+        Implements IEnumerable
+        Private ReadOnly mItems As List(Of Parameter)
+        Friend Sub New(items As IEnumerable(Of Parameter))
+            mItems = New List(Of Parameter)(items)
+        End Sub
+        Public ReadOnly Property Size As Integer
+            Get
+                Return mItems.Count
+            End Get
+        End Property
+        Public ReadOnly Property IsEmpty As Boolean
+            Get
+                Return mItems.Count = 0
+            End Get
+        End Property
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return mItems.GetEnumerator()
+        End Function
+    End Class
+
+    Public MustInherit Class Location
+        Public Overridable Function Move(translation As XYZ) As Boolean
+            Return False
+        End Function
+    End Class
+
+    Public Class LocationPoint
+        Inherits Location
+        Friend Owner As Element
+        Private mPoint As XYZ
+        Private mRotation As Double
+        Friend Sub New(point As XYZ, rotation As Double)
+            mPoint = point : mRotation = rotation
+        End Sub
+        Public Property Point As XYZ
+            Get
+                Return mPoint
+            End Get
+            Set(value As XYZ)
+                If Owner IsNot Nothing Then Owner.Document.Touch(Owner)
+                mPoint = value
+            End Set
+        End Property
+        Public ReadOnly Property Rotation As Double
+            Get
+                Return mRotation
+            End Get
+        End Property
+        Public Overrides Function Move(translation As XYZ) As Boolean
+            Point = mPoint.Add(translation)
+            If Owner IsNot Nothing AndAlso Owner.mBox IsNot Nothing Then
+                Owner.mBox = New BoundingBoxXYZ With {.Min = Owner.mBox.Min.Add(translation), .Max = Owner.mBox.Max.Add(translation)}
+            End If
+            Return True
+        End Function
+    End Class
+
+    ''' <summary>What a transaction keeps of an element to put it back on roll-back.</summary>
+    Friend Class ElementState
+        Friend Shell As Element
+        Friend Params As List(Of Parameter)
+        Friend ParamValues As List(Of Object)
+        Friend LocationShell As Object
+        Friend Entities As Dictionary(Of Guid, Dictionary(Of String, Object))
+    End Class
+
+    Public Class Element
+        Friend mDoc As Document
+        Friend mId As ElementId = ElementId.InvalidElementId
+        Friend mUniqueId As String = Guid.NewGuid().ToString()
+        Friend mName As String = ""
+        Friend mCategory As BuiltInCategory = BuiltInCategory.INVALID
+        Friend mTypeId As ElementId = ElementId.InvalidElementId
+        Friend mLevelId As ElementId = ElementId.InvalidElementId
+        Friend mOwnerViewId As ElementId = ElementId.InvalidElementId
+        Friend mLocation As Location
+        Friend mBox As BoundingBoxXYZ
+        Friend mParams As New List(Of Parameter)
+        ''' <summary>Extensible-storage values: schema GUID to field name to value.</summary>
+        Friend mEntities As New Dictionary(Of Guid, Dictionary(Of String, Object))
+
+        Friend Sub New()
+        End Sub
+
+        Public ReadOnly Property Document As Document
+            Get
+                Return mDoc
+            End Get
+        End Property
+        Public ReadOnly Property Id As ElementId
+            Get
+                Return mId
+            End Get
+        End Property
+        Public ReadOnly Property UniqueId As String
+            Get
+                Return mUniqueId
+            End Get
+        End Property
+        Public ReadOnly Property IsValidObject As Boolean
+            Get
+                Return mDoc IsNot Nothing AndAlso mDoc.GetElement(mId) Is Me
+            End Get
+        End Property
+
+        Public Overridable Property Name As String
+            Get
+                Return mName
+            End Get
+            Set(value As String)
+                mDoc.Touch(Me)
+                mName = value
+            End Set
+        End Property
+
+        Public ReadOnly Property Category As Category
+            Get
+                If mCategory = BuiltInCategory.INVALID Then Return Nothing
+                Return mDoc.GetCategory(mCategory)
+            End Get
+        End Property
+
+        Public ReadOnly Property LevelId As ElementId
+            Get
+                Return mLevelId
+            End Get
+        End Property
+        Public ReadOnly Property OwnerViewId As ElementId
+            Get
+                Return mOwnerViewId
+            End Get
+        End Property
+        Public ReadOnly Property ViewSpecific As Boolean
+            Get
+                Return mOwnerViewId <> ElementId.InvalidElementId
+            End Get
+        End Property
+        Public ReadOnly Property Location As Location
+            Get
+                Return mLocation
+            End Get
+        End Property
+
+        Public Function GetTypeId() As ElementId
+            Return mTypeId
+        End Function
+        Public Function ChangeTypeId(typeId As ElementId) As ElementId
+            mDoc.Touch(Me)
+            mTypeId = typeId
+            Return Id
+        End Function
+
+        ''' <summary>The element's box in model coordinates (the same in every view here); Nothing when it has none.</summary>
+        Public ReadOnly Property BoundingBox(view As View) As BoundingBoxXYZ
+            Get
+                Return If(mBox Is Nothing, Nothing, mBox.Copy())
+            End Get
+        End Property
+
+        Public ReadOnly Property Parameter(parameterId As BuiltInParameter) As Parameter
+            Get
+                Return mParams.FirstOrDefault(Function(p) DirectCast(p.Definition, InternalDefinition).BuiltInParameter = parameterId AndAlso parameterId <> BuiltInParameter.INVALID)
+            End Get
+        End Property
+
+        Public Function LookupParameter(name As String) As Parameter
+            Return mParams.FirstOrDefault(Function(p) p.Definition.Name = name)
+        End Function
+
+        Public Function GetParameters(name As String) As IList(Of Parameter)
+            Return mParams.Where(Function(p) p.Definition.Name = name).ToList()
+        End Function
+
+        Public ReadOnly Property Parameters As ParameterSet
+            Get
+                Return New ParameterSet(mParams)
+            End Get
+        End Property
+
+        Public Function GetOrderedParameters() As IList(Of Parameter)
+            Return New List(Of Parameter)(mParams)
+        End Function
+
+        ''' <summary>Adds a parameter while the model is built (model file, creation calls).</summary>
+        Friend Function AddParameter(name As String, bip As BuiltInParameter, storage As StorageType, value As Object, isReadOnly As Boolean) As Parameter
+            Dim p As New Parameter(Me, name, bip, storage, value, isReadOnly)
+            mParams.Add(p)
+            Return p
+        End Function
+
+        Public Function GetEntity(schema As Schema) As Entity
+            Dim values As Dictionary(Of String, Object) = Nothing
+            If schema Is Nothing OrElse Not mEntities.TryGetValue(schema.GUID, values) Then Return New Entity()
+            Return New Entity(schema, values)
+        End Function
+
+        Public Sub SetEntity(entity As Entity)
+            mDoc.Touch(Me)
+            mEntities(entity.Schema.GUID) = New Dictionary(Of String, Object)(entity.Values)
+        End Sub
+
+        Public Function DeleteEntity(schema As Schema) As Boolean
+            mDoc.Touch(Me)
+            Return mEntities.Remove(schema.GUID)
+        End Function
+
+        ''' <summary>Class-specific values read from and written to the model file (see ModelFile.vb).</summary>
+        Friend Overridable Sub ReadXml(x As Xml.Linq.XElement)
+        End Sub
+        Friend Overridable Sub WriteXml(x As Xml.Linq.XElement)
+        End Sub
+
+        Friend Overridable Function Capture() As ElementState
+            Dim s As New ElementState
+            s.Shell = DirectCast(MemberwiseClone(), Element)
+            s.Params = New List(Of Parameter)(mParams)
+            s.ParamValues = mParams.Select(Function(p) p.mValue).ToList()
+            If mLocation IsNot Nothing Then s.LocationShell = ModelState.ShallowCopy(mLocation)
+            s.Entities = mEntities.ToDictionary(Function(kv) kv.Key, Function(kv) New Dictionary(Of String, Object)(kv.Value))
+            Return s
+        End Function
+
+        Friend Overridable Sub Restore(s As ElementState)
+            ModelState.CopyFields(s.Shell, Me)
+            mParams = New List(Of Parameter)(s.Params)
+            For i = 0 To s.Params.Count - 1
+                s.Params(i).mValue = s.ParamValues(i)
+            Next
+            If mLocation IsNot Nothing AndAlso s.LocationShell IsNot Nothing Then ModelState.CopyFields(s.LocationShell, mLocation)
+            mEntities = s.Entities.ToDictionary(Function(kv) kv.Key, Function(kv) New Dictionary(Of String, Object)(kv.Value))
+        End Sub
+    End Class
+
+    Public Class ElementType
+        Inherits Element
+        Friend mFamilyName As String = ""
+        Friend Sub New()
+        End Sub
+        Public ReadOnly Property FamilyName As String
+            Get
+                Return mFamilyName
+            End Get
+        End Property
+        Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
+            mFamilyName = If(CStr(x.Attribute("family")), "")
+        End Sub
+        Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
+            If mFamilyName <> "" Then x.SetAttributeValue("family", mFamilyName)
+        End Sub
+    End Class
+
+    Public Class FamilySymbol
+        Inherits ElementType
+        Friend Sub New()
+        End Sub
+    End Class
+
+    Public Class FamilyInstance
+        Inherits Element
+        Friend Sub New()
+        End Sub
+        Public ReadOnly Property Symbol As FamilySymbol
+            Get
+                Return TryCast(mDoc.GetElement(mTypeId), FamilySymbol)
+            End Get
+        End Property
+    End Class
+
+    Public Class ProjectInfo
+        Inherits Element
+        Friend Sub New()
+        End Sub
+    End Class
+
+    Public Class Level
+        Inherits Element
+        Friend mElevation As Double
+        Friend Sub New()
+        End Sub
+        Public ReadOnly Property Elevation As Double
+            Get
+                Return mElevation
+            End Get
+        End Property
+        Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
+            mElevation = ModelFile.ParseDouble(CStr(x.Attribute("elevation")))
+        End Sub
+        Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
+            x.SetAttributeValue("elevation", ModelFile.FormatDouble(mElevation))
+        End Sub
+    End Class
+
+    Public Class Wall
+        Inherits Element
+        Friend Sub New()
+        End Sub
+    End Class
+
+End Namespace

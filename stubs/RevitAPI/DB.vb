@@ -1,0 +1,284 @@
+' Stand-in for the host API's Autodesk.Revit.DB basics: ids, points and boxes, categories, built-in
+' enums, element and document sets, model paths.
+Namespace Autodesk.Revit.DB
+
+    Public Class ElementId
+        Implements IEquatable(Of ElementId), IComparable(Of ElementId)
+
+        Public Sub New(id As Long)
+            Value = id
+        End Sub
+        Public Sub New(id As Integer)
+            Value = id
+        End Sub
+        Public Sub New(id As BuiltInCategory)
+            Value = CLng(id)
+        End Sub
+        Public Sub New(id As BuiltInParameter)
+            Value = CLng(id)
+        End Sub
+
+        Public ReadOnly Property Value As Long
+        Public Shared ReadOnly Property InvalidElementId As New ElementId(-1L)
+
+        Public Overrides Function Equals(obj As Object) As Boolean
+            Return Equals(TryCast(obj, ElementId))
+        End Function
+        Public Overloads Function Equals(other As ElementId) As Boolean Implements IEquatable(Of ElementId).Equals
+            Return other IsNot Nothing AndAlso other.Value = Value
+        End Function
+        Public Overrides Function GetHashCode() As Integer
+            Return Value.GetHashCode()
+        End Function
+        Public Function Compare(other As ElementId) As Integer
+            Return Value.CompareTo(other.Value)
+        End Function
+        Private Function CompareTo(other As ElementId) As Integer Implements IComparable(Of ElementId).CompareTo
+            Return Compare(other)
+        End Function
+        Public Overrides Function ToString() As String
+            Return Value.ToString(Globalization.CultureInfo.InvariantCulture)
+        End Function
+        Public Shared Operator =(a As ElementId, b As ElementId) As Boolean
+            If a Is Nothing Then Return b Is Nothing
+            Return a.Equals(b)
+        End Operator
+        Public Shared Operator <>(a As ElementId, b As ElementId) As Boolean
+            Return Not a = b
+        End Operator
+    End Class
+
+    ''' <summary>A point or vector (internal units: feet).</summary>
+    Public Class XYZ
+        Public Sub New()
+        End Sub
+        Public Sub New(x As Double, y As Double, z As Double)
+            Me.X = x : Me.Y = y : Me.Z = z
+        End Sub
+        Public ReadOnly Property X As Double
+        Public ReadOnly Property Y As Double
+        Public ReadOnly Property Z As Double
+        Public Shared ReadOnly Property Zero As New XYZ(0, 0, 0)
+        Public Shared ReadOnly Property BasisX As New XYZ(1, 0, 0)
+        Public Shared ReadOnly Property BasisY As New XYZ(0, 1, 0)
+        Public Shared ReadOnly Property BasisZ As New XYZ(0, 0, 1)
+
+        Default Public ReadOnly Property Item(index As Integer) As Double
+            Get
+                Select Case index
+                    Case 0 : Return X
+                    Case 1 : Return Y
+                    Case 2 : Return Z
+                End Select
+                Throw New ArgumentOutOfRangeException(NameOf(index))
+            End Get
+        End Property
+
+        Public Function Add(p As XYZ) As XYZ
+            Return New XYZ(X + p.X, Y + p.Y, Z + p.Z)
+        End Function
+        Public Function Subtract(p As XYZ) As XYZ
+            Return New XYZ(X - p.X, Y - p.Y, Z - p.Z)
+        End Function
+        Public Function Multiply(f As Double) As XYZ
+            Return New XYZ(X * f, Y * f, Z * f)
+        End Function
+        Public Function DistanceTo(p As XYZ) As Double
+            Return Subtract(p).GetLength()
+        End Function
+        Public Function GetLength() As Double
+            Return Math.Sqrt(X * X + Y * Y + Z * Z)
+        End Function
+        Public Function IsAlmostEqualTo(p As XYZ) As Boolean
+            Return DistanceTo(p) < 0.000000001
+        End Function
+        Public Shared Operator +(a As XYZ, b As XYZ) As XYZ
+            Return a.Add(b)
+        End Operator
+        Public Shared Operator -(a As XYZ, b As XYZ) As XYZ
+            Return a.Subtract(b)
+        End Operator
+        Public Shared Operator *(a As XYZ, f As Double) As XYZ
+            Return a.Multiply(f)
+        End Operator
+        Public Overrides Function ToString() As String
+            Return String.Format(Globalization.CultureInfo.InvariantCulture, "({0:0.000000000}, {1:0.000000000}, {2:0.000000000})", X, Y, Z)
+        End Function
+    End Class
+
+    Public Class BoundingBoxXYZ
+        Public Property Min As XYZ = XYZ.Zero
+        Public Property Max As XYZ = XYZ.Zero
+        Public Property Enabled As Boolean = True
+        Friend Function Copy() As BoundingBoxXYZ
+            Return New BoundingBoxXYZ With {.Min = Min, .Max = Max, .Enabled = Enabled}
+        End Function
+    End Class
+
+    ''' <summary>Built-in categories (numbers of the stand-in's own; callers that cast numbers get them added).</summary>
+    Public Enum BuiltInCategory As Integer
+        INVALID = -1
+        OST_ProjectInformation = -5000001
+        OST_Levels = -5000002
+        OST_Views = -5000003
+        OST_Sheets = -5000004
+        OST_Walls = -5000005
+        OST_Rooms = -5000006
+        OST_GenericModel = -5000007
+        OST_ElectricalFixtures = -5000008
+        OST_LightingFixtures = -5000009
+        OST_MechanicalEquipment = -5000010
+    End Enum
+
+    ''' <summary>Built-in parameters (numbers of the stand-in's own; callers that cast numbers get them added).</summary>
+    Public Enum BuiltInParameter As Integer
+        INVALID = -1
+        ALL_MODEL_MARK = -5100001
+        ALL_MODEL_INSTANCE_COMMENTS = -5100002
+        PROJECT_NAME = -5100003
+        PROJECT_NUMBER = -5100004
+    End Enum
+
+    Public Enum CategoryType
+        Invalid = 0
+        Model = 1
+        Annotation = 2
+        Internal = 3
+        AnalyticalModel = 4
+    End Enum
+
+    Public Class Category
+        Friend Sub New(bic As BuiltInCategory, name As String)
+            BuiltInCategory = bic
+            Me.Name = name
+            Id = New ElementId(bic)
+        End Sub
+        Public ReadOnly Property Id As ElementId
+        Public ReadOnly Property Name As String
+        Public ReadOnly Property BuiltInCategory As BuiltInCategory
+        Public ReadOnly Property CategoryType As CategoryType
+            Get
+                Select Case BuiltInCategory
+                    Case BuiltInCategory.OST_ProjectInformation, BuiltInCategory.OST_Views, BuiltInCategory.OST_Sheets : Return CategoryType.Internal
+                    Case BuiltInCategory.OST_Levels : Return CategoryType.Annotation
+                End Select
+                Return CategoryType.Model
+            End Get
+        End Property
+
+        Public Shared Function GetCategory(doc As Document, categoryId As BuiltInCategory) As Category
+            Return doc.GetCategory(categoryId)
+        End Function
+        Public Shared Function GetCategory(doc As Document, categoryId As ElementId) As Category
+            Return doc.GetCategory(CType(CInt(categoryId.Value), BuiltInCategory))
+        End Function
+
+        ''' <summary>The shown name made from the enum name: OST_ElectricalFixtures gives "Electrical Fixtures".</summary>
+        Friend Shared Function ShownName(bic As BuiltInCategory) As String
+            Dim s = bic.ToString()
+            If s.StartsWith("OST_") Then s = s.Substring(4)
+            Return Text.RegularExpressions.Regex.Replace(s, "(?<=[a-z])(?=[A-Z])", " ")
+        End Function
+    End Class
+
+    Public Class ElementSet
+        Implements IEnumerable
+        Private ReadOnly mItems As New List(Of Element)
+        Public Function Insert(element As Element) As Boolean
+            If mItems.Contains(element) Then Return False
+            mItems.Add(element)
+            Return True
+        End Function
+        Public Function [Erase](element As Element) As Integer
+            Return If(mItems.Remove(element), 1, 0)
+        End Function
+        Public Function Contains(element As Element) As Boolean
+            Return mItems.Contains(element)
+        End Function
+        Public Sub Clear()
+            mItems.Clear()
+        End Sub
+        Public ReadOnly Property Size As Integer
+            Get
+                Return mItems.Count
+            End Get
+        End Property
+        Public ReadOnly Property IsEmpty As Boolean
+            Get
+                Return mItems.Count = 0
+            End Get
+        End Property
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return mItems.GetEnumerator()
+        End Function
+    End Class
+
+    Public Class DocumentSet
+        Implements IEnumerable
+        Private ReadOnly mItems As New List(Of Document)
+        Public Function Insert(doc As Document) As Boolean
+            If mItems.Contains(doc) Then Return False
+            mItems.Add(doc)
+            Return True
+        End Function
+        Public ReadOnly Property Size As Integer
+            Get
+                Return mItems.Count
+            End Get
+        End Property
+        Public ReadOnly Property IsEmpty As Boolean
+            Get
+                Return mItems.Count = 0
+            End Get
+        End Property
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return mItems.GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>Where a model lives: a file path, or a server/cloud path (ServerPath True).</summary>
+    Public Class ModelPath
+        Friend ReadOnly UserVisiblePath As String
+        Friend ProjectGuid As Guid
+        Friend ModelGuid As Guid
+
+        Friend Sub New(path As String, serverPath As Boolean)
+            UserVisiblePath = path
+            Me.ServerPath = serverPath
+        End Sub
+        Public ReadOnly Property ServerPath As Boolean
+        Public Property Region As String = ""
+        Public ReadOnly Property Empty As Boolean
+            Get
+                Return String.IsNullOrEmpty(UserVisiblePath)
+            End Get
+        End Property
+        Public Function GetProjectGUID() As Guid
+            Return ProjectGuid
+        End Function
+        Public Function GetModelGUID() As Guid
+            Return ModelGuid
+        End Function
+    End Class
+
+    Public Class FilePath
+        Inherits ModelPath
+        Public Sub New(path As String)
+            MyBase.New(path, False)
+        End Sub
+    End Class
+
+    Public NotInheritable Class ModelPathUtils
+        Private Sub New()
+        End Sub
+        Public Shared Function ConvertModelPathToUserVisiblePath(path As ModelPath) As String
+            Return path.UserVisiblePath
+        End Function
+        ''' <summary>A path starting with RSN:// (a model server) or "cloud:" gives a server path.</summary>
+        Public Shared Function ConvertUserVisiblePathToModelPath(path As String) As ModelPath
+            Dim server = path.StartsWith("RSN://", StringComparison.OrdinalIgnoreCase) OrElse path.StartsWith("cloud:", StringComparison.OrdinalIgnoreCase)
+            Return If(server, New ModelPath(path, True), New FilePath(path))
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,10 @@
+' Stand-in for the host API's Autodesk.Revit.UI.Events: the Idling event's arguments.
+Namespace Autodesk.Revit.UI.Events
+
+    Public Class IdlingEventArgs
+        Inherits EventArgs
+        Public Sub SetRaiseWithoutDelay()
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,80 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using RevitHost;
+using Xunit;
+
+// The start: the host stand-in reads the suite's manifest where the install manager puts it and calls
+// GARRILORRibbon.OnStartup, which builds the tab whose buttons run the Bridge's commands.
+public class StartTests
+{
+    static readonly string Root = FindRoot();
+    static readonly string Settings = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "BradeRia Files", "RFSettings.ini");
+
+    static string FindRoot()
+    {
+        var dir = AppDomain.CurrentDomain.BaseDirectory;
+        while (!File.Exists(Path.Combine(dir, "GARRILOR.slnx"))) dir = Path.GetDirectoryName(dir);
+        return dir;
+    }
+
+    // The built Ribbon and Bridge installed as the per-user bundle with the suite's manifest (once: a process
+    // keeps the first Ribbon it loads, as Revit does).
+    static readonly string Addins = Install();
+
+    static string Install()
+    {
+        var addins = Path.Combine(Path.GetTempPath(), "addins-" + Guid.NewGuid().ToString("N"));
+        var contents = Path.Combine(addins, "RushforthToolsForRevit2025.bundle", "Contents");
+        Directory.CreateDirectory(contents);
+        foreach (var dll in new[] { "2025Ribbon.dll", "2025Bridge.dll" })
+            File.Copy(Path.Combine(Root, "build", dll), Path.Combine(contents, dll));
+        File.Copy(Path.Combine(Root, "008_Revit/src/RFInstallManager/Resources/ZenvarexToolsForRevit2025.addin"), Path.Combine(addins, "ZenvarexToolsForRevit2025.addin"));
+        return addins;
+    }
+
+    static HostSession StartInstalled()
+    {
+        var host = new HostSession { ManifestFolders = new List<string> { Addins } };
+        host.Start();
+        return host;
+    }
+
+    [Fact]
+    public void OnStartupBuildsTheTabWhoseButtonsRunTheBridgeBesideTheRibbon()
+    {
+        File.Delete(Settings);
+        var host = StartInstalled();
+
+        Assert.Equal(Autodesk.Revit.UI.Result.Succeeded, host.Applications.Single().StartupResult);
+        Assert.Equal(new[] { "BradeRia" }, host.TabNames);
+        Assert.Equal(new[] { "Shared Tools", "MEP Tools", "Settings" }, host.GetPanels("BradeRia").Select(p => p.Name));
+        var ribbonDll = host.Applications.Single().Entry.Assembly;
+        var bridgeDll = ribbonDll.Replace("2025Ribbon.dll", "2025Bridge.dll");
+        var transformer = host.FindButton("ParameterTransformer");
+        Assert.Equal("Revit.GARRILOR.Updateparametermodifier", transformer.ClassName);
+        Assert.Equal(bridgeDll, transformer.AssemblyName);
+        Assert.Equal("Revit.GARRILOR.UpdateCreate3DViewsDrawBox", host.FindButton("3DBox").ClassName);
+        // Every command lives in the Bridge, but for Get Updates and Documentation, which the Ribbon runs itself.
+        var buttons = host.AllPushButtons();
+        Assert.All(buttons, b => Assert.Contains(b.AssemblyName, new[] { bridgeDll, ribbonDll }));
+        Assert.All(buttons.Where(b => b.AssemblyName == bridgeDll), b => Assert.StartsWith("Revit.GARRILOR.", b.ClassName));
+        Assert.Equal(2, buttons.Count(b => b.AssemblyName == ribbonDll));
+    }
+
+    [Fact]
+    public void SettingsFileRenamesTheTabAndHidesOnlyButtonsSetToFalse()
+    {
+        Directory.CreateDirectory(Path.GetDirectoryName(Settings));
+        File.WriteAllLines(Settings, new[] { "[ToolBarName]=My Tools", "[ShowButton_ParameterTransformer]=FALSE", "[ShowButton_DraftXL]=no" });
+        try
+        {
+            var host = StartInstalled();
+            Assert.Equal(new[] { "My Tools" }, host.TabNames);
+            Assert.Null(host.FindButton("ParameterTransformer"));
+            Assert.NotNull(host.FindButton("DraftXL"));
+        }
+        finally { File.Delete(Settings); }
+    }
+}
