@@ -29,6 +29,7 @@ Public Class ForwardingTests
         Return Path.Combine(folder, "2025Bridge.dll")
     End Function
 
+    ' The tests run with a fresh home folder, so this first command starts the trial and shows its countdown.
     <Fact>
     Public Sub BridgeCommandPassesTheGateAndRunsTheToolBesideIt()
         Dim record = Path.GetTempFileName()
@@ -40,6 +41,8 @@ Public Class ForwardingTests
 
         Assert.Equal(Result.Cancelled, result)
         Assert.Equal("2025 True", File.ReadAllText(record))
+        Dim countdown = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Single(Function(f) f.Text = "BradeRia License is in Trial Mode")
+        Assert.StartsWith("You have 30 days left in your trial", countdown.Controls.Cast(Of System.Windows.Forms.Control)().Single(Function(c) c.Text <> "").Text)
     End Sub
 
 End Class
