@@ -235,27 +235,18 @@ Namespace Autodesk.Revit.DB
         Proceed = 6
     End Enum
 
-    Public Class Transaction
-        Implements IDisposable
-        Private ReadOnly mDoc As Document
-        Private mName As String
-        Private mStatus As TransactionStatus = TransactionStatus.Uninitialized
-        Private mState As ModelState
+    ''' <summary>What Transaction, SubTransaction and TransactionGroup share: the document, the status and the model at the start.</summary>
+    Public MustInherit Class TransactionBase
+        Friend ReadOnly mDoc As Document
+        Friend mName As String
+        Friend mStatus As TransactionStatus = TransactionStatus.Uninitialized
+        Friend mState As ModelState
 
-        Public Sub New(document As Document)
-            Me.New(document, "")
-        End Sub
-        Public Sub New(document As Document, name As String)
+        Friend Sub New(document As Document, name As String)
             mDoc = document
             mName = name
         End Sub
 
-        Public Function GetName() As String
-            Return mName
-        End Function
-        Public Sub SetName(name As String)
-            mName = name
-        End Sub
         Public Function GetStatus() As TransactionStatus
             Return mStatus
         End Function
@@ -265,6 +256,38 @@ Namespace Autodesk.Revit.DB
         Public Function HasEnded() As Boolean
             Return mStatus = TransactionStatus.Committed OrElse mStatus = TransactionStatus.RolledBack
         End Function
+
+        ''' <summary>Keeps the model as it is now and marks the start.</summary>
+        Friend Sub MarkStarted()
+            mState = New ModelState(mDoc)
+            mStatus = TransactionStatus.Started
+        End Sub
+
+        ''' <summary>Marks the end (Committed or RolledBack); a rollback first puts the model back as it was at the start.</summary>
+        Friend Sub MarkEnded(status As TransactionStatus)
+            If status = TransactionStatus.RolledBack Then mState.Restore(mDoc)
+            mState = Nothing
+            mStatus = status
+        End Sub
+    End Class
+
+    Public Class Transaction
+        Inherits TransactionBase
+        Implements IDisposable
+
+        Public Sub New(document As Document)
+            Me.New(document, "")
+        End Sub
+        Public Sub New(document As Document, name As String)
+            MyBase.New(document, name)
+        End Sub
+
+        Public Function GetName() As String
+            Return mName
+        End Function
+        Public Sub SetName(name As String)
+            mName = name
+        End Sub
         Public ReadOnly Property IsValidObject As Boolean
             Get
                 Return True
@@ -280,16 +303,21 @@ Namespace Autodesk.Revit.DB
             If String.IsNullOrEmpty(mName) Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A transaction needs a name to start.")
             If mStatus = TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The transaction has already started.")
             If mDoc.OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("Another transaction is already open in the document.")
-            mState = New ModelState(mDoc)
+            MarkStarted()
             mDoc.OpenTransaction = Me
             mDoc.Touched.Clear()
-            mStatus = TransactionStatus.Started
             Return mStatus
         End Function
 
         Private Sub CheckOpen()
             If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The transaction has not been started.")
             If mDoc.OpenSubTransactions > 0 Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A sub-transaction is still open.")
+        End Sub
+
+        Private Sub Finish(status As TransactionStatus)
+            MarkEnded(status)
+            mDoc.OpenTransaction = Nothing
+            mDoc.Touched.Clear()
         End Sub
 
         Public Function Commit() As TransactionStatus
@@ -299,10 +327,7 @@ Namespace Autodesk.Revit.DB
             Dim added = now.Where(Function(i) Not before.Contains(i)).ToList()
             Dim deleted = before.Where(Function(i) Not now.Contains(i)).ToList()
             Dim modified = mDoc.Touched.Where(Function(i) now.Contains(i) AndAlso before.Contains(i)).ToList()
-            mDoc.OpenTransaction = Nothing
-            mDoc.Touched.Clear()
-            mState = Nothing
-            mStatus = TransactionStatus.Committed
+            Finish(TransactionStatus.Committed)
             If added.Count + deleted.Count + modified.Count > 0 Then
                 mDoc.IsModified = True
                 mDoc.Application.RaiseDocumentChanged(New Autodesk.Revit.DB.Events.DocumentChangedEventArgs(mDoc, New List(Of String) From {mName}, added, deleted, modified))
@@ -312,11 +337,7 @@ Namespace Autodesk.Revit.DB
 
         Public Function RollBack() As TransactionStatus
             CheckOpen()
-            mState.Restore(mDoc)
-            mDoc.OpenTransaction = Nothing
-            mDoc.Touched.Clear()
-            mState = Nothing
-            mStatus = TransactionStatus.RolledBack
+            Finish(TransactionStatus.RolledBack)
             Return mStatus
         End Function
 
@@ -330,48 +351,33 @@ Namespace Autodesk.Revit.DB
 
     ''' <summary>A part of an open transaction that can be rolled back alone.</summary>
     Public Class SubTransaction
+        Inherits TransactionBase
         Implements IDisposable
-        Private ReadOnly mDoc As Document
-        Private mStatus As TransactionStatus = TransactionStatus.Uninitialized
-        Private mState As ModelState
 
         Public Sub New(document As Document)
-            mDoc = document
+            MyBase.New(document, Nothing)
         End Sub
-
-        Public Function GetStatus() As TransactionStatus
-            Return mStatus
-        End Function
-        Public Function HasStarted() As Boolean
-            Return mStatus <> TransactionStatus.Uninitialized
-        End Function
-        Public Function HasEnded() As Boolean
-            Return mStatus = TransactionStatus.Committed OrElse mStatus = TransactionStatus.RolledBack
-        End Function
 
         Public Function Start() As TransactionStatus
             If mDoc.OpenTransaction Is Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A sub-transaction needs an open transaction.")
-            mState = New ModelState(mDoc)
+            MarkStarted()
             mDoc.OpenSubTransactions += 1
-            mStatus = TransactionStatus.Started
+            Return mStatus
+        End Function
+
+        Private Function Finish(status As TransactionStatus) As TransactionStatus
+            If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The sub-transaction has not been started.")
+            MarkEnded(status)
+            mDoc.OpenSubTransactions -= 1
             Return mStatus
         End Function
 
         Public Function Commit() As TransactionStatus
-            If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The sub-transaction has not been started.")
-            mDoc.OpenSubTransactions -= 1
-            mState = Nothing
-            mStatus = TransactionStatus.Committed
-            Return mStatus
+            Return Finish(TransactionStatus.Committed)
         End Function
 
         Public Function RollBack() As TransactionStatus
-            If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The sub-transaction has not been started.")
-            mState.Restore(mDoc)
-            mDoc.OpenSubTransactions -= 1
-            mState = Nothing
-            mStatus = TransactionStatus.RolledBack
-            Return mStatus
+            Return Finish(TransactionStatus.RolledBack)
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -381,29 +387,15 @@ Namespace Autodesk.Revit.DB
 
     ''' <summary>Several transactions that are kept or rolled back together.</summary>
     Public Class TransactionGroup
+        Inherits TransactionBase
         Implements IDisposable
-        Private ReadOnly mDoc As Document
-        Private mName As String
-        Private mStatus As TransactionStatus = TransactionStatus.Uninitialized
-        Private mState As ModelState
 
         Public Sub New(document As Document)
             Me.New(document, "")
         End Sub
         Public Sub New(document As Document, name As String)
-            mDoc = document
-            mName = name
+            MyBase.New(document, name)
         End Sub
-
-        Public Function GetStatus() As TransactionStatus
-            Return mStatus
-        End Function
-        Public Function HasStarted() As Boolean
-            Return mStatus <> TransactionStatus.Uninitialized
-        End Function
-        Public Function HasEnded() As Boolean
-            Return mStatus = TransactionStatus.Committed OrElse mStatus = TransactionStatus.RolledBack
-        End Function
 
         Public Function Start(name As String) As TransactionStatus
             mName = name
@@ -412,19 +404,16 @@ Namespace Autodesk.Revit.DB
 
         Public Function Start() As TransactionStatus
             If mDoc.OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A transaction group can't start inside an open transaction.")
-            mState = New ModelState(mDoc)
+            MarkStarted()
             mDoc.OpenGroups += 1
-            mStatus = TransactionStatus.Started
             Return mStatus
         End Function
 
         Private Function Finish(status As TransactionStatus) As TransactionStatus
             If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The transaction group has not been started.")
             If mDoc.OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A transaction is still open.")
-            If status = TransactionStatus.RolledBack Then mState.Restore(mDoc)
+            MarkEnded(status)
             mDoc.OpenGroups -= 1
-            mState = Nothing
-            mStatus = status
             Return mStatus
         End Function
 

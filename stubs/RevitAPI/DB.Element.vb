@@ -121,24 +121,10 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Public Class ParameterSet
-        Implements IEnumerable
-        Private ReadOnly mItems As List(Of Parameter)
+        Inherits ItemSet(Of Parameter)
         Friend Sub New(items As IEnumerable(Of Parameter))
-            mItems = New List(Of Parameter)(items)
+            MyBase.New(items)
         End Sub
-        Public ReadOnly Property Size As Integer
-            Get
-                Return mItems.Count
-            End Get
-        End Property
-        Public ReadOnly Property IsEmpty As Boolean
-            Get
-                Return mItems.Count = 0
-            End Get
-        End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return mItems.GetEnumerator()
-        End Function
     End Class
 
     Public MustInherit Class Location

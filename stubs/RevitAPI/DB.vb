@@ -181,23 +181,22 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
-    Public Class ElementSet
+    ''' <summary>What ElementSet, DocumentSet and ParameterSet share: their items in order, counted and enumerated.</summary>
+    Public MustInherit Class ItemSet(Of T)
         Implements IEnumerable
-        Private ReadOnly mItems As New List(Of Element)
-        Public Function Insert(element As Element) As Boolean
-            If mItems.Contains(element) Then Return False
-            mItems.Add(element)
+        Friend ReadOnly mItems As List(Of T)
+        Friend Sub New()
+            mItems = New List(Of T)
+        End Sub
+        Friend Sub New(items As IEnumerable(Of T))
+            mItems = New List(Of T)(items)
+        End Sub
+        ''' <summary>Adds the item unless it is there already.</summary>
+        Friend Function InsertItem(item As T) As Boolean
+            If mItems.Contains(item) Then Return False
+            mItems.Add(item)
             Return True
         End Function
-        Public Function [Erase](element As Element) As Integer
-            Return If(mItems.Remove(element), 1, 0)
-        End Function
-        Public Function Contains(element As Element) As Boolean
-            Return mItems.Contains(element)
-        End Function
-        Public Sub Clear()
-            mItems.Clear()
-        End Sub
         Public ReadOnly Property Size As Integer
             Get
                 Return mItems.Count
@@ -213,26 +212,26 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
-    Public Class DocumentSet
-        Implements IEnumerable
-        Private ReadOnly mItems As New List(Of Document)
-        Public Function Insert(doc As Document) As Boolean
-            If mItems.Contains(doc) Then Return False
-            mItems.Add(doc)
-            Return True
+    Public Class ElementSet
+        Inherits ItemSet(Of Element)
+        Public Function Insert(element As Element) As Boolean
+            Return InsertItem(element)
         End Function
-        Public ReadOnly Property Size As Integer
-            Get
-                Return mItems.Count
-            End Get
-        End Property
-        Public ReadOnly Property IsEmpty As Boolean
-            Get
-                Return mItems.Count = 0
-            End Get
-        End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return mItems.GetEnumerator()
+        Public Function [Erase](element As Element) As Integer
+            Return If(mItems.Remove(element), 1, 0)
+        End Function
+        Public Function Contains(element As Element) As Boolean
+            Return mItems.Contains(element)
+        End Function
+        Public Sub Clear()
+            mItems.Clear()
+        End Sub
+    End Class
+
+    Public Class DocumentSet
+        Inherits ItemSet(Of Document)
+        Public Function Insert(doc As Document) As Boolean
+            Return InsertItem(doc)
         End Function
     End Class
 

@@ -43,11 +43,8 @@ Namespace Autodesk.Revit.UI
 
     '---------------------------------------------------------------- data (what add-ins fill in)
 
-    Public MustInherit Class RibbonItemData
-        Protected Sub New(name As String)
-            Me.Name = name
-        End Sub
-        Public Property Name As String
+    ''' <summary>What an item's data and the item share: tool tip, description and contextual help.</summary>
+    Public MustInherit Class RibbonItemTips
         Public Property ToolTip As String
         Public Property LongDescription As String
         Public Property ToolTipImage As ImageSource
@@ -58,6 +55,14 @@ Namespace Autodesk.Revit.UI
         Public Function GetContextualHelp() As ContextualHelp
             Return Help
         End Function
+    End Class
+
+    Public MustInherit Class RibbonItemData
+        Inherits RibbonItemTips
+        Protected Sub New(name As String)
+            Me.Name = name
+        End Sub
+        Public Property Name As String
     End Class
 
     Public MustInherit Class ButtonData
@@ -100,6 +105,7 @@ Namespace Autodesk.Revit.UI
     '---------------------------------------------------------------- items (what the ribbon holds)
 
     Public MustInherit Class RibbonItem
+        Inherits RibbonItemTips
         Friend Sub New(data As RibbonItemData, panel As RibbonPanel)
             Name = data.Name
             ToolTip = data.ToolTip
@@ -110,21 +116,11 @@ Namespace Autodesk.Revit.UI
         End Sub
         Public ReadOnly Property Name As String
         Public Property ItemText As String
-        Public Property ToolTip As String
-        Public Property LongDescription As String
-        Public Property ToolTipImage As ImageSource
         Public Property Enabled As Boolean = True
         Public Property Visible As Boolean = True
         Public MustOverride ReadOnly Property ItemType As RibbonItemType
         ''' <summary>The panel the item (or its pull-down) sits in.</summary>
         Friend ReadOnly Panel As RibbonPanel
-        Friend Help As ContextualHelp
-        Public Sub SetContextualHelp(contextualHelp As ContextualHelp)
-            Help = contextualHelp
-        End Sub
-        Public Function GetContextualHelp() As ContextualHelp
-            Return Help
-        End Function
     End Class
 
     Public MustInherit Class RibbonButton
