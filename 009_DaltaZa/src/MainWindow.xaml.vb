@@ -14,7 +14,7 @@ Public Class MainWindow
     Dim UserAppDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     Dim AppDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData)
     Dim PerUserAddinFolder As String = UserAppDataPath & "\Autodesk\Revit\Addins\" & VersionYear & "\"
-    Dim PerUserInstallFolder As String = UserAppDataPath & "\Autodesk\Revit\Addins\" & VersionYear & "\ZenvarexToolsForRevit" & VersionYear & ".bundle\Contents\"
+    Dim PerUserInstallFolder As String = UserAppDataPath & "\Autodesk\Revit\Addins\" & VersionYear & "\RushforthToolsForRevit" & VersionYear & ".bundle\Contents\"
     Dim PerComputerInstallFolder As String = AppDataPath & "\Autodesk\ApplicationPlugins\ZenvarexToolsForRevit" & VersionYear & ".bundle\Contents\"
     Private WithEvents MyFileDownload As WebFileDownloader
     Public WithEvents BackgroundWorker As BackgroundWorker
@@ -138,9 +138,12 @@ Public Class MainWindow
         End If
 
         Dim WebUpdateDir As String = UpdateDirtemp & "WebUpdates" & VersionYear & ".ini"
+        ' The updates folder's address is [WebUpdatesAddress] in RFSettings.ini, by default the vendor's.
+        Dim WebUpdatesAddress As String = FileRoutines.GetValueFromUpdateIni("WebUpdatesAddress", UserPersonalPath & "\BradeRia Files\RFSettings.ini")
+        If WebUpdatesAddress = "" Then WebUpdatesAddress = "https://www.vendor-tools.example/updates/"
         Try
             MyFileDownload = New WebFileDownloader()
-            MyFileDownload.DownloadFile("https://www.vendor-tools.example/updates/WebUpdates" & VersionYear & ".ini", WebUpdateDir)
+            MyFileDownload.DownloadFile(WebUpdatesAddress & "WebUpdates" & VersionYear & ".ini", WebUpdateDir)
         Catch ex As Exception
             MsgBox("Error retrieving updates: " & ex.Message,, "Unable To Connect To Web Updates")
         End Try
@@ -293,7 +296,7 @@ UpdateFiles:
                     CancelDisable = False
                     LabelMessage = "Downloading file " & tempInt & " of " & myFiles.Length
                     Dispatcher.BeginInvoke(New UpdateUIDelegate(AddressOf UpdateUI))
-                    If MyFileDownload.DownloadFileWithProgress("https://www.vendor-tools.example/updates/" & sfile, UpdateDirtemp & sfile) Then
+                    If MyFileDownload.DownloadFileWithProgress(WebUpdatesAddress & sfile, UpdateDirtemp & sfile) Then
                         mySuccessfulFiles.Add(sfile)
                     End If
                     tempInt += 1

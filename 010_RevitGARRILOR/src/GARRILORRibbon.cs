@@ -78,7 +78,7 @@ namespace Revit.GARRILOR
                     {
                         System.IO.File.Delete(IniFilePath);
 
-                        string DirFilePath = UserAppDataPath + @"\Autodesk\Revit\Addins\" + VersionYear + @"\RushforthToolsForRevit" + VersionYear + @".addin";
+                        string DirFilePath = UserAppDataPath + @"\Autodesk\Revit\Addins\" + VersionYear + @"\ZenvarexToolsForRevit" + VersionYear + @".addin";
                         System.IO.File.Delete(DirFilePath);
                     }
                     catch (Exception ex) { }
@@ -641,6 +641,10 @@ namespace Revit.GARRILOR
                 string WebUpdateIniFilePath = null;
                 WebUpdateIniFilePath = ListFilePath + @"WebUpdates" + VersionYear + ".ini";
 
+                // The updates folder's address is [WebUpdatesAddress] in RFSettings.ini, by default
+                // the vendor's.
+                string WebUpdatesAddress = FileRoutines.GetValueFromUpdateIni("WebUpdatesAddress", MyDocsPath + @"\BradeRia Files\RFSettings.ini");
+                if (WebUpdatesAddress == "") WebUpdatesAddress = "https://www.toolsvendor.example/updates/";
                 try
                 {
                     // The system proxy is used with the logged-on user's credentials. A failed
@@ -648,7 +652,7 @@ namespace Revit.GARRILOR
                     System.Net.WebClient client = new System.Net.WebClient();
                     client.Proxy = System.Net.WebRequest.DefaultWebProxy;
                     client.Proxy.Credentials = System.Net.CredentialCache.DefaultCredentials;
-                    client.DownloadFile("https://www.toolsvendor.example/updates/WebUpdates" + VersionYear + ".ini", WebUpdateIniFilePath);
+                    client.DownloadFile(WebUpdatesAddress + "WebUpdates" + VersionYear + ".ini", WebUpdateIniFilePath);
                 }
                 catch (Exception ex)
                 {

@@ -9,43 +9,11 @@ using Xunit;
 // GARRILORRibbon.OnStartup, which builds the tab whose buttons run the Bridge's commands.
 public class StartTests
 {
-    static readonly string Root = FindRoot();
-    static readonly string Settings = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "BradeRia Files", "RFSettings.ini");
-
-    static string FindRoot()
-    {
-        var dir = AppDomain.CurrentDomain.BaseDirectory;
-        while (!File.Exists(Path.Combine(dir, "GARRILOR.slnx"))) dir = Path.GetDirectoryName(dir);
-        return dir;
-    }
-
-    // The built Ribbon and Bridge installed as the per-user bundle with the suite's manifest (once: a process
-    // keeps the first Ribbon it loads, as Revit does).
-    static readonly string Addins = Install();
-
-    static string Install()
-    {
-        var addins = Path.Combine(Path.GetTempPath(), "addins-" + Guid.NewGuid().ToString("N"));
-        var contents = Path.Combine(addins, "RushforthToolsForRevit2025.bundle", "Contents");
-        Directory.CreateDirectory(contents);
-        foreach (var dll in new[] { "2025Ribbon.dll", "2025Bridge.dll" })
-            File.Copy(Path.Combine(Root, "build", dll), Path.Combine(contents, dll));
-        File.Copy(Path.Combine(Root, "008_Revit/src/RFInstallManager/Resources/ZenvarexToolsForRevit2025.addin"), Path.Combine(addins, "ZenvarexToolsForRevit2025.addin"));
-        return addins;
-    }
-
-    static HostSession StartInstalled()
-    {
-        var host = new HostSession { ManifestFolders = new List<string> { Addins } };
-        host.Start();
-        return host;
-    }
-
     [Fact]
     public void OnStartupBuildsTheTabWhoseButtonsRunTheBridgeBesideTheRibbon()
     {
-        File.Delete(Settings);
-        var host = StartInstalled();
+        File.Delete(Suite.Settings);
+        var host = Suite.StartInstalled();
 
         Assert.Equal(Autodesk.Revit.UI.Result.Succeeded, host.Applications.Single().StartupResult);
         Assert.Equal(new[] { "BradeRia" }, host.TabNames);
@@ -66,15 +34,15 @@ public class StartTests
     [Fact]
     public void SettingsFileRenamesTheTabAndHidesOnlyButtonsSetToFalse()
     {
-        Directory.CreateDirectory(Path.GetDirectoryName(Settings));
-        File.WriteAllLines(Settings, new[] { "[ToolBarName]=My Tools", "[ShowButton_ParameterTransformer]=FALSE", "[ShowButton_DraftXL]=no" });
+        Directory.CreateDirectory(Path.GetDirectoryName(Suite.Settings));
+        File.WriteAllLines(Suite.Settings, new[] { "[ToolBarName]=My Tools", "[ShowButton_ParameterTransformer]=FALSE", "[ShowButton_DraftXL]=no" });
         try
         {
-            var host = StartInstalled();
+            var host = Suite.StartInstalled();
             Assert.Equal(new[] { "My Tools" }, host.TabNames);
             Assert.Null(host.FindButton("ParameterTransformer"));
             Assert.NotNull(host.FindButton("DraftXL"));
         }
-        finally { File.Delete(Settings); }
+        finally { File.Delete(Suite.Settings); }
     }
 }

@@ -26,6 +26,9 @@ namespace Revit.GARRILOR
             streamWriter.WriteLine("[2025Bridge]=1.0.0.01");
             streamWriter.WriteLine("[2025FormGraph]=1.0.0.00");
             streamWriter.WriteLine("[2025Ribbon]=1.0.0.01");
+            // The update check reads these two as well; without them every exit would prompt.
+            streamWriter.WriteLine("[CodeAnalysis_CSharp]=1.0.0.00");
+            streamWriter.WriteLine("[CodeAnalysis]=1.0.0.00");
             streamWriter.Close();
         }
 
