@@ -19,10 +19,10 @@ Public Class UpdateFamilyParamScheduler2
         Const AppName As String = "Revit.GARRILOR.FamilyParamScheduler2"
         Dim BridgeFileName As String = GetType(UpdateFamilyParamScheduler2).Assembly.Location()
         Dim AddinsFileName As String = BridgeFileName
-        AddinsFileName = (AddinsFileName.Replace("2021Bridge.dll", "2021AddIns.dll"))
+        AddinsFileName = (AddinsFileName.Replace("2025Bridge.dll", "2025AddIns.dll"))
         Dim strEndPath As String
         Dim CR As New CommonRoutines
-        strEndPath = CR.GetNetworkPathForDll("2021AddIns.dll")
+        strEndPath = CR.GetNetworkPathForDll("2025AddIns.dll")
 
         'Check to make sure DLL is current on SERVER. 
         'If so DLL GetFileUpdates() will copy them to the client

@@ -12,7 +12,7 @@ Public Class UpdateFamilyLoadForm
         Dim inquiry As Integer = GetInquiry()
         If inquiry = 3 Then Return Nothing
         Dim ClassName As String = "Revit.GARRILOR.FamilyLoadForm"
-        Dim CurrentUpdateDLLPath As String = GetType(UpdateFamilyLoadForm).Assembly.Location.Replace("2025Bridge.dll", "2025Addins.dll")
+        Dim CurrentUpdateDLLPath As String = GetType(UpdateFamilyLoadForm).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim NetworkDLLPath As String = New CommonRoutines().GetNetworkPathForDll("2025Addins.dll")
         If Dir(CurrentUpdateDLLPath) = "" Then
             MsgBox("This tool has not been completed yet and will be updated at a later time.")

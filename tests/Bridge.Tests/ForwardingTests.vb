@@ -1,48 +1,50 @@
-Imports System.CodeDom.Compiler
 Imports Autodesk.Revit.UI
-Imports RevitHost
 
 ' A ribbon click runs a Bridge command, which passes the licence gate and hands the command data on to the
 ' tool's class in the library beside the Bridge.
 Public Class ForwardingTests
 
-    Private Shared Function FindRoot() As String
-        Dim dir = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(dir, "GARRILOR.slnx"))
-            dir = Path.GetDirectoryName(dir)
-        Loop
-        Return dir
-    End Function
-
-    ' The Bridge in a folder of its own, beside a 2025AddIns.dll whose ShowSelection records the call it gets.
-    Private Shared Function BridgeBesideRecordingAddIns(record As String) As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "bridge-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        File.Copy(Path.Combine(FindRoot(), "build", "2025Bridge.dll"), Path.Combine(folder, "2025Bridge.dll"))
-        Dim source = "namespace Revit.GARRILOR { public class ShowSelection {" &
-            " public Autodesk.Revit.UI.Result Execute(Autodesk.Revit.UI.ExternalCommandData revit, ref string message, Autodesk.Revit.DB.ElementSet elements) {" &
-            " System.IO.File.WriteAllText(@""" & record & """, revit.Application.Application.VersionNumber + "" "" + (elements != null));" &
-            " return Autodesk.Revit.UI.Result.Cancelled; } } }"
-        Dim options As New CompilerParameters({GetType(ExternalCommandData).Assembly.Location}, Path.Combine(folder, "2025AddIns.dll"))
-        Dim compiled = New Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(options, source)
-        Assert.Empty(compiled.Errors.Cast(Of CompilerError).Where(Function(e) Not e.IsWarning))
-        Return Path.Combine(folder, "2025Bridge.dll")
-    End Function
-
-    ' The tests run with a fresh home folder, so this first command starts the trial and shows its countdown.
+    ' The tests run with a fresh home folder, so the first command starts the trial; every command in the
+    ' trial shows its countdown.
     <Fact>
     Public Sub BridgeCommandPassesTheGateAndRunsTheToolBesideIt()
-        Dim record = Path.GetTempFileName()
-        File.Delete(record)
-        Dim host As New HostSession With {.ManifestFolders = New List(Of String)}
-        host.Start()
+        Dim host = NewHost()
+        Dim shown = Countdowns()
 
-        Dim result = host.RunCommand(BridgeBesideRecordingAddIns(record), "Revit.GARRILOR.UpdateShowSelection")
+        Dim forwarded = Forward(host, "UpdateShowSelection")
 
-        Assert.Equal(Result.Cancelled, result)
-        Assert.Equal("2025 True", File.ReadAllText(record))
-        Dim countdown = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Single(Function(f) f.Text = "BradeRia License is in Trial Mode")
-        Assert.StartsWith("You have 30 days left in your trial", countdown.Controls.Cast(Of System.Windows.Forms.Control)().Single(Function(c) c.Text <> "").Text)
+        Assert.Equal(Result.Cancelled, forwarded.Item1)
+        Assert.Equal("2025AddIns ShowSelection ", forwarded.Item2)
+        Dim countdown = Countdowns().Except(shown).Single()
+        Assert.StartsWith("You have 30 days left in your trial", countdown.Controls.Cast(Of Control)().Single(Function(c) c.Text <> "").Text)
+        CloseCountdowns()
+    End Sub
+
+    <Fact>
+    Public Sub EveryCommandReachesItsTargetWithItsMode()
+        Dim host = NewHost()
+        Dim wrong As New List(Of String)
+
+        Dim dialogs = Answering(Sub() ForwardAll(host, wrong))
+
+        Assert.Empty(dialogs)
+        Assert.Empty(wrong)
+        CloseCountdowns()
+    End Sub
+
+    Private Sub ForwardAll(host As RevitHost.HostSession, wrong As List(Of String))
+        For Each line In Forwards
+            Dim f = line.Split({" "c}, 4)
+            Dim forwarded = Forward(host, f(0))
+            If forwarded.Item1 <> Result.Cancelled OrElse forwarded.Item2 <> "2025" & f(1) & " " & f(2) & " " & f(3) Then wrong.Add(f(0) & ": " & forwarded.ToString())
+        Next
+        For Each line In AppForwards
+            Dim f = line.Split(" "c)
+            File.Delete(Calls)
+            Dim command = Reflection.Assembly.LoadFrom(Bridge).CreateInstance("Revit.GARRILOR." & f(0))
+            Dim r = command.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, command, New Object() {host.UIApplication})
+            If CType(r, Result) <> Result.Cancelled OrElse File.ReadAllText(Calls) <> "2025" & f(1) & " " & f(2) Then wrong.Add(f(0))
+        Next
     End Sub
 
 End Class
