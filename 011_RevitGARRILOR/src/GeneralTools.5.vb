@@ -66,9 +66,9 @@ Partial Public Class GeneralTools
                 ModelSearchPoint = New XYZ(ModelSearchPoint.X - MyModelDocument.DocumentTransform.X, ModelSearchPoint.Y - MyModelDocument.DocumentTransform.Y, ModelSearchPoint.Z - MyModelDocument.DocumentTransform.Z)
             End If
             Dim CurrentLinkPhaseMap As New Dictionary(Of ElementId, ElementId)
-            ' ListOfLinkedModelElements must be filled before this call. A link counts as this
-            ' document's link when its type name occurs in the document's PathName, and the first
-            ' such link wins.
+            ' A link counts as this document's link when its type name occurs in the document's
+            ' PathName, and the first such link wins.
+            ListOfLinkedModelElements = New FilteredElementCollector(CurrentElement.Document).OfCategory(BuiltInCategory.OST_RvtLinks).ToElements
             For Each MyLinkElement In ListOfLinkedModelElements
                 Dim CurrentInstance As Instance = TryCast(MyLinkElement, Instance)
                 If Not CurrentInstance Is Nothing Then

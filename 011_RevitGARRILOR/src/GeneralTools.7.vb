@@ -399,7 +399,7 @@ Partial Public Class GeneralTools
 
         ElseIf MyResult = UnitTypeId.Feet Then
 
-            Return FeetInput * 12
+            Return FeetInput
 
         ElseIf MyResult = UnitTypeId.FeetFractionalInches Then
 
@@ -459,7 +459,7 @@ Partial Public Class GeneralTools
 
         ElseIf MyResult = UnitTypeId.Feet Then
 
-            Return FeetInput / 12
+            Return FeetInput
 
         ElseIf MyResult = UnitTypeId.FeetFractionalInches Then
 

@@ -487,7 +487,7 @@ Partial Public Class GeneralTools
             End If
 
             resultEl = ""
-        ElseIf ParamNameToSet.ToLower = "location.z" Or ParamNameToSet.ToLower = "sharedcoordinates.z" Then
+        ElseIf ParamNameToSet.ToLower = "location.z" Or ParamNameToSet.ToLower = "location.z_vp" Or ParamNameToSet.ToLower = "sharedcoordinates.z" Then
             If ParamValueToSet = "" Then
                 Return ""
             End If
@@ -518,7 +518,7 @@ Partial Public Class GeneralTools
                     'not on a sheet
                 Else
                     'get the actual point origin within the current sheet
-                    If ParamNameToSet.ToLower = "location.x_vp" Then
+                    If ParamNameToSet.ToLower = "location.z_vp" Then
                         StartPoint = vp.GetBoxOutline.MinimumPoint
                     Else
                         StartPoint = GetViewPositionOnSheetFromCrop(vp.Document.GetElement(vp.ViewId), vp, vpSheet,
@@ -1418,6 +1418,9 @@ Partial Public Class GeneralTools
                                                 For Each workS As Workset In filteredWorksetCollector2
                                                     If workS.Kind = WorksetKind.StandardWorkset Then
                                                         If workS.Name.ToLower = ParamValueToSet.ToLower Then
+                                                            If loopParam.AsInteger <> workS.Id.IntegerValue Then
+                                                                loopParam.Set(workS.Id.IntegerValue)
+                                                            End If
                                                             WorksetMatch = True
                                                             Exit For
                                                         End If

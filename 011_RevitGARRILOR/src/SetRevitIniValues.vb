@@ -30,7 +30,7 @@ Public Class SetRevitIniValues
             Dim ImportLineweightsValue As String = GetValueFromNetworkIni("ImportLineweightsNameDWG", revit.Application)
 
             '--- Revit.ini
-            Dim RevitIni2024 As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Autodesk\Revit\Autodesk Revit 2024\Revit.ini"
+            Dim RevitIni2024 As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Autodesk\Revit\Autodesk Revit " & revit.Application.Application.VersionNumber & "\Revit.ini"
             ' The network value is written even when empty, which leaves a bare
             ' "ImportLineweightsNameDWG=" line.
             WriteValueToRevitIni(RevitIni2024, "ImportLineweightsNameDWG", ImportLineweightsValue)

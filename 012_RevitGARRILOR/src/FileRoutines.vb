@@ -71,4 +71,264 @@ Public Module FileRoutines
     Public Sub GetFileUpdates(UpdaterPath As String, NetworkDLLPath As String)
     End Sub
 
+    ''' <summary>
+    ''' The value of "[ParameterName]=" in the ini (the first line holding it, case-sensitive), or ""
+    ''' when the file or the key is missing.
+    ''' </summary>
+    Public Function ReadValueFromIni(ByVal ParameterName As String, ByVal INIPathToRead As String) As String
+        Return GetValueFromUpdateIni(ParameterName, INIPathToRead)
+    End Function
+
+    ''' <summary>
+    ''' The company settings file that the Ribbon copies from the network at start-up.
+    ''' </summary>
+    Public Const BradeRiaIniPath As String = "C:\Revit\Common\BradeRia.ini"
+
+    ''' <summary>
+    ''' A value of the company settings (DatabasesNetworkPath, FamiliesNetworkPath1,
+    ''' {year}AddinsNetworkPath ...), "" when missing.
+    ''' </summary>
+    Public Function GetValueFromIni(ByVal ParameterName As String) As String
+        Return ReadValueFromIni(ParameterName, BradeRiaIniPath)
+    End Function
+
+    ''' <summary>
+    ''' The file name after the last backslash ("C:\a\b.rfps" gives "b.rfps"); the whole text when it
+    ''' has none.
+    ''' </summary>
+    Public Function NameOnlyFromFullPath(ByVal FileFullPath As String) As String
+        Return FileFullPath.Substring(FileFullPath.LastIndexOf("\") + 1)
+    End Function
+
+    ''' <summary>
+    ''' Appends one line, stamped with the date and time, to the log file (the file and its folder are
+    ''' made when missing). A log that can't be written is passed over.
+    ''' </summary>
+    Public Sub WriteorCreateLog(ByVal LogFilePath As String, ByVal TextToWrite As String)
+        Try
+            My.Computer.FileSystem.CreateDirectory(System.IO.Path.GetDirectoryName(LogFilePath))
+            System.IO.File.AppendAllText(LogFilePath, DateTime.Now.ToString() & vbTab & TextToWrite & vbCrLf)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Callers pass project paths on a "data1" share (CORP domain) to have them written as the
+    ''' company's DFS path. Nothing in the repository names that DFS namespace, so the path is given
+    ''' back as it is.
+    ''' </summary>
+    Public Function ConvertNetworkProjectPathToGarnetraDFSPath(ByVal NetworkPath As String) As String
+        Return NetworkPath
+    End Function
+
+    ''' <summary>
+    ''' Callers pass a share path (TT domain) to have it replaced by the closest copy of that resource.
+    ''' Nothing in the repository names the copies, so the path is given back as it is.
+    ''' </summary>
+    Public Function ConvertPathToClosestTTNetworkResource(ByVal NetworkPath As String) As String
+        Return NetworkPath
+    End Function
+
+    ''' <summary>
+    ''' Takes a finished task off the RF Automation task list: the first line that matches the row
+    ''' (trailing tabs aside) is removed and the file written back.
+    ''' </summary>
+    Public Sub RemoveLineFromRFAutomationFile(ByVal TaskFilePath As String, ByVal LineToRemove As String)
+        If Not System.IO.File.Exists(TaskFilePath) Then Exit Sub
+        Dim Lines As New List(Of String)(System.IO.File.ReadAllLines(TaskFilePath))
+        Dim Index As Integer = Lines.FindIndex(Function(l) l.TrimEnd(vbTab.ToCharArray()) = LineToRemove.TrimEnd(vbTab.ToCharArray()))
+        If Index = -1 Then Exit Sub
+        Lines.RemoveAt(Index)
+        System.IO.File.WriteAllLines(TaskFilePath, Lines)
+    End Sub
+
+    ''' <summary>
+    ''' Copies the RF Automator program (RFAutomator.exe) from the add-ins network folder of the company
+    ''' settings ({year}AddinsNetworkPath) to Documents\BradeRia Files\RFAutomation (when the network
+    ''' copy is there) and starts the local copy; says so when there is none.
+    ''' </summary>
+    Public Sub CopyAndOpenRFAutomator()
+        Dim LocalFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\BradeRia Files\RFAutomation\"
+        Dim LocalExe As String = LocalFolder & "RFAutomator.exe"
+        Dim NetworkFolder As String = GetValueFromIni(VersionYear & "AddinsNetworkPath")
+        Try
+            If NetworkFolder <> "" AndAlso System.IO.File.Exists(System.IO.Path.Combine(NetworkFolder, "RFAutomator.exe")) Then
+                My.Computer.FileSystem.CreateDirectory(LocalFolder)
+                System.IO.File.Copy(System.IO.Path.Combine(NetworkFolder, "RFAutomator.exe"), LocalExe, True)
+            End If
+        Catch ex As Exception
+        End Try
+        If System.IO.File.Exists(LocalExe) Then
+            Process.Start(New ProcessStartInfo() With {.FileName = LocalExe, .UseShellExecute = True})
+        Else
+            MsgBox("The RF Automator could not be found on your computer or the network drive.")
+        End If
+    End Sub
+
+#Region "Translations"
+    ' The translations of the tools' texts. They are kept in Documents\BradeRia Files\RFTranslations.txt
+    ' (UTF-16): a line "PreferredLanguage<tab>language", then one line per text and language,
+    ' "language<tab>English text<tab>translation<tab>the user's improvement". Tabs, line breaks and
+    ' backslashes inside a text are written as \t, \r, \n and \\.
+
+    ''' <summary>Every translation read (the user's file, or a downloaded one while RFTranslate merges).</summary>
+    Public GlobalTranslationMaps As List(Of TranslationMap)
+    ''' <summary>The languages in the translations, English first.</summary>
+    Public ListOfLanguages As New List(Of String) From {"English"}
+    ''' <summary>The language the forms are shown in ("English" shows the texts as written).</summary>
+    Public PreferredLanguage As String = "English"
+    Public TranslationsFilePath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\BradeRia Files\RFTranslations.txt"
+
+    ''' <summary>The English text of each control translated so far, so a form can be translated again.</summary>
+    Private ReadOnly OriginalTexts As New System.Runtime.CompilerServices.ConditionalWeakTable(Of Object, String)
+
+    Private Function EscapeTranslationText(ByVal Text As String) As String
+        Return If(Text, "").Replace("\", "\\").Replace(vbTab, "\t").Replace(vbCr, "\r").Replace(vbLf, "\n")
+    End Function
+
+    Private Function UnescapeTranslationText(ByVal Text As String) As String
+        Dim Result As New System.Text.StringBuilder
+        Dim i As Integer = 0
+        While i < Text.Length
+            If Text(i) = "\"c AndAlso i + 1 < Text.Length Then
+                Select Case Text(i + 1)
+                    Case "t"c : Result.Append(vbTab)
+                    Case "r"c : Result.Append(vbCr)
+                    Case "n"c : Result.Append(vbLf)
+                    Case Else : Result.Append(Text(i + 1))
+                End Select
+                i += 2
+            Else
+                Result.Append(Text(i))
+                i += 1
+            End If
+        End While
+        Return Result.ToString()
+    End Function
+
+    ''' <summary>
+    ''' Reads the translations file into GlobalTranslationMaps (in place of what it held), sets
+    ''' PreferredLanguage when the file names one and lists the languages. A missing file leaves the
+    ''' list empty.
+    ''' </summary>
+    Public Sub ReadTranslationMapsFromTextFile(ByVal FilePath As String)
+        GlobalTranslationMaps = New List(Of TranslationMap)
+        ListOfLanguages = New List(Of String) From {"English"}
+        If FilePath = "" OrElse Not System.IO.File.Exists(FilePath) Then Exit Sub
+        For Each Line As String In System.IO.File.ReadAllLines(FilePath)
+            Dim Fields As String() = Line.Split(vbTab.ToCharArray())
+            If Fields(0) = "PreferredLanguage" Then
+                If Fields.Length > 1 AndAlso Fields(1) <> "" Then PreferredLanguage = Fields(1)
+            ElseIf Fields.Length >= 3 Then
+                Dim Map As New TranslationMap
+                Map.Language = Fields(0)
+                Map.Text = UnescapeTranslationText(Fields(1))
+                Map.Translation = UnescapeTranslationText(Fields(2))
+                Map.MyTranslationImprovement = If(Fields.Length > 3, UnescapeTranslationText(Fields(3)), "")
+                If Not GlobalTranslationMaps.Contains(Map) Then GlobalTranslationMaps.Add(Map)
+                If Not ListOfLanguages.Contains(Map.Language) Then ListOfLanguages.Add(Map.Language)
+            End If
+        Next
+        If Not ListOfLanguages.Contains(PreferredLanguage) Then ListOfLanguages.Add(PreferredLanguage)
+    End Sub
+
+    ''' <summary>Writes PreferredLanguage and GlobalTranslationMaps to the translations file.</summary>
+    Public Sub WriteTextFileFromMaps()
+        Dim Lines As New List(Of String) From {"PreferredLanguage" & vbTab & PreferredLanguage}
+        If GlobalTranslationMaps IsNot Nothing Then
+            For Each Map As TranslationMap In GlobalTranslationMaps
+                Lines.Add(Map.Language & vbTab & EscapeTranslationText(Map.Text) & vbTab & EscapeTranslationText(Map.Translation) & vbTab & EscapeTranslationText(Map.MyTranslationImprovement))
+            Next
+        End If
+        My.Computer.FileSystem.CreateDirectory(System.IO.Path.GetDirectoryName(TranslationsFilePath))
+        System.IO.File.WriteAllLines(TranslationsFilePath, Lines, System.Text.Encoding.Unicode)
+    End Sub
+
+    ''' <summary>
+    ''' The text in the preferred language: the user's improvement, else the translation, else the
+    ''' text itself (always the text itself for English). The translations are read on first use.
+    ''' </summary>
+    Public Function TranslateThisText(ByVal TextToTranslate As String) As String
+        If GlobalTranslationMaps Is Nothing Then ReadTranslationMapsFromTextFile(TranslationsFilePath)
+        If PreferredLanguage = "English" OrElse String.IsNullOrEmpty(TextToTranslate) Then Return TextToTranslate
+        Dim Index As Integer = GlobalTranslationMaps.IndexOf(New TranslationMap With {.Language = PreferredLanguage, .Text = TextToTranslate})
+        If Index = -1 Then Return TextToTranslate
+        Dim Map As TranslationMap = GlobalTranslationMaps(Index)
+        If Map.MyTranslationImprovement <> "" Then Return Map.MyTranslationImprovement
+        If Map.Translation <> "" Then Return Map.Translation
+        Return TextToTranslate
+    End Function
+
+    ''' <summary>
+    ''' Shows a form in the preferred language: its caption, its controls' texts, grid column headers
+    ''' and menu and tool strip items, each from the English text it had when first translated.
+    ''' IsFirstLoad (when the form opens) reads the translations file first; False (after the language
+    ''' window closed) uses the translations already read.
+    ''' </summary>
+    Public Sub TranslateThisForm(ByVal FormToTranslate As Control, ByVal IsFirstLoad As Boolean)
+        If IsFirstLoad OrElse GlobalTranslationMaps Is Nothing Then ReadTranslationMapsFromTextFile(TranslationsFilePath)
+        TranslateControl(FormToTranslate)
+    End Sub
+
+    Private Sub TranslateItemText(ByVal Item As Object, ByVal CurrentText As String, ByVal SetText As Action(Of String))
+        Dim Original As String = Nothing
+        If Not OriginalTexts.TryGetValue(Item, Original) Then
+            Original = CurrentText
+            OriginalTexts.Add(Item, Original)
+        End If
+        SetText(TranslateThisText(Original))
+    End Sub
+
+    Private Sub TranslateControl(ByVal MyControl As Control)
+        If Not (TypeOf MyControl Is TextBoxBase OrElse TypeOf MyControl Is ComboBox OrElse TypeOf MyControl Is ListControl) Then
+            TranslateItemText(MyControl, MyControl.Text, Sub(t) MyControl.Text = t)
+        End If
+        Dim Grid As DataGridView = TryCast(MyControl, DataGridView)
+        If Grid IsNot Nothing Then
+            For Each Column As DataGridViewColumn In Grid.Columns
+                Dim C As DataGridViewColumn = Column
+                TranslateItemText(C, C.HeaderText, Sub(t) C.HeaderText = t)
+            Next
+        End If
+        Dim Strip As ToolStrip = TryCast(MyControl, ToolStrip)
+        If Strip IsNot Nothing Then
+            For Each Item As ToolStripItem In Strip.Items
+                TranslateToolStripItem(Item)
+            Next
+        End If
+        For Each Child As Control In MyControl.Controls
+            TranslateControl(Child)
+        Next
+    End Sub
+
+    Private Sub TranslateToolStripItem(ByVal Item As ToolStripItem)
+        TranslateItemText(Item, Item.Text, Sub(t) Item.Text = t)
+        Dim Menu As ToolStripDropDownItem = TryCast(Item, ToolStripDropDownItem)
+        If Menu IsNot Nothing Then
+            For Each SubItem As ToolStripItem In Menu.DropDownItems
+                TranslateToolStripItem(SubItem)
+            Next
+        End If
+    End Sub
+#End Region
+
 End Module
+
+''' <summary>
+''' One text of the tools in one language; two maps are the same when their language and text are.
+''' </summary>
+Public Class TranslationMap
+    Public Property Language As String = ""
+    Public Property Text As String = ""
+    Public Property Translation As String = ""
+    Public Property MyTranslationImprovement As String = ""
+
+    Public Overrides Function Equals(obj As Object) As Boolean
+        Dim Other As TranslationMap = TryCast(obj, TranslationMap)
+        Return Other IsNot Nothing AndAlso Other.Language = Language AndAlso Other.Text = Text
+    End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return (If(Language, "") & vbTab & If(Text, "")).GetHashCode()
+    End Function
+End Class

@@ -15,6 +15,8 @@ Namespace Autodesk.Revit.ApplicationServices
         Public ReadOnly Property SubVersionNumber As String = "2025.0"
         Public ReadOnly Property Username As String = Environment.UserName
         Public ReadOnly Property LoginUserId As String = Environment.UserName
+        ''' <summary>Makes geometry objects and options.</summary>
+        Public ReadOnly Property Create As New Autodesk.Revit.Creation.Application
 
         ''' <summary>Open documents, in the order they were opened.</summary>
         Friend ReadOnly OpenDocuments As New List(Of Document)
@@ -22,6 +24,8 @@ Namespace Autodesk.Revit.ApplicationServices
         Friend ActiveDocument As Document
         ''' <summary>The ribbon that add-ins build (read by the host).</summary>
         Friend ReadOnly RibbonTabs As New List(Of Autodesk.Revit.UI.RibbonTab)
+        ''' <summary>Answers for the next picks (Selection.PickPoint, PickBox, PickObject(s)), taken before a pick asks.</summary>
+        Friend ReadOnly PickAnswers As New Queue(Of Object)
 
         Public ReadOnly Property Documents As DocumentSet
             Get

@@ -2,7 +2,13 @@
 Namespace Autodesk.Revit.DB.Architecture
 
     Public Class Room
-        Inherits Element
+        Inherits SpatialElement
+        Friend Sub New()
+        End Sub
+    End Class
+
+    Public Class RoomTagType
+        Inherits FamilySymbol
         Friend Sub New()
         End Sub
     End Class

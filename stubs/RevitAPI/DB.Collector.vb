@@ -48,6 +48,34 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
+    Public Class LogicalAndFilter
+        Inherits ElementFilter
+        Private ReadOnly mFilters As List(Of ElementFilter)
+        Public Sub New(filter1 As ElementFilter, filter2 As ElementFilter)
+            mFilters = New List(Of ElementFilter) From {filter1, filter2}
+        End Sub
+        Public Sub New(filters As IList(Of ElementFilter))
+            mFilters = New List(Of ElementFilter)(filters)
+        End Sub
+        Friend Overrides Function Passes(el As Element) As Boolean
+            Return mFilters.All(Function(f) f.Passes(el))
+        End Function
+    End Class
+
+    Public Class LogicalOrFilter
+        Inherits ElementFilter
+        Private ReadOnly mFilters As List(Of ElementFilter)
+        Public Sub New(filter1 As ElementFilter, filter2 As ElementFilter)
+            mFilters = New List(Of ElementFilter) From {filter1, filter2}
+        End Sub
+        Public Sub New(filters As IList(Of ElementFilter))
+            mFilters = New List(Of ElementFilter)(filters)
+        End Sub
+        Friend Overrides Function Passes(el As Element) As Boolean
+            Return mFilters.Any(Function(f) f.Passes(el))
+        End Function
+    End Class
+
     Public Class ElementIsElementTypeFilter
         Inherits ElementFilter
         Private ReadOnly mInverted As Boolean

@@ -9,6 +9,8 @@ Namespace Autodesk.Revit.DB
         Friend ReadOnly Elements As New SortedDictionary(Of Long, Element)
         Friend NextId As Long = 1
         Friend ReadOnly SelectedIds As New List(Of ElementId)
+        ''' <summary>The elements last zoomed to (UIDocument.ShowElements).</summary>
+        Friend ReadOnly ShownIds As New List(Of ElementId)
         Private ReadOnly mCategories As New Dictionary(Of BuiltInCategory, Category)
         ''' <summary>True while the model is read from its file: changes need no transaction then.</summary>
         Friend Loading As Boolean
@@ -56,9 +58,35 @@ Namespace Autodesk.Revit.DB
         End Property
         Public ReadOnly Property IsLinked As Boolean
             Get
-                Return False
+                Return mIsLinked
             End Get
         End Property
+        ''' <summary>Set on a document opened as a link (RevitLinkInstance.GetLinkDocument).</summary>
+        Friend mIsLinked As Boolean
+        ''' <summary>The worksets of a workshared model (a new workshared model has the usual two).</summary>
+        Friend ReadOnly Worksets As New List(Of Workset) From {New Workset(1, "Shared Levels and Grids", WorksetKind.UserWorkset), New Workset(2, "Workset1", WorksetKind.UserWorkset)}
+
+        ''' <summary>The survey position: the model's ProjectLocation element, or one made at the origin.</summary>
+        Public ReadOnly Property ActiveProjectLocation As ProjectLocation
+            Get
+                Dim pl = Elements.Values.OfType(Of ProjectLocation)().FirstOrDefault()
+                Return If(pl, New ProjectLocation() With {.mDoc = Me})
+            End Get
+        End Property
+
+        ''' <summary>The room whose box holds the point (any phase).</summary>
+        Public Function GetRoomAtPoint(point As XYZ) As Autodesk.Revit.DB.Architecture.Room
+            Return Elements.Values.OfType(Of Autodesk.Revit.DB.Architecture.Room)().FirstOrDefault(Function(r) r.ContainsPoint(point))
+        End Function
+        Public Function GetRoomAtPoint(point As XYZ, phase As Element) As Autodesk.Revit.DB.Architecture.Room
+            Return GetRoomAtPoint(point)
+        End Function
+        Public Function GetSpaceAtPoint(point As XYZ) As Autodesk.Revit.DB.Mechanical.Space
+            Return Elements.Values.OfType(Of Autodesk.Revit.DB.Mechanical.Space)().FirstOrDefault(Function(r) r.ContainsPoint(point))
+        End Function
+        Public Function GetSpaceAtPoint(point As XYZ, phase As Element) As Autodesk.Revit.DB.Mechanical.Space
+            Return GetSpaceAtPoint(point)
+        End Function
         Public ReadOnly Property IsReadOnly As Boolean
             Get
                 Return False
@@ -77,6 +105,20 @@ Namespace Autodesk.Revit.DB
         Public Function GetCloudModelPath() As ModelPath
             Return CloudPath
         End Function
+
+        Friend ReadOnly mUnits As New Units(UnitTypeId.FeetFractionalInches)
+        Public Function GetUnits() As Units
+            Return mUnits
+        End Function
+        Public Sub SetUnits(units As Units)
+            CheckModifiable()
+            mUnits.mLengthUnit = units.mLengthUnit
+        End Sub
+        Public ReadOnly Property Settings As Settings
+            Get
+                Return New Settings(Me)
+            End Get
+        End Property
 
         Public ReadOnly Property ProjectInformation As ProjectInfo
             Get
@@ -163,6 +205,7 @@ Namespace Autodesk.Revit.DB
             el.mDoc = Me
             el.mId = New ElementId(id)
             If TypeOf el.mLocation Is LocationPoint Then DirectCast(el.mLocation, LocationPoint).Owner = el
+            If TypeOf el.mLocation Is LocationCurve Then DirectCast(el.mLocation, LocationCurve).Owner = el
             Elements(id) = el
             NextId = Math.Max(NextId, id + 1)
             Return el

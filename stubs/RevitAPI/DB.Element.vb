@@ -71,6 +71,11 @@ Namespace Autodesk.Revit.DB
             Return If(StorageType = StorageType.ElementId AndAlso mValue IsNot Nothing, DirectCast(mValue, ElementId), ElementId.InvalidElementId)
         End Function
         ''' <summary>The value as shown to the user: numbers plainly, element ids as the element's name.</summary>
+        ''' <summary>The unit of a number value: lengths in feet (the internal unit); other storage has none.</summary>
+        Public Function GetUnitTypeId() As ForgeTypeId
+            If StorageType <> StorageType.Double Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The parameter has no unit.")
+            Return UnitTypeId.Feet
+        End Function
         Public Function AsValueString() As String
             If mValue Is Nothing Then Return Nothing
             Select Case StorageType
@@ -124,6 +129,34 @@ Namespace Autodesk.Revit.DB
         Inherits ItemSet(Of Parameter)
         Friend Sub New(items As IEnumerable(Of Parameter))
             MyBase.New(items)
+        End Sub
+        Public Shadows Function GetEnumerator() As ParameterSetIterator
+            Return New ParameterSetIterator(mItems)
+        End Function
+        Public Function ForwardIterator() As ParameterSetIterator
+            Return New ParameterSetIterator(mItems)
+        End Function
+    End Class
+
+    ''' <summary>Walks a ParameterSet: MoveNext, then Current.</summary>
+    Public Class ParameterSetIterator
+        Implements IEnumerator
+        Private ReadOnly mItems As List(Of Parameter)
+        Private mIndex As Integer = -1
+        Friend Sub New(items As List(Of Parameter))
+            mItems = items
+        End Sub
+        Public ReadOnly Property Current As Object Implements IEnumerator.Current
+            Get
+                Return mItems(mIndex)
+            End Get
+        End Property
+        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
+            mIndex += 1
+            Return mIndex < mItems.Count
+        End Function
+        Public Sub Reset() Implements IEnumerator.Reset
+            mIndex = -1
         End Sub
     End Class
 
@@ -222,7 +255,7 @@ Namespace Autodesk.Revit.DB
             End Set
         End Property
 
-        Public ReadOnly Property Category As Category
+        Public Overridable ReadOnly Property Category As Category
             Get
                 If mCategory = BuiltInCategory.INVALID Then Return Nothing
                 Return mDoc.GetCategory(mCategory)
@@ -253,6 +286,29 @@ Namespace Autodesk.Revit.DB
         Public Function GetTypeId() As ElementId
             Return mTypeId
         End Function
+        Friend mPinned As Boolean
+        Public Property Pinned As Boolean
+            Get
+                Return mPinned
+            End Get
+            Set(value As Boolean)
+                mDoc.Touch(Me)
+                mPinned = value
+            End Set
+        End Property
+        ''' <summary>The types the element may change to: the types of its category (and class of its type).</summary>
+        Public Function GetValidTypes() As ICollection(Of ElementId)
+            Dim own = mDoc.GetElement(mTypeId)
+            Return mDoc.Elements.Values.OfType(Of ElementType)().Where(Function(t) t.mCategory = mCategory AndAlso (own Is Nothing OrElse t.GetType() Is own.GetType())).Select(Function(t) t.Id).ToList()
+        End Function
+        ''' <summary>The element's geometry: its box as one solid (empty when it has no box).</summary>
+        Public ReadOnly Property Geometry(options As Options) As GeometryElement
+            Get
+                Dim g As New GeometryElement
+                If mBox IsNot Nothing Then g.mObjects.Add(New Solid(mBox))
+                Return g
+            End Get
+        End Property
         Public Function ChangeTypeId(typeId As ElementId) As ElementId
             mDoc.Touch(Me)
             mTypeId = typeId
@@ -288,6 +344,21 @@ Namespace Autodesk.Revit.DB
 
         Public Function GetOrderedParameters() As IList(Of Parameter)
             Return New List(Of Parameter)(mParams)
+        End Function
+
+        ''' <summary>A copy of the element (values, place, box) added to the document as a new element.</summary>
+        Friend Function CopyInto(document As Document) As Element
+            Dim c = DirectCast(MemberwiseClone(), Element)
+            c.mUniqueId = Guid.NewGuid().ToString()
+            c.mParams = New List(Of Parameter)
+            If mLocation IsNot Nothing Then c.mLocation = DirectCast(ModelState.ShallowCopy(mLocation), Location)
+            If mBox IsNot Nothing Then c.mBox = mBox.Copy()
+            c.mEntities = mEntities.ToDictionary(Function(kv) kv.Key, Function(kv) New Dictionary(Of String, Object)(kv.Value))
+            document.AddElement(c)
+            For Each p In mParams
+                c.AddParameter(p.Definition.Name, DirectCast(p.Definition, InternalDefinition).BuiltInParameter, p.StorageType, p.mValue, p.IsReadOnly).IsShared = p.IsShared
+            Next
+            Return c
         End Function
 
         ''' <summary>Adds a parameter while the model is built (model file, creation calls).</summary>
@@ -362,10 +433,39 @@ Namespace Autodesk.Revit.DB
         Inherits ElementType
         Friend Sub New()
         End Sub
+        ''' <summary>The family of the symbol: the Family element of that name (made when the model has none).</summary>
+        Public ReadOnly Property Family As Family
+            Get
+                Dim f = mDoc.Elements.Values.OfType(Of Family)().FirstOrDefault(Function(e) e.mName = mFamilyName)
+                Return If(f, New Family() With {.mDoc = mDoc, .mName = mFamilyName, .mCategory = mCategory})
+            End Get
+        End Property
+        Public ReadOnly Property IsActive As Boolean = True
+        Public Sub Activate()
+        End Sub
+    End Class
+
+    Public Class Family
+        Inherits Element
+        Friend Sub New()
+        End Sub
+        Public ReadOnly Property FamilyCategory As Category
+            Get
+                Return Category
+            End Get
+        End Property
+        Public ReadOnly Property IsEditable As Boolean = True
+        Public ReadOnly Property IsInPlace As Boolean
+        Public Function GetFamilySymbolIds() As ISet(Of ElementId)
+            Return New HashSet(Of ElementId)(mDoc.Elements.Values.OfType(Of FamilySymbol)().Where(Function(s) s.mFamilyName = mName).Select(Function(s) s.Id))
+        End Function
     End Class
 
     Public Class FamilyInstance
         Inherits Element
+        Friend mHostId As ElementId = ElementId.InvalidElementId
+        Friend mFacing As XYZ = XYZ.BasisY
+        Friend mHand As XYZ = XYZ.BasisX
         Friend Sub New()
         End Sub
         Public ReadOnly Property Symbol As FamilySymbol
@@ -373,6 +473,66 @@ Namespace Autodesk.Revit.DB
                 Return TryCast(mDoc.GetElement(mTypeId), FamilySymbol)
             End Get
         End Property
+        Public ReadOnly Property Host As Element
+            Get
+                Return mDoc.GetElement(mHostId)
+            End Get
+        End Property
+        ''' <summary>The MEP side of the instance (its circuits).</summary>
+        Public ReadOnly Property MEPModel As MEPModel
+            Get
+                Return New MEPModel(Me)
+            End Get
+        End Property
+        Private Function Point() As XYZ
+            Dim lp = TryCast(mLocation, LocationPoint)
+            Return If(lp Is Nothing, Nothing, lp.Point)
+        End Function
+        ''' <summary>The room that holds the instance's point.</summary>
+        Public ReadOnly Property Room As Autodesk.Revit.DB.Architecture.Room
+            Get
+                Dim p = Point()
+                Return If(p Is Nothing, Nothing, mDoc.GetRoomAtPoint(p))
+            End Get
+        End Property
+        Public ReadOnly Property Space As Autodesk.Revit.DB.Mechanical.Space
+            Get
+                Dim p = Point()
+                Return If(p Is Nothing, Nothing, mDoc.GetSpaceAtPoint(p))
+            End Get
+        End Property
+        Public ReadOnly Property FacingOrientation As XYZ
+            Get
+                Return Transform.CreateRotation(XYZ.BasisZ, Rotation()).OfVector(mFacing)
+            End Get
+        End Property
+        Public ReadOnly Property HandOrientation As XYZ
+            Get
+                Return Transform.CreateRotation(XYZ.BasisZ, Rotation()).OfVector(mHand)
+            End Get
+        End Property
+        Private Function Rotation() As Double
+            Dim lp = TryCast(mLocation, LocationPoint)
+            Return If(lp Is Nothing, 0, lp.Rotation)
+        End Function
+        Public ReadOnly Property Mirrored As Boolean
+        Public ReadOnly Property FacingFlipped As Boolean
+        Public ReadOnly Property HandFlipped As Boolean
+        Public ReadOnly Property CanFlipFacing As Boolean
+        Public ReadOnly Property CanFlipHand As Boolean
+        Public ReadOnly Property CanFlipWorkPlane As Boolean
+        Public Property IsWorkPlaneFlipped As Boolean
+        Public Function GetTotalTransform() As Transform
+            Dim p = Point()
+            Return Transform.CreateTranslation(If(p, XYZ.Zero)).Multiply(Transform.CreateRotation(XYZ.BasisZ, Rotation()))
+        End Function
+        Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
+            Dim h = CStr(x.Attribute("host"))
+            If h IsNot Nothing Then mHostId = New ElementId(Long.Parse(h, Globalization.CultureInfo.InvariantCulture))
+        End Sub
+        Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
+            If mHostId <> ElementId.InvalidElementId Then x.SetAttributeValue("host", mHostId.ToString())
+        End Sub
     End Class
 
     Public Class ProjectInfo
@@ -391,6 +551,12 @@ Namespace Autodesk.Revit.DB
                 Return mElevation
             End Get
         End Property
+        ''' <summary>The elevation from the project base point (the same as Elevation here).</summary>
+        Public ReadOnly Property ProjectElevation As Double
+            Get
+                Return mElevation
+            End Get
+        End Property
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
             mElevation = ModelFile.ParseDouble(CStr(x.Attribute("elevation")))
         End Sub
@@ -403,6 +569,21 @@ Namespace Autodesk.Revit.DB
         Inherits Element
         Friend Sub New()
         End Sub
+        Public Property WallType As WallType
+            Get
+                Return TryCast(mDoc.GetElement(mTypeId), WallType)
+            End Get
+            Set(value As WallType)
+                ChangeTypeId(value.Id)
+            End Set
+        End Property
+        ''' <summary>The wall's thickness: its "Width" value, else the type's.</summary>
+        Public ReadOnly Property Width As Double
+            Get
+                Dim p = If(LookupParameter("Width"), If(WallType Is Nothing, Nothing, WallType.LookupParameter("Width")))
+                Return If(p Is Nothing, 0, p.AsDouble())
+            End Get
+        End Property
     End Class
 
 End Namespace

@@ -19,6 +19,11 @@ Namespace Autodesk.Revit.DB
         End Sub
 
         Public ReadOnly Property Value As Long
+        Public ReadOnly Property IntegerValue As Integer
+            Get
+                Return CInt(Value)
+            End Get
+        End Property
         Public Shared ReadOnly Property InvalidElementId As New ElementId(-1L)
 
         Public Overrides Function Equals(obj As Object) As Boolean
@@ -92,6 +97,31 @@ Namespace Autodesk.Revit.DB
         Public Function IsAlmostEqualTo(p As XYZ) As Boolean
             Return DistanceTo(p) < 0.000000001
         End Function
+        Public Function Normalize() As XYZ
+            Dim l = GetLength()
+            Return If(l = 0, Me, New XYZ(X / l, Y / l, Z / l))
+        End Function
+        Public Function DotProduct(p As XYZ) As Double
+            Return X * p.X + Y * p.Y + Z * p.Z
+        End Function
+        Public Function CrossProduct(p As XYZ) As XYZ
+            Return New XYZ(Y * p.Z - Z * p.Y, Z * p.X - X * p.Z, X * p.Y - Y * p.X)
+        End Function
+        Public Function Divide(f As Double) As XYZ
+            Return New XYZ(X / f, Y / f, Z / f)
+        End Function
+        Public Function Negate() As XYZ
+            Return New XYZ(-X, -Y, -Z)
+        End Function
+        Public Shared Operator /(a As XYZ, f As Double) As XYZ
+            Return a.Divide(f)
+        End Operator
+        Public Shared Operator -(a As XYZ) As XYZ
+            Return a.Negate()
+        End Operator
+        Public Shared Operator *(f As Double, a As XYZ) As XYZ
+            Return a.Multiply(f)
+        End Operator
         Public Shared Operator +(a As XYZ, b As XYZ) As XYZ
             Return a.Add(b)
         End Operator
@@ -110,8 +140,10 @@ Namespace Autodesk.Revit.DB
         Public Property Min As XYZ = XYZ.Zero
         Public Property Max As XYZ = XYZ.Zero
         Public Property Enabled As Boolean = True
+        ''' <summary>Places the box (Min and Max are in its own coordinates).</summary>
+        Public Property Transform As Transform = Transform.Identity
         Friend Function Copy() As BoundingBoxXYZ
-            Return New BoundingBoxXYZ With {.Min = Min, .Max = Max, .Enabled = Enabled}
+            Return New BoundingBoxXYZ With {.Min = Min, .Max = Max, .Enabled = Enabled, .Transform = New Transform(Transform)}
         End Function
     End Class
 
@@ -128,6 +160,30 @@ Namespace Autodesk.Revit.DB
         OST_ElectricalFixtures = -5000008
         OST_LightingFixtures = -5000009
         OST_MechanicalEquipment = -5000010
+        OST_RvtLinks = -5000011
+        OST_VolumeOfInterest = -5000012
+        OST_Topography = -5000013
+        OST_Grids = -5000014
+        OST_Materials = -5000015
+        OST_MEPSpaces = -5000016
+        OST_TitleBlocks = -5000017
+        OST_ElectricalCircuit = -5000018
+        OST_Viewports = -5000019
+        OST_TextNotes = -5000020
+        OST_Floors = -5000021
+        OST_Ceilings = -5000022
+        OST_Doors = -5000023
+        OST_Windows = -5000024
+        OST_ElectricalEquipment = -5000025
+        OST_Conduit = -5000026
+        OST_Wire = -5000027
+        OST_DuctCurves = -5000028
+        OST_PipeCurves = -5000029
+        OST_Lines = -5000030
+        OST_ImportObjectStyles = -5000031
+        OST_RoomTags = -5000032
+        OST_MEPSpaceTags = -5000033
+        OST_ElectricalFixtureTags = -5000034
     End Enum
 
     ''' <summary>Built-in parameters (numbers of the stand-in's own; callers that cast numbers get them added).</summary>
@@ -137,6 +193,21 @@ Namespace Autodesk.Revit.DB
         ALL_MODEL_INSTANCE_COMMENTS = -5100002
         PROJECT_NAME = -5100003
         PROJECT_NUMBER = -5100004
+        ROOM_NUMBER = -5100005
+        CAMERA_SHOW_CROP_REGION = -5100006
+        ELEM_TYPE_PARAM = -5100007
+        ELEM_FAMILY_PARAM = -5100008
+        ELEM_FAMILY_AND_TYPE_PARAM = -5100009
+        ELEM_CATEGORY_PARAM = -5100010
+        PHASE_CREATED = -5100011
+        RBS_ELEC_CIRCUIT_PATH_OFFSET_PARAM = -5100012
+        RBS_ELEC_CIRCUIT_PATH_MODE_PARAM = -5100013
+        WALL_BASE_CONSTRAINT = -5100014
+        WALL_HEIGHT_TYPE = -5100015
+        ROOM_NAME = -5100016
+        VIEW_NAME = -5100017
+        SHEET_NUMBER = -5100018
+        SHEET_NAME = -5100019
     End Enum
 
     Public Enum CategoryType
@@ -156,6 +227,11 @@ Namespace Autodesk.Revit.DB
         Public ReadOnly Property Id As ElementId
         Public ReadOnly Property Name As String
         Public ReadOnly Property BuiltInCategory As BuiltInCategory
+        ''' <summary>The category a subcategory belongs to (Nothing for a main category).</summary>
+        Public Property Parent As Category
+        Public ReadOnly Property SubCategories As New CategoryNameMap
+        Public Property AllowsBoundParameters As Boolean = True
+        Public Property IsCuttable As Boolean
         Public ReadOnly Property CategoryType As CategoryType
             Get
                 Select Case BuiltInCategory
@@ -178,6 +254,81 @@ Namespace Autodesk.Revit.DB
             Dim s = bic.ToString()
             If s.StartsWith("OST_") Then s = s.Substring(4)
             Return Text.RegularExpressions.Regex.Replace(s, "(?<=[a-z])(?=[A-Z])", " ")
+        End Function
+    End Class
+
+    ''' <summary>Categories by name (subcategories).</summary>
+    Public Class CategoryNameMap
+        Implements IEnumerable
+        Friend ReadOnly mItems As New List(Of Category)
+        Public ReadOnly Property Size As Integer
+            Get
+                Return mItems.Count
+            End Get
+        End Property
+        Public Function Contains(name As String) As Boolean
+            Return mItems.Any(Function(c) c.Name = name)
+        End Function
+        Public Function Item(name As String) As Category
+            Return mItems.FirstOrDefault(Function(c) c.Name = name)
+        End Function
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return mItems.GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>The document's categories: every built-in category.</summary>
+    Public Class Categories
+        Implements IEnumerable
+        Private ReadOnly mDoc As Document
+        Friend Sub New(doc As Document)
+            mDoc = doc
+        End Sub
+        Public Function Item(bic As BuiltInCategory) As Category
+            Return mDoc.GetCategory(bic)
+        End Function
+        Public Function Item(name As String) As Category
+            Return [Enum].GetValues(GetType(BuiltInCategory)).Cast(Of BuiltInCategory)().Select(Function(b) mDoc.GetCategory(b)).FirstOrDefault(Function(c) c IsNot Nothing AndAlso c.Name = name)
+        End Function
+        Public ReadOnly Property Size As Integer
+            Get
+                Return [Enum].GetValues(GetType(BuiltInCategory)).Length - 1
+            End Get
+        End Property
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return [Enum].GetValues(GetType(BuiltInCategory)).Cast(Of BuiltInCategory)().Where(Function(b) b <> BuiltInCategory.INVALID).Select(Function(b) mDoc.GetCategory(b)).GetEnumerator()
+        End Function
+    End Class
+
+    Public Class Settings
+        Friend Sub New(doc As Document)
+            Categories = New Categories(doc)
+        End Sub
+        Public ReadOnly Property Categories As Categories
+    End Class
+
+    ''' <summary>The shown names of built-in parameters and categories.</summary>
+    Public NotInheritable Class LabelUtils
+        Private Sub New()
+        End Sub
+        Private Shared ReadOnly Labels As New Dictionary(Of BuiltInParameter, String) From {
+            {BuiltInParameter.ALL_MODEL_MARK, "Mark"}, {BuiltInParameter.ALL_MODEL_INSTANCE_COMMENTS, "Comments"},
+            {BuiltInParameter.ELEM_TYPE_PARAM, "Type"}, {BuiltInParameter.ELEM_FAMILY_PARAM, "Family"},
+            {BuiltInParameter.ELEM_FAMILY_AND_TYPE_PARAM, "Family and Type"}, {BuiltInParameter.ELEM_CATEGORY_PARAM, "Category"},
+            {BuiltInParameter.PHASE_CREATED, "Phase Created"}, {BuiltInParameter.ROOM_NUMBER, "Number"}, {BuiltInParameter.ROOM_NAME, "Name"},
+            {BuiltInParameter.RBS_ELEC_CIRCUIT_PATH_OFFSET_PARAM, "Path Offset"}, {BuiltInParameter.RBS_ELEC_CIRCUIT_PATH_MODE_PARAM, "Path Mode"},
+            {BuiltInParameter.WALL_BASE_CONSTRAINT, "Base Constraint"}, {BuiltInParameter.WALL_HEIGHT_TYPE, "Top Constraint"},
+            {BuiltInParameter.PROJECT_NAME, "Project Name"}, {BuiltInParameter.PROJECT_NUMBER, "Project Number"},
+            {BuiltInParameter.VIEW_NAME, "View Name"}, {BuiltInParameter.SHEET_NUMBER, "Sheet Number"}, {BuiltInParameter.SHEET_NAME, "Sheet Name"}}
+        ''' <summary>The label of a built-in parameter: its known label, else its enum name in words ("" for a number with no name).</summary>
+        Public Shared Function GetLabelFor(bip As BuiltInParameter) As String
+            Dim s As String = Nothing
+            If Labels.TryGetValue(bip, s) Then Return s
+            If Not [Enum].IsDefined(GetType(BuiltInParameter), bip) Then Return ""
+            Return Globalization.CultureInfo.InvariantCulture.TextInfo.ToTitleCase(bip.ToString().Replace("_PARAM", "").Replace("_", " ").ToLowerInvariant())
+        End Function
+        Public Shared Function GetLabelFor(bic As BuiltInCategory) As String
+            Return Category.ShownName(bic)
         End Function
     End Class
 

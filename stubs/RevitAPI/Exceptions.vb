@@ -15,6 +15,13 @@ Namespace Autodesk.Revit.Exceptions
         End Sub
     End Class
 
+    Public Class ArgumentsInconsistentException
+        Inherits ArgumentException
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+    End Class
+
     Public Class ArgumentNullException
         Inherits System.ArgumentNullException
         Public Sub New(paramName As String)

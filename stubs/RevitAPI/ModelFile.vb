@@ -24,7 +24,12 @@
 '   BuiltInCategory name), name, type (id of its type element), level (id of its level), view (id of the view
 '   that owns it), uniqueId; all but id and class may be left out. Level has elevation, View viewType,
 '   types family (the family name).
-' - Location point is "x y z" in feet; BoundingBox min and max likewise.
+' - Location point is "x y z" in feet (with rotation), or start and end "x y z" for a line-based element;
+'   BoundingBox min and max likewise.
+' - More classes (see DB.ModelElements.vb, DB.Mep.vb, DB.View.vb) with their own attributes: TextNote text;
+'   IndependentTag tagged (ids, space-separated); Viewport viewId and center; ElectricalSystem panel and
+'   elements (ids); FamilyInstance and Opening host; CADLinkType and RevitLinkType path (the linked file);
+'   ViewFamilyType viewFamily; View3D sectionBoxMin and sectionBoxMax.
 ' - Parameter: bip (a BuiltInParameter name) for a built-in one, else found by name (name defaults to the bip
 '   name); storage String (default), Integer, Double or ElementId (the id number); readOnly, shared; the text is
 '   the value (hasValue="false" for none).
@@ -52,11 +57,11 @@ Namespace Autodesk.Revit.DB
         Friend Shared Function FormatDouble(d As Double) As String
             Return d.ToString("R", CultureInfo.InvariantCulture)
         End Function
-        Private Shared Function ParsePoint(s As String) As XYZ
+        Friend Shared Function ParsePoint(s As String) As XYZ
             Dim p = s.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
             Return New XYZ(ParseDouble(p(0)), ParseDouble(p(1)), ParseDouble(p(2)))
         End Function
-        Private Shared Function FormatPoint(p As XYZ) As String
+        Friend Shared Function FormatPoint(p As XYZ) As String
             Return FormatDouble(p.X) & " " & FormatDouble(p.Y) & " " & FormatDouble(p.Z)
         End Function
         Private Shared Function ParseId(s As String) As ElementId
@@ -103,7 +108,11 @@ Namespace Autodesk.Revit.DB
                 el.mOwnerViewId = ParseId(CStr(e.Attribute("view")))
                 If e.Attribute("uniqueId") IsNot Nothing Then el.mUniqueId = e.Attribute("uniqueId").Value
                 Dim loc = e.Element("Location")
-                If loc IsNot Nothing Then el.mLocation = New LocationPoint(ParsePoint(CStr(loc.Attribute("point"))), ParseDouble(CStr(loc.Attribute("rotation"))))
+                If loc IsNot Nothing AndAlso loc.Attribute("start") IsNot Nothing Then
+                    el.mLocation = New LocationCurve(Line.CreateBound(ParsePoint(CStr(loc.Attribute("start"))), ParsePoint(CStr(loc.Attribute("end")))))
+                ElseIf loc IsNot Nothing Then
+                    el.mLocation = New LocationPoint(ParsePoint(CStr(loc.Attribute("point"))), ParseDouble(CStr(loc.Attribute("rotation"))))
+                End If
                 Dim box = e.Element("BoundingBox")
                 If box IsNot Nothing Then el.mBox = New BoundingBoxXYZ With {.Min = ParsePoint(CStr(box.Attribute("min"))), .Max = ParsePoint(CStr(box.Attribute("max")))}
                 For Each p In e.Elements("Parameter")
@@ -164,6 +173,8 @@ Namespace Autodesk.Revit.DB
                 el.WriteXml(e)
                 Dim lp = TryCast(el.mLocation, LocationPoint)
                 If lp IsNot Nothing Then e.Add(New XElement("Location", New XAttribute("point", FormatPoint(lp.Point)), New XAttribute("rotation", FormatDouble(lp.Rotation))))
+                Dim lc = TryCast(el.mLocation, LocationCurve)
+                If lc IsNot Nothing Then e.Add(New XElement("Location", New XAttribute("start", FormatPoint(lc.Curve.GetEndPoint(0))), New XAttribute("end", FormatPoint(lc.Curve.GetEndPoint(1)))))
                 If el.mBox IsNot Nothing Then e.Add(New XElement("BoundingBox", New XAttribute("min", FormatPoint(el.mBox.Min)), New XAttribute("max", FormatPoint(el.mBox.Max))))
                 For Each p In el.mParams
                     Dim bip = DirectCast(p.Definition, InternalDefinition).BuiltInParameter

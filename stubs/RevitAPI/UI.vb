@@ -162,6 +162,19 @@ Namespace Autodesk.Revit.UI
 
         Public Sub RefreshActiveView()
         End Sub
+
+        ''' <summary>Zooms to the elements: here it makes them the selection shown.</summary>
+        Public Sub ShowElements(elementIds As ICollection(Of ElementId))
+            If elementIds Is Nothing OrElse elementIds.Count = 0 Then Throw New Autodesk.Revit.Exceptions.ArgumentException("No elements to show.")
+            Document.ShownIds.Clear()
+            Document.ShownIds.AddRange(elementIds)
+        End Sub
+        Public Sub ShowElements(elementId As ElementId)
+            ShowElements(New List(Of ElementId) From {elementId})
+        End Sub
+        Public Sub ShowElements(elements As ElementSet)
+            ShowElements(elements.mItems.Select(Function(e) e.Id).ToList())
+        End Sub
     End Class
 
     ''' <summary>What an IExternalApplication gets at start-up and shut-down: the ribbon and the application's events.</summary>

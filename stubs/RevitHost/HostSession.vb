@@ -130,10 +130,28 @@ Public Class HostSession
         Note("Closed " & doc.PathName)
     End Sub
 
+    ''' <summary>
+    ''' Answers for the next picks, each taken in turn instead of asking in the pick dialog: an XYZ for a point
+    ''' (two for PickBox's corners), an ElementId, Element or Reference for PickObject, a list of them for
+    ''' PickObjects; Nothing cancels that pick.
+    ''' </summary>
+    Public ReadOnly Property PickAnswers As Queue(Of Object)
+        Get
+            Return Application.PickAnswers
+        End Get
+    End Property
+
     ''' <summary>Makes these elements the active document's selection (what commands find in Selection).</summary>
     Public Sub SelectElements(ids As IEnumerable(Of ElementId))
         UIApplication.ActiveUIDocument.Selection.SetElementIds(ids.ToList())
     End Sub
+
+    ''' <summary>The elements that the active document's view was last zoomed to (UIDocument.ShowElements).</summary>
+    Public ReadOnly Property ShownElementIds As List(Of ElementId)
+        Get
+            Return New List(Of ElementId)(ActiveDocument.ShownIds)
+        End Get
+    End Property
 
     '---------------------------------------------------------------- ribbon
 

@@ -1,0 +1,274 @@
+' Stand-in for the host API's rooms and spaces (SpatialElement, Autodesk.Revit.DB.Mechanical) and MEP
+' classes (Autodesk.Revit.DB.Electrical, MEPModel, fabrication parts). A room or space is bounded by its
+' box (four boundary segments at its base); a circuit (ElectricalSystem) keeps its panel, number, rating,
+' load name and the elements on it.
+Namespace Autodesk.Revit.DB
+
+    Public Class SpatialElementBoundaryOptions
+        Public Property SpatialElementBoundaryLocation As Integer
+    End Class
+
+    Public Class BoundarySegment
+        Private ReadOnly mCurve As Curve
+        Friend Sub New(curve As Curve, elementId As ElementId)
+            mCurve = curve
+            Me.ElementId = elementId
+        End Sub
+        Public Function GetCurve() As Curve
+            Return mCurve
+        End Function
+        Public ReadOnly Property ElementId As ElementId
+    End Class
+
+    ''' <summary>A room, space or area: its number, its box as its extent.</summary>
+    Public Class SpatialElement
+        Inherits Element
+        Friend Sub New()
+        End Sub
+        Public Property Number As String
+            Get
+                Dim p = Parameter(BuiltInParameter.ROOM_NUMBER)
+                Return If(p Is Nothing, "", p.AsString())
+            End Get
+            Set(value As String)
+                Dim p = Parameter(BuiltInParameter.ROOM_NUMBER)
+                If p Is Nothing Then
+                    mDoc.Touch(Me)
+                    AddParameter("Number", BuiltInParameter.ROOM_NUMBER, StorageType.String, value, False)
+                Else
+                    p.Set(value)
+                End If
+            End Set
+        End Property
+        Public ReadOnly Property Level As Level
+            Get
+                Return TryCast(mDoc.GetElement(mLevelId), Level)
+            End Get
+        End Property
+        Public ReadOnly Property Area As Double
+            Get
+                If mBox Is Nothing Then Return 0
+                Return (mBox.Max.X - mBox.Min.X) * (mBox.Max.Y - mBox.Min.Y)
+            End Get
+        End Property
+        ''' <summary>The box's outline at its base, one loop of four segments.</summary>
+        Public Function GetBoundarySegments(options As SpatialElementBoundaryOptions) As IList(Of IList(Of BoundarySegment))
+            Dim loops As New List(Of IList(Of BoundarySegment))
+            If mBox Is Nothing Then Return loops
+            Dim z = mBox.Min.Z
+            Dim c = {New XYZ(mBox.Min.X, mBox.Min.Y, z), New XYZ(mBox.Max.X, mBox.Min.Y, z), New XYZ(mBox.Max.X, mBox.Max.Y, z), New XYZ(mBox.Min.X, mBox.Max.Y, z)}
+            Dim segs As New List(Of BoundarySegment)
+            For i = 0 To 3
+                segs.Add(New BoundarySegment(New Line(c(i), c((i + 1) Mod 4)), ElementId.InvalidElementId))
+            Next
+            loops.Add(segs)
+            Return loops
+        End Function
+        Friend Function ContainsPoint(point As XYZ) As Boolean
+            Return mBox IsNot Nothing AndAlso New Outline(mBox.Min, mBox.Max).Contains(point, 0.000001)
+        End Function
+    End Class
+
+    ''' <summary>What a family instance carries for MEP: the circuits it is on.</summary>
+    Public Class MEPModel
+        Private ReadOnly mOwner As FamilyInstance
+        Friend Sub New(owner As FamilyInstance)
+            mOwner = owner
+        End Sub
+        ''' <summary>The circuits that hold the element (for a panel also those it feeds).</summary>
+        Public Function GetElectricalSystems() As HashSet(Of Electrical.ElectricalSystem)
+            Return New HashSet(Of Electrical.ElectricalSystem)(mOwner.Document.Elements.Values.OfType(Of Electrical.ElectricalSystem)().Where(Function(s) s.mElementIds.Contains(mOwner.Id)))
+        End Function
+        Public Function GetAssignedElectricalSystems() As HashSet(Of Electrical.ElectricalSystem)
+            Return New HashSet(Of Electrical.ElectricalSystem)(mOwner.Document.Elements.Values.OfType(Of Electrical.ElectricalSystem)().Where(Function(s) s.mPanelId = mOwner.Id))
+        End Function
+        Public ReadOnly Property ElectricalSystems As HashSet(Of Electrical.ElectricalSystem)
+            Get
+                Return GetElectricalSystems()
+            End Get
+        End Property
+    End Class
+
+    Public Class FabricationPart
+        Inherits Element
+        Friend Sub New()
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace Autodesk.Revit.DB.Mechanical
+
+    Public Class Space
+        Inherits SpatialElement
+        Friend Sub New()
+        End Sub
+        ''' <summary>The room at the space's centre (in the same document).</summary>
+        Public ReadOnly Property Room As Autodesk.Revit.DB.Architecture.Room
+            Get
+                If mBox Is Nothing Then Return Nothing
+                Return mDoc.GetRoomAtPoint((mBox.Min + mBox.Max) / 2)
+            End Get
+        End Property
+    End Class
+
+    Public Class SpaceTagType
+        Inherits FamilySymbol
+        Friend Sub New()
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace Autodesk.Revit.DB.Electrical
+
+    Public Enum CircuitType
+        Circuit = 0
+        Spare = 1
+        Space = 2
+    End Enum
+
+    Public Enum ElectricalCircuitPathMode
+        FarthestDevice = 0
+        AllDevices = 1
+        Custom = 2
+    End Enum
+
+    ''' <summary>A circuit: the panel that feeds it and the elements on it.</summary>
+    Public Class ElectricalSystem
+        Inherits Element
+        Friend mPanelId As ElementId = ElementId.InvalidElementId
+        Friend mElementIds As New List(Of ElementId)
+        Friend Sub New()
+        End Sub
+        Private Function Value(name As String) As Parameter
+            Return LookupParameter(name)
+        End Function
+        Private Function Text(name As String) As String
+            Dim p = Value(name)
+            Return If(p Is Nothing, "", If(p.AsValueString(), ""))
+        End Function
+        Private Sub SetText(name As String, v As String)
+            Dim p = Value(name)
+            If p Is Nothing Then
+                mDoc.Touch(Me)
+                AddParameter(name, BuiltInParameter.INVALID, StorageType.String, v, False)
+            Else
+                p.Set(v)
+            End If
+        End Sub
+        Public ReadOnly Property CircuitNumber As String
+            Get
+                Return Text("Circuit Number")
+            End Get
+        End Property
+        Public Property LoadName As String
+            Get
+                Return Text("Load Name")
+            End Get
+            Set(v As String)
+                SetText("Load Name", v)
+            End Set
+        End Property
+        Public Property Rating As Double
+            Get
+                Dim p = Value("Rating")
+                Return If(p Is Nothing, 0, If(p.StorageType = StorageType.Double, p.AsDouble(), Val(p.AsString())))
+            End Get
+            Set(v As Double)
+                Dim p = Value("Rating")
+                If p Is Nothing Then
+                    mDoc.Touch(Me)
+                    AddParameter("Rating", BuiltInParameter.INVALID, StorageType.Double, v, False)
+                ElseIf p.StorageType = StorageType.Double Then
+                    p.Set(v)
+                Else
+                    p.Set(CStr(v))
+                End If
+            End Set
+        End Property
+        Public Property Frame As Double
+            Get
+                Dim p = Value("Frame")
+                Return If(p Is Nothing, 0, If(p.StorageType = StorageType.Double, p.AsDouble(), Val(p.AsString())))
+            End Get
+            Set(v As Double)
+                Dim p = Value("Frame")
+                If p Is Nothing Then
+                    mDoc.Touch(Me)
+                    AddParameter("Frame", BuiltInParameter.INVALID, StorageType.Double, v, False)
+                ElseIf p.StorageType = StorageType.Double Then
+                    p.Set(v)
+                Else
+                    p.Set(CStr(v))
+                End If
+            End Set
+        End Property
+        Public ReadOnly Property ApparentLoad As Double
+            Get
+                Dim p = Value("Apparent Load")
+                Return If(p Is Nothing, 0, p.AsDouble())
+            End Get
+        End Property
+        Public ReadOnly Property CircuitType As CircuitType
+            Get
+                Dim t = Text("Circuit Type")
+                If t = "" Then Return CircuitType.Circuit
+                Return CType([Enum].Parse(GetType(CircuitType), t), CircuitType)
+            End Get
+        End Property
+        Public Property CircuitPathMode As ElectricalCircuitPathMode = ElectricalCircuitPathMode.FarthestDevice
+        Public ReadOnly Property PathOffset As Double
+        Public ReadOnly Property BaseEquipment As FamilyInstance
+            Get
+                Return TryCast(mDoc.GetElement(mPanelId), FamilyInstance)
+            End Get
+        End Property
+        Public ReadOnly Property PanelName As String
+            Get
+                Dim p = BaseEquipment
+                Return If(p Is Nothing, "", p.Name)
+            End Get
+        End Property
+        Public ReadOnly Property Elements As ElementSet
+            Get
+                Dim s As New ElementSet
+                For Each eid In mElementIds
+                    Dim el = mDoc.GetElement(eid)
+                    If el IsNot Nothing Then s.Insert(el)
+                Next
+                Return s
+            End Get
+        End Property
+        Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
+            Dim p = CStr(x.Attribute("panel"))
+            If p IsNot Nothing Then mPanelId = New ElementId(Long.Parse(p, Globalization.CultureInfo.InvariantCulture))
+            For Each s In If(CStr(x.Attribute("elements")), "").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
+                mElementIds.Add(New ElementId(Long.Parse(s, Globalization.CultureInfo.InvariantCulture)))
+            Next
+        End Sub
+        Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
+            x.SetAttributeValue("panel", mPanelId.ToString())
+            x.SetAttributeValue("elements", String.Join(" ", mElementIds.Select(Function(i) i.ToString())))
+        End Sub
+    End Class
+
+    Public Class Wire
+        Inherits Element
+        Friend Sub New()
+        End Sub
+    End Class
+
+    Public Class Conduit
+        Inherits Element
+        Friend Sub New()
+        End Sub
+    End Class
+
+    Public Class PanelScheduleSheetInstance
+        Inherits Element
+        Friend Sub New()
+        End Sub
+    End Class
+
+End Namespace
