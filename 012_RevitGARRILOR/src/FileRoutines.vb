@@ -179,8 +179,9 @@ Public Module FileRoutines
     Public PreferredLanguage As String = "English"
     Public TranslationsFilePath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\BradeRia Files\RFTranslations.txt"
 
-    ''' <summary>The English text of each control translated so far, so a form can be translated again.</summary>
-    Private ReadOnly OriginalTexts As New System.Runtime.CompilerServices.ConditionalWeakTable(Of Object, String)
+    ''' <summary>The English text of each control translated so far and the text last shown for it, so a
+    ''' form can be translated again.</summary>
+    Private ReadOnly OriginalTexts As New System.Runtime.CompilerServices.ConditionalWeakTable(Of Object, String())
 
     Private Function EscapeTranslationText(ByVal Text As String) As String
         Return If(Text, "").Replace("\", "\\").Replace(vbTab, "\t").Replace(vbCr, "\r").Replace(vbLf, "\n")
@@ -261,7 +262,8 @@ Public Module FileRoutines
 
     ''' <summary>
     ''' Shows a form in the preferred language: its caption, its controls' texts, grid column headers
-    ''' and menu and tool strip items, each from the English text it had when first translated.
+    ''' and menu and tool strip items, each from its English text (the one it had when first translated,
+    ''' or the one the code set since).
     ''' IsFirstLoad (when the form opens) reads the translations file first; False (after the language
     ''' window closed) uses the translations already read.
     ''' </summary>
@@ -271,12 +273,15 @@ Public Module FileRoutines
     End Sub
 
     Private Sub TranslateItemText(ByVal Item As Object, ByVal CurrentText As String, ByVal SetText As Action(Of String))
-        Dim Original As String = Nothing
-        If Not OriginalTexts.TryGetValue(Item, Original) Then
-            Original = CurrentText
-            OriginalTexts.Add(Item, Original)
+        Dim Texts As String() = Nothing
+        If Not OriginalTexts.TryGetValue(Item, Texts) Then
+            Texts = {CurrentText, CurrentText}
+            OriginalTexts.Add(Item, Texts)
+        ElseIf CurrentText <> Texts(1) Then
+            Texts(0) = CurrentText ' the code set a new text since the last translation
         End If
-        SetText(TranslateThisText(Original))
+        Texts(1) = TranslateThisText(Texts(0))
+        SetText(Texts(1))
     End Sub
 
     Private Sub TranslateControl(ByVal MyControl As Control)

@@ -367,6 +367,15 @@ Namespace Autodesk.Revit.DB
             mParams.Add(p)
             Return p
         End Function
+        ''' <summary>Sets a String value, adding the parameter (this name, this built-in one) when the element has none.</summary>
+        Friend Sub SetOrAddText(p As Parameter, name As String, bip As BuiltInParameter, value As String)
+            If p Is Nothing Then
+                mDoc.Touch(Me)
+                AddParameter(name, bip, StorageType.String, value, False)
+            Else
+                p.Set(value)
+            End If
+        End Sub
 
         Public Function GetEntity(schema As Schema) As Entity
             Dim values As Dictionary(Of String, Object) = Nothing
@@ -527,8 +536,7 @@ Namespace Autodesk.Revit.DB
             Return Transform.CreateTranslation(If(p, XYZ.Zero)).Multiply(Transform.CreateRotation(XYZ.BasisZ, Rotation()))
         End Function
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
-            Dim h = CStr(x.Attribute("host"))
-            If h IsNot Nothing Then mHostId = New ElementId(Long.Parse(h, Globalization.CultureInfo.InvariantCulture))
+            mHostId = ModelFile.ParseId(CStr(x.Attribute("host")))
         End Sub
         Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
             If mHostId <> ElementId.InvalidElementId Then x.SetAttributeValue("host", mHostId.ToString())

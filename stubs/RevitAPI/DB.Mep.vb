@@ -31,13 +31,7 @@ Namespace Autodesk.Revit.DB
                 Return If(p Is Nothing, "", p.AsString())
             End Get
             Set(value As String)
-                Dim p = Parameter(BuiltInParameter.ROOM_NUMBER)
-                If p Is Nothing Then
-                    mDoc.Touch(Me)
-                    AddParameter("Number", BuiltInParameter.ROOM_NUMBER, StorageType.String, value, False)
-                Else
-                    p.Set(value)
-                End If
+                SetOrAddText(Parameter(BuiltInParameter.ROOM_NUMBER), "Number", BuiltInParameter.ROOM_NUMBER, value)
             End Set
         End Property
         Public ReadOnly Property Level As Level
@@ -148,13 +142,20 @@ Namespace Autodesk.Revit.DB.Electrical
             Dim p = Value(name)
             Return If(p Is Nothing, "", If(p.AsValueString(), ""))
         End Function
-        Private Sub SetText(name As String, v As String)
+        ''' <summary>A number, kept as a Double value (or as text).</summary>
+        Private Function Number(name As String) As Double
+            Dim p = Value(name)
+            Return If(p Is Nothing, 0, If(p.StorageType = StorageType.Double, p.AsDouble(), Val(p.AsString())))
+        End Function
+        Private Sub SetNumber(name As String, v As Double)
             Dim p = Value(name)
             If p Is Nothing Then
                 mDoc.Touch(Me)
-                AddParameter(name, BuiltInParameter.INVALID, StorageType.String, v, False)
-            Else
+                AddParameter(name, BuiltInParameter.INVALID, StorageType.Double, v, False)
+            ElseIf p.StorageType = StorageType.Double Then
                 p.Set(v)
+            Else
+                p.Set(CStr(v))
             End If
         End Sub
         Public ReadOnly Property CircuitNumber As String
@@ -167,41 +168,23 @@ Namespace Autodesk.Revit.DB.Electrical
                 Return Text("Load Name")
             End Get
             Set(v As String)
-                SetText("Load Name", v)
+                SetOrAddText(Value("Load Name"), "Load Name", BuiltInParameter.INVALID, v)
             End Set
         End Property
         Public Property Rating As Double
             Get
-                Dim p = Value("Rating")
-                Return If(p Is Nothing, 0, If(p.StorageType = StorageType.Double, p.AsDouble(), Val(p.AsString())))
+                Return Number("Rating")
             End Get
             Set(v As Double)
-                Dim p = Value("Rating")
-                If p Is Nothing Then
-                    mDoc.Touch(Me)
-                    AddParameter("Rating", BuiltInParameter.INVALID, StorageType.Double, v, False)
-                ElseIf p.StorageType = StorageType.Double Then
-                    p.Set(v)
-                Else
-                    p.Set(CStr(v))
-                End If
+                SetNumber("Rating", v)
             End Set
         End Property
         Public Property Frame As Double
             Get
-                Dim p = Value("Frame")
-                Return If(p Is Nothing, 0, If(p.StorageType = StorageType.Double, p.AsDouble(), Val(p.AsString())))
+                Return Number("Frame")
             End Get
             Set(v As Double)
-                Dim p = Value("Frame")
-                If p Is Nothing Then
-                    mDoc.Touch(Me)
-                    AddParameter("Frame", BuiltInParameter.INVALID, StorageType.Double, v, False)
-                ElseIf p.StorageType = StorageType.Double Then
-                    p.Set(v)
-                Else
-                    p.Set(CStr(v))
-                End If
+                SetNumber("Frame", v)
             End Set
         End Property
         Public ReadOnly Property ApparentLoad As Double
@@ -241,15 +224,12 @@ Namespace Autodesk.Revit.DB.Electrical
             End Get
         End Property
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
-            Dim p = CStr(x.Attribute("panel"))
-            If p IsNot Nothing Then mPanelId = New ElementId(Long.Parse(p, Globalization.CultureInfo.InvariantCulture))
-            For Each s In If(CStr(x.Attribute("elements")), "").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
-                mElementIds.Add(New ElementId(Long.Parse(s, Globalization.CultureInfo.InvariantCulture)))
-            Next
+            mPanelId = ModelFile.ParseId(CStr(x.Attribute("panel")))
+            mElementIds.AddRange(ModelFile.ParseIds(CStr(x.Attribute("elements"))))
         End Sub
         Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
             x.SetAttributeValue("panel", mPanelId.ToString())
-            x.SetAttributeValue("elements", String.Join(" ", mElementIds.Select(Function(i) i.ToString())))
+            x.SetAttributeValue("elements", ModelFile.FormatIds(mElementIds))
         End Sub
     End Class
 

@@ -200,8 +200,7 @@ Namespace Autodesk.Revit.DB
             End Get
         End Property
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
-            Dim h = CStr(x.Attribute("host"))
-            If h IsNot Nothing Then mHostId = New ElementId(Long.Parse(h, Globalization.CultureInfo.InvariantCulture))
+            mHostId = ModelFile.ParseId(CStr(x.Attribute("host")))
         End Sub
         Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
             If mHostId <> ElementId.InvalidElementId Then x.SetAttributeValue("host", mHostId.ToString())
@@ -317,12 +316,10 @@ Namespace Autodesk.Revit.DB
             End Set
         End Property
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
-            For Each s In If(CStr(x.Attribute("tagged")), "").Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
-                mTagged.Add(New ElementId(Long.Parse(s, Globalization.CultureInfo.InvariantCulture)))
-            Next
+            mTagged.AddRange(ModelFile.ParseIds(CStr(x.Attribute("tagged"))))
         End Sub
         Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
-            If mTagged.Count > 0 Then x.SetAttributeValue("tagged", String.Join(" ", mTagged.Select(Function(i) i.ToString())))
+            If mTagged.Count > 0 Then x.SetAttributeValue("tagged", ModelFile.FormatIds(mTagged))
         End Sub
     End Class
 
@@ -373,17 +370,13 @@ Namespace Autodesk.Revit.DB
             Return Transform.CreateTranslation(mCenter)
         End Function
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
-            Dim v = CStr(x.Attribute("viewId"))
-            If v IsNot Nothing Then mViewId = New ElementId(Long.Parse(v, Globalization.CultureInfo.InvariantCulture))
+            mViewId = ModelFile.ParseId(CStr(x.Attribute("viewId")))
             Dim c = CStr(x.Attribute("center"))
-            If c IsNot Nothing Then
-                Dim p = c.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
-                mCenter = New XYZ(ModelFile.ParseDouble(p(0)), ModelFile.ParseDouble(p(1)), ModelFile.ParseDouble(p(2)))
-            End If
+            If c IsNot Nothing Then mCenter = ModelFile.ParsePoint(c)
         End Sub
         Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
             x.SetAttributeValue("viewId", mViewId.ToString())
-            x.SetAttributeValue("center", ModelFile.FormatDouble(mCenter.X) & " " & ModelFile.FormatDouble(mCenter.Y) & " " & ModelFile.FormatDouble(mCenter.Z))
+            x.SetAttributeValue("center", ModelFile.FormatPoint(mCenter))
         End Sub
     End Class
 

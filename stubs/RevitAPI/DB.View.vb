@@ -305,13 +305,7 @@ Namespace Autodesk.Revit.DB
                 Return If(p Is Nothing, "", p.AsString())
             End Get
             Set(value As String)
-                Dim p = Parameter(BuiltInParameter.SHEET_NUMBER)
-                If p Is Nothing Then
-                    mDoc.Touch(Me)
-                    AddParameter("Sheet Number", BuiltInParameter.SHEET_NUMBER, StorageType.String, value, False)
-                Else
-                    p.Set(value)
-                End If
+                SetOrAddText(Parameter(BuiltInParameter.SHEET_NUMBER), "Sheet Number", BuiltInParameter.SHEET_NUMBER, value)
             End Set
         End Property
         ''' <summary>The sheet's drawing area (a 3 by 2 foot sheet).</summary>

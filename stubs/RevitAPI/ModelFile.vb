@@ -64,9 +64,16 @@ Namespace Autodesk.Revit.DB
         Friend Shared Function FormatPoint(p As XYZ) As String
             Return FormatDouble(p.X) & " " & FormatDouble(p.Y) & " " & FormatDouble(p.Z)
         End Function
-        Private Shared Function ParseId(s As String) As ElementId
+        Friend Shared Function ParseId(s As String) As ElementId
             If String.IsNullOrEmpty(s) Then Return ElementId.InvalidElementId
             Return New ElementId(Long.Parse(s, CultureInfo.InvariantCulture))
+        End Function
+        ''' <summary>Ids written space-separated (none for Nothing).</summary>
+        Friend Shared Function ParseIds(s As String) As List(Of ElementId)
+            Return If(s, "").Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(i) ParseId(i)).ToList()
+        End Function
+        Friend Shared Function FormatIds(ids As IEnumerable(Of ElementId)) As String
+            Return String.Join(" ", ids.Select(Function(i) i.ToString()))
         End Function
         Private Shared Function IsTrue(a As XAttribute) As Boolean
             Return a IsNot Nothing AndAlso String.Equals(a.Value, "true", StringComparison.OrdinalIgnoreCase)

@@ -10,7 +10,6 @@ Imports RevitHost
 ' licence gate and hands over to the tool in the 2025AddIns.dll beside it, on a model opened in the host.
 Module Suite
 
-    Public ReadOnly Root As String = FindRoot()
     Public ReadOnly Bridge As String = Path.Combine(Root, "build", "2025Bridge.dll")
     ''' <summary>
     ''' This machine's drive root: on Mono a drive path ("C:\Revit\Common\BradeRia.ini") is taken from the
@@ -18,14 +17,6 @@ Module Suite
     ''' </summary>
     Public ReadOnly Machine As String = MakeMachine()
     Public ReadOnly User As String = Environment.UserName
-
-    Private Function FindRoot() As String
-        Dim dir = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(dir, "GARRILOR.slnx"))
-            dir = Path.GetDirectoryName(dir)
-        Loop
-        Return dir
-    End Function
 
     Private Function MakeMachine() As String
         Dim folder = Path.Combine(Path.GetTempPath(), "addins-" & Guid.NewGuid().ToString("N"))
@@ -67,8 +58,7 @@ Module Suite
 
     ''' <summary>A started host (no add-ins installed: the tests run the Bridge's commands) with this model open.</summary>
     Public Function OpenModel(xml As String) As HostSession
-        Dim host As New HostSession With {.ManifestFolders = New List(Of String)}
-        host.Start()
+        Dim host = NewHost()
         Dim file = Path.Combine(NewFolder(), "Tower.xml")
         IO.File.WriteAllText(file, xml)
         host.OpenDocument(file)
@@ -80,38 +70,8 @@ Module Suite
         Try
             Return host.RunCommand(Bridge, "Revit.GARRILOR." & command)
         Finally
-            Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = "BradeRia License is in Trial Mode").ToList().ForEach(Sub(f) f.Close())
+            CloseCountdowns()
         End Try
-    End Function
-
-    ''' <summary>
-    ''' Runs the action; each modal window it opens (a message box, a dialog) is handed to drive (from the
-    ''' window's own loop), then closed with Cancel unless drive answered it. Gives back each window's title, with a
-    ''' message box's text after a colon.
-    ''' </summary>
-    Public Function Answering(run As Action, Optional drive As Action(Of Form) = Nothing) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim handled As New HashSet(Of Form)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f))
-                If dialog Is Nothing Then Return
-                handled.Add(dialog)
-                Dim text = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                seen.Add(dialog.Text & If(text Is Nothing, "", ": " & CStr(text.GetValue(dialog))))
-                dialog.BeginInvoke(Sub()
-                                       If drive IsNot Nothing Then drive(dialog)
-                                       If dialog.Visible AndAlso dialog.DialogResult = DialogResult.None Then dialog.DialogResult = DialogResult.Cancel
-                                   End Sub)
-            End Sub
-        timer.Start()
-        Try
-            run()
-        Finally
-            timer.Dispose()
-        End Try
-        Return seen
     End Function
 
     ''' <summary>

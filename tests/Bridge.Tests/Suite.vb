@@ -43,20 +43,11 @@ Module Suite
     ' Not commands: the Ribbon's StartRFAutomationHandler calls UpdateRFAutomation.Execute with the UIApplication.
     Public ReadOnly AppForwards As String() = {"UpdateRFAutomation ParameterXfmr RFAutomation", "UpdateFamilyParamScheduler2 AddIns FamilyParamScheduler2"}
 
-    Public ReadOnly Root As String = FindRoot()
     Public ReadOnly Settings As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "BradeRia Files", "RFSettings.ini")
     Public ReadOnly Addins As String = Path.Combine(Path.GetTempPath(), "bridge-" & Guid.NewGuid().ToString("N"))
     Public ReadOnly Contents As String = Path.Combine(Addins, "RushforthToolsForRevit2025.bundle", "Contents")
     Public ReadOnly Calls As String = Path.Combine(Addins, "calls.txt")
     Public ReadOnly Bridge As String = Install()
-
-    Private Function FindRoot() As String
-        Dim dir = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(dir, "GARRILOR.slnx"))
-            dir = Path.GetDirectoryName(dir)
-        Loop
-        Return dir
-    End Function
 
     Private Function Install() As String
         Directory.CreateDirectory(Contents)
@@ -83,55 +74,11 @@ Module Suite
         Return Path.Combine(Contents, "2025Bridge.dll")
     End Function
 
-    ''' <summary>Runs a Bridge command; gives back its result and what the libraries beside it recorded.</summary>
+    ''' <summary>Runs a Bridge command (its trial countdown stays open); gives back its result and what the libraries beside it recorded.</summary>
     Public Function Forward(host As HostSession, command As String) As Tuple(Of Result, String)
         File.Delete(Calls)
         Dim r = host.RunCommand(Bridge, "Revit.GARRILOR." & command)
         Return Tuple.Create(r, If(File.Exists(Calls), File.ReadAllText(Calls), ""))
-    End Function
-
-    Public Function NewHost() As HostSession
-        Dim host As New HostSession With {.ManifestFolders = New List(Of String)}
-        host.Start()
-        Return host
-    End Function
-
-    ''' <summary>The trial countdowns now open (each command in the trial shows one; here no loop closes them).</summary>
-    Public Function Countdowns() As List(Of Form)
-        Return Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Text = "BradeRia License is in Trial Mode").ToList()
-    End Function
-
-    Public Sub CloseCountdowns()
-        Countdowns().ForEach(Sub(f) f.Close())
-    End Sub
-
-    ''' <summary>
-    ''' Runs the action; each modal window it opens (a message box, a form's ShowDialog) is handed to drive
-    ''' (later, from the window's own loop, so drive may open another), then closed if still open. Gives back each window's title, with a message box's text after a colon.
-    ''' </summary>
-    Public Function Answering(run As Action, Optional drive As Action(Of Form) = Nothing) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim handled As New HashSet(Of Form)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f))
-                If dialog Is Nothing Then Return
-                handled.Add(dialog)
-                Dim text = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                seen.Add(dialog.Text & If(text Is Nothing, "", ": " & CStr(text.GetValue(dialog))))
-                dialog.BeginInvoke(Sub()
-                                       If drive IsNot Nothing Then drive(dialog)
-                                       If dialog.Visible Then dialog.DialogResult = DialogResult.Cancel
-                                   End Sub)
-            End Sub
-        timer.Start()
-        Try
-            run()
-        Finally
-            timer.Dispose()
-        End Try
-        Return seen
     End Function
 
 End Module
