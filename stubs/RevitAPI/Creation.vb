@@ -9,12 +9,6 @@ Namespace Autodesk.Revit.Creation
         Public Function NewGeometryOptions() As Options
             Return New Options()
         End Function
-        Public Function NewLineBound(start As XYZ, [end] As XYZ) As Line
-            Return Line.CreateBound(start, [end])
-        End Function
-        Public Function NewXYZ(x As Double, y As Double, z As Double) As XYZ
-            Return New XYZ(x, y, z)
-        End Function
     End Class
 
 End Namespace

@@ -4,9 +4,6 @@ Namespace Autodesk.Revit.DB
 
     Public MustInherit Class ElementFilter
         Friend MustOverride Function Passes(el As Element) As Boolean
-        Public Function PassesFilter(element As Element) As Boolean
-            Return Passes(element)
-        End Function
     End Class
 
     Public Class ElementClassFilter
@@ -28,23 +25,14 @@ Namespace Autodesk.Revit.DB
     Public Class ElementCategoryFilter
         Inherits ElementFilter
         Private ReadOnly mCategory As Long
-        Private ReadOnly mInverted As Boolean
         Public Sub New(category As BuiltInCategory)
-            Me.New(category, False)
-        End Sub
-        Public Sub New(category As BuiltInCategory, inverted As Boolean)
             mCategory = category
-            mInverted = inverted
         End Sub
         Public Sub New(categoryId As ElementId)
-            Me.New(categoryId, False)
-        End Sub
-        Public Sub New(categoryId As ElementId, inverted As Boolean)
             mCategory = categoryId.Value
-            mInverted = inverted
         End Sub
         Friend Overrides Function Passes(el As Element) As Boolean
-            Return (el.mCategory <> BuiltInCategory.INVALID AndAlso CLng(el.mCategory) = mCategory) <> mInverted
+            Return el.mCategory <> BuiltInCategory.INVALID AndAlso CLng(el.mCategory) = mCategory
         End Function
     End Class
 
@@ -53,9 +41,6 @@ Namespace Autodesk.Revit.DB
         Private ReadOnly mFilters As List(Of ElementFilter)
         Public Sub New(filter1 As ElementFilter, filter2 As ElementFilter)
             mFilters = New List(Of ElementFilter) From {filter1, filter2}
-        End Sub
-        Public Sub New(filters As IList(Of ElementFilter))
-            mFilters = New List(Of ElementFilter)(filters)
         End Sub
         Friend Overrides Function Passes(el As Element) As Boolean
             Return mFilters.All(Function(f) f.Passes(el))
@@ -68,25 +53,8 @@ Namespace Autodesk.Revit.DB
         Public Sub New(filter1 As ElementFilter, filter2 As ElementFilter)
             mFilters = New List(Of ElementFilter) From {filter1, filter2}
         End Sub
-        Public Sub New(filters As IList(Of ElementFilter))
-            mFilters = New List(Of ElementFilter)(filters)
-        End Sub
         Friend Overrides Function Passes(el As Element) As Boolean
             Return mFilters.Any(Function(f) f.Passes(el))
-        End Function
-    End Class
-
-    Public Class ElementIsElementTypeFilter
-        Inherits ElementFilter
-        Private ReadOnly mInverted As Boolean
-        Public Sub New()
-            Me.New(False)
-        End Sub
-        Public Sub New(inverted As Boolean)
-            mInverted = inverted
-        End Sub
-        Friend Overrides Function Passes(el As Element) As Boolean
-            Return (TypeOf el Is ElementType) <> mInverted
         End Function
     End Class
 
@@ -144,10 +112,10 @@ Namespace Autodesk.Revit.DB
             Return WherePasses(New ElementCategoryFilter(categoryId))
         End Function
         Public Function WhereElementIsElementType() As FilteredElementCollector
-            Return WherePasses(New ElementIsElementTypeFilter())
+            Return WherePasses(New ElementClassFilter(GetType(ElementType)))
         End Function
         Public Function WhereElementIsNotElementType() As FilteredElementCollector
-            Return WherePasses(New ElementIsElementTypeFilter(True))
+            Return WherePasses(New ElementClassFilter(GetType(ElementType), True))
         End Function
 
         Public Function ToElements() As IList(Of Element)
@@ -158,13 +126,6 @@ Namespace Autodesk.Revit.DB
         End Function
         Public Function FirstElement() As Element
             Return Items().FirstOrDefault()
-        End Function
-        Public Function FirstElementId() As ElementId
-            Dim el = FirstElement()
-            Return If(el Is Nothing, ElementId.InvalidElementId, el.Id)
-        End Function
-        Public Function GetElementCount() As Integer
-            Return Items().Count()
         End Function
 
         Public Function GetEnumerator() As IEnumerator(Of Element) Implements IEnumerable(Of Element).GetEnumerator

@@ -1,6 +1,6 @@
 ' Stand-in for the host API's Document and transactions (Autodesk.Revit.DB): a model kept in memory,
-' elements by id; Transaction, SubTransaction and TransactionGroup put the model back as it was at
-' their start when rolled back. A committed transaction raises DocumentChanged.
+' elements by id; Transaction and SubTransaction put the model back as it was at their start when
+' rolled back. A committed transaction raises DocumentChanged.
 Imports Autodesk.Revit.ApplicationServices
 
 Namespace Autodesk.Revit.DB
@@ -22,7 +22,6 @@ Namespace Autodesk.Revit.DB
         Friend mIsFamily As Boolean
         Friend OpenTransaction As Transaction
         Friend OpenSubTransactions As Integer
-        Friend OpenGroups As Integer
         ''' <summary>Ids of elements changed in the open transaction.</summary>
         Friend ReadOnly Touched As New HashSet(Of ElementId)
 
@@ -92,11 +91,6 @@ Namespace Autodesk.Revit.DB
                 Return False
             End Get
         End Property
-        Public ReadOnly Property IsModifiable As Boolean
-            Get
-                Return OpenTransaction IsNot Nothing
-            End Get
-        End Property
         Public Property IsModified As Boolean
 
         Public Function GetWorksharingCentralModelPath() As ModelPath
@@ -110,10 +104,6 @@ Namespace Autodesk.Revit.DB
         Public Function GetUnits() As Units
             Return mUnits
         End Function
-        Public Sub SetUnits(units As Units)
-            CheckModifiable()
-            mUnits.mLengthUnit = units.mLengthUnit
-        End Sub
         Public ReadOnly Property Settings As Settings
             Get
                 Return New Settings(Me)
@@ -204,8 +194,7 @@ Namespace Autodesk.Revit.DB
             If Elements.ContainsKey(id) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("Element id " & id & " is already used.")
             el.mDoc = Me
             el.mId = New ElementId(id)
-            If TypeOf el.mLocation Is LocationPoint Then DirectCast(el.mLocation, LocationPoint).Owner = el
-            If TypeOf el.mLocation Is LocationCurve Then DirectCast(el.mLocation, LocationCurve).Owner = el
+            If el.mLocation IsNot Nothing Then el.mLocation.Owner = el
             Elements(id) = el
             NextId = Math.Max(NextId, id + 1)
             Return el
@@ -278,7 +267,7 @@ Namespace Autodesk.Revit.DB
         Proceed = 6
     End Enum
 
-    ''' <summary>What Transaction, SubTransaction and TransactionGroup share: the document, the status and the model at the start.</summary>
+    ''' <summary>What Transaction and SubTransaction share: the document, the status and the model at the start.</summary>
     Public MustInherit Class TransactionBase
         Friend ReadOnly mDoc As Document
         Friend mName As String
@@ -289,16 +278,6 @@ Namespace Autodesk.Revit.DB
             mDoc = document
             mName = name
         End Sub
-
-        Public Function GetStatus() As TransactionStatus
-            Return mStatus
-        End Function
-        Public Function HasStarted() As Boolean
-            Return mStatus <> TransactionStatus.Uninitialized
-        End Function
-        Public Function HasEnded() As Boolean
-            Return mStatus = TransactionStatus.Committed OrElse mStatus = TransactionStatus.RolledBack
-        End Function
 
         ''' <summary>Keeps the model as it is now and marks the start.</summary>
         Friend Sub MarkStarted()
@@ -318,9 +297,6 @@ Namespace Autodesk.Revit.DB
         Inherits TransactionBase
         Implements IDisposable
 
-        Public Sub New(document As Document)
-            Me.New(document, "")
-        End Sub
         Public Sub New(document As Document, name As String)
             MyBase.New(document, name)
         End Sub
@@ -368,12 +344,12 @@ Namespace Autodesk.Revit.DB
             Dim before = mState.Ids
             Dim now = New HashSet(Of ElementId)(mDoc.Elements.Values.Select(Function(e) e.Id))
             Dim added = now.Where(Function(i) Not before.Contains(i)).ToList()
-            Dim deleted = before.Where(Function(i) Not now.Contains(i)).ToList()
+            Dim anyDeleted = before.Any(Function(i) Not now.Contains(i))
             Dim modified = mDoc.Touched.Where(Function(i) now.Contains(i) AndAlso before.Contains(i)).ToList()
             Finish(TransactionStatus.Committed)
-            If added.Count + deleted.Count + modified.Count > 0 Then
+            If added.Count + modified.Count > 0 OrElse anyDeleted Then
                 mDoc.IsModified = True
-                mDoc.Application.RaiseDocumentChanged(New Autodesk.Revit.DB.Events.DocumentChangedEventArgs(mDoc, New List(Of String) From {mName}, added, deleted, modified))
+                mDoc.Application.RaiseDocumentChanged(New Autodesk.Revit.DB.Events.DocumentChangedEventArgs(mDoc, New List(Of String) From {mName}, added, modified))
             End If
             Return mStatus
         End Function
@@ -425,53 +401,6 @@ Namespace Autodesk.Revit.DB
 
         Public Sub Dispose() Implements IDisposable.Dispose
             If mStatus = TransactionStatus.Started Then RollBack()
-        End Sub
-    End Class
-
-    ''' <summary>Several transactions that are kept or rolled back together.</summary>
-    Public Class TransactionGroup
-        Inherits TransactionBase
-        Implements IDisposable
-
-        Public Sub New(document As Document)
-            Me.New(document, "")
-        End Sub
-        Public Sub New(document As Document, name As String)
-            MyBase.New(document, name)
-        End Sub
-
-        Public Function Start(name As String) As TransactionStatus
-            mName = name
-            Return Start()
-        End Function
-
-        Public Function Start() As TransactionStatus
-            If mDoc.OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A transaction group can't start inside an open transaction.")
-            MarkStarted()
-            mDoc.OpenGroups += 1
-            Return mStatus
-        End Function
-
-        Private Function Finish(status As TransactionStatus) As TransactionStatus
-            If mStatus <> TransactionStatus.Started Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The transaction group has not been started.")
-            If mDoc.OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("A transaction is still open.")
-            MarkEnded(status)
-            mDoc.OpenGroups -= 1
-            Return mStatus
-        End Function
-
-        Public Function Commit() As TransactionStatus
-            Return Finish(TransactionStatus.Committed)
-        End Function
-        Public Function Assimilate() As TransactionStatus
-            Return Finish(TransactionStatus.Committed)
-        End Function
-        Public Function RollBack() As TransactionStatus
-            Return Finish(TransactionStatus.RolledBack)
-        End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            If mStatus = TransactionStatus.Started AndAlso mDoc.OpenTransaction Is Nothing Then RollBack()
         End Sub
     End Class
 

@@ -70,12 +70,12 @@ Namespace Autodesk.Revit.DB
         Public Function AsElementId() As ElementId
             Return If(StorageType = StorageType.ElementId AndAlso mValue IsNot Nothing, DirectCast(mValue, ElementId), ElementId.InvalidElementId)
         End Function
-        ''' <summary>The value as shown to the user: numbers plainly, element ids as the element's name.</summary>
         ''' <summary>The unit of a number value: lengths in feet (the internal unit); other storage has none.</summary>
         Public Function GetUnitTypeId() As ForgeTypeId
             If StorageType <> StorageType.Double Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The parameter has no unit.")
             Return UnitTypeId.Feet
         End Function
+        ''' <summary>The value as shown to the user: numbers plainly, element ids as the element's name.</summary>
         Public Function AsValueString() As String
             If mValue Is Nothing Then Return Nothing
             Select Case StorageType
@@ -106,22 +106,6 @@ Namespace Autodesk.Revit.DB
         End Function
         Public Function [Set](value As ElementId) As Boolean
             Return SetValue(StorageType.ElementId, value)
-        End Function
-        ''' <summary>Sets the value from its shown text.</summary>
-        Public Function SetValueString(text As String) As Boolean
-            Select Case StorageType
-                Case StorageType.Double
-                    Dim d As Double
-                    If Not Double.TryParse(text, Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, d) Then Return False
-                    Return SetValue(StorageType.Double, d)
-                Case StorageType.Integer
-                    Dim i As Integer
-                    If Not Integer.TryParse(text, i) Then Return False
-                    Return SetValue(StorageType.Integer, i)
-                Case StorageType.String
-                    Return SetValue(StorageType.String, text)
-            End Select
-            Return False
         End Function
     End Class
 
@@ -161,6 +145,8 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Public MustInherit Class Location
+        ''' <summary>The element the location belongs to (set when the element is put into a document).</summary>
+        Friend Owner As Element
         Public Overridable Function Move(translation As XYZ) As Boolean
             Return False
         End Function
@@ -168,7 +154,6 @@ Namespace Autodesk.Revit.DB
 
     Public Class LocationPoint
         Inherits Location
-        Friend Owner As Element
         Private mPoint As XYZ
         Private mRotation As Double
         Friend Sub New(point As XYZ, rotation As Double)
@@ -190,9 +175,7 @@ Namespace Autodesk.Revit.DB
         End Property
         Public Overrides Function Move(translation As XYZ) As Boolean
             Point = mPoint.Add(translation)
-            If Owner IsNot Nothing AndAlso Owner.mBox IsNot Nothing Then
-                Owner.mBox = New BoundingBoxXYZ With {.Min = Owner.mBox.Min.Add(translation), .Max = Owner.mBox.Max.Add(translation)}
-            End If
+            If Owner IsNot Nothing Then Owner.MoveBox(translation)
             Return True
         End Function
     End Class
@@ -342,10 +325,6 @@ Namespace Autodesk.Revit.DB
             End Get
         End Property
 
-        Public Function GetOrderedParameters() As IList(Of Parameter)
-            Return New List(Of Parameter)(mParams)
-        End Function
-
         ''' <summary>A copy of the element (values, place, box) added to the document as a new element.</summary>
         Friend Function CopyInto(document As Document) As Element
             Dim c = DirectCast(MemberwiseClone(), Element)
@@ -366,6 +345,10 @@ Namespace Autodesk.Revit.DB
             Dim p As New Parameter(Me, name, bip, storage, value, isReadOnly)
             mParams.Add(p)
             Return p
+        End Function
+        ''' <summary>The String value of the parameter ("" when there is none).</summary>
+        Friend Shared Function TextOf(p As Parameter) As String
+            Return If(p Is Nothing, "", p.AsString())
         End Function
         ''' <summary>Sets a String value, adding the parameter (this name, this built-in one) when the element has none.</summary>
         Friend Sub SetOrAddText(p As Parameter, name As String, bip As BuiltInParameter, value As String)
@@ -388,10 +371,10 @@ Namespace Autodesk.Revit.DB
             mEntities(entity.Schema.GUID) = New Dictionary(Of String, Object)(entity.Values)
         End Sub
 
-        Public Function DeleteEntity(schema As Schema) As Boolean
-            mDoc.Touch(Me)
-            Return mEntities.Remove(schema.GUID)
-        End Function
+        ''' <summary>Moves the element's box (when it has one) by the translation.</summary>
+        Friend Sub MoveBox(translation As XYZ)
+            If mBox IsNot Nothing Then mBox = New BoundingBoxXYZ With {.Min = mBox.Min + translation, .Max = mBox.Max + translation}
+        End Sub
 
         ''' <summary>Class-specific values read from and written to the model file (see ModelFile.vb).</summary>
         Friend Overridable Sub ReadXml(x As Xml.Linq.XElement)
@@ -463,7 +446,6 @@ Namespace Autodesk.Revit.DB
                 Return Category
             End Get
         End Property
-        Public ReadOnly Property IsEditable As Boolean = True
         Public ReadOnly Property IsInPlace As Boolean
         Public Function GetFamilySymbolIds() As ISet(Of ElementId)
             Return New HashSet(Of ElementId)(mDoc.Elements.Values.OfType(Of FamilySymbol)().Where(Function(s) s.mFamilyName = mName).Select(Function(s) s.Id))
@@ -473,8 +455,6 @@ Namespace Autodesk.Revit.DB
     Public Class FamilyInstance
         Inherits Element
         Friend mHostId As ElementId = ElementId.InvalidElementId
-        Friend mFacing As XYZ = XYZ.BasisY
-        Friend mHand As XYZ = XYZ.BasisX
         Friend Sub New()
         End Sub
         Public ReadOnly Property Symbol As FamilySymbol
@@ -512,12 +492,12 @@ Namespace Autodesk.Revit.DB
         End Property
         Public ReadOnly Property FacingOrientation As XYZ
             Get
-                Return Transform.CreateRotation(XYZ.BasisZ, Rotation()).OfVector(mFacing)
+                Return Transform.CreateRotation(XYZ.BasisZ, Rotation()).OfVector(XYZ.BasisY)
             End Get
         End Property
         Public ReadOnly Property HandOrientation As XYZ
             Get
-                Return Transform.CreateRotation(XYZ.BasisZ, Rotation()).OfVector(mHand)
+                Return Transform.CreateRotation(XYZ.BasisZ, Rotation()).OfVector(XYZ.BasisX)
             End Get
         End Property
         Private Function Rotation() As Double
@@ -526,9 +506,7 @@ Namespace Autodesk.Revit.DB
         End Function
         Public ReadOnly Property Mirrored As Boolean
         Public ReadOnly Property FacingFlipped As Boolean
-        Public ReadOnly Property HandFlipped As Boolean
         Public ReadOnly Property CanFlipFacing As Boolean
-        Public ReadOnly Property CanFlipHand As Boolean
         Public ReadOnly Property CanFlipWorkPlane As Boolean
         Public Property IsWorkPlaneFlipped As Boolean
         Public Function GetTotalTransform() As Transform

@@ -17,24 +17,21 @@ Namespace Autodesk.Revit.DB.Events
         Inherits RevitAPIEventArgs
     End Class
 
-    ''' <summary>Raised after a transaction is committed: the ids added, deleted and modified in it.</summary>
+    ''' <summary>Raised after a transaction is committed: the ids added and modified in it.</summary>
     Public Class DocumentChangedEventArgs
         Inherits RevitAPIEventArgs
         Private ReadOnly mDoc As Document
-        Private ReadOnly mAdded, mDeleted, mModified As ICollection(Of ElementId)
+        Private ReadOnly mAdded, mModified As ICollection(Of ElementId)
         Private ReadOnly mNames As IList(Of String)
 
-        Friend Sub New(doc As Document, names As IList(Of String), added As ICollection(Of ElementId), deleted As ICollection(Of ElementId), modified As ICollection(Of ElementId))
-            mDoc = doc : mNames = names : mAdded = added : mDeleted = deleted : mModified = modified
+        Friend Sub New(doc As Document, names As IList(Of String), added As ICollection(Of ElementId), modified As ICollection(Of ElementId))
+            mDoc = doc : mNames = names : mAdded = added : mModified = modified
         End Sub
         Public Function GetDocument() As Document
             Return mDoc
         End Function
         Public Function GetAddedElementIds() As ICollection(Of ElementId)
             Return mAdded
-        End Function
-        Public Function GetDeletedElementIds() As ICollection(Of ElementId)
-            Return mDeleted
         End Function
         Public Function GetModifiedElementIds() As ICollection(Of ElementId)
             Return mModified

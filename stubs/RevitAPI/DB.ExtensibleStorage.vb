@@ -26,9 +26,6 @@ Namespace Autodesk.Revit.DB.ExtensibleStorage
             Me.Name = name
             Me.ValueType = valueType
         End Sub
-        Public Function SetDocumentation(documentation As String) As FieldBuilder
-            Return Me
-        End Function
     End Class
 
     Public Class Schema
@@ -51,9 +48,6 @@ Namespace Autodesk.Revit.DB.ExtensibleStorage
 
         Public Function GetField(fieldName As String) As Field
             Return mFields.FirstOrDefault(Function(f) f.FieldName = fieldName)
-        End Function
-        Public Function ListFields() As IList(Of Field)
-            Return New List(Of Field)(mFields)
         End Function
         Public Shared Function Lookup(guid As Guid) As Schema
             Dim s As Schema = Nothing
@@ -89,9 +83,6 @@ Namespace Autodesk.Revit.DB.ExtensibleStorage
             mName = name
             Return Me
         End Function
-        Public Function SetDocumentation(documentation As String) As SchemaBuilder
-            Return Me
-        End Function
         Public Function AddSimpleField(fieldName As String, fieldType As Type) As FieldBuilder
             Dim f As New FieldBuilder(fieldName, fieldType)
             mFields.Add(f)
@@ -120,23 +111,15 @@ Namespace Autodesk.Revit.DB.ExtensibleStorage
             Me.New()
             Me.Schema = schema
         End Sub
-        Public Sub New(schemaGuid As Guid)
-            Me.New(Schema.Lookup(schemaGuid))
-        End Sub
         Friend Sub New(schema As Schema, values As Dictionary(Of String, Object))
             Me.Schema = schema
             Me.Values = New Dictionary(Of String, Object)(values)
         End Sub
 
         Public ReadOnly Property Schema As Schema
-        Public Function IsValid() As Boolean
-            Return Schema IsNot Nothing
-        End Function
 
         Public Function [Get](Of T)(field As Field) As T
-            Return [Get](Of T)(field.FieldName)
-        End Function
-        Public Function [Get](Of T)(fieldName As String) As T
+            Dim fieldName = field.FieldName
             If Schema Is Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The entity is not valid.")
             If Schema.GetField(fieldName) Is Nothing Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The schema has no field """ & fieldName & """.")
             Dim v As Object = Nothing
@@ -149,9 +132,7 @@ Namespace Autodesk.Revit.DB.ExtensibleStorage
         End Function
 
         Public Sub [Set](Of T)(field As Field, value As T)
-            [Set](Of T)(field.FieldName, value)
-        End Sub
-        Public Sub [Set](Of T)(fieldName As String, value As T)
+            Dim fieldName = field.FieldName
             If Schema Is Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The entity is not valid.")
             If Schema.GetField(fieldName) Is Nothing Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The schema has no field """ & fieldName & """.")
             Values(fieldName) = value

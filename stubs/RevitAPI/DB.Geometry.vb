@@ -20,7 +20,6 @@ Namespace Autodesk.Revit.DB
         Inherits GeometryObject
         Friend mP0 As XYZ
         Friend mP1 As XYZ
-        Friend mBound As Boolean = True
         Friend Sub New(p0 As XYZ, p1 As XYZ)
             mP0 = p0 : mP1 = p1
         End Sub
@@ -29,7 +28,7 @@ Namespace Autodesk.Revit.DB
         End Function
         Public ReadOnly Property IsBound As Boolean
             Get
-                Return mBound
+                Return True
             End Get
         End Property
         Public Overridable ReadOnly Property Length As Double
@@ -37,18 +36,10 @@ Namespace Autodesk.Revit.DB
                 Return mP0.DistanceTo(mP1)
             End Get
         End Property
-        ''' <summary>The point at a parameter (normalized: 0 start, 1 end).</summary>
-        Public Overridable Function Evaluate(parameter As Double, normalized As Boolean) As XYZ
-            If Not normalized AndAlso Length > 0 Then parameter /= Length
-            Return mP0 + (mP1 - mP0) * parameter
-        End Function
         Public Function CreateTransformed(transform As Transform) As Curve
             Dim c = DirectCast(MemberwiseClone(), Curve)
             c.mP0 = transform.OfPoint(mP0) : c.mP1 = transform.OfPoint(mP1)
             Return c
-        End Function
-        Public Function Tessellate() As IList(Of XYZ)
-            Return New List(Of XYZ) From {mP0, mP1}
         End Function
     End Class
 
@@ -60,9 +51,6 @@ Namespace Autodesk.Revit.DB
         Public Shared Function CreateBound(endpoint1 As XYZ, endpoint2 As XYZ) As Line
             If endpoint1.DistanceTo(endpoint2) < 0.0026 Then Throw New Autodesk.Revit.Exceptions.ArgumentsInconsistentException("The points are too close to each other.")
             Return New Line(endpoint1, endpoint2)
-        End Function
-        Public Shared Function CreateUnbound(origin As XYZ, direction As XYZ) As Line
-            Return New Line(origin, origin + direction) With {.mBound = False}
         End Function
         Public ReadOnly Property Direction As XYZ
             Get
@@ -143,11 +131,6 @@ Namespace Autodesk.Revit.DB
                 Return New Transform()
             End Get
         End Property
-        Public ReadOnly Property IsIdentity As Boolean
-            Get
-                Return Origin.IsAlmostEqualTo(XYZ.Zero) AndAlso BasisX.IsAlmostEqualTo(XYZ.BasisX) AndAlso BasisY.IsAlmostEqualTo(XYZ.BasisY) AndAlso BasisZ.IsAlmostEqualTo(XYZ.BasisZ)
-            End Get
-        End Property
         Public Shared Function CreateTranslation(vector As XYZ) As Transform
             Return New Transform() With {.Origin = vector}
         End Function
@@ -220,11 +203,6 @@ Namespace Autodesk.Revit.DB
 
     ''' <summary>An origin and three axes.</summary>
     Public Class Frame
-        Public Sub New()
-        End Sub
-        Public Sub New(origin As XYZ, basisX As XYZ, basisY As XYZ, basisZ As XYZ)
-            Me.Origin = origin : Me.BasisX = basisX : Me.BasisY = basisY : Me.BasisZ = basisZ
-        End Sub
         Public Property Origin As XYZ = XYZ.Zero
         Public Property BasisX As XYZ = XYZ.BasisX
         Public Property BasisY As XYZ = XYZ.BasisY
@@ -240,9 +218,6 @@ Namespace Autodesk.Revit.DB
         End Function
         Public Property Origin As XYZ = XYZ.Zero
         Public Property Normal As XYZ = XYZ.BasisZ
-        Public Shared Function CreateByNormalAndOrigin(normal As XYZ, origin As XYZ) As Plane
-            Return New Plane() With {.Normal = normal, .Origin = origin}
-        End Function
     End Class
 
     Public Class Options
@@ -332,9 +307,6 @@ Namespace Autodesk.Revit.DB
                 Return mTransform
             End Get
         End Property
-        Public Function GetSymbolGeometry() As GeometryElement
-            Return mSymbolGeometry
-        End Function
         Public Function GetInstanceGeometry() As GeometryElement
             Return mSymbolGeometry
         End Function

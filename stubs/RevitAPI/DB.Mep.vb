@@ -5,7 +5,6 @@
 Namespace Autodesk.Revit.DB
 
     Public Class SpatialElementBoundaryOptions
-        Public Property SpatialElementBoundaryLocation As Integer
     End Class
 
     Public Class BoundarySegment
@@ -27,8 +26,7 @@ Namespace Autodesk.Revit.DB
         End Sub
         Public Property Number As String
             Get
-                Dim p = Parameter(BuiltInParameter.ROOM_NUMBER)
-                Return If(p Is Nothing, "", p.AsString())
+                Return TextOf(Parameter(BuiltInParameter.ROOM_NUMBER))
             End Get
             Set(value As String)
                 SetOrAddText(Parameter(BuiltInParameter.ROOM_NUMBER), "Number", BuiltInParameter.ROOM_NUMBER, value)
@@ -69,12 +67,9 @@ Namespace Autodesk.Revit.DB
         Friend Sub New(owner As FamilyInstance)
             mOwner = owner
         End Sub
-        ''' <summary>The circuits that hold the element (for a panel also those it feeds).</summary>
+        ''' <summary>The circuits that hold the element.</summary>
         Public Function GetElectricalSystems() As HashSet(Of Electrical.ElectricalSystem)
             Return New HashSet(Of Electrical.ElectricalSystem)(mOwner.Document.Elements.Values.OfType(Of Electrical.ElectricalSystem)().Where(Function(s) s.mElementIds.Contains(mOwner.Id)))
-        End Function
-        Public Function GetAssignedElectricalSystems() As HashSet(Of Electrical.ElectricalSystem)
-            Return New HashSet(Of Electrical.ElectricalSystem)(mOwner.Document.Elements.Values.OfType(Of Electrical.ElectricalSystem)().Where(Function(s) s.mPanelId = mOwner.Id))
         End Function
         Public ReadOnly Property ElectricalSystems As HashSet(Of Electrical.ElectricalSystem)
             Get
@@ -135,20 +130,17 @@ Namespace Autodesk.Revit.DB.Electrical
         Friend mElementIds As New List(Of ElementId)
         Friend Sub New()
         End Sub
-        Private Function Value(name As String) As Parameter
-            Return LookupParameter(name)
-        End Function
         Private Function Text(name As String) As String
-            Dim p = Value(name)
+            Dim p = LookupParameter(name)
             Return If(p Is Nothing, "", If(p.AsValueString(), ""))
         End Function
         ''' <summary>A number, kept as a Double value (or as text).</summary>
         Private Function Number(name As String) As Double
-            Dim p = Value(name)
+            Dim p = LookupParameter(name)
             Return If(p Is Nothing, 0, If(p.StorageType = StorageType.Double, p.AsDouble(), Val(p.AsString())))
         End Function
         Private Sub SetNumber(name As String, v As Double)
-            Dim p = Value(name)
+            Dim p = LookupParameter(name)
             If p Is Nothing Then
                 mDoc.Touch(Me)
                 AddParameter(name, BuiltInParameter.INVALID, StorageType.Double, v, False)
@@ -168,7 +160,7 @@ Namespace Autodesk.Revit.DB.Electrical
                 Return Text("Load Name")
             End Get
             Set(v As String)
-                SetOrAddText(Value("Load Name"), "Load Name", BuiltInParameter.INVALID, v)
+                SetOrAddText(LookupParameter("Load Name"), "Load Name", BuiltInParameter.INVALID, v)
             End Set
         End Property
         Public Property Rating As Double
@@ -189,7 +181,7 @@ Namespace Autodesk.Revit.DB.Electrical
         End Property
         Public ReadOnly Property ApparentLoad As Double
             Get
-                Dim p = Value("Apparent Load")
+                Dim p = LookupParameter("Apparent Load")
                 Return If(p Is Nothing, 0, p.AsDouble())
             End Get
         End Property

@@ -6,7 +6,6 @@ Namespace Autodesk.Revit.DB
     ''' <summary>Where a line-based element lies: its curve.</summary>
     Public Class LocationCurve
         Inherits Location
-        Friend Owner As Element
         Private mCurve As Curve
         Friend Sub New(curve As Curve)
             mCurve = curve
@@ -22,9 +21,7 @@ Namespace Autodesk.Revit.DB
         End Property
         Public Overrides Function Move(translation As XYZ) As Boolean
             Curve = mCurve.CreateTransformed(Transform.CreateTranslation(translation))
-            If Owner IsNot Nothing AndAlso Owner.mBox IsNot Nothing Then
-                Owner.mBox = New BoundingBoxXYZ With {.Min = Owner.mBox.Min.Add(translation), .Max = Owner.mBox.Max.Add(translation)}
-            End If
+            If Owner IsNot Nothing Then Owner.MoveBox(translation)
             Return True
         End Function
     End Class
@@ -88,16 +85,11 @@ Namespace Autodesk.Revit.DB
             document.Touch(el)
             If el.mLocation IsNot Nothing Then
                 el.mLocation.Move(translation)
-            ElseIf el.mBox IsNot Nothing Then
-                el.mBox = New BoundingBoxXYZ With {.Min = el.mBox.Min + translation, .Max = el.mBox.Max + translation}
+            Else
+                el.MoveBox(translation)
             End If
             Dim vp = TryCast(el, Viewport)
             If vp IsNot Nothing Then vp.mCenter = vp.mCenter + translation
-        End Sub
-        Public Shared Sub MoveElements(document As Document, elementsToMove As ICollection(Of ElementId), translation As XYZ)
-            For Each i In elementsToMove
-                MoveElement(document, i, translation)
-            Next
         End Sub
         Public Shared Sub RotateElement(document As Document, elementToRotate As ElementId, axis As Line, angle As Double)
             Dim el = document.GetElement(elementToRotate)
@@ -112,17 +104,6 @@ Namespace Autodesk.Revit.DB
             Dim lc = TryCast(el.mLocation, LocationCurve)
             If lc IsNot Nothing Then lc.Curve = lc.Curve.CreateTransformed(t)
         End Sub
-        ''' <summary>Copies the elements (values and place) moved by the translation; returns the new ids.</summary>
-        Public Shared Function CopyElements(document As Document, elementsToCopy As ICollection(Of ElementId), translation As XYZ) As ICollection(Of ElementId)
-            Dim ids As New List(Of ElementId)
-            For Each i In elementsToCopy
-                Dim src = document.GetElement(i)
-                Dim c = src.CopyInto(document)
-                ids.Add(c.Id)
-                If translation IsNot Nothing AndAlso Not translation.IsAlmostEqualTo(XYZ.Zero) Then MoveElement(document, c.Id, translation)
-            Next
-            Return ids
-        End Function
         ''' <summary>Copies the elements from another document (or view) into the document; returns the new ids.</summary>
         Public Shared Function CopyElements(sourceDocument As Document, elementsToCopy As ICollection(Of ElementId), destinationDocument As Document, transform As Transform, options As CopyPasteOptions) As ICollection(Of ElementId)
             Dim ids As New List(Of ElementId)
@@ -228,12 +209,11 @@ Namespace Autodesk.Revit.DB
     ''' <summary>A placed element with a transform (links, imports).</summary>
     Public Class Instance
         Inherits Element
-        Friend mTransform As Transform = Transform.Identity
         Friend Sub New()
         End Sub
         Public Function GetTotalTransform() As Transform
             Dim lp = TryCast(mLocation, LocationPoint)
-            If lp Is Nothing Then Return New Transform(mTransform)
+            If lp Is Nothing Then Return Transform.Identity
             Return Transform.CreateTranslation(lp.Point).Multiply(Transform.CreateRotation(XYZ.BasisZ, lp.Rotation))
         End Function
         Public Function GetTransform() As Transform
@@ -354,10 +334,6 @@ Namespace Autodesk.Revit.DB
         Public Function GetBoxCenter() As XYZ
             Return mCenter
         End Function
-        Public Sub SetBoxCenter(point As XYZ)
-            mDoc.Touch(Me)
-            mCenter = point
-        End Sub
         ''' <summary>The box on the sheet: the element's box when it has one, else one foot square around the centre.</summary>
         Public Function GetBoxOutline() As Outline
             If mBox IsNot Nothing Then
@@ -384,17 +360,15 @@ Namespace Autodesk.Revit.DB
         Inherits Element
         Friend Sub New()
         End Sub
-        Public Property ScheduleId As ElementId = ElementId.InvalidElementId
     End Class
 
-    ''' <summary>The model's survey position: its transform from project to shared coordinates.</summary>
+    ''' <summary>The model's survey position: its transform from project to shared coordinates (the identity here).</summary>
     Public Class ProjectLocation
         Inherits Element
-        Friend mTransform As Transform = Transform.Identity
         Friend Sub New()
         End Sub
         Public Function GetTotalTransform() As Transform
-            Return New Transform(mTransform)
+            Return Transform.Identity
         End Function
     End Class
 
@@ -429,11 +403,6 @@ Namespace Autodesk.Revit.DB
             MyBase.WriteXml(x)
             x.SetAttributeValue("path", mPath)
         End Sub
-        Public ReadOnly Property IsExternalFileReference As Boolean
-            Get
-                Return True
-            End Get
-        End Property
         Public Function GetExternalFileReference() As ExternalFileReference
             Return New ExternalFileReference(Me)
         End Function
@@ -511,9 +480,6 @@ Namespace Autodesk.Revit.DB
         Public Function GetAbsolutePath() As ModelPath
             Return GetPath()
         End Function
-        Public Function GetReferencingId() As ElementId
-            Return mType.Id
-        End Function
     End Class
 
     Public NotInheritable Class ExternalFileUtils
@@ -526,9 +492,6 @@ Namespace Autodesk.Revit.DB
         Public Shared Function GetExternalFileReference(doc As Document, elementId As ElementId) As ExternalFileReference
             Dim t = TryCast(doc.GetElement(elementId), LinkType)
             Return If(t Is Nothing, Nothing, t.GetExternalFileReference())
-        End Function
-        Public Shared Function IsExternalFileReference(doc As Document, elementId As ElementId) As Boolean
-            Return TypeOf doc.GetElement(elementId) Is LinkType
         End Function
     End Class
 
@@ -567,8 +530,6 @@ Namespace Autodesk.Revit.DB
         Public ReadOnly Property Id As WorksetId
         Public Property Name As String
         Public ReadOnly Property Kind As WorksetKind
-        Public ReadOnly Property IsOpen As Boolean = True
-        Public ReadOnly Property IsEditable As Boolean = True
         Public ReadOnly Property Owner As String = ""
         Public ReadOnly Property UniqueId As Guid = Guid.NewGuid()
     End Class
@@ -584,11 +545,8 @@ Namespace Autodesk.Revit.DB
             mKind = kind
             Return Me
         End Function
-        Public Function ToWorksets() As IList(Of Workset)
-            Return mDoc.Worksets.Where(Function(w) Not mKind.HasValue OrElse w.Kind = mKind.Value).ToList()
-        End Function
         Public Function GetEnumerator() As IEnumerator(Of Workset) Implements IEnumerable(Of Workset).GetEnumerator
-            Return ToWorksets().GetEnumerator()
+            Return mDoc.Worksets.Where(Function(w) Not mKind.HasValue OrElse w.Kind = mKind.Value).ToList().GetEnumerator()
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return GetEnumerator()
@@ -617,15 +575,9 @@ Namespace Autodesk.Revit.DB
             Dim info As New WorksharingTooltipInfo
             Dim el = document.GetElement(elementId)
             If el IsNot Nothing Then
-                For Each p In {"Creator", "Owner", "LastChangedBy"}
-                    Dim prm = el.LookupParameter(p)
-                    If prm Is Nothing Then Continue For
-                    Select Case p
-                        Case "Creator" : info.Creator = prm.AsString()
-                        Case "Owner" : info.Owner = prm.AsString()
-                        Case "LastChangedBy" : info.LastChangedBy = prm.AsString()
-                    End Select
-                Next
+                info.Creator = Element.TextOf(el.LookupParameter("Creator"))
+                info.Owner = Element.TextOf(el.LookupParameter("Owner"))
+                info.LastChangedBy = Element.TextOf(el.LookupParameter("LastChangedBy"))
             End If
             Return info
         End Function

@@ -87,9 +87,9 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
-    ''' <summary>The document's units: the length unit (feet and fractional inches unless the model says otherwise).</summary>
+    ''' <summary>The document's units: the length unit (feet and fractional inches).</summary>
     Public Class Units
-        Friend mLengthUnit As ForgeTypeId
+        Private ReadOnly mLengthUnit As ForgeTypeId
         Friend Sub New(lengthUnit As ForgeTypeId)
             mLengthUnit = lengthUnit
         End Sub
@@ -97,9 +97,6 @@ Namespace Autodesk.Revit.DB
             If specTypeId = DB.SpecTypeId.Length Then Return New FormatOptions(mLengthUnit)
             Return New FormatOptions(UnitTypeId.General)
         End Function
-        Public Sub SetFormatOptions(specTypeId As ForgeTypeId, options As FormatOptions)
-            If specTypeId = DB.SpecTypeId.Length Then mLengthUnit = options.GetUnitTypeId()
-        End Sub
     End Class
 
     Public NotInheritable Class UnitUtils

@@ -83,9 +83,8 @@ Namespace Autodesk.Revit.DB
         ViewDepthPlane = 4
     End Enum
 
-    ''' <summary>A plan's view range: the level and offset of each plane (all on the plan's level unless set).</summary>
+    ''' <summary>A plan's view range: the offset of each plane, all on the plan's level.</summary>
     Public Class PlanViewRange
-        Friend ReadOnly Levels As New Dictionary(Of PlanViewPlane, ElementId)
         Friend ReadOnly Offsets As New Dictionary(Of PlanViewPlane, Double)
         Friend mLevelId As ElementId
         Friend Sub New(levelId As ElementId)
@@ -96,20 +95,13 @@ Namespace Autodesk.Revit.DB
             Offsets(PlanViewPlane.ViewDepthPlane) = 0
         End Sub
         Public Function GetLevelId(plane As PlanViewPlane) As ElementId
-            Dim id As ElementId = Nothing
-            Return If(Levels.TryGetValue(plane, id), id, mLevelId)
+            Return mLevelId
         End Function
         Public Function GetOffset(plane As PlanViewPlane) As Double
             Dim d As Double
             Offsets.TryGetValue(plane, d)
             Return d
         End Function
-        Public Sub SetLevelId(plane As PlanViewPlane, levelId As ElementId)
-            Levels(plane) = levelId
-        End Sub
-        Public Sub SetOffset(plane As PlanViewPlane, offset As Double)
-            Offsets(plane) = offset
-        End Sub
     End Class
 
     ''' <summary>A view type (family and name); new 3D, plan and drafting views are made from one.</summary>
@@ -159,7 +151,6 @@ Namespace Autodesk.Revit.DB
         Public Property Origin As XYZ = XYZ.Zero
         Public Property Scale As Integer = 96
         Public Property CropBoxActive As Boolean
-        Public Property CropBoxVisible As Boolean
         Public Property DisplayStyle As DisplayStyle = DisplayStyle.HLR
         Public Property DetailLevel As ViewDetailLevel = ViewDetailLevel.Medium
         Public Property Discipline As ViewDiscipline = ViewDiscipline.Coordination
@@ -228,10 +219,6 @@ Namespace Autodesk.Revit.DB
             If mViewRange Is Nothing Then mViewRange = New PlanViewRange(mLevelId)
             Return mViewRange
         End Function
-        Public Sub SetViewRange(range As PlanViewRange)
-            mDoc.Touch(Me)
-            mViewRange = range
-        End Sub
     End Class
 
     Public Class View3D
@@ -254,11 +241,6 @@ Namespace Autodesk.Revit.DB
             document.AddElement(v)
             Return v
         End Function
-        Public ReadOnly Property IsSectionBoxActive As Boolean
-            Get
-                Return mSectionBox IsNot Nothing
-            End Get
-        End Property
         Public Sub SetSectionBox(boundingBox As BoundingBoxXYZ)
             mDoc.Touch(Me)
             mSectionBox = boundingBox.Copy()
@@ -301,8 +283,7 @@ Namespace Autodesk.Revit.DB
         End Sub
         Public Property SheetNumber As String
             Get
-                Dim p = Parameter(BuiltInParameter.SHEET_NUMBER)
-                Return If(p Is Nothing, "", p.AsString())
+                Return TextOf(Parameter(BuiltInParameter.SHEET_NUMBER))
             End Get
             Set(value As String)
                 SetOrAddText(Parameter(BuiltInParameter.SHEET_NUMBER), "Sheet Number", BuiltInParameter.SHEET_NUMBER, value)

@@ -231,7 +231,6 @@ Namespace Autodesk.Revit.DB
         Public Property Parent As Category
         Public ReadOnly Property SubCategories As New CategoryNameMap
         Public Property AllowsBoundParameters As Boolean = True
-        Public Property IsCuttable As Boolean
         Public ReadOnly Property CategoryType As CategoryType
             Get
                 Select Case BuiltInCategory
@@ -241,13 +240,6 @@ Namespace Autodesk.Revit.DB
                 Return CategoryType.Model
             End Get
         End Property
-
-        Public Shared Function GetCategory(doc As Document, categoryId As BuiltInCategory) As Category
-            Return doc.GetCategory(categoryId)
-        End Function
-        Public Shared Function GetCategory(doc As Document, categoryId As ElementId) As Category
-            Return doc.GetCategory(CType(CInt(categoryId.Value), BuiltInCategory))
-        End Function
 
         ''' <summary>The shown name made from the enum name: OST_ElectricalFixtures gives "Electrical Fixtures".</summary>
         Friend Shared Function ShownName(bic As BuiltInCategory) As String
@@ -287,9 +279,6 @@ Namespace Autodesk.Revit.DB
         Public Function Item(bic As BuiltInCategory) As Category
             Return mDoc.GetCategory(bic)
         End Function
-        Public Function Item(name As String) As Category
-            Return [Enum].GetValues(GetType(BuiltInCategory)).Cast(Of BuiltInCategory)().Select(Function(b) mDoc.GetCategory(b)).FirstOrDefault(Function(c) c IsNot Nothing AndAlso c.Name = name)
-        End Function
         Public ReadOnly Property Size As Integer
             Get
                 Return [Enum].GetValues(GetType(BuiltInCategory)).Length - 1
@@ -307,7 +296,7 @@ Namespace Autodesk.Revit.DB
         Public ReadOnly Property Categories As Categories
     End Class
 
-    ''' <summary>The shown names of built-in parameters and categories.</summary>
+    ''' <summary>The shown names of built-in parameters.</summary>
     Public NotInheritable Class LabelUtils
         Private Sub New()
         End Sub
@@ -326,9 +315,6 @@ Namespace Autodesk.Revit.DB
             If Labels.TryGetValue(bip, s) Then Return s
             If Not [Enum].IsDefined(GetType(BuiltInParameter), bip) Then Return ""
             Return Globalization.CultureInfo.InvariantCulture.TextInfo.ToTitleCase(bip.ToString().Replace("_PARAM", "").Replace("_", " ").ToLowerInvariant())
-        End Function
-        Public Shared Function GetLabelFor(bic As BuiltInCategory) As String
-            Return Category.ShownName(bic)
         End Function
     End Class
 

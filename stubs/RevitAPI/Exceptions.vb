@@ -1,13 +1,6 @@
 ' Stand-in for the host API's Autodesk.Revit.Exceptions: the exceptions its calls throw.
 Namespace Autodesk.Revit.Exceptions
 
-    Public Class ApplicationException
-        Inherits System.ApplicationException
-        Public Sub New(message As String)
-            MyBase.New(message)
-        End Sub
-    End Class
-
     Public Class ArgumentException
         Inherits System.ArgumentException
         Public Sub New(message As String)
