@@ -29,13 +29,8 @@ Namespace System.DirectoryServices.AccountManagement
         Implements IDisposable
 
         Public Sub New(contextType As ContextType, name As String)
-            Me.ContextType = contextType
-            Me.Name = name
             If contextType <> ContextType.Machine Then Throw New PrincipalServerDownException("The server could not be contacted.")
         End Sub
-
-        Public ReadOnly Property ContextType As ContextType
-        Public ReadOnly Property Name As String
 
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
@@ -45,21 +40,13 @@ Namespace System.DirectoryServices.AccountManagement
     Public MustInherit Class Principal
         Implements IDisposable
 
-        Private ReadOnly mExtensions As New Dictionary(Of String, Object())
-
         Protected Sub New()
         End Sub
 
-        Public Property Context As PrincipalContext
-
+        ''' <summary>The attribute's values: none, as nothing is read from a directory here.</summary>
         Protected Function ExtensionGet(attribute As String) As Object()
-            Dim values As Object() = Nothing
-            Return If(mExtensions.TryGetValue(attribute, values), values, New Object() {})
+            Return New Object() {}
         End Function
-
-        Protected Sub ExtensionSet(attribute As String, value As Object)
-            mExtensions(attribute) = New Object() {value}
-        End Sub
 
         Protected Shared Function FindByIdentityWithType(context As PrincipalContext, principalType As Type, identityType As IdentityType, identityValue As String) As Principal
             If context Is Nothing Then Throw New ArgumentNullException(NameOf(context))
@@ -74,7 +61,6 @@ Namespace System.DirectoryServices.AccountManagement
         Inherits Principal
 
         Public Sub New(context As PrincipalContext)
-            Me.Context = context
         End Sub
     End Class
 
@@ -82,27 +68,21 @@ Namespace System.DirectoryServices.AccountManagement
     Public NotInheritable Class DirectoryRdnPrefixAttribute
         Inherits Attribute
         Public Sub New(rdnPrefix As String)
-            Me.RdnPrefix = rdnPrefix
         End Sub
-        Public ReadOnly Property RdnPrefix As String
     End Class
 
     <AttributeUsage(AttributeTargets.Class)>
     Public NotInheritable Class DirectoryObjectClassAttribute
         Inherits Attribute
         Public Sub New(objectClass As String)
-            Me.ObjectClass = objectClass
         End Sub
-        Public ReadOnly Property ObjectClass As String
     End Class
 
     <AttributeUsage(AttributeTargets.Property)>
     Public NotInheritable Class DirectoryPropertyAttribute
         Inherits Attribute
         Public Sub New(schemaAttributeName As String)
-            Me.SchemaAttributeName = schemaAttributeName
         End Sub
-        Public ReadOnly Property SchemaAttributeName As String
     End Class
 
 End Namespace

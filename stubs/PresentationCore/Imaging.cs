@@ -7,8 +7,6 @@ namespace System.Windows.Media
 {
     public abstract class ImageSource
     {
-        public abstract double Width { get; }
-        public abstract double Height { get; }
     }
 }
 
@@ -20,10 +18,6 @@ namespace System.Windows.Media.Imaging
 
         /// <summary>The picture as a System.Drawing bitmap (null when the handle could not be read).</summary>
         public System.Drawing.Bitmap Bitmap { get; }
-        public int PixelWidth => Bitmap == null ? 0 : Bitmap.Width;
-        public int PixelHeight => Bitmap == null ? 0 : Bitmap.Height;
-        public override double Width => PixelWidth;
-        public override double Height => PixelHeight;
     }
 
     public class BitmapSizeOptions

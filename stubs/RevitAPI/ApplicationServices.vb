@@ -10,9 +10,7 @@ Namespace Autodesk.Revit.ApplicationServices
         End Sub
 
         Public ReadOnly Property VersionNumber As String = "2025"
-        Public ReadOnly Property VersionName As String = "Autodesk Revit 2025"
         Public ReadOnly Property VersionBuild As String = "25.0.0.0"
-        Public ReadOnly Property SubVersionNumber As String = "2025.0"
         Public ReadOnly Property Username As String = Environment.UserName
         Public ReadOnly Property LoginUserId As String = Environment.UserName
         ''' <summary>Makes geometry objects and options.</summary>
@@ -87,16 +85,6 @@ Namespace Autodesk.Revit.ApplicationServices
                 Return App.VersionNumber
             End Get
         End Property
-        Public ReadOnly Property VersionName As String
-            Get
-                Return App.VersionName
-            End Get
-        End Property
-        Public ReadOnly Property VersionBuild As String
-            Get
-                Return App.VersionBuild
-            End Get
-        End Property
 
         Public Custom Event DocumentOpened As EventHandler(Of DocumentOpenedEventArgs)
             AddHandler(value As EventHandler(Of DocumentOpenedEventArgs))
@@ -106,17 +94,6 @@ Namespace Autodesk.Revit.ApplicationServices
                 RemoveHandler App.DocumentOpened, value
             End RemoveHandler
             RaiseEvent(sender As Object, e As DocumentOpenedEventArgs)
-            End RaiseEvent
-        End Event
-
-        Public Custom Event DocumentChanged As EventHandler(Of DocumentChangedEventArgs)
-            AddHandler(value As EventHandler(Of DocumentChangedEventArgs))
-                AddHandler App.DocumentChanged, value
-            End AddHandler
-            RemoveHandler(value As EventHandler(Of DocumentChangedEventArgs))
-                RemoveHandler App.DocumentChanged, value
-            End RemoveHandler
-            RaiseEvent(sender As Object, e As DocumentChangedEventArgs)
             End RaiseEvent
         End Event
 

@@ -21,27 +21,21 @@ Namespace Autodesk.Revit.Attributes
     Public Class TransactionAttribute
         Inherits Attribute
         Public Sub New(mode As TransactionMode)
-            Me.Mode = mode
         End Sub
-        Public ReadOnly Property Mode As TransactionMode
     End Class
 
     <AttributeUsage(AttributeTargets.Class, Inherited:=False)>
     Public Class RegenerationAttribute
         Inherits Attribute
         Public Sub New([option] As RegenerationOption)
-            Me.Option = [option]
         End Sub
-        Public ReadOnly Property [Option] As RegenerationOption
     End Class
 
     <AttributeUsage(AttributeTargets.Class, Inherited:=False)>
     Public Class JournalingAttribute
         Inherits Attribute
         Public Sub New(mode As JournalingMode)
-            Me.Mode = mode
         End Sub
-        Public ReadOnly Property Mode As JournalingMode
     End Class
 
 End Namespace

@@ -3,8 +3,6 @@ Namespace Autodesk.Revit.UI.Events
 
     Public Class IdlingEventArgs
         Inherits EventArgs
-        Public Sub SetRaiseWithoutDelay()
-        End Sub
     End Class
 
 End Namespace

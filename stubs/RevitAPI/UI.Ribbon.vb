@@ -1,5 +1,5 @@
 ' Stand-in for the host API's ribbon classes (Autodesk.Revit.UI): tabs, panels, buttons, pull-downs,
-' split buttons, stacked items, contextual help. Everything made is kept in lists that the host reads
+' stacked items, contextual help. Everything made is kept in lists that the host reads
 ' to draw its ribbon.
 Imports System.Windows.Media
 
@@ -28,18 +28,7 @@ Namespace Autodesk.Revit.UI
         End Sub
         Public Property HelpType As ContextualHelpType
         Public Property HelpPath As String
-        Public Property HelpTopicUrl As String
     End Class
-
-    Public Enum RibbonItemType
-        PushButton = 0
-        PulldownButton = 1
-        SplitButton = 2
-        RadioButtonGroup = 3
-        ComboBox = 4
-        TextBox = 5
-        ToggleButton = 6
-    End Enum
 
     '---------------------------------------------------------------- data (what add-ins fill in)
 
@@ -47,7 +36,6 @@ Namespace Autodesk.Revit.UI
     Public MustInherit Class RibbonItemTips
         Public Property ToolTip As String
         Public Property LongDescription As String
-        Public Property ToolTipImage As ImageSource
         Friend Help As ContextualHelp
         Public Sub SetContextualHelp(contextualHelp As ContextualHelp)
             Help = contextualHelp
@@ -85,7 +73,6 @@ Namespace Autodesk.Revit.UI
         End Sub
         Public Property AssemblyName As String
         Public Property ClassName As String
-        Public Property AvailabilityClassName As String
     End Class
 
     Public Class PulldownButtonData
@@ -95,38 +82,24 @@ Namespace Autodesk.Revit.UI
         End Sub
     End Class
 
-    Public Class SplitButtonData
-        Inherits PulldownButtonData
-        Public Sub New(name As String, text As String)
-            MyBase.New(name, text)
-        End Sub
-    End Class
-
     '---------------------------------------------------------------- items (what the ribbon holds)
 
     Public MustInherit Class RibbonItem
         Inherits RibbonItemTips
-        Friend Sub New(data As RibbonItemData, panel As RibbonPanel)
+        Friend Sub New(data As RibbonItemData)
             Name = data.Name
             ToolTip = data.ToolTip
             LongDescription = data.LongDescription
-            ToolTipImage = data.ToolTipImage
             Help = data.Help
-            Me.Panel = panel
         End Sub
         Public ReadOnly Property Name As String
         Public Property ItemText As String
-        Public Property Enabled As Boolean = True
-        Public Property Visible As Boolean = True
-        Public MustOverride ReadOnly Property ItemType As RibbonItemType
-        ''' <summary>The panel the item (or its pull-down) sits in.</summary>
-        Friend ReadOnly Panel As RibbonPanel
     End Class
 
     Public MustInherit Class RibbonButton
         Inherits RibbonItem
-        Friend Sub New(data As ButtonData, panel As RibbonPanel)
-            MyBase.New(data, panel)
+        Friend Sub New(data As ButtonData)
+            MyBase.New(data)
             ItemText = data.Text
             Image = data.Image
             LargeImage = data.LargeImage
@@ -137,102 +110,54 @@ Namespace Autodesk.Revit.UI
 
     Public Class PushButton
         Inherits RibbonButton
-        Friend Sub New(data As PushButtonData, panel As RibbonPanel)
-            MyBase.New(data, panel)
+        Friend Sub New(data As PushButtonData)
+            MyBase.New(data)
             AssemblyName = data.AssemblyName
             ClassName = data.ClassName
-            AvailabilityClassName = data.AvailabilityClassName
         End Sub
         Public Property AssemblyName As String
         Public Property ClassName As String
-        Public Property AvailabilityClassName As String
-        Public Overrides ReadOnly Property ItemType As RibbonItemType
-            Get
-                Return RibbonItemType.PushButton
-            End Get
-        End Property
     End Class
 
     Public Class PulldownButton
         Inherits RibbonButton
-        ''' <summary>The buttons of the drop-down; Nothing stands for a separator.</summary>
-        Friend ReadOnly Entries As New List(Of PushButton)
+        Private ReadOnly mButtons As New List(Of PushButton)
 
-        Friend Sub New(data As PulldownButtonData, panel As RibbonPanel)
-            MyBase.New(data, panel)
+        Friend Sub New(data As PulldownButtonData)
+            MyBase.New(data)
         End Sub
 
-        Public Overrides ReadOnly Property ItemType As RibbonItemType
-            Get
-                Return RibbonItemType.PulldownButton
-            End Get
-        End Property
-
         Public Function AddPushButton(buttonData As PushButtonData) As PushButton
-            If Entries.Any(Function(e) e IsNot Nothing AndAlso e.Name = buttonData.Name) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("An item named """ & buttonData.Name & """ already exists.")
-            Dim b As New PushButton(buttonData, Panel)
-            Entries.Add(b)
+            If mButtons.Any(Function(e) e.Name = buttonData.Name) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("An item named """ & buttonData.Name & """ already exists.")
+            Dim b As New PushButton(buttonData)
+            mButtons.Add(b)
             Return b
         End Function
 
-        Public Sub AddSeparator()
-            Entries.Add(Nothing)
-        End Sub
-
         Public Function GetItems() As IList(Of PushButton)
-            Return Entries.Where(Function(b) b IsNot Nothing).ToList()
+            Return New List(Of PushButton)(mButtons)
         End Function
     End Class
 
-    Public Class SplitButton
-        Inherits PulldownButton
-        Friend Sub New(data As SplitButtonData, panel As RibbonPanel)
-            MyBase.New(data, panel)
-        End Sub
-        Public Overrides ReadOnly Property ItemType As RibbonItemType
-            Get
-                Return RibbonItemType.SplitButton
-            End Get
-        End Property
-        Private mCurrent As PushButton
-        Public Property CurrentButton As PushButton
-            Get
-                Return If(mCurrent, Entries.FirstOrDefault(Function(b) b IsNot Nothing))
-            End Get
-            Set(value As PushButton)
-                mCurrent = value
-            End Set
-        End Property
-        Public Property IsSynchronizedWithCurrentItem As Boolean = True
-    End Class
-
     Public Class RibbonPanel
-        Friend Sub New(name As String, tabName As String)
+        Friend Sub New(name As String)
             Me.Name = name
-            Me.TabName = tabName
         End Sub
 
         Public ReadOnly Property Name As String
-        Public Property Title As String
-        Public Property Enabled As Boolean = True
-        Public Property Visible As Boolean = True
-        Friend ReadOnly TabName As String
-        ''' <summary>The panel's rows in order: a RibbonItem, a List(Of RibbonItem) for stacked items, or Nothing for a separator.</summary>
-        Friend ReadOnly Entries As New List(Of Object)
-        ''' <summary>Index in Entries where the slide-out starts (-1: none).</summary>
-        Friend SlideOutIndex As Integer = -1
+        ''' <summary>The panel's rows in order: one item, or two or three stacked items.</summary>
+        Friend ReadOnly Rows As New List(Of List(Of RibbonItem))
 
         Private Function MakeItem(data As RibbonItemData) As RibbonItem
             If GetItems().Any(Function(i) i.Name = data.Name) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("An item named """ & data.Name & """ already exists in panel """ & Name & """.")
-            If TypeOf data Is PushButtonData Then Return New PushButton(DirectCast(data, PushButtonData), Me)
-            If TypeOf data Is SplitButtonData Then Return New SplitButton(DirectCast(data, SplitButtonData), Me)
-            If TypeOf data Is PulldownButtonData Then Return New PulldownButton(DirectCast(data, PulldownButtonData), Me)
+            If TypeOf data Is PushButtonData Then Return New PushButton(DirectCast(data, PushButtonData))
+            If TypeOf data Is PulldownButtonData Then Return New PulldownButton(DirectCast(data, PulldownButtonData))
             Throw New Autodesk.Revit.Exceptions.ArgumentException("Unsupported item data " & data.GetType().Name & ".")
         End Function
 
         Public Function AddItem(itemData As RibbonItemData) As RibbonItem
             Dim item = MakeItem(itemData)
-            Entries.Add(item)
+            Rows.Add(New List(Of RibbonItem) From {item})
             Return item
         End Function
 
@@ -249,30 +174,13 @@ Namespace Autodesk.Revit.UI
             For Each d In data
                 stack.Add(MakeItem(d))
             Next
-            Entries.Add(stack)
+            Rows.Add(stack)
             Return New List(Of RibbonItem)(stack)
         End Function
 
-        Public Sub AddSeparator()
-            Entries.Add(Nothing)
-        End Sub
-
-        Public Sub AddSlideOut()
-            If SlideOutIndex >= 0 Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The panel already has a slide-out.")
-            SlideOutIndex = Entries.Count
-        End Sub
-
         ''' <summary>Every item of the panel, stacked ones included, in order (not the pull-downs' buttons).</summary>
         Public Function GetItems() As IList(Of RibbonItem)
-            Dim items As New List(Of RibbonItem)
-            For Each e In Entries
-                If TypeOf e Is RibbonItem Then
-                    items.Add(DirectCast(e, RibbonItem))
-                ElseIf TypeOf e Is List(Of RibbonItem) Then
-                    items.AddRange(DirectCast(e, List(Of RibbonItem)))
-                End If
-            Next
-            Return items
+            Return Rows.SelectMany(Function(r) r).ToList()
         End Function
     End Class
 

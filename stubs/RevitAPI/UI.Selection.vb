@@ -45,26 +45,14 @@ Namespace Autodesk.Revit.UI.Selection
             Return New XYZ(v(0), v(1), v(2))
         End Function
 
-        Public Function PickPoint() As XYZ
-            Return AskPoint("Pick a point")
-        End Function
-        Public Function PickPoint(statusPrompt As String) As XYZ
-            Return AskPoint(statusPrompt)
-        End Function
-        Public Function PickPoint(snapSettings As ObjectSnapTypes) As XYZ
-            Return AskPoint("Pick a point")
-        End Function
         Public Function PickPoint(snapSettings As ObjectSnapTypes, statusPrompt As String) As XYZ
             Return AskPoint(statusPrompt)
         End Function
 
         ''' <summary>Asks for the two corners of a box.</summary>
         Public Function PickBox(style As PickBoxStyle) As PickedBox
-            Return PickBox(style, "Pick a box")
-        End Function
-        Public Function PickBox(style As PickBoxStyle, statusPrompt As String) As PickedBox
-            Dim a = AskPoint(statusPrompt & ": first corner")
-            Dim b = AskPoint(statusPrompt & ": second corner")
+            Dim a = AskPoint("Pick a box: first corner")
+            Dim b = AskPoint("Pick a box: second corner")
             Return New PickedBox(a, b)
         End Function
 
@@ -115,14 +103,8 @@ Namespace Autodesk.Revit.UI.Selection
             End Using
         End Function
 
-        Public Function PickObject(objectType As ObjectType) As Reference
-            Return AskElements(objectType, "Pick an element", False)(0)
-        End Function
         Public Function PickObject(objectType As ObjectType, statusPrompt As String) As Reference
             Return AskElements(objectType, statusPrompt, False)(0)
-        End Function
-        Public Function PickObjects(objectType As ObjectType) As IList(Of Reference)
-            Return AskElements(objectType, "Pick elements", True)
         End Function
         Public Function PickObjects(objectType As ObjectType, statusPrompt As String) As IList(Of Reference)
             Return AskElements(objectType, statusPrompt, True)

@@ -34,12 +34,9 @@ Namespace Autodesk.Revit.UI
 
     ''' <summary>An event an add-in raises from a modeless window; the host runs its handler when it is idle.</summary>
     Public Class ExternalEvent
-        Implements IDisposable
-
         ''' <summary>Raised events waiting for the host (shared by the process, like the host's own queue).</summary>
         Friend Shared ReadOnly Raised As New List(Of ExternalEvent)
         Private ReadOnly mHandler As IExternalEventHandler
-        Private mDisposed As Boolean
 
         Private Sub New(handler As IExternalEventHandler)
             mHandler = handler
@@ -50,29 +47,13 @@ Namespace Autodesk.Revit.UI
             Return New ExternalEvent(handler)
         End Function
 
-        Public ReadOnly Property IsPending As Boolean
-            Get
-                SyncLock Raised
-                    Return Raised.Contains(Me)
-                End SyncLock
-            End Get
-        End Property
-
         Public Function Raise() As ExternalEventRequest
-            If mDisposed Then Return ExternalEventRequest.Denied
             SyncLock Raised
                 If Raised.Contains(Me) Then Return ExternalEventRequest.Pending
                 Raised.Add(Me)
             End SyncLock
             Return ExternalEventRequest.Accepted
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mDisposed = True
-            SyncLock Raised
-                Raised.Remove(Me)
-            End SyncLock
-        End Sub
 
         ''' <summary>Runs every raised event's handler once (called by the host); returns how many ran.</summary>
         Friend Shared Function RunRaised(uiapp As UIApplication) As Integer
@@ -93,13 +74,6 @@ Namespace Autodesk.Revit.UI
             Application = app
         End Sub
         Public Property Application As UIApplication
-        Public ReadOnly Property JournalData As IDictionary(Of String, String) = New Dictionary(Of String, String)
-        Public ReadOnly Property View As View
-            Get
-                If Application.ActiveUIDocument Is Nothing Then Return Nothing
-                Return Application.ActiveUIDocument.ActiveView
-            End Get
-        End Property
     End Class
 
     Public Class UIApplication
@@ -160,17 +134,11 @@ Namespace Autodesk.Revit.UI
             End Set
         End Property
 
-        Public Sub RefreshActiveView()
-        End Sub
-
         ''' <summary>Zooms to the elements: here it makes them the selection shown.</summary>
         Public Sub ShowElements(elementIds As ICollection(Of ElementId))
             If elementIds Is Nothing OrElse elementIds.Count = 0 Then Throw New Autodesk.Revit.Exceptions.ArgumentException("No elements to show.")
             Document.ShownIds.Clear()
             Document.ShownIds.AddRange(elementIds)
-        End Sub
-        Public Sub ShowElements(elementId As ElementId)
-            ShowElements(New List(Of ElementId) From {elementId})
         End Sub
         Public Sub ShowElements(elements As ElementSet)
             ShowElements(elements.mItems.Select(Function(e) e.Id).ToList())
@@ -188,9 +156,6 @@ Namespace Autodesk.Revit.UI
 
         Public ReadOnly Property ControlledApplication As ControlledApplication
 
-        ''' <summary>Panels made without a tab name go to this tab.</summary>
-        Friend Const AddInsTab As String = "Add-Ins"
-
         Private Function FindTab(tabName As String) As RibbonTab
             Return mApp.RibbonTabs.FirstOrDefault(Function(t) t.Name = tabName)
         End Function
@@ -201,41 +166,14 @@ Namespace Autodesk.Revit.UI
             mApp.RibbonTabs.Add(New RibbonTab(tabName))
         End Sub
 
-        Public Function CreateRibbonPanel(panelName As String) As RibbonPanel
-            If FindTab(AddInsTab) Is Nothing Then mApp.RibbonTabs.Add(New RibbonTab(AddInsTab))
-            Return CreateRibbonPanel(AddInsTab, panelName)
-        End Function
-
         Public Function CreateRibbonPanel(tabName As String, panelName As String) As RibbonPanel
             Dim tab = FindTab(tabName)
             If tab Is Nothing Then Throw New Autodesk.Revit.Exceptions.ArgumentException("Tab """ & tabName & """ does not exist.")
             If tab.Panels.Any(Function(p) p.Name = panelName) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("Panel """ & panelName & """ already exists in tab """ & tabName & """.")
-            Dim panel As New RibbonPanel(panelName, tabName)
+            Dim panel As New RibbonPanel(panelName)
             tab.Panels.Add(panel)
             Return panel
         End Function
-
-        Public Function GetRibbonPanels() As List(Of RibbonPanel)
-            Dim tab = FindTab(AddInsTab)
-            Return If(tab Is Nothing, New List(Of RibbonPanel), New List(Of RibbonPanel)(tab.Panels))
-        End Function
-
-        Public Function GetRibbonPanels(tabName As String) As List(Of RibbonPanel)
-            Dim tab = FindTab(tabName)
-            If tab Is Nothing Then Throw New Autodesk.Revit.Exceptions.ArgumentException("Tab """ & tabName & """ does not exist.")
-            Return New List(Of RibbonPanel)(tab.Panels)
-        End Function
-
-        Public Custom Event Idling As EventHandler(Of Autodesk.Revit.UI.Events.IdlingEventArgs)
-            AddHandler(value As EventHandler(Of Autodesk.Revit.UI.Events.IdlingEventArgs))
-                AddHandler mApp.Idling, value
-            End AddHandler
-            RemoveHandler(value As EventHandler(Of Autodesk.Revit.UI.Events.IdlingEventArgs))
-                RemoveHandler mApp.Idling, value
-            End RemoveHandler
-            RaiseEvent(sender As Object, e As Autodesk.Revit.UI.Events.IdlingEventArgs)
-            End RaiseEvent
-        End Event
     End Class
 
     Public Enum TaskDialogResult
@@ -248,57 +186,11 @@ Namespace Autodesk.Revit.UI
         Close = 8
     End Enum
 
-    <Flags>
-    Public Enum TaskDialogCommonButtons
-        None = 0
-        Ok = 1
-        Yes = 2
-        No = 4
-        Cancel = 8
-        Retry = 16
-        Close = 32
-    End Enum
-
     ''' <summary>The host's message dialog, shown here as a message box.</summary>
     Public Class TaskDialog
-        Public Sub New(title As String)
-            Me.Title = title
-        End Sub
-
-        Public Property Title As String
-        Public Property MainInstruction As String
-        Public Property MainContent As String
-        Public Property CommonButtons As TaskDialogCommonButtons = TaskDialogCommonButtons.Ok
-
+        ''' <summary>Shows the message with an OK button; Ok, or Close when the box was cancelled.</summary>
         Public Shared Function Show(title As String, mainInstruction As String) As TaskDialogResult
-            Return New TaskDialog(title) With {.MainInstruction = mainInstruction}.Show()
-        End Function
-
-        Public Shared Function Show(title As String, mainInstruction As String, buttons As TaskDialogCommonButtons) As TaskDialogResult
-            Return New TaskDialog(title) With {.MainInstruction = mainInstruction, .CommonButtons = buttons}.Show()
-        End Function
-
-        Public Function Show() As TaskDialogResult
-            Dim text = MainInstruction
-            If Not String.IsNullOrEmpty(MainContent) Then text = If(String.IsNullOrEmpty(text), MainContent, text & Environment.NewLine & Environment.NewLine & MainContent)
-            Dim b = CommonButtons
-            Dim mb As System.Windows.Forms.MessageBoxButtons
-            If b.HasFlag(TaskDialogCommonButtons.Yes) AndAlso b.HasFlag(TaskDialogCommonButtons.No) Then
-                mb = If(b.HasFlag(TaskDialogCommonButtons.Cancel), System.Windows.Forms.MessageBoxButtons.YesNoCancel, System.Windows.Forms.MessageBoxButtons.YesNo)
-            ElseIf b.HasFlag(TaskDialogCommonButtons.Retry) AndAlso b.HasFlag(TaskDialogCommonButtons.Cancel) Then
-                mb = System.Windows.Forms.MessageBoxButtons.RetryCancel
-            ElseIf b.HasFlag(TaskDialogCommonButtons.Cancel) Then
-                mb = System.Windows.Forms.MessageBoxButtons.OKCancel
-            Else
-                mb = System.Windows.Forms.MessageBoxButtons.OK
-            End If
-            Select Case System.Windows.Forms.MessageBox.Show(text, Title, mb)
-                Case System.Windows.Forms.DialogResult.Yes : Return TaskDialogResult.Yes
-                Case System.Windows.Forms.DialogResult.No : Return TaskDialogResult.No
-                Case System.Windows.Forms.DialogResult.Cancel : Return If(b.HasFlag(TaskDialogCommonButtons.Cancel), TaskDialogResult.Cancel, TaskDialogResult.Close)
-                Case System.Windows.Forms.DialogResult.Retry : Return TaskDialogResult.Retry
-                Case Else : Return If(b.HasFlag(TaskDialogCommonButtons.Ok) OrElse b = TaskDialogCommonButtons.None, TaskDialogResult.Ok, TaskDialogResult.Close)
-            End Select
+            Return If(System.Windows.Forms.MessageBox.Show(mainInstruction, title) = System.Windows.Forms.DialogResult.Cancel, TaskDialogResult.Close, TaskDialogResult.Ok)
         End Function
     End Class
 

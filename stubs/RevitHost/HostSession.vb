@@ -165,21 +165,6 @@ Public Class HostSession
         Return Application.RibbonTabs.First(Function(t) t.Name = tabName).Panels.ToList()
     End Function
 
-    ''' <summary>A panel's rows in order: one item, two or three stacked items, or none for a separator.</summary>
-    Public Function GetRows(panel As RibbonPanel) As List(Of List(Of RibbonItem))
-        Dim rows As New List(Of List(Of RibbonItem))
-        For Each e In panel.Entries
-            If TypeOf e Is RibbonItem Then
-                rows.Add(New List(Of RibbonItem) From {DirectCast(e, RibbonItem)})
-            ElseIf TypeOf e Is List(Of RibbonItem) Then
-                rows.Add(New List(Of RibbonItem)(DirectCast(e, List(Of RibbonItem))))
-            Else
-                rows.Add(New List(Of RibbonItem))
-            End If
-        Next
-        Return rows
-    End Function
-
     ''' <summary>Every push button of the ribbon, those in pull-downs included.</summary>
     Public Function AllPushButtons() As List(Of PushButton)
         Dim buttons As New List(Of PushButton)
@@ -208,15 +193,7 @@ Public Class HostSession
     Public Function ClickButton(nameOrText As String) As Result
         Dim b = FindButton(nameOrText)
         If b Is Nothing Then Throw New ArgumentException("No ribbon button """ & nameOrText & """.")
-        If Not b.Enabled Then Throw New InvalidOperationException("The button """ & nameOrText & """ is disabled.")
         Return RunCommand(b.AssemblyName, b.ClassName)
-    End Function
-
-    ''' <summary>Runs a command that a manifest registers (the External Tools menu), by its Name, Text or class.</summary>
-    Public Function RunExternalTool(nameOrClass As String) As Result
-        Dim c = Commands.FirstOrDefault(Function(a) a.Name = nameOrClass OrElse a.Text = nameOrClass OrElse a.FullClassName = nameOrClass)
-        If c Is Nothing Then Throw New ArgumentException("No external tool """ & nameOrClass & """.")
-        Return RunCommand(c.Assembly, c.FullClassName)
     End Function
 
     ''' <summary>
@@ -227,7 +204,7 @@ Public Class HostSession
         Dim asm = LoadAddIn(assemblyPath)
         Dim command = TryCast(asm.CreateInstance(className), IExternalCommand)
         If command Is Nothing Then Throw New TypeLoadException("Class " & className & " in " & assemblyPath & " is not an external command.")
-        Dim data As New ExternalCommandData(New UIApplication(Application))
+        Dim data As New ExternalCommandData(UIApplication)
         Dim message As String = ""
         Dim elements As New ElementSet()
         Dim result = command.Execute(data, message, elements)

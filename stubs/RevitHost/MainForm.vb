@@ -48,12 +48,6 @@ Public Class MainForm
         AddHandler session.Application.DocumentChanged, Sub(s, e) RefreshModel()
     End Sub
 
-    Public WriteOnly Property Status As String
-        Set(value As String)
-            mStatusText.Text = value
-        End Set
-    End Property
-
     ''' <summary>Draws the ribbon, the External Tools menu and the model again from the session.</summary>
     Public Sub RefreshAll()
         BuildRibbon()
@@ -89,7 +83,7 @@ Public Class MainForm
         For Each tabName In mSession.TabNames
             Dim page As New TabPage(tabName)
             Dim flow As New FlowLayoutPanel() With {.Dock = DockStyle.Fill, .WrapContents = True, .AutoScroll = True}
-            For Each panel In mSession.GetPanels(tabName).Where(Function(p) p.Visible)
+            For Each panel In mSession.GetPanels(tabName)
                 flow.Controls.Add(MakePanel(panel))
             Next
             page.Controls.Add(flow)
@@ -115,17 +109,14 @@ Public Class MainForm
     End Sub
 
     Private Function MakePanel(panel As RibbonPanel) As Control
-        Dim box As New GroupBox() With {.Text = panel.Name, .Enabled = panel.Enabled}
+        Dim box As New GroupBox() With {.Text = panel.Name}
         Dim row As New FlowLayoutPanel() With {.Location = New Point(4, 16), .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False}
-        For Each entry In mSession.GetRows(panel)
-            Dim items = entry.Where(Function(i) i.Visible).ToList()
-            If entry.Count = 0 Then
-                row.Controls.Add(New Label() With {.BorderStyle = BorderStyle.Fixed3D, .Width = 2, .Height = 100})
-            ElseIf entry.Count = 1 Then
-                If items.Count = 1 Then row.Controls.Add(MakeButton(items(0), False))
+        For Each entry In panel.Rows
+            If entry.Count = 1 Then
+                row.Controls.Add(MakeButton(entry(0), False))
             Else
                 Dim stack As New FlowLayoutPanel() With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True, .WrapContents = False}
-                For Each item In items
+                For Each item In entry
                     stack.Controls.Add(MakeButton(item, True))
                 Next
                 row.Controls.Add(stack)
@@ -145,7 +136,7 @@ Public Class MainForm
     Private Function MakeButton(item As RibbonItem, small As Boolean) As Control
         Dim rb = TryCast(item, RibbonButton)
         Dim text = If(item.ItemText, item.Name)
-        Dim b As New Button() With {.Enabled = item.Enabled, .Tag = item}
+        Dim b As New Button() With {.Tag = item}
         If small Then
             b.Text = text.Replace(vbLf, " ")
             b.AutoSize = True
@@ -165,15 +156,8 @@ Public Class MainForm
         If TypeOf item Is PulldownButton Then
             b.Text &= " ▾"
             Dim menu As New ContextMenuStrip()
-            Dim pull = DirectCast(item, PulldownButton)
-            For Each entry In pull.Entries
-                If entry Is Nothing Then
-                    menu.Items.Add(New ToolStripSeparator())
-                Else
-                    Dim pb = entry
-                    Dim mi As New ToolStripMenuItem(If(pb.ItemText, pb.Name).Replace(vbLf, " "), Picture(pb.Image), Sub() RunButton(pb)) With {.Enabled = pb.Enabled, .Visible = pb.Visible, .ToolTipText = pb.ToolTip}
-                    menu.Items.Add(mi)
-                End If
+            For Each pb In DirectCast(item, PulldownButton).GetItems()
+                menu.Items.Add(New ToolStripMenuItem(If(pb.ItemText, pb.Name).Replace(vbLf, " "), Picture(pb.Image), Sub() RunButton(pb)) With {.ToolTipText = pb.ToolTip})
             Next
             AddHandler b.Click, Sub() menu.Show(b, New Point(0, b.Height))
         ElseIf TypeOf item Is PushButton Then
@@ -222,13 +206,18 @@ Public Class MainForm
     Private Sub OpenModel(sender As Object, e As EventArgs)
         Using dlg As New OpenFileDialog() With {.Filter = "Model files (*.xml;*.rvt)|*.xml;*.rvt|All files|*.*"}
             If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
-            Try
-                mSession.OpenDocument(dlg.FileName)
-                mStatusText.Text = "Opened " & dlg.FileName
-            Catch ex As Exception
-                ShowFailure("Open model", ex)
-            End Try
+            OpenModel(dlg.FileName)
         End Using
+    End Sub
+
+    ''' <summary>Opens a model file through the session and shows it (File > Open, or the command line at start).</summary>
+    Public Sub OpenModel(path As String)
+        Try
+            mSession.OpenDocument(path)
+            mStatusText.Text = "Opened " & path
+        Catch ex As Exception
+            ShowFailure("Open model", ex)
+        End Try
         RefreshModel()
     End Sub
 

@@ -7,16 +7,9 @@ Public Module Program
         Dim session As New HostSession()
         Dim form As New MainForm(session)
         session.Start()
-        Dim model = args.FirstOrDefault(Function(a) Not a.StartsWith("-"))
-        If model IsNot Nothing Then
-            Try
-                session.OpenDocument(model)
-                form.Status = "Opened " & model
-            Catch ex As Exception
-                MessageBox.Show(ex.Message, "Open model")
-            End Try
-        End If
         form.RefreshAll()
+        Dim model = args.FirstOrDefault(Function(a) Not a.StartsWith("-"))
+        If model IsNot Nothing Then form.OpenModel(model)
         System.Windows.Forms.Application.Run(form)
     End Sub
 End Module
