@@ -81,19 +81,15 @@ Public Class WebFileDownloader
     ''' the system proxy is used with the logged-on user's credentials.
     ''' </summary>
     Private Shared Sub SetProxy(ByVal Request As WebRequest)
-        Dim Settings As New Dictionary(Of String, String)
         Dim IniPath As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\BradeRia Files\Updates\Updates2025.ini"
-        If File.Exists(IniPath) Then
-            For Each Line As String In File.ReadAllLines(IniPath)
-                If Line.StartsWith("[Proxy") AndAlso Line.Contains("]=") Then Settings(Line.Substring(1, Line.IndexOf("]=") - 1)) = Line.Substring(Line.IndexOf("]=") + 2)
-            Next
-        End If
-        If Settings.ContainsKey("ProxyAddress") AndAlso Settings("ProxyAddress") <> "" Then
-            Dim Address As String = Settings("ProxyAddress")
-            If Settings.ContainsKey("ProxyPort") AndAlso Settings("ProxyPort") <> "" Then Address &= ":" & Settings("ProxyPort")
+        Dim Address As String = FileRoutines.GetValueFromUpdateIni("ProxyAddress", IniPath)
+        If Address <> "" Then
+            Dim Port As String = FileRoutines.GetValueFromUpdateIni("ProxyPort", IniPath)
+            If Port <> "" Then Address &= ":" & Port
             Request.Proxy = New WebProxy(Address)
-            If Settings.ContainsKey("ProxyUser") AndAlso Settings("ProxyUser") <> "" Then
-                Request.Proxy.Credentials = New NetworkCredential(Settings("ProxyUser"), If(Settings.ContainsKey("ProxyPassword"), Settings("ProxyPassword"), ""))
+            Dim User As String = FileRoutines.GetValueFromUpdateIni("ProxyUser", IniPath)
+            If User <> "" Then
+                Request.Proxy.Credentials = New NetworkCredential(User, FileRoutines.GetValueFromUpdateIni("ProxyPassword", IniPath))
             Else
                 Request.Proxy.Credentials = CredentialCache.DefaultCredentials
             End If

@@ -29,8 +29,7 @@ Partial Public Class GeneralTools
     ''' </summary>
     Public Function GetElementSetFromCategory(ByVal MyDoc As Document, ByVal CategoryToFilter As BuiltInCategory) As ElementSet
         Dim FoundElementSet As New ElementSet
-        Dim CategoryAndNotTypeFilter As New LogicalAndFilter(New ElementCategoryFilter(CategoryToFilter), New ElementClassFilter(GetType(ElementType), True))
-        For Each CurrentElem As Element In New FilteredElementCollector(MyDoc).WherePasses(CategoryAndNotTypeFilter).ToElements()
+        For Each CurrentElem As Element In ReturnElementCollectionFromCategory(CategoryToFilter, MyDoc)
             FoundElementSet.Insert(CurrentElem)
         Next
         Return FoundElementSet

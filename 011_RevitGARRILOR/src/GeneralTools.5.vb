@@ -51,6 +51,7 @@ Partial Public Class GeneralTools
         If CurrentXYZ Is Nothing Then Return ReturnRoomElement
         Dim TempRoom As Autodesk.Revit.DB.Architecture.Room
         TempRoom = Nothing
+        ListOfLinkedModelElements = New FilteredElementCollector(CurrentElement.Document).OfCategory(BuiltInCategory.OST_RvtLinks).ToElements
         For Each MyModelDocument In ListofDocumentsWithRooomSpaceLists
             Dim CurrentDoc As Autodesk.Revit.DB.Document = MyModelDocument.DocumentElement
             Dim ModelSearchPoint As XYZ = CurrentXYZ
@@ -68,7 +69,6 @@ Partial Public Class GeneralTools
             Dim CurrentLinkPhaseMap As New Dictionary(Of ElementId, ElementId)
             ' A link counts as this document's link when its type name occurs in the document's
             ' PathName, and the first such link wins.
-            ListOfLinkedModelElements = New FilteredElementCollector(CurrentElement.Document).OfCategory(BuiltInCategory.OST_RvtLinks).ToElements
             For Each MyLinkElement In ListOfLinkedModelElements
                 Dim CurrentInstance As Instance = TryCast(MyLinkElement, Instance)
                 If Not CurrentInstance Is Nothing Then
