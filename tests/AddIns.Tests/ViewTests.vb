@@ -58,7 +58,7 @@ Public Class ViewTests
     ' Outside a plan, and with no selection in SelectedItems mode, the user is told and nothing is made.
     <Fact>
     Public Sub NoPlanOrNoSelectionMakesNoView()
-        Dim host = OpenModel(ModelXml().Replace("activeView=""3""", "activeView=""5""").Replace("</Model>", "<Element id=""5"" class=""ViewSection"" category=""OST_Views"" name=""Section 1""/></Model>"))
+        Dim host = OpenModel(ModelXml("<Element id=""5"" class=""ViewSection"" category=""OST_Views"" name=""Section 1""/>").Replace("activeView=""3""", "activeView=""5"""))
         Dim planDialogs = Answering(Sub() Run(host, "UpdateCreate3DViews"))
         host.UIApplication.ActiveUIDocument.ActiveView = host.ActiveDocument.GetElement(New ElementId(3))
         Dim selectionDialogs = Answering(Sub() Run(host, "UpdateCreate3DViewsSelectedItems"))

@@ -38,8 +38,7 @@ public class JobTests
     // Settings that point the update check at this folder (file://) instead of the vendor's address.
     static void PointUpdatesAt(string folder)
     {
-        Directory.CreateDirectory(Path.GetDirectoryName(Suite.Settings));
-        File.WriteAllLines(Suite.Settings, new[] { "[WebUpdatesAddress]=" + new Uri(folder + "/").AbsoluteUri });
+        Suite.WriteSettings("[WebUpdatesAddress]=" + new Uri(folder + "/").AbsoluteUri);
     }
 
     // Runs the action, answering the message boxes it shows with these answers in turn (Cancel after them);
@@ -140,8 +139,7 @@ public class JobTests
         var manifest = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Autodesk", "Revit", "Addins", "2025", "ZenvarexToolsForRevit2025.addin");
         Directory.CreateDirectory(Path.GetDirectoryName(manifest));
         File.Copy(Path.Combine(Suite.Addins, "ZenvarexToolsForRevit2025.addin"), manifest, true);
-        Directory.CreateDirectory(Path.GetDirectoryName(Suite.Settings));
-        File.WriteAllLines(Suite.Settings, new[] { "[CreatedByInstallManager2025]=True" });
+        Suite.WriteSettings("[CreatedByInstallManager2025]=True");
 
         var host = Suite.StartInstalled();
 

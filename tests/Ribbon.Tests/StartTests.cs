@@ -34,8 +34,7 @@ public class StartTests
     [Fact]
     public void SettingsFileRenamesTheTabAndHidesOnlyButtonsSetToFalse()
     {
-        Directory.CreateDirectory(Path.GetDirectoryName(Suite.Settings));
-        File.WriteAllLines(Suite.Settings, new[] { "[ToolBarName]=My Tools", "[ShowButton_ParameterTransformer]=FALSE", "[ShowButton_DraftXL]=no" });
+        Suite.WriteSettings("[ToolBarName]=My Tools", "[ShowButton_ParameterTransformer]=FALSE", "[ShowButton_DraftXL]=no");
         try
         {
             var host = Suite.StartInstalled();

@@ -50,6 +50,13 @@ static class Suite
         Assert.DoesNotContain(compiled.Errors.Cast<CompilerError>(), e => !e.IsWarning);
     }
 
+    // Writes the user's RFSettings.ini with these "[Key]=Value" lines.
+    public static void WriteSettings(params string[] lines)
+    {
+        Directory.CreateDirectory(Path.GetDirectoryName(Settings));
+        File.WriteAllLines(Settings, lines);
+    }
+
     public static HostSession StartInstalled()
     {
         var host = new HostSession { ManifestFolders = new List<string> { Addins } };
