@@ -143,14 +143,6 @@ Partial Public Class PSched2
         End If
     End Sub
 
-    Function FolderFromFileName(ByVal FileFullPath As String) As String
-        ' VB turns the string into a char array here. For "C:\a\b.rfps" the last backslash is at
-        ' 4, so "C:\a\" is returned. With no backslash the index is -1, so an empty string is
-        ' returned.
-        Dim LocSlash As Integer = FileFullPath.LastIndexOfAny("\")
-        LocSlash = LocSlash + 1
-        Return FileFullPath.Substring(0, LocSlash)
-    End Function
     Function NameOnlyFromFullPath(ByVal FileFullPath As String) As String
         ' For "C:\a\b.rfps" this returns "b.rfps". With no backslash the whole string is returned.
         Dim LocSlash As Integer = FileFullPath.LastIndexOfAny("\")

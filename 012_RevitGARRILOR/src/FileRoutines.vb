@@ -100,6 +100,15 @@ Public Module FileRoutines
         Return FileFullPath.Substring(FileFullPath.LastIndexOf("\") + 1)
     End Function
 
+    Public Function FolderFromFileName(ByVal FileFullPath As String) As String
+        ' VB turns the string into a char array here. For "C:\a\b.rfps" the last backslash is at
+        ' 4, so "C:\a\" is returned. With no backslash the index is -1, so an empty string is
+        ' returned.
+        Dim LocSlash As Integer = FileFullPath.LastIndexOfAny("\")
+        LocSlash = LocSlash + 1
+        Return FileFullPath.Substring(0, LocSlash)
+    End Function
+
     ''' <summary>
     ''' Appends one line, stamped with the date and time, to the log file (the file and its folder are
     ''' made when missing). A log that can't be written is passed over.
