@@ -256,6 +256,8 @@ Partial Public Class DraftXL
                     Catch ex As Exception
                         OpenFilesReadOnlyCheckBox.Checked = False
                     End Try
+                    ' The saved default sets the box that every open reads.
+                    CheckBoxOpenReadOnly.Checked = OpenFilesReadOnlyCheckBox.Checked
 
                 End If
             Catch ex As Exception

@@ -240,10 +240,10 @@ Partial Public Class DraftXL
 
                         Dim CellX As Double = CDbl(TheCommand.Input1) / 12
                         Dim CellY As Double = CDbl(TheCommand.Input2) / 12
-                        ' Height and width are converted from inches to feet like the position,
-                        ' e.g. 165 becomes 13.75 ft.
-                        Dim CellHeight As Double = CDbl(TheCommand.Input3) / 12
-                        Dim CellWidth As Double = CDbl(TheCommand.Input4) / 12
+                        ' Width and height are converted from inches to feet like the position,
+                        ' e.g. 165 becomes 13.75 ft; the DXF writer reads them in the same order.
+                        Dim CellHeight As Double = CDbl(TheCommand.Input4) / 12
+                        Dim CellWidth As Double = CDbl(TheCommand.Input3) / 12
                         Dim CellForegroundColor As String = TheCommand.Input5
 
                         ' Input6 is not read for Rectangle commands.

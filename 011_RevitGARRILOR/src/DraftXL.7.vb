@@ -431,17 +431,18 @@ Partial Public Class DraftXL
     Private Sub ReleaseExcel()
         ' Each field is set to Nothing after release, so a second call does nothing.
         If Not mExcelWorkbook Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelWorkbook)
+            ' Only a COM object can be released (the Excel stand-in's objects are managed).
+            If System.Runtime.InteropServices.Marshal.IsComObject(mExcelWorkbook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelWorkbook)
             mExcelWorkbook = Nothing
         End If
 
         If Not mExcelWorksheet Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelWorksheet)
+            If System.Runtime.InteropServices.Marshal.IsComObject(mExcelWorksheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelWorksheet)
             mExcelWorksheet = Nothing
         End If
 
         If Not mExcelApplication Is Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelApplication)
+            If System.Runtime.InteropServices.Marshal.IsComObject(mExcelApplication) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelApplication)
             mExcelApplication = Nothing
         End If
 

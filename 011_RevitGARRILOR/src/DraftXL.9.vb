@@ -138,8 +138,8 @@ HereInside:
 
         Dim lines1 = DXFFile.ToArray()
         Dim lines2 As IEnumerable(Of String) = lines1
-        ' Encoding.Unicode writes the file as UTF-16 with a byte order mark.
-        System.IO.File.WriteAllLines(fName, lines2, System.Text.Encoding.Unicode)
+        ' DXF readers take 8-bit text without a byte order mark, not UTF-16.
+        System.IO.File.WriteAllLines(fName, lines2, New System.Text.UTF8Encoding(False))
     End Sub
 
     Private Sub SelectAllButton_Click(sender As System.Object, e As System.EventArgs) Handles SelectAllButton.Click

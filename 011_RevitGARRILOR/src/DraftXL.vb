@@ -112,11 +112,7 @@ Partial Public Class DraftXL
     Dim GlobalExcelRange As Excel.Range
     Dim ProgCurrent As Integer
 
-    ''' <summary>
-    ''' ReadOnly, so this can only be assigned in a constructor. Without an initializer it stays
-    ''' Nothing, and SyncLock on Nothing throws at run time.
-    ''' </summary>
-    Private ReadOnly _lockObject As Object ' Lock object for synchronizing access
+    Private ReadOnly _lockObject As New Object ' Lock object for synchronizing access
     ''' <summary>
     ''' Starts at zero. Increments from several threads must happen inside a SyncLock on _lockObject
     ''' or use Interlocked, because += is a separate read and write and concurrent updates can be

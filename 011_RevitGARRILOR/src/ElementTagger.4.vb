@@ -23,7 +23,7 @@ Partial Public Class ElementTagger
         Dim MyDocTransform As Autodesk.Revit.DB.Transform = GetLinkTransform(MyDoc)
         Dim MyElementViewPairs As New List(Of ElementViewPair)
         Dim GenTools As New GeneralTools()
-        Dim LinkScopeBoxes As ElementSet
+        Dim LinkLevels As ElementSet
         Dim myViewBoundingBox As Autodesk.Revit.DB.BoundingBoxXYZ
         Dim OpenDocs As DB.DocumentSet = New Autodesk.Revit.DB.DocumentSet()
         If IncludeLinks Then
@@ -44,9 +44,9 @@ Partial Public Class ElementTagger
                     Dim Somestring As String = ""
                 End Try
             Next
-            ' LinkScopeBoxes is filled only when links are included, and it is read only in those
-            ' branches.
-            LinkScopeBoxes = GenTools.GetElementSetFromCategory(MyDoc, BuiltInCategory.OST_VolumeOfInterest)
+            ' LinkLevels is filled only when links are included, and it is read only in those
+            ' branches: a plan view's box falls back on the lowest and highest level.
+            LinkLevels = GenTools.GetElementSetFromCategory(MyDoc, BuiltInCategory.OST_Levels)
         End If
 
 
@@ -65,7 +65,7 @@ Partial Public Class ElementTagger
             If IncludeLinks Then
                 ' The view box is worked out once per view and shared by all linked documents
                 ' checked against that view.
-                myViewBoundingBox = GetBoundingBoxOfView(CurView, LinkScopeBoxes)
+                myViewBoundingBox = GetBoundingBoxOfView(CurView, LinkLevels)
                 For Each curOpenDoc As Autodesk.Revit.DB.Document In OpenDocs
 
                     Dim OpenDocCol As FilteredElementCollector = New FilteredElementCollector(curOpenDoc)
@@ -181,7 +181,7 @@ Partial Public Class ElementTagger
                         MyElementViewPairs.Add(curElemViewPair)
                     Next
                     If IncludeLinks Then
-                        myViewBoundingBox = GetBoundingBoxOfView(CurView, LinkScopeBoxes)
+                        myViewBoundingBox = GetBoundingBoxOfView(CurView, LinkLevels)
                         For Each curOpenDoc As Autodesk.Revit.DB.Document In OpenDocs
                             Dim OpenDocCol As FilteredElementCollector = New FilteredElementCollector(curOpenDoc)
                             Dim OpenDocListOfCurElements As ICollection(Of Element) = OpenDocCol.WhereElementIsNotElementType().WhereElementIsViewIndependent().ToElements()

@@ -29,7 +29,7 @@ Partial Public Class GeneralTools
     ''' <summary>
     ''' The inverted class filter keeps instances and drops element types of the category.
     ''' </summary>
-    Private Function ReturnElementCollectionFromCategory(ByVal CurrentCategory As BuiltInCategory, ByVal CurrentDocument As Document) As ICollection(Of Element)
+    Friend Function ReturnElementCollectionFromCategory(ByVal CurrentCategory As BuiltInCategory, ByVal CurrentDocument As Document) As ICollection(Of Element)
         Dim collector As New FilteredElementCollector(CurrentDocument)
         Dim categoryFilter As New ElementCategoryFilter(CurrentCategory)
         Dim typeFilter = New ElementClassFilter(GetType(ElementType), True)

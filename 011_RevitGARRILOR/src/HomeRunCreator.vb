@@ -159,10 +159,10 @@ Public Class HomeRunCreator
                                 'try to connect to the electrical panel
                                 ''get the location of the fixture
                                 Dim GenToolsF As GeneralTools = New GeneralTools
-                                ''get the parameters of the fixture, source and target
-                                Dim Fx As Double = GenToolsF.GetParameterOrPropertyValue(ConnectFixture, "Location.X", rvtdoc, "Either", rvtdoc)
-                                Dim Fy As Double = GenToolsF.GetParameterOrPropertyValue(ConnectFixture, "Location.Y", rvtdoc, "Either", rvtdoc)
-                                Dim Fz As Double = GenToolsF.GetParameterOrPropertyValue(ConnectFixture, "Location.Z", rvtdoc, "Either", rvtdoc)
+                                ''get the parameters of the fixture, source and target (given in project units, taken back to feet)
+                                Dim Fx As Double = GenToolsF.ConvertProjectUnitsToFeet(GenToolsF.GetParameterOrPropertyValue(ConnectFixture, "Location.X", rvtdoc, "Either", rvtdoc), rvtdoc)
+                                Dim Fy As Double = GenToolsF.ConvertProjectUnitsToFeet(GenToolsF.GetParameterOrPropertyValue(ConnectFixture, "Location.Y", rvtdoc, "Either", rvtdoc), rvtdoc)
+                                Dim Fz As Double = GenToolsF.ConvertProjectUnitsToFeet(GenToolsF.GetParameterOrPropertyValue(ConnectFixture, "Location.Z", rvtdoc, "Either", rvtdoc), rvtdoc)
                                 Dim GenLoc As XYZ = New XYZ(Fx, Fy, Fz)
                                 ' Line-based elements take their rotation from the curve
                                 ' direction. Family instances overwrite it below with the hand

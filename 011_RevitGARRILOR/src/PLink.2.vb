@@ -10,21 +10,21 @@ Partial Public Class PLink
   ''' <summary>
   ''' Both fields start filled, so reads before any assignment never return Nothing.
   ''' </summary>
-  Dim PickedListOfElementsElementMapVariable As List(Of PLink.ElementMap) = New List(Of ElementMap)
-  Dim PickedElementsElementMapVariable As New PLink.ElementMap
-  Public Property PickedListOfElementsElementMap() As List(Of PLink.ElementMap)
+  Dim PickedListOfElementsElementMapVariable As List(Of PlinkUpdater.ElementMap) = New List(Of ElementMap)
+  Dim PickedElementsElementMapVariable As New PlinkUpdater.ElementMap
+  Public Property PickedListOfElementsElementMap() As List(Of PlinkUpdater.ElementMap)
     Get
       Return PickedListOfElementsElementMapVariable
     End Get
-    Set(value As List(Of PLink.ElementMap))
+    Set(value As List(Of PlinkUpdater.ElementMap))
       PickedListOfElementsElementMapVariable = value
     End Set
   End Property
-  Public Property PickedElementsElementMap() As PLink.ElementMap
+  Public Property PickedElementsElementMap() As PlinkUpdater.ElementMap
     Get
       Return PickedElementsElementMapVariable
     End Get
-    Set(value As PLink.ElementMap)
+    Set(value As PlinkUpdater.ElementMap)
       PickedElementsElementMapVariable = value
     End Set
   End Property

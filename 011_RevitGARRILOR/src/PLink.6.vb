@@ -543,7 +543,7 @@ Partial Public Class PLink
                             ' value, "_", source UniqueId, then destination ID.
                             NewMatchPair.SortingParameter = SortingParam & "_" & NewMatchPair.SourceUniqueID & NewMatchPair.DestinationID
                             NewMatchPair.ShowParameters = "+"
-                            If AllElementMaps.Contains(PickedElementsElementMapVariable) = False Then
+                            If AllElementMaps.Contains(NewMatchPair) = False Then
                                 AllElementMaps.Add(NewMatchPair)
                             End If
                         End If

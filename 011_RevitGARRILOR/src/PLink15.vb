@@ -94,7 +94,7 @@ Partial Public Class PLink
                 Autodesk.Revit.DB.UpdaterRegistry.UnregisterUpdater(MyUpdaterID)
                 'Test changing button:
                 ToggleAutoUpdatesButton.Text = "Enable Auto-Updates"
-                ToggleAutoUpdatesButton.BackColor = Color.Orange
+                ToggleAutoUpdatesButton.BackColor = System.Drawing.Color.Orange
             End If
 
         Catch ex As Exception
@@ -172,7 +172,7 @@ Partial Public Class PLink
 
                 'Test changing button:
                 ToggleAutoUpdatesButton.Text = "Disable Auto-Updates"
-                ToggleAutoUpdatesButton.BackColor = Color.PaleGreen
+                ToggleAutoUpdatesButton.BackColor = System.Drawing.Color.PaleGreen
             End If
 
         Catch ex As Exception
@@ -328,7 +328,7 @@ Partial Public Class PLink
             ' the only sign of a discrepancy that this reads, so it depends on the color the
             ' grid-filling code uses.
             If Row.Cells(0).Value.ToString = "ElementMap" Then
-                If Row.Cells(4).Style.BackColor = Color.LightPink Then
+                If Row.Cells(4).Style.BackColor = System.Drawing.Color.LightPink Then
                     'Get Element map related to current row:
                     Dim EMap As ElementMap = GetElementMapFromSelectedDataGridRow(Row)
 
@@ -359,7 +359,7 @@ Partial Public Class PLink
 
                 'Test changing button:
                 ToggleAutoUpdatesButton.Text = "Enable Auto-Updates"
-                ToggleAutoUpdatesButton.BackColor = Color.Orange
+                ToggleAutoUpdatesButton.BackColor = System.Drawing.Color.Orange
                 MsgBox(FileRoutines.TranslateThisText("Automatic updating is now disabled."), , FileRoutines.TranslateThisText("Auto-Update Disabled"))
 
             Else
@@ -376,7 +376,7 @@ Partial Public Class PLink
 
                 'Test changing button:
                 ToggleAutoUpdatesButton.Text = "Disable Auto-Updates"
-                ToggleAutoUpdatesButton.BackColor = Color.PaleGreen
+                ToggleAutoUpdatesButton.BackColor = System.Drawing.Color.PaleGreen
                 MsgBox(FileRoutines.TranslateThisText("Bi-directional automatic updating is now enabled for this session of Revit.  Changes made to either a source or destination element will automatically synchronize.") & vbCrLf & vbCrLf & FileRoutines.TranslateThisText("Note: Discrepancies can occur due to permission issues, so save your work before enabling automatic updates and open the tool periodically to review for discrepancies."), , FileRoutines.TranslateThisText("Auto-Update Enabled"))
 
             End If
@@ -747,6 +747,11 @@ Partial Public Class PLink
                 For Each EMap As ElementMap In AllElementMaps
                     OrigElementMaps.Add(EMap)
                 Next
+            End If
+
+            If Not AllMaps(2) Is Nothing Then
+                AllMatchElementRules = CType(AllMaps(2), List(Of MatchElementsRule))
+                OrigMatchElementRules = New List(Of MatchElementsRule)(AllMatchElementRules)
             End If
 
         End If

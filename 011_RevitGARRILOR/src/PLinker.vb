@@ -359,7 +359,7 @@ Public Class PLinker
                 End If
                 ' Every creation request ends this loop, whether or not an element was found.
                 Exit Do  ' this exits the loop if nothing is changed in the fields
-            ElseIf MyPlinkForm.StatusCommand.Contains("Pick") Then
+            ElseIf MyPlinkForm.StatusCommand IsNot Nothing AndAlso MyPlinkForm.StatusCommand.StartsWith("Pick") Then
                 ' if picking something then process the picked element and return the unique id and doc name
                 MyUIDoc.Selection.SetElementIds(New List(Of ElementId))
 
@@ -382,10 +382,10 @@ Public Class PLinker
                         Continue Do
                     End Try
 
-                    Dim MyMultipleElementMapList As New List(Of PLink.ElementMap)
+                    Dim MyMultipleElementMapList As New List(Of PlinkUpdater.ElementMap)
                     ' Source fields already in the form's map are kept, and each pick sets only
                     ' the destination fields.
-                    Dim TempElementMap As PLink.ElementMap = MyPlinkForm.PickedElementsElementMap ' get the original mapping which is the source element
+                    Dim TempElementMap As PlinkUpdater.ElementMap = MyPlinkForm.PickedElementsElementMap ' get the original mapping which is the source element
                     For Each PickedReference As Reference In MyMultipleElements
                         Dim MyDestinationDoc As Document = MyDoc
                         Dim picked As Element
@@ -472,7 +472,7 @@ Public Class PLinker
                         picked = MyDoc.GetElement(MyReference.ElementId)
                     End If
 
-                    Dim TempElementMap As PLink.ElementMap = MyPlinkForm.PickedElementsElementMap
+                    Dim TempElementMap As PlinkUpdater.ElementMap = MyPlinkForm.PickedElementsElementMap
                     ' "Element2" fills the destination fields. Any other single pick fills the
                     ' source fields.
                     If MyPlinkForm.StatusCommand.Contains("Element2") Then

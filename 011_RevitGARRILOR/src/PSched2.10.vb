@@ -19,13 +19,13 @@ Partial Public Class PSched2
         If TempParamGroupName.ToLower = "dimensions" Then
             Return BuiltInParameterGroup.PG_GEOMETRY
         ElseIf TempParamGroupName.ToLower = "electrical" Then
-            Return BuiltInParameterGroup.PG_ELECTRICAL
-        ElseIf TempParamGroupName.ToLower = "electrical_engineering" Or TempParamGroupName.ToLower = "electricalengineering" Then
             Return BuiltInParameterGroup.PG_AELECTRICAL
+        ElseIf TempParamGroupName.ToLower = "electrical_engineering" Or TempParamGroupName.ToLower = "electricalengineering" Then
+            Return BuiltInParameterGroup.PG_ELECTRICAL
         ElseIf TempParamGroupName.ToUpper = "OTHER" Then
             Return BuiltInParameterGroup.INVALID
         ElseIf TempParamGroupName.ToUpper = "SET" Then
-            Return BuiltInParameterGroup.PG_SET
+            Return BuiltInParameterGroup.PG_COUPLER_ARRAY
         Else
             ' The lookup key is the input upper-cased, prefixed with "PG_" and stripped of every
             ' underscore. Underscores and letter case in the typed name therefore don't matter,

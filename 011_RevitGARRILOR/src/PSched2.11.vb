@@ -1,6 +1,7 @@
 Imports System.DirectoryServices.AccountManagement
 Imports System.Windows.Forms
 Imports System.IO
+Imports Autodesk.Revit
 Imports Autodesk.Revit.ApplicationServices
 Imports Autodesk.Revit.Attributes
 Imports Autodesk.Revit.DB

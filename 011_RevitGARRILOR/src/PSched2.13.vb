@@ -133,13 +133,12 @@ Partial Public Class PSched2
                 If NamedSchedule IsNot Nothing Then
                     Dim collector2 As New FilteredElementCollector(MyDoc, NamedSchedule.Id)
                     Dim MyScheduledElems As ICollection(Of Element) = collector2.ToElements
-                    Dim RemovedTypes As Boolean = False
                     For Each elem As Element In MyScheduledElems
+                        Dim RemovedTypes As Boolean = False
                         Try
-                            ' Once an element of category -2001352 is met, RemovedTypes stays True
-                            ' for the rest of this schedule, so that element and every element
-                            ' after it are left out. An element whose Category is Nothing throws
-                            ' here; the catch swallows it and the element is still added.
+                            ' An element of category -2001352 is left out. An element whose
+                            ' Category is Nothing throws here; the catch swallows it and the
+                            ' element is still added.
                             If elem.Category.Id.IntegerValue = -2001352 Then RemovedTypes = True
                         Catch ex As Exception
                             Dim st As String = ""

@@ -332,8 +332,8 @@ Partial Public Class PSched2
             ' Every row is preselected unless its GUID column reads "<Not Shared>".
             If row.Cells(2).Value.ToString <> "<Not Shared>" Then row.Selected = True
         Next
-        ' Sorting happens after selection, ascending on the first column.
-        SPListDataGrid.Sort(SPListDataGrid.Columns.GetFirstColumn(DataGridViewElementStates.None), System.ComponentModel.ListSortDirection.Ascending)
+        ' Sorting happens after selection, ascending on the first column (Columns(0): Mono's GetFirstColumn(None) gives Nothing).
+        SPListDataGrid.Sort(SPListDataGrid.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
     End Sub
 
     Private Sub GetCurrentParameterListFromSelectedElements()

@@ -227,7 +227,7 @@ Partial Public Class PSched2
 
         'GroupUnder
         Dim FamilyParameterGroupName As String = currentParam.Definition.ParameterGroup.ToString
-        ' ParameterGroup.ToString gives the enum name. Four names are mapped by hand, and all
+        ' ParameterGroup.ToString gives the enum name. Five names are mapped by hand, and all
         ' others lose "PG_", so "PG_CONSTRAINTS" becomes "CONSTRAINTS". Replace removes every
         ' "PG_" in the name, not just the prefix. The same mapping sits in
         ' SetParamInfoFromProjectParam and must be kept in step.
@@ -235,6 +235,8 @@ Partial Public Class PSched2
             FamilyParameterGroupName = "OTHER"
         ElseIf FamilyParameterGroupName.ToUpper = "PG_AELECTRICAL" Then
             FamilyParameterGroupName = "ELECTRICAL"
+        ElseIf FamilyParameterGroupName.ToUpper = "PG_ELECTRICAL" Then
+            FamilyParameterGroupName = "ELECTRICAL_ENGINEERING"
         ElseIf FamilyParameterGroupName.ToUpper = "PG_GEOMETRY" Then
             FamilyParameterGroupName = "DIMENSIONS"
         ElseIf FamilyParameterGroupName.ToUpper = "PG_COUPLER_ARRAY" Then
@@ -315,6 +317,8 @@ Partial Public Class PSched2
             ProjectParameterGroupName = "OTHER"
         ElseIf ProjectParameterGroupName.ToUpper = "PG_AELECTRICAL" Then
             ProjectParameterGroupName = "ELECTRICAL"
+        ElseIf ProjectParameterGroupName.ToUpper = "PG_ELECTRICAL" Then
+            ProjectParameterGroupName = "ELECTRICAL_ENGINEERING"
         ElseIf ProjectParameterGroupName.ToUpper = "PG_GEOMETRY" Then
             ProjectParameterGroupName = "DIMENSIONS"
         ElseIf ProjectParameterGroupName.ToUpper = "PG_COUPLER_ARRAY" Then

@@ -43,6 +43,7 @@ Restartpoint:
                     ' the catch below handles. Fields 12 to 16 are optional and each has its own
                     ' Try.
                     Dim LineVals() As String = MyAllTemplateRowsList(i).Split(vbTab)
+                    temppi = New ParameterInfo
                     temppi.TemplateName = LineVals(0)
                     temppi.GUID = LineVals(1)
                     temppi.Name = LineVals(2)

@@ -452,7 +452,7 @@ RETRY:
 
             '--Add definition for each parameter on list--
             Try
-                For Each paramItem As ParameterInfo In MyParameterList
+                For Each paramItem As ParameterInfo In MyParameterList.ToList()
                     Try
                         Dim strGUID As String = paramItem.GUID
                         Dim strParamName As String = paramItem.Name

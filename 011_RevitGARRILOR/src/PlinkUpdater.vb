@@ -16,7 +16,7 @@ Public Class PlinkUpdater
     ''' public GetPLinkFilePath, relies on that having happened.
     ''' </summary>
     Private MyApp As UIApplication
-    Private MyDoc As Document
+    Friend MyDoc As Document
     Private docs As DocumentSet
 
     ''' <summary>
@@ -624,7 +624,7 @@ Public Class PlinkUpdater
     ''' <param name="UseParameterSet">UseParameterSet</param>
     ''' <returns>ParameterValuPairs</returns>
     ''' <remarks></remarks>
-    Private Function FillParameterValuePairsFromElement(ByVal SourceElement As Element, ByVal SourceDocument As Document, ByVal SourceParameterValuePairsToModify As List(Of ParameterMap), ByVal UseParameterSet As String) As List(Of ParameterMap)
+    Friend Function FillParameterValuePairsFromElement(ByVal SourceElement As Element, ByVal SourceDocument As Document, ByVal SourceParameterValuePairsToModify As List(Of ParameterMap), ByVal UseParameterSet As String) As List(Of ParameterMap)
         Dim GenTools As New GeneralTools
 
         Dim splitterPara() As String = New String() {"-["}

@@ -292,8 +292,11 @@ Public Class RFTranslate
         My.Computer.FileSystem.CreateDirectory(TargetDirURL)
         Dim TargetFileURL As String = TargetDirURL & "RetrievedRFTranslations.txt"
 
+        ' The shared translations' address is [WebTranslationsAddress] in RFSettings.ini, by default the vendor's.
+        Dim TranslationsAddress As String = FileRoutines.GetValueFromUpdateIni("WebTranslationsAddress", toolsdir & "RFSettings.ini")
+        If TranslationsAddress = "" Then TranslationsAddress = "http://www.tools.example/files/RFTranslations.txt"
         Try
-            Success = MyFileDownload.DownloadFile("http://www.tools.example/files/RFTranslations.txt", TargetFileURL)
+            Success = MyFileDownload.DownloadFile(TranslationsAddress, TargetFileURL)
         Catch ex As Exception
             If IsSilent = False Then
                 MsgBox(TranslateThisText("Error loading translations: ") & ex.Message, , TranslateThisText("Unable To Load Translations"))
@@ -353,6 +356,7 @@ Public Class RFTranslate
             Next
 
             WriteTextFileFromMaps()
+            ReadTranslationMapsFromTextFile(TranslationsFilePath) ' lists the kept local languages too
 
             DoneInitializing = False
             PreferredLanguageComboBox.DataSource = Nothing
@@ -401,7 +405,10 @@ Public Class RFTranslate
             Client.Credentials = New NetworkCredential("<FTP_USER>", "<FTP_PASSWORD>")
             Client.Encoding = Encoding.Unicode
 
-            Client.UploadFile("ftp://uploads.example/" & URL, "STOR", Location)
+            ' The upload folder's address is [TranslationsUploadAddress] in RFSettings.ini, by default the vendor's.
+            Dim UploadAddress As String = FileRoutines.GetValueFromUpdateIni("TranslationsUploadAddress", FolderFromFileName(TranslationsFilePath) & "RFSettings.ini")
+            If UploadAddress = "" Then UploadAddress = "ftp://uploads.example/"
+            Client.UploadFile(UploadAddress & URL, "STOR", Location)
 
             Return True
 

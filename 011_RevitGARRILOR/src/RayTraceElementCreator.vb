@@ -401,7 +401,7 @@ Public Class RayTraceElementCreator
             If RadioButtonDirection.Checked Then
                 ArrayOfRays = GetDirectionRays(SelectedSpaces, Directions, LinkedDoc)
             Else
-                ArrayOfRays = GetPerimeterRays(SelectedSpaces, LinkedDoc, MyTransaction, LinkedView, TextBoxDeviceSpacing.Text, 2, 2, TextBoxMinDistanceFromCorners.Text)
+                ArrayOfRays = GetPerimeterRays(SelectedSpaces, LinkedDoc, MyTransaction, LinkedView, Val(TextBoxDeviceSpacing.Text), 2, 2, Val(TextBoxMinDistanceFromCorners.Text))
             End If
 
             'Prepare progress bar
@@ -1336,7 +1336,7 @@ Public Class RayTraceElementCreator
                     'Use as placeholder
                     If TypeChosen Is Nothing Then TypeChosen = SystemType.Id
                     'If an "other" systemtype is found, then redefine it
-                    If SystemType.SystemClassification = Autodesk.Revit.DB.MEPSystemClassification.OtherPipe Then
+                    If SystemType.SystemClassification = Autodesk.Revit.DB.MEPSystemClassification.OtherAir Then
                         TypeChosen = SystemType.Id
                         Exit For
                     End If
@@ -1361,7 +1361,7 @@ Public Class RayTraceElementCreator
                     'Use as placeholder
                     If TypeChosen Is Nothing Then TypeChosen = SystemType.Id
                     'If an "other" systemtype is found, then redefine it
-                    If SystemType.SystemClassification = Autodesk.Revit.DB.MEPSystemClassification.OtherPipe Then
+                    If SystemType.SystemClassification = Autodesk.Revit.DB.MEPSystemClassification.OtherAir Then
                         TypeChosen = SystemType.Id
                         Exit For
                     End If

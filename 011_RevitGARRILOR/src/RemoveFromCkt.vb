@@ -44,7 +44,9 @@ Public Class RemoveFromCkt
                For Each es As ElectricalSystem In ecs
 
                   Try
-                     es.RemoveFromCircuit(selected)
+                     Dim fixtureSet As New ElementSet ' only this element: the rest of the selection may be on other circuits
+                     fixtureSet.Insert(el)
+                     es.RemoveFromCircuit(fixtureSet)
                      Dim m_collector As FilteredElementCollector = New FilteredElementCollector(D)
                      Dim filter As ElementCategoryFilter = New ElementCategoryFilter(BuiltInCategory.OST_Wire)
                      Dim wires As ICollection(Of Element) = m_collector.WherePasses(filter).ToElements()

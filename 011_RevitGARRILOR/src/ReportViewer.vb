@@ -151,8 +151,9 @@ Public Class ReportViewer
     Private Sub WriteHTML(ByVal ReceivedString As String)
         WebBrowser1.Hide()
         WebBrowser1.Navigate("about:blank")
-        WebBrowser1.Document.OpenNew(True)
-        WebBrowser1.Document.Write(ReceivedString)
+        ' Without a browser engine (Mono) Document stays Nothing: the page is then only set as DocumentText.
+        WebBrowser1.Document?.OpenNew(True)
+        WebBrowser1.Document?.Write(ReceivedString)
         WebBrowser1.DocumentText = ReceivedString
         WebBrowser1.Show()
     End Sub

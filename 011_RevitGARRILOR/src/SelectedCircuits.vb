@@ -56,8 +56,10 @@ Public Class SelectedCircuits
                         ' Ids are compared as strings, in the same format the constructor stored.
                         If eSystem.Id.IntegerValue().ToString <> CircuitsList(WhichSystem) Then
                             Try
-                                ' The whole selection set is passed, not only this fixture.
-                                eSystem.RemoveFromCircuit(selectedElementset)
+                                ' Only this fixture is taken off; the rest of the selection may not be on this circuit.
+                                Dim fixtureSet As New ElementSet
+                                fixtureSet.Insert(selectedElement)
+                                eSystem.RemoveFromCircuit(fixtureSet)
                                 'Now remove all wires from the circuit
                                 'Filtered element collector for wires
                                 Dim collector As New FilteredElementCollector(doc)
@@ -136,7 +138,7 @@ Public Class SelectedCircuits
                         If eSystem.Id.IntegerValue().ToString = CircuitsList(WhichSystem) Then
                             ' The set is pruned to fixtures that are not yet on the target and
                             ' that have an electrical connector.
-                            For Each element2 As Element In selectedElementset
+                            For Each element2 As Element In selectedElementset.Cast(Of Element).ToList() ' a copy: the loop erases from the set
                                 If TypeOf element2 Is FamilyInstance Then
                                     If eSystem.Elements.Contains(element2) Then
                                         selectedElementset.Erase(element2)
@@ -281,7 +283,7 @@ Public Class SelectedCircuits
         For Each cableid As ElementId In uidoc.Selection.GetElementIds()
             selectedElementset.Insert(doc.GetElement(cableid)) 'Create elementset from element selection
         Next
-        For Each selectedElement In selectedElementset
+        For Each selectedElement In selectedElementset.Cast(Of Element).ToList() ' a copy: the loop erases from the set
             If TypeOf selectedElement Is FamilyInstance Then
                 Dim fi As FamilyInstance = TryCast(selectedElement, FamilyInstance)
                 Dim mep As MEPModel = fi.MEPModel

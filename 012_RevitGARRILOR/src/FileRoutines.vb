@@ -326,6 +326,22 @@ Public Module FileRoutines
     End Sub
 #End Region
 
+    ''' <summary>A workbook open in a running Excel: its display name (the file's path) and the workbook.</summary>
+    Public Class ExcelFile
+        Public DisplayName As String
+        Public BoundObject As Object
+    End Class
+
+    ''' <summary>
+    ''' Lists the workbooks that running Excel instances have open. There is no running Excel (nor a
+    ''' running object table) here, so the list is empty and the callers go on to open the file themselves.
+    ''' </summary>
+    Public Class ExcelHelper
+        Public Shared Function GetRunningExcelFiles() As List(Of ExcelFile)
+            Return New List(Of ExcelFile)
+        End Function
+    End Class
+
 End Module
 
 ''' <summary>

@@ -5,14 +5,22 @@ Imports Autodesk.Revit.DB.Events
 
 Namespace Autodesk.Revit.ApplicationServices
 
+    Public Enum LanguageType
+        English_USA = 0
+        English_GB = 17
+    End Enum
+
     Public Class Application
         Friend Sub New()
         End Sub
 
         Public ReadOnly Property VersionNumber As String = "2025"
         Public ReadOnly Property VersionBuild As String = "25.0.0.0"
+        Public ReadOnly Property Language As LanguageType = LanguageType.English_USA
         Public ReadOnly Property Username As String = Environment.UserName
         Public ReadOnly Property LoginUserId As String = Environment.UserName
+        ''' <summary>The add-in now running: the host stand-in runs every add-in under one id.</summary>
+        Public ReadOnly Property ActiveAddInId As New AddInId(Guid.Empty)
         ''' <summary>Makes geometry objects and options.</summary>
         Public ReadOnly Property Create As New Autodesk.Revit.Creation.Application
 
@@ -24,6 +32,8 @@ Namespace Autodesk.Revit.ApplicationServices
         Friend ReadOnly RibbonTabs As New List(Of Autodesk.Revit.UI.RibbonTab)
         ''' <summary>Answers for the next picks (Selection.PickPoint, PickBox, PickObject(s)), taken before a pick asks.</summary>
         Friend ReadOnly PickAnswers As New Queue(Of Object)
+        ''' <summary>Placements that commands posted (UIDocument.PostRequestForElementTypePlacement), run by the host.</summary>
+        Friend ReadOnly PostedPlacements As New List(Of ElementType)
 
         Public ReadOnly Property Documents As DocumentSet
             Get
@@ -49,6 +59,10 @@ Namespace Autodesk.Revit.ApplicationServices
         Friend Function OpenDocument(fileName As String, activate As Boolean) As Document
             Dim doc = ModelFile.Load(Me, fileName)
             OpenDocuments.Add(doc)
+            ' Its Revit links are loaded with it (and so open too).
+            For Each link In doc.Elements.Values.OfType(Of RevitLinkInstance)().ToList()
+                link.GetLinkDocument()
+            Next
             If activate Then ActiveDocument = doc
             RaiseEvent DocumentOpened(Me, New DocumentOpenedEventArgs(doc))
             Return doc

@@ -36,6 +36,14 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
+    ''' <summary>Elements that no view owns (the collector's WhereElementIsViewIndependent).</summary>
+    Friend Class ElementOwnerViewFilter
+        Inherits ElementFilter
+        Friend Overrides Function Passes(el As Element) As Boolean
+            Return el.mOwnerViewId = ElementId.InvalidElementId
+        End Function
+    End Class
+
     Public Class LogicalAndFilter
         Inherits ElementFilter
         Private ReadOnly mFilters As List(Of ElementFilter)
@@ -84,6 +92,8 @@ Namespace Autodesk.Revit.DB
 
         Private Function InView(el As Element) As Boolean
             If el.mOwnerViewId <> ElementId.InvalidElementId Then Return el.mOwnerViewId = mViewId
+            Dim schedule = TryCast(mDoc.GetElement(mViewId), ViewSchedule) ' a schedule lists the elements of its category
+            If schedule IsNot Nothing AndAlso schedule.Definition.mCategory <> BuiltInCategory.INVALID AndAlso el.mCategory <> schedule.Definition.mCategory Then Return False
             Return Not (TypeOf el Is ElementType OrElse TypeOf el Is View OrElse TypeOf el Is Level OrElse TypeOf el Is ProjectInfo) AndAlso el.mCategory <> BuiltInCategory.INVALID
         End Function
 
@@ -116,6 +126,10 @@ Namespace Autodesk.Revit.DB
         End Function
         Public Function WhereElementIsNotElementType() As FilteredElementCollector
             Return WherePasses(New ElementClassFilter(GetType(ElementType), True))
+        End Function
+        ''' <summary>Elements no view owns.</summary>
+        Public Function WhereElementIsViewIndependent() As FilteredElementCollector
+            Return WherePasses(New ElementOwnerViewFilter())
         End Function
 
         Public Function ToElements() As IList(Of Element)

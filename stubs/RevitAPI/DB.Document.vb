@@ -100,7 +100,7 @@ Namespace Autodesk.Revit.DB
             Return CloudPath
         End Function
 
-        Friend ReadOnly mUnits As New Units(UnitTypeId.FeetFractionalInches)
+        Friend mUnits As New Units(UnitTypeId.FeetFractionalInches)
         Public Function GetUnits() As Units
             Return mUnits
         End Function
@@ -129,6 +129,24 @@ Namespace Autodesk.Revit.DB
             Return el
         End Function
 
+        Public Function GetElement(reference As Reference) As Element
+            Return GetElement(reference.ElementId)
+        End Function
+        ''' <summary>The type that placing an element of a category starts with, by category id.</summary>
+        Friend ReadOnly DefaultTypeIds As New Dictionary(Of ElementId, ElementId)
+        Public Sub SetDefaultFamilyTypeId(familyCategoryId As ElementId, familyTypeId As ElementId)
+            DefaultTypeIds(familyCategoryId) = familyTypeId
+        End Sub
+        ''' <summary>Creation of elements in the model (see Creation.vb).</summary>
+        Public ReadOnly Property Create As Autodesk.Revit.Creation.Document
+            Get
+                Return New Autodesk.Revit.Creation.Document(Me)
+            End Get
+        End Property
+        ''' <summary>Nothing to bring up to date here (boxes follow every change at once).</summary>
+        Public Sub Regenerate()
+        End Sub
+
         Public Function GetElement(uniqueId As String) As Element
             Return Elements.Values.FirstOrDefault(Function(e) e.mUniqueId = uniqueId)
         End Function
@@ -137,7 +155,7 @@ Namespace Autodesk.Revit.DB
             Return Delete(New List(Of ElementId) From {elementId})
         End Function
 
-        ''' <summary>Deletes the elements and those that depend on them (owned by a deleted view, or of a deleted type).</summary>
+        ''' <summary>Deletes the elements and those that depend on them (owned by a deleted view, of a deleted type, or tags of a deleted element).</summary>
         Public Function Delete(elementIds As ICollection(Of ElementId)) As ICollection(Of ElementId)
             CheckModifiable()
             Dim gone As New List(Of ElementId)
@@ -147,11 +165,28 @@ Namespace Autodesk.Revit.DB
                 If Not Elements.ContainsKey(id.Value) Then Continue While
                 Elements.Remove(id.Value)
                 gone.Add(id)
-                For Each dependent In Elements.Values.Where(Function(e) e.mOwnerViewId = id OrElse e.mTypeId = id).ToList()
+                For Each dependent In Elements.Values.Where(Function(e) e.mOwnerViewId = id OrElse e.mTypeId = id OrElse (TypeOf e Is IndependentTag AndAlso DirectCast(e, IndependentTag).mTagged.Contains(id))).ToList()
                     queue.Enqueue(dependent.Id)
                 Next
             End While
             Return gone
+        End Function
+
+        ''' <summary>
+        ''' Loads a family file (a model file with family="true"): a family named after the file, with the
+        ''' category of the file's Family element, and the file's types; False when that family is loaded already.
+        ''' </summary>
+        Public Function LoadFamily(filename As String) As Boolean
+            CheckModifiable()
+            Dim name = IO.Path.GetFileNameWithoutExtension(filename)
+            If Elements.Values.OfType(Of Family)().Any(Function(f) f.mName = name) Then Return False
+            Dim file = ModelFile.Load(Application, filename)
+            If Not file.IsFamilyDocument Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The file is not a family.")
+            AddElement(New Family With {.mName = name, .mCategory = file.Elements.Values.OfType(Of Family)().First().mCategory})
+            For Each t In file.Elements.Values.OfType(Of FamilySymbol)()
+                DirectCast(t.CopyInto(Me), FamilySymbol).mFamilyName = name
+            Next
+            Return True
         End Function
 
         ''' <summary>Writes the model back to its file.</summary>
@@ -217,8 +252,10 @@ Namespace Autodesk.Revit.DB
         Private ReadOnly mElements As List(Of KeyValuePair(Of Long, Element))
         Private ReadOnly mStates As New List(Of ElementState)
         Private ReadOnly mNextId As Long
+        Private ReadOnly mFamily As Xml.Linq.XElement
 
         Friend Sub New(doc As Document)
+            mFamily = New Xml.Linq.XElement("Model", doc.FamilyXml())
             mElements = doc.Elements.ToList()
             For Each kv In mElements
                 mStates.Add(kv.Value.Capture())
@@ -239,6 +276,7 @@ Namespace Autodesk.Revit.DB
                 mElements(i).Value.Restore(mStates(i))
             Next
             doc.NextId = mNextId
+            doc.ReadFamilyXml(mFamily)
         End Sub
 
         Friend Shared Function ShallowCopy(o As Object) As Object
@@ -341,6 +379,7 @@ Namespace Autodesk.Revit.DB
 
         Public Function Commit() As TransactionStatus
             CheckOpen()
+            UpdaterRegistry.RunFor(mDoc, mState.Ids)
             Dim before = mState.Ids
             Dim now = New HashSet(Of ElementId)(mDoc.Elements.Values.Select(Function(e) e.Id))
             Dim added = now.Where(Function(i) Not before.Contains(i)).ToList()

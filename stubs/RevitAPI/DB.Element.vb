@@ -18,6 +18,18 @@ Namespace Autodesk.Revit.DB
             Me.Name = name
         End Sub
         Public ReadOnly Property Name As String
+        ''' <summary>The spec (Nothing: taken from the parameter's storage), group and GUID (a shared parameter's) of the definition.</summary>
+        Friend mDataType As ForgeTypeId
+        Friend mGroup As BuiltInParameterGroup = BuiltInParameterGroup.INVALID
+        Friend mGuid As Guid
+        Public Function GetDataType() As ForgeTypeId
+            Return If(mDataType, New ForgeTypeId(""))
+        End Function
+        Public ReadOnly Property ParameterGroup As BuiltInParameterGroup
+            Get
+                Return mGroup
+            End Get
+        End Property
     End Class
 
     Public Class InternalDefinition
@@ -36,6 +48,7 @@ Namespace Autodesk.Revit.DB
         Friend Sub New(element As Element, name As String, bip As BuiltInParameter, storage As StorageType, value As Object, isReadOnly As Boolean)
             Me.Element = element
             Definition = New InternalDefinition(name, bip)
+            Definition.mDataType = If(storage = StorageType.String, SpecTypeId.String.Text, If(storage = StorageType.Integer, SpecTypeId.Int.Integer, If(storage = StorageType.Double, SpecTypeId.Number, Nothing)))
             StorageType = storage
             mValue = value
             Me.IsReadOnly = isReadOnly
@@ -46,6 +59,14 @@ Namespace Autodesk.Revit.DB
         Public ReadOnly Property StorageType As StorageType
         Public ReadOnly Property IsReadOnly As Boolean
         Public Property IsShared As Boolean
+        ''' <summary>A shared parameter's GUID (see Definition).</summary>
+        Public ReadOnly Property GUID As Guid
+            Get
+                If Not IsShared Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The parameter is not shared.")
+                Return Definition.mGuid
+            End Get
+        End Property
+        Public ReadOnly Property UserModifiable As Boolean = True
         Public ReadOnly Property HasValue As Boolean
             Get
                 Return mValue IsNot Nothing
@@ -54,6 +75,10 @@ Namespace Autodesk.Revit.DB
         Public ReadOnly Property Id As ElementId
             Get
                 Dim bip = DirectCast(Definition, InternalDefinition).BuiltInParameter
+                If bip = BuiltInParameter.INVALID AndAlso IsShared Then ' a shared parameter's id is its SharedParameterElement's
+                    Dim spe = Element.Document.Elements.Values.OfType(Of SharedParameterElement)().FirstOrDefault(Function(e) e.mGuid = Definition.mGuid)
+                    If spe IsNot Nothing Then Return spe.Id
+                End If
                 Return If(bip <> BuiltInParameter.INVALID, New ElementId(bip), New ElementId(-1L))
             End Get
         End Property
@@ -288,10 +313,15 @@ Namespace Autodesk.Revit.DB
         Public ReadOnly Property Geometry(options As Options) As GeometryElement
             Get
                 Dim g As New GeometryElement
-                If mBox IsNot Nothing Then g.mObjects.Add(New Solid(mBox))
+                If mBox IsNot Nothing Then g.mObjects.Add(New Solid(mBox) With {.mElement = Me, .mBox = mBox.Copy()})
                 Return g
             End Get
         End Property
+        ''' <summary>The face of the element's box that the reference names (Nothing for none).</summary>
+        Public Function GetGeometryObjectFromReference(reference As Reference) As GeometryObject
+            If mBox Is Nothing OrElse reference.FaceIndex < 0 Then Return Nothing
+            Return PlanarFace.OfBox(Me, mBox, reference.FaceIndex)
+        End Function
         Public Function ChangeTypeId(typeId As ElementId) As ElementId
             mDoc.Touch(Me)
             mTypeId = typeId
@@ -307,20 +337,24 @@ Namespace Autodesk.Revit.DB
 
         Public ReadOnly Property Parameter(parameterId As BuiltInParameter) As Parameter
             Get
+                BindParameters()
                 Return mParams.FirstOrDefault(Function(p) DirectCast(p.Definition, InternalDefinition).BuiltInParameter = parameterId AndAlso parameterId <> BuiltInParameter.INVALID)
             End Get
         End Property
 
         Public Function LookupParameter(name As String) As Parameter
+            BindParameters()
             Return mParams.FirstOrDefault(Function(p) p.Definition.Name = name)
         End Function
 
         Public Function GetParameters(name As String) As IList(Of Parameter)
+            BindParameters()
             Return mParams.Where(Function(p) p.Definition.Name = name).ToList()
         End Function
 
         Public ReadOnly Property Parameters As ParameterSet
             Get
+                BindParameters()
                 Return New ParameterSet(mParams)
             End Get
         End Property
@@ -335,7 +369,9 @@ Namespace Autodesk.Revit.DB
             c.mEntities = mEntities.ToDictionary(Function(kv) kv.Key, Function(kv) New Dictionary(Of String, Object)(kv.Value))
             document.AddElement(c)
             For Each p In mParams
-                c.AddParameter(p.Definition.Name, DirectCast(p.Definition, InternalDefinition).BuiltInParameter, p.StorageType, p.mValue, p.IsReadOnly).IsShared = p.IsShared
+                Dim cp = c.AddParameter(p.Definition.Name, DirectCast(p.Definition, InternalDefinition).BuiltInParameter, p.StorageType, p.mValue, p.IsReadOnly)
+                cp.IsShared = p.IsShared
+                cp.Definition.mGuid = p.Definition.mGuid
             Next
             Return c
         End Function
@@ -370,6 +406,10 @@ Namespace Autodesk.Revit.DB
             mDoc.Touch(Me)
             mEntities(entity.Schema.GUID) = New Dictionary(Of String, Object)(entity.Values)
         End Sub
+        Public Function DeleteEntity(schema As Schema) As Boolean
+            mDoc.Touch(Me)
+            Return mEntities.Remove(schema.GUID)
+        End Function
 
         ''' <summary>Moves the element's box (when it has one) by the translation.</summary>
         Friend Sub MoveBox(translation As XYZ)
@@ -453,7 +493,7 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Public Class FamilyInstance
-        Inherits Element
+        Inherits Instance
         Friend mHostId As ElementId = ElementId.InvalidElementId
         Friend Sub New()
         End Sub
@@ -509,10 +549,6 @@ Namespace Autodesk.Revit.DB
         Public ReadOnly Property CanFlipFacing As Boolean
         Public ReadOnly Property CanFlipWorkPlane As Boolean
         Public Property IsWorkPlaneFlipped As Boolean
-        Public Function GetTotalTransform() As Transform
-            Dim p = Point()
-            Return Transform.CreateTranslation(If(p, XYZ.Zero)).Multiply(Transform.CreateRotation(XYZ.BasisZ, Rotation()))
-        End Function
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
             mHostId = ModelFile.ParseId(CStr(x.Attribute("host")))
         End Sub
@@ -525,6 +561,15 @@ Namespace Autodesk.Revit.DB
         Inherits Element
         Friend Sub New()
         End Sub
+        ''' <summary>The Author parameter (PROJECT_AUTHOR).</summary>
+        Public Property Author As String
+            Get
+                Return TextOf(Parameter(BuiltInParameter.PROJECT_AUTHOR))
+            End Get
+            Set(value As String)
+                SetOrAddText(Parameter(BuiltInParameter.PROJECT_AUTHOR), "Author", BuiltInParameter.PROJECT_AUTHOR, value)
+            End Set
+        End Property
     End Class
 
     Public Class Level
@@ -571,5 +616,18 @@ Namespace Autodesk.Revit.DB
             End Get
         End Property
     End Class
+
+    ''' <summary>The accessor names of Element's indexed properties, as C#-style callers write them.</summary>
+    <Runtime.CompilerServices.Extension>
+    Public Module ElementAccessors
+        <Runtime.CompilerServices.Extension>
+        Public Function get_BoundingBox(element As Element, view As View) As BoundingBoxXYZ
+            Return element.BoundingBox(view)
+        End Function
+        <Runtime.CompilerServices.Extension>
+        Public Function get_Geometry(element As Element, options As Options) As GeometryElement
+            Return element.Geometry(options)
+        End Function
+    End Module
 
 End Namespace

@@ -36,6 +36,11 @@ Namespace Autodesk.Revit.DB
                 Return mP0.DistanceTo(mP1)
             End Get
         End Property
+        Public ReadOnly Property ApproximateLength As Double
+            Get
+                Return Length
+            End Get
+        End Property
         Public Function CreateTransformed(transform As Transform) As Curve
             Dim c = DirectCast(MemberwiseClone(), Curve)
             c.mP0 = transform.OfPoint(mP0) : c.mP1 = transform.OfPoint(mP1)
@@ -272,6 +277,18 @@ Namespace Autodesk.Revit.DB
                 Return mEdges
             End Get
         End Property
+        ''' <summary>The element whose box this is and the box (for the faces).</summary>
+        Friend mElement As Element
+        Friend mBox As BoundingBoxXYZ
+        Public ReadOnly Property Faces As FaceArray
+            Get
+                Dim a As New FaceArray
+                For i = 0 To 5
+                    a.mFaces.Add(PlanarFace.OfBox(mElement, mBox, i))
+                Next
+                Return a
+            End Get
+        End Property
         Public ReadOnly Property Volume As Double
             Get
                 Return 0
@@ -290,6 +307,26 @@ Namespace Autodesk.Revit.DB
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
             Return mObjects.GetEnumerator()
+        End Function
+        ''' <summary>The box around the solids' corners (Nothing when there are none).</summary>
+        Public Function GetBoundingBox() As BoundingBoxXYZ
+            Return BoxAround(Corners(mObjects.OfType(Of Solid)(), Transform.Identity))
+        End Function
+        ''' <summary>The geometry moved by the transform: each solid becomes the box around its moved corners.</summary>
+        Public Function GetTransformed(transform As Transform) As GeometryElement
+            Dim moved As New GeometryElement
+            For Each o In mObjects.OfType(Of Solid)()
+                moved.mObjects.Add(New Solid(BoxAround(Corners({o}, transform))))
+            Next
+            Return moved
+        End Function
+        Private Shared Function Corners(solids As IEnumerable(Of Solid), transform As Transform) As List(Of XYZ)
+            Return solids.SelectMany(Function(o) o.Edges.mEdges).SelectMany(Function(e) {e.AsCurve().GetEndPoint(0), e.AsCurve().GetEndPoint(1)}).Select(Function(p) transform.OfPoint(p)).ToList()
+        End Function
+        Private Shared Function BoxAround(pts As List(Of XYZ)) As BoundingBoxXYZ
+            If pts.Count = 0 Then Return Nothing
+            Return New BoundingBoxXYZ With {.Min = New XYZ(pts.Min(Function(p) p.X), pts.Min(Function(p) p.Y), pts.Min(Function(p) p.Z)),
+                                            .Max = New XYZ(pts.Max(Function(p) p.X), pts.Max(Function(p) p.Y), pts.Max(Function(p) p.Z))}
         End Function
     End Class
 
@@ -331,6 +368,17 @@ Namespace Autodesk.Revit.DB
         Public Property LinkedElementId As ElementId = ElementId.InvalidElementId
         Public Property GlobalPoint As XYZ
         Public Property ElementReferenceType As ElementReferenceType = ElementReferenceType.REFERENCE_TYPE_NONE
+        ''' <summary>Where on the face a ray met it (ReferenceIntersector).</summary>
+        Public Property UVPoint As UV
+        ''' <summary>The face of the element's box (see DB.RayCast.vb), -1 for none.</summary>
+        Friend FaceIndex As Integer = -1
+        ''' <summary>This reference (to an element of a linked model) taken through the link instance.</summary>
+        Public Function CreateLinkReference(linkInstance As RevitLinkInstance) As Reference
+            Dim r = DirectCast(MemberwiseClone(), Reference)
+            r.LinkedElementId = ElementId
+            r.ElementId = linkInstance.Id
+            Return r
+        End Function
     End Class
 
 End Namespace

@@ -82,6 +82,13 @@ Namespace Autodesk.Revit.DB
         Inherits Element
         Friend Sub New()
         End Sub
+        ''' <summary>The part's location point (Nothing when it has none).</summary>
+        Public ReadOnly Property Origin As XYZ
+            Get
+                Dim lp = TryCast(mLocation, LocationPoint)
+                Return If(lp Is Nothing, Nothing, lp.Point)
+            End Get
+        End Property
     End Class
 
 End Namespace
@@ -92,6 +99,9 @@ Namespace Autodesk.Revit.DB.Mechanical
         Inherits SpatialElement
         Friend Sub New()
         End Sub
+        Public Function IsPointInSpace(point As XYZ) As Boolean
+            Return ContainsPoint(point)
+        End Function
         ''' <summary>The room at the space's centre (in the same document).</summary>
         Public ReadOnly Property Room As Autodesk.Revit.DB.Architecture.Room
             Get
@@ -226,7 +236,7 @@ Namespace Autodesk.Revit.DB.Electrical
     End Class
 
     Public Class Wire
-        Inherits Element
+        Inherits MEPCurve
         Friend Sub New()
         End Sub
     End Class
@@ -240,6 +250,32 @@ Namespace Autodesk.Revit.DB.Electrical
     Public Class PanelScheduleSheetInstance
         Inherits Element
         Friend Sub New()
+        End Sub
+    End Class
+
+    ''' <summary>A panel's schedule; model file: panel (the panel's id), template="true" for a template.</summary>
+    Public Class PanelScheduleView
+        Inherits View
+        Friend mPanelId As ElementId = ElementId.InvalidElementId
+        Friend mTemplate As Boolean
+        Friend Sub New()
+            mViewType = ViewType.PanelSchedule
+        End Sub
+        Public Function IsPanelScheduleTemplate() As Boolean
+            Return mTemplate
+        End Function
+        Public Function GetPanel() As ElementId
+            Return mPanelId
+        End Function
+        Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
+            MyBase.ReadXml(x)
+            mPanelId = ModelFile.ParseId(CStr(x.Attribute("panel")))
+            mTemplate = ModelFile.IsTrue(x.Attribute("template"))
+        End Sub
+        Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
+            MyBase.WriteXml(x)
+            x.SetAttributeValue("panel", mPanelId.ToString())
+            If mTemplate Then x.SetAttributeValue("template", "true")
         End Sub
     End Class
 

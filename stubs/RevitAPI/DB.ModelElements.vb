@@ -30,6 +30,8 @@ Namespace Autodesk.Revit.DB
         Inherits Element
         Friend Sub New()
         End Sub
+        ''' <summary>The line style the curve is drawn with.</summary>
+        Public Property LineStyle As Element
         Public ReadOnly Property GeometryCurve As Curve
             Get
                 Dim lc = TryCast(mLocation, LocationCurve)
@@ -131,6 +133,25 @@ Namespace Autodesk.Revit.DB
         Inherits ElementType
         Friend Sub New()
         End Sub
+        ''' <summary>One layer: the type's "Width" and "Structural Material" parameters.</summary>
+        Public Function GetCompoundStructure() As CompoundStructure
+            Dim w = LookupParameter("Width"), m = LookupParameter("Structural Material")
+            Return New CompoundStructure With {.mLayers = {New CompoundStructureLayer With {.Width = If(w Is Nothing, 0, w.AsDouble()), .MaterialId = If(m Is Nothing, ElementId.InvalidElementId, m.AsElementId())}}}
+        End Function
+    End Class
+
+    Public Class CompoundStructure
+        Friend mLayers As IList(Of CompoundStructureLayer)
+        Friend Sub New()
+        End Sub
+        Public Function GetLayers() As IList(Of CompoundStructureLayer)
+            Return mLayers
+        End Function
+    End Class
+
+    Public Class CompoundStructureLayer
+        Public Property MaterialId As ElementId = ElementId.InvalidElementId
+        Public Property Width As Double
     End Class
 
     Public Class WallSweep
@@ -277,15 +298,80 @@ Namespace Autodesk.Revit.DB
         End Sub
     End Class
 
-    ''' <summary>A tag in a view (OwnerViewId) of local elements, at its head position.</summary>
+    Public Enum TagMode
+        TM_ADDBY_CATEGORY = 0
+    End Enum
+
+    Public Enum TagOrientation
+        Horizontal = 0
+        Vertical = 1
+    End Enum
+
+    Public Enum LeaderEndCondition
+        Attached = 0
+        Free = 1
+    End Enum
+
+    ''' <summary>
+    ''' An element a tag refers to: a local one (HostElementId), or one inside a linked model (LinkedElementId)
+    ''' through its link instance (LinkInstanceId); the ids that don't apply are invalid.
+    ''' </summary>
+    Public Class LinkElementId
+        Public Sub New(hostElementId As ElementId)
+            Me.HostElementId = hostElementId
+        End Sub
+        Public Sub New(linkInstanceId As ElementId, linkedElementId As ElementId)
+            Me.LinkInstanceId = linkInstanceId
+            Me.LinkedElementId = linkedElementId
+        End Sub
+        Public ReadOnly Property HostElementId As ElementId = ElementId.InvalidElementId
+        Public ReadOnly Property LinkInstanceId As ElementId = ElementId.InvalidElementId
+        Public ReadOnly Property LinkedElementId As ElementId = ElementId.InvalidElementId
+    End Class
+
+    ''' <summary>
+    ''' A tag in a view (OwnerViewId) of local elements, or of an element of a linked model through its link
+    ''' instance (mLink), at its head position. Its category is the tag category of the tagged element's.
+    ''' </summary>
     Public Class IndependentTag
         Inherits Element
         Friend mTagged As New List(Of ElementId)
+        Friend mLink As ElementId = ElementId.InvalidElementId
         Friend Sub New()
         End Sub
+        ''' <summary>
+        ''' Tags the referenced element in the view with the first loaded tag type of its category's tag category
+        ''' (for OST_Doors, OST_DoorTags); throws when the element can't be tagged or no such type is loaded.
+        ''' </summary>
+        Public Shared Function Create(document As Document, ownerDBViewId As ElementId, referenceToTag As Reference, addLeader As Boolean, tagMode As TagMode, tagOrientation As TagOrientation, pnt As XYZ) As IndependentTag
+            Dim linked = referenceToTag.LinkedElementId <> ElementId.InvalidElementId
+            Dim el = If(linked, DirectCast(document.GetElement(referenceToTag.ElementId), RevitLinkInstance).GetLinkDocument().GetElement(referenceToTag.LinkedElementId), document.GetElement(referenceToTag.ElementId))
+            Dim bic As BuiltInCategory
+            If el Is Nothing OrElse Not [Enum].TryParse(el.mCategory.ToString().TrimEnd("s"c) & "Tags", bic) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The element can't be tagged.")
+            Dim tagType = document.Elements.Values.OfType(Of FamilySymbol)().FirstOrDefault(Function(t) t.mCategory = bic)
+            If tagType Is Nothing Then Throw New Autodesk.Revit.Exceptions.ArgumentException("No tag type of the category is loaded.")
+            Dim tag As New IndependentTag With {.mCategory = bic, .mTypeId = tagType.Id, .mOwnerViewId = ownerDBViewId, .mLocation = New LocationPoint(pnt, 0), .mName = tagType.Name, .mLink = If(linked, referenceToTag.ElementId, ElementId.InvalidElementId)}
+            tag.mTagged.Add(If(linked, referenceToTag.LinkedElementId, el.Id))
+            tag.mBox = New BoundingBoxXYZ With {.Min = pnt - New XYZ(0.75, 0.25, 0), .Max = pnt + New XYZ(0.75, 0.25, 0)} ' its text, 1.5 by 0.5 ft
+            document.AddElement(tag)
+            tag.HasLeader = addLeader
+            Return tag
+        End Function
+        ''' <summary>The tagged local elements (the invalid id for an element of a linked model).</summary>
         Public Function GetTaggedLocalElementIds() As HashSet(Of ElementId)
+            If mLink <> ElementId.InvalidElementId Then Return New HashSet(Of ElementId) From {ElementId.InvalidElementId}
             Return New HashSet(Of ElementId)(mTagged)
         End Function
+        Public Function GetTaggedElementIds() As HashSet(Of LinkElementId)
+            Return New HashSet(Of LinkElementId)(mTagged.Select(Function(i) If(mLink <> ElementId.InvalidElementId, New LinkElementId(mLink, i), New LinkElementId(i))))
+        End Function
+        ''' <summary>A tag type of the tag's own category.</summary>
+        Public Function IsValidType(typeId As ElementId) As Boolean
+            Dim t = TryCast(mDoc.GetElement(typeId), FamilySymbol)
+            Return t IsNot Nothing AndAlso t.mCategory = mCategory
+        End Function
+        Public Property HasLeader As Boolean
+        Public Property LeaderEndCondition As LeaderEndCondition
         Public Property TagHeadPosition As XYZ
             Get
                 Dim lp = TryCast(mLocation, LocationPoint)
@@ -297,9 +383,11 @@ Namespace Autodesk.Revit.DB
         End Property
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
             mTagged.AddRange(ModelFile.ParseIds(CStr(x.Attribute("tagged"))))
+            mLink = ModelFile.ParseId(CStr(x.Attribute("link")))
         End Sub
         Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
             If mTagged.Count > 0 Then x.SetAttributeValue("tagged", ModelFile.FormatIds(mTagged))
+            If mLink <> ElementId.InvalidElementId Then x.SetAttributeValue("link", mLink.ToString())
         End Sub
     End Class
 
@@ -356,9 +444,17 @@ Namespace Autodesk.Revit.DB
         End Sub
     End Class
 
+    ''' <summary>A schedule on a sheet (OwnerViewId); model file: titleblockRevision="true" for a title block's revision schedule.</summary>
     Public Class ScheduleSheetInstance
         Inherits Element
         Friend Sub New()
+        End Sub
+        Public Property IsTitleblockRevisionSchedule As Boolean
+        Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
+            IsTitleblockRevisionSchedule = ModelFile.IsTrue(x.Attribute("titleblockRevision"))
+        End Sub
+        Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
+            If IsTitleblockRevisionSchedule Then x.SetAttributeValue("titleblockRevision", "true")
         End Sub
     End Class
 

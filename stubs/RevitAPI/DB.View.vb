@@ -298,6 +298,10 @@ Namespace Autodesk.Revit.DB
         Public Function GetAllViewports() As ICollection(Of ElementId)
             Return mDoc.Elements.Values.OfType(Of Viewport)().Where(Function(v) v.mOwnerViewId = Id).Select(Function(v) v.Id).ToList()
         End Function
+        ''' <summary>The views of the sheet's viewports.</summary>
+        Public Function GetAllPlacedViews() As ISet(Of ElementId)
+            Return New HashSet(Of ElementId)(mDoc.Elements.Values.OfType(Of Viewport)().Where(Function(v) v.mOwnerViewId = Id).Select(Function(v) v.ViewId))
+        End Function
     End Class
 
 End Namespace

@@ -97,6 +97,13 @@ Namespace Autodesk.Revit.DB
         Public Function IsAlmostEqualTo(p As XYZ) As Boolean
             Return DistanceTo(p) < 0.000000001
         End Function
+        Public Function IsAlmostEqualTo(p As XYZ, tolerance As Double) As Boolean
+            Return DistanceTo(p) < tolerance
+        End Function
+        ''' <summary>The angle to the other vector, 0 to pi.</summary>
+        Public Function AngleTo(p As XYZ) As Double
+            Return Math.Acos(Math.Max(-1, Math.Min(1, Normalize().DotProduct(p.Normalize()))))
+        End Function
         Public Function Normalize() As XYZ
             Dim l = GetLength()
             Return If(l = 0, Me, New XYZ(X / l, Y / l, Z / l))
@@ -158,7 +165,7 @@ Namespace Autodesk.Revit.DB
         OST_Rooms = -5000006
         OST_GenericModel = -5000007
         OST_ElectricalFixtures = -5000008
-        OST_LightingFixtures = -5000009
+        OST_LightingFixtures = -2001120 ' MultiTag knows lighting fixtures by this number
         OST_MechanicalEquipment = -5000010
         OST_RvtLinks = -5000011
         OST_VolumeOfInterest = -5000012
@@ -179,11 +186,26 @@ Namespace Autodesk.Revit.DB
         OST_Wire = -5000027
         OST_DuctCurves = -5000028
         OST_PipeCurves = -5000029
+        OST_PlaceHolderDucts = -5000130
+        OST_PlaceHolderPipes = -5000131
+        OST_CableTray = -5000132
+        OST_StairsRailing = -5000133
         OST_Lines = -5000030
         OST_ImportObjectStyles = -5000031
         OST_RoomTags = -5000032
         OST_MEPSpaceTags = -5000033
         OST_ElectricalFixtureTags = -5000034
+        OST_ElectricalLoadClassifications = -5000190
+        OST_LightingFixtureTags = -5000035
+        OST_MechanicalEquipmentTags = -5000036
+        OST_SwitchSystem = -5000037
+        OST_DuctTerminal = -5000101
+        OST_DuctAccessory = -5000102
+        OST_PanelScheduleGraphics = -5000103
+        OST_ScheduleGraphics = -5000104
+        OST_GenericAnnotation = -5000105
+        OST_RasterImages = -5000106
+        OST_DetailComponents = -5000701 ' filled regions and detail items (DraftXL)
     End Enum
 
     ''' <summary>Built-in parameters (numbers of the stand-in's own; callers that cast numbers get them added).</summary>
@@ -208,6 +230,25 @@ Namespace Autodesk.Revit.DB
         VIEW_NAME = -5100017
         SHEET_NUMBER = -5100018
         SHEET_NAME = -5100019
+        ALL_MODEL_TYPE_MARK = -5100101
+        INSTANCE_SCHEDULE_ONLY_LEVEL_PARAM = -5100102
+        RBS_ELEC_PANEL_NAME = -5100103
+        RBS_ELEC_PANEL_TOTALLOAD_PARAM = -5100104
+        FAMILY_CONTENT_PART_TYPE = -5100105
+        SHEET_SCHEDULED = -5100106
+        RBS_ELEC_CIRCUIT_PANEL_PARAM = -5100107
+        RBS_ELEC_CIRCUIT_NUMBER = -5100108
+        PROJECT_AUTHOR = -5100109
+        TEXT_FONT = -5107001 ' text types (DraftXL)
+        TEXT_SIZE = -5107002
+        TEXT_WIDTH_SCALE = -5107003
+        TEXT_TAB_SIZE = -5107004
+        TEXT_BACKGROUND = -5107005
+        LEADER_ARROWHEAD = -5107006
+        TEXT_STYLE_BOLD = -5107007
+        TEXT_STYLE_ITALIC = -5107008
+        TEXT_STYLE_UNDERLINE = -5107009
+        TEXT_NOTE_KEEP_READABLE = -1006503 ' DraftXL sets it on each new note by this number
     End Enum
 
     Public Enum CategoryType
@@ -231,6 +272,15 @@ Namespace Autodesk.Revit.DB
         Public Property Parent As Category
         Public ReadOnly Property SubCategories As New CategoryNameMap
         Public Property AllowsBoundParameters As Boolean = True
+        ''' <summary>A category of tags (its enum name ends in "Tags").</summary>
+        Public ReadOnly Property IsTagCategory As Boolean
+            Get
+                Return BuiltInCategory.ToString().EndsWith("Tags")
+            End Get
+        End Property
+        Public Function GetGraphicsStyle(type As GraphicsStyleType) As GraphicsStyle
+            Return New GraphicsStyle() With {.mName = Name, .mCategory = BuiltInCategory, .GraphicsStyleType = type}
+        End Function
         Public ReadOnly Property CategoryType As CategoryType
             Get
                 Select Case BuiltInCategory
@@ -249,11 +299,24 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
+    Public Enum GraphicsStyleType
+        Projection = 1
+        Cut = 2
+    End Enum
+
+    ''' <summary>A category's line style (not kept in the model).</summary>
+    Public Class GraphicsStyle
+        Inherits Element
+        Friend Sub New()
+        End Sub
+        Public Property GraphicsStyleType As GraphicsStyleType
+    End Class
+
     ''' <summary>Categories by name (subcategories).</summary>
     Public Class CategoryNameMap
         Implements IEnumerable
         Friend ReadOnly mItems As New List(Of Category)
-        Public ReadOnly Property Size As Integer
+        Public Overridable ReadOnly Property Size As Integer
             Get
                 Return mItems.Count
             End Get
@@ -264,14 +327,14 @@ Namespace Autodesk.Revit.DB
         Public Function Item(name As String) As Category
             Return mItems.FirstOrDefault(Function(c) c.Name = name)
         End Function
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Public Overridable Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return mItems.GetEnumerator()
         End Function
     End Class
 
-    ''' <summary>The document's categories: every built-in category.</summary>
+    ''' <summary>The document's categories: every built-in category (a CategoryNameMap of them all).</summary>
     Public Class Categories
-        Implements IEnumerable
+        Inherits CategoryNameMap
         Private ReadOnly mDoc As Document
         Friend Sub New(doc As Document)
             mDoc = doc
@@ -279,12 +342,12 @@ Namespace Autodesk.Revit.DB
         Public Function Item(bic As BuiltInCategory) As Category
             Return mDoc.GetCategory(bic)
         End Function
-        Public ReadOnly Property Size As Integer
+        Public Overrides ReadOnly Property Size As Integer
             Get
                 Return [Enum].GetValues(GetType(BuiltInCategory)).Length - 1
             End Get
         End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Public Overrides Function GetEnumerator() As IEnumerator
             Return [Enum].GetValues(GetType(BuiltInCategory)).Cast(Of BuiltInCategory)().Where(Function(b) b <> BuiltInCategory.INVALID).Select(Function(b) mDoc.GetCategory(b)).GetEnumerator()
         End Function
     End Class
@@ -308,7 +371,11 @@ Namespace Autodesk.Revit.DB
             {BuiltInParameter.RBS_ELEC_CIRCUIT_PATH_OFFSET_PARAM, "Path Offset"}, {BuiltInParameter.RBS_ELEC_CIRCUIT_PATH_MODE_PARAM, "Path Mode"},
             {BuiltInParameter.WALL_BASE_CONSTRAINT, "Base Constraint"}, {BuiltInParameter.WALL_HEIGHT_TYPE, "Top Constraint"},
             {BuiltInParameter.PROJECT_NAME, "Project Name"}, {BuiltInParameter.PROJECT_NUMBER, "Project Number"},
-            {BuiltInParameter.VIEW_NAME, "View Name"}, {BuiltInParameter.SHEET_NUMBER, "Sheet Number"}, {BuiltInParameter.SHEET_NAME, "Sheet Name"}}
+            {BuiltInParameter.VIEW_NAME, "View Name"}, {BuiltInParameter.SHEET_NUMBER, "Sheet Number"}, {BuiltInParameter.SHEET_NAME, "Sheet Name"},
+            {BuiltInParameter.ALL_MODEL_TYPE_MARK, "Type Mark"}, {BuiltInParameter.INSTANCE_SCHEDULE_ONLY_LEVEL_PARAM, "Level"},
+            {BuiltInParameter.RBS_ELEC_PANEL_NAME, "Panel Name"}, {BuiltInParameter.RBS_ELEC_PANEL_TOTALLOAD_PARAM, "Total Connected Load"},
+            {BuiltInParameter.FAMILY_CONTENT_PART_TYPE, "Part Type"}, {BuiltInParameter.SHEET_SCHEDULED, "Appears In Sheet List"},
+            {BuiltInParameter.RBS_ELEC_CIRCUIT_PANEL_PARAM, "Panel"}, {BuiltInParameter.RBS_ELEC_CIRCUIT_NUMBER, "Circuit Number"}, {BuiltInParameter.PROJECT_AUTHOR, "Author"}}
         ''' <summary>The label of a built-in parameter: its known label, else its enum name in words ("" for a number with no name).</summary>
         Public Shared Function GetLabelFor(bip As BuiltInParameter) As String
             Dim s As String = Nothing

@@ -27,15 +27,31 @@
 ' - Location point is "x y z" in feet (with rotation), or start and end "x y z" for a line-based element;
 '   BoundingBox min and max likewise.
 ' - More classes (see DB.ModelElements.vb, DB.Mep.vb, DB.View.vb) with their own attributes: TextNote text;
-'   IndependentTag tagged (ids, space-separated); Viewport viewId and center; ElectricalSystem panel and
-'   elements (ids); FamilyInstance and Opening host; CADLinkType and RevitLinkType path (the linked file);
-'   ViewFamilyType viewFamily; View3D sectionBoxMin and sectionBoxMax.
+'   IndependentTag tagged (ids, space-separated) and link (the link instance
+'   when the tagged element is in a linked model); Viewport viewId and center; ElectricalSystem panel and
+'   elements (ids) (its values are parameters, see DB.Electrical.vb); Wire vertices ("x y z" each, ';'-separated)
+'   and ends (the ids joined to its first and last vertex, -1 for a free end); FamilyInstance and Opening host; CADLinkType and RevitLinkType path (the linked file);
+'   ViewFamilyType viewFamily; View3D sectionBoxMin and sectionBoxMax; PanelScheduleView panel (id) and
+'   template="true"; ScheduleSheetInstance titleblockRevision="true".
+' - Ray casting (DB.RayCast.vb) meets elements by their BoundingBox (walls, floors, ceilings...; a Space or Room
+'   box is its extent, not geometry); Family placement (a FamilyPlacementType name, OneLevelBased when left out);
+'   MechanicalSystemType and PipingSystemType classification (an MEPSystemClassification name); RoomTag room
+'   (id) and link (its link instance, for a linked room); SpaceTag space (id). A model's RevitLinkInstances
+'   (with their RevitLinkType's path) are opened with it.
 ' - Parameter: bip (a BuiltInParameter name) for a built-in one, else found by name (name defaults to the bip
 '   name); storage String (default), Integer, Double or ElementId (the id number); readOnly, shared; the text is
 '   the value (hasValue="false" for none).
 ' - Model: central (the central model's path; makes the model workshared; RSN:// or cloud: paths are server
 '   paths), cloud="true" with projectGuid, modelGuid and region for a cloud model, family="true" for a family
-'   document, activeView (the id of the view shown). A model without a ProjectInfo element gets one.
+'   document, activeView (the id of the view shown), lengthUnit (the unit lengths are shown in, e.g.
+'   millimeters; feet and fractional inches when left out). A model without a ProjectInfo element gets one.
+' - Parameter guid: a shared parameter's GUID; spec: its spec (a type id or a legacy name such as TEXT).
+' - Family data (DB.Family.vb), after the elements: FamilyParameter (name, instance, group, spec, guid, formula,
+'   userModifiable) and FamilyType (name, current; Value children with parameter and the value) in a family
+'   document; Binding (name, guid, spec, group, kind Instance or Type, categories: BuiltInCategory names) for
+'   project parameters; FamilyDocument (family: the family's name) holding the family's own Model, as
+'   EditFamily opens it. ViewSchedule has scheduleCategory and Field children (parameter: an id, name);
+'   SharedParameterElement has guid.
 ' Numbers are written with a decimal point. Saving writes all of this back.
 Imports System.Globalization
 Imports System.Xml.Linq
@@ -75,7 +91,7 @@ Namespace Autodesk.Revit.DB
         Friend Shared Function FormatIds(ids As IEnumerable(Of ElementId)) As String
             Return String.Join(" ", ids.Select(Function(i) i.ToString()))
         End Function
-        Private Shared Function IsTrue(a As XAttribute) As Boolean
+        Friend Shared Function IsTrue(a As XAttribute) As Boolean
             Return a IsNot Nothing AndAlso String.Equals(a.Value, "true", StringComparison.OrdinalIgnoreCase)
         End Function
 
@@ -87,12 +103,16 @@ Namespace Autodesk.Revit.DB
         End Function
 
         Friend Shared Function Load(app As Application, path As String) As Document
-            Dim x = XDocument.Load(path).Root
+            Return Load(app, XDocument.Load(path).Root, path)
+        End Function
+
+        Friend Shared Function Load(app As Application, x As XElement, path As String) As Document
             Dim doc As New Document(app)
             doc.Loading = True
             doc.mPathName = path
             doc.mTitle = If(CStr(x.Attribute("title")), IO.Path.GetFileNameWithoutExtension(path))
             doc.mIsFamily = IsTrue(x.Attribute("family"))
+            If x.Attribute("lengthUnit") IsNot Nothing Then doc.mUnits = New Units(New ForgeTypeId("unit:" & x.Attribute("lengthUnit").Value))
             Dim central = CStr(x.Attribute("central"))
             If Not String.IsNullOrEmpty(central) Then doc.CentralPath = ModelPathUtils.ConvertUserVisiblePathToModelPath(central)
             If IsTrue(x.Attribute("cloud")) Then
@@ -135,7 +155,10 @@ Namespace Autodesk.Revit.DB
                             Case Else : value = p.Value
                         End Select
                     End If
-                    el.AddParameter(If(CStr(p.Attribute("name")), bipName), bip, storage, value, IsTrue(p.Attribute("readOnly"))).IsShared = IsTrue(p.Attribute("shared"))
+                    Dim par = el.AddParameter(If(CStr(p.Attribute("name")), bipName), bip, storage, value, IsTrue(p.Attribute("readOnly")))
+                    par.IsShared = IsTrue(p.Attribute("shared"))
+                    If p.Attribute("guid") IsNot Nothing Then par.Definition.mGuid = Guid.Parse(CStr(p.Attribute("guid")))
+                    If p.Attribute("spec") IsNot Nothing Then par.Definition.mDataType = SpecUtils.FromFileName(CStr(p.Attribute("spec")))
                 Next
                 For Each ent In e.Elements("Entity")
                     el.mEntities(Guid.Parse(CStr(ent.Attribute("schema")))) = ent.Elements("Field").ToDictionary(Function(f) CStr(f.Attribute("name")), Function(f) CObj(f.Value))
@@ -149,6 +172,7 @@ Namespace Autodesk.Revit.DB
                 info.mCategory = BuiltInCategory.OST_ProjectInformation
                 doc.AddElement(info)
             End If
+            doc.ReadFamilyXml(x)
             doc.ActiveViewId = ParseId(CStr(x.Attribute("activeView")))
             If doc.ActiveView Is Nothing Then
                 Dim v = doc.Elements.Values.OfType(Of View)().FirstOrDefault()
@@ -159,8 +183,14 @@ Namespace Autodesk.Revit.DB
         End Function
 
         Friend Shared Sub Save(doc As Document, path As String)
+            ToXml(doc).Save(path)
+        End Sub
+
+        Friend Shared Function ToXml(doc As Document) As XElement
             Dim x As New XElement("Model", New XAttribute("title", doc.Title))
             If doc.IsFamilyDocument Then x.SetAttributeValue("family", "true")
+            Dim unit = doc.mUnits.GetFormatOptions(SpecTypeId.Length).GetUnitTypeId()
+            If unit <> UnitTypeId.FeetFractionalInches Then x.SetAttributeValue("lengthUnit", unit.TypeId.Substring(5))
             If doc.CentralPath IsNot Nothing Then x.SetAttributeValue("central", doc.CentralPath.UserVisiblePath)
             If doc.CloudPath IsNot Nothing Then
                 x.SetAttributeValue("cloud", "true")
@@ -191,6 +221,7 @@ Namespace Autodesk.Revit.DB
                     pe.SetAttributeValue("storage", p.StorageType.ToString())
                     If p.IsReadOnly Then pe.SetAttributeValue("readOnly", "true")
                     If p.IsShared Then pe.SetAttributeValue("shared", "true")
+                    If p.Definition.mGuid <> Guid.Empty Then pe.SetAttributeValue("guid", p.Definition.mGuid.ToString())
                     If p.mValue Is Nothing Then
                         pe.SetAttributeValue("hasValue", "false")
                     ElseIf p.StorageType = StorageType.Double Then
@@ -206,8 +237,9 @@ Namespace Autodesk.Revit.DB
                 Next
                 x.Add(e)
             Next
-            x.Save(path)
-        End Sub
+            x.Add(doc.FamilyXml())
+            Return x
+        End Function
     End Class
 
 End Namespace

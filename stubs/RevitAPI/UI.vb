@@ -83,6 +83,12 @@ Namespace Autodesk.Revit.UI
 
         Public ReadOnly Property Application As Autodesk.Revit.ApplicationServices.Application
 
+        Public ReadOnly Property ActiveAddInId As AddInId
+            Get
+                Return Application.ActiveAddInId
+            End Get
+        End Property
+
         Public ReadOnly Property ActiveUIDocument As UIDocument
             Get
                 If Application.ActiveDocument Is Nothing Then Return Nothing
@@ -143,6 +149,29 @@ Namespace Autodesk.Revit.UI
         Public Sub ShowElements(elements As ElementSet)
             ShowElements(elements.mItems.Select(Function(e) e.Id).ToList())
         End Sub
+
+        ''' <summary>Places instances of the type, each at a point the user gives, until a pick is cancelled (which throws).</summary>
+        Public Sub PromptForFamilyInstancePlacement(familySymbol As FamilySymbol, options As PromptForFamilyInstancePlacementOptions)
+            Do
+                PlaceInstance(familySymbol)
+            Loop
+        End Sub
+        ''' <summary>Queues a placement of the type; the host runs it when the command has returned (HostSession.RunPostedPlacements).</summary>
+        Public Sub PostRequestForElementTypePlacement(elementType As ElementType)
+            Document.Application.PostedPlacements.Add(elementType)
+        End Sub
+        ''' <summary>One instance of the type at a point the user picks, in a transaction of its own.</summary>
+        Friend Sub PlaceInstance(symbol As FamilySymbol)
+            Dim point = Selection.PickPoint(Autodesk.Revit.UI.Selection.ObjectSnapTypes.None, "Place " & symbol.Name)
+            Using t As New Transaction(Document, "Place " & symbol.Name)
+                t.Start()
+                Document.Create.NewFamilyInstance(point, symbol, Autodesk.Revit.DB.Structure.StructuralType.NonStructural)
+                t.Commit()
+            End Using
+        End Sub
+    End Class
+
+    Public Class PromptForFamilyInstancePlacementOptions
     End Class
 
     ''' <summary>What an IExternalApplication gets at start-up and shut-down: the ribbon and the application's events.</summary>

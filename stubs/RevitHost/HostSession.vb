@@ -210,8 +210,22 @@ Public Class HostSession
         Dim result = command.Execute(data, message, elements)
         LastMessage = If(message, "")
         Note("Command " & className & ": " & result.ToString() & If(LastMessage <> "", " (" & LastMessage & ")", ""))
+        RunPostedPlacements()
         Return result
     End Function
+
+    ''' <summary>Runs the placements the command posted: one instance of each type, at a point the user picks.</summary>
+    Public Sub RunPostedPlacements()
+        Do While Application.PostedPlacements.Count > 0
+            Dim type = Application.PostedPlacements(0)
+            Application.PostedPlacements.RemoveAt(0)
+            Try
+                If TypeOf type Is FamilySymbol Then Call New UIDocument(type.Document).PlaceInstance(DirectCast(type, FamilySymbol))
+            Catch ex As Autodesk.Revit.Exceptions.OperationCanceledException
+                Note("Placement of " & type.Name & " cancelled")
+            End Try
+        Loop
+    End Sub
 
     '---------------------------------------------------------------- idling, external events, shut-down
 

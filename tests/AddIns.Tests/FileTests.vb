@@ -63,8 +63,7 @@ Public Class FileTests
         Assert.Equal(File.ReadAllText(Path.Combine(network, "RevitReferenceDB.accde")), File.ReadAllText(copy))
         Assert.Equal("RevitRefDB", File.ReadAllText(Path.Combine(Documents, "BradeRia Files", "DBUpdate1.dat")).Trim())
         Assert.Equal(copy, Opened(record))
-        ' Bringing the database's window to the front calls user32, which Mono lacks.
-        Assert.IsType(Of EntryPointNotFoundException)(failure)
+        Assert.Null(failure)
     End Sub
 
     ' The training survey is opened where it lies on the network; without it the user is told.
@@ -83,7 +82,7 @@ Public Class FileTests
         Assert.Equal({": Unable to connect to network survey."}, missing.Select(Function(d) d.Substring(d.IndexOf(":"c))))
         Assert.Equal(New String() {}, dialogs)
         Assert.Equal(network & "/RevitTrainingSurvey.accde", Opened(record))
-        Assert.IsType(Of EntryPointNotFoundException)(failure)
+        Assert.Null(failure)
     End Sub
 
     ' A workshared model whose central folder can't be reached opens the folder stored in the project, in
