@@ -65,7 +65,6 @@ Public Class DraftXLTests
         Dim dialogs = Answering(Sub() Run(host, "UpdateDXL"),
                                 Sub(f)
                                     If f.Text <> "DraftXL" Then Return
-                                    Try
                                     C(Of TextBox)(f, "ExcelFileNameTextBox").Text = book
                                     C(Of ListBox)(f, "ListBox1").ClearSelected()
                                     C(Of Button)(f, "ProcessFileButton").PerformClick()
@@ -74,9 +73,6 @@ Public Class DraftXLTests
                                     C(Of CheckBox)(f, "SaveAsDXFCheckbox").Checked = True
                                     C(Of TextBox)(f, "DXFFilePathTextBox").Text = dxf
                                     C(Of Button)(f, "ProcessFileButton").PerformClick()
-                                    Catch ex As Exception
-                                    File.WriteAllText("/tmp/dxl_t1.txt", ex.ToString()) : f.Close()
-                                    End Try
                                 End Sub)
 
         Assert.Equal({"DraftXL", "Select Range: Please select a Range."}, dialogs)
