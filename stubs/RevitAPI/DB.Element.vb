@@ -149,23 +149,9 @@ Namespace Autodesk.Revit.DB
 
     ''' <summary>Walks a ParameterSet: MoveNext, then Current.</summary>
     Public Class ParameterSetIterator
-        Implements IEnumerator
-        Private ReadOnly mItems As List(Of Parameter)
-        Private mIndex As Integer = -1
+        Inherits ItemSetIterator(Of Parameter)
         Friend Sub New(items As List(Of Parameter))
-            mItems = items
-        End Sub
-        Public ReadOnly Property Current As Object Implements IEnumerator.Current
-            Get
-                Return mItems(mIndex)
-            End Get
-        End Property
-        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-            mIndex += 1
-            Return mIndex < mItems.Count
-        End Function
-        Public Sub Reset() Implements IEnumerator.Reset
-            mIndex = -1
+            MyBase.New(items)
         End Sub
     End Class
 

@@ -340,42 +340,19 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Public Class FamilyParameterSet
-        Implements IEnumerable
-        Private ReadOnly mItems As List(Of FamilyParameter)
+        Inherits ItemSet(Of FamilyParameter)
         Friend Sub New(items As IEnumerable(Of FamilyParameter))
-            mItems = items.ToList()
+            MyBase.New(items)
         End Sub
-        Public ReadOnly Property Size As Integer
-            Get
-                Return mItems.Count
-            End Get
-        End Property
-        Public Function GetEnumerator() As FamilyParameterSetIterator
+        Public Shadows Function GetEnumerator() As FamilyParameterSetIterator
             Return New FamilyParameterSetIterator(mItems)
-        End Function
-        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return mItems.GetEnumerator()
         End Function
     End Class
 
     Public Class FamilyParameterSetIterator
-        Implements IEnumerator
-        Private ReadOnly mItems As List(Of FamilyParameter)
-        Private mIndex As Integer = -1
+        Inherits ItemSetIterator(Of FamilyParameter)
         Friend Sub New(items As List(Of FamilyParameter))
-            mItems = items
-        End Sub
-        Public ReadOnly Property Current As Object Implements IEnumerator.Current
-            Get
-                Return mItems(mIndex)
-            End Get
-        End Property
-        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-            mIndex += 1
-            Return mIndex < mItems.Count
-        End Function
-        Public Sub Reset() Implements IEnumerator.Reset
-            mIndex = -1
+            MyBase.New(items)
         End Sub
     End Class
 
@@ -413,19 +390,10 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Public Class FamilyTypeSet
-        Implements IEnumerable
-        Private ReadOnly mItems As List(Of FamilyType)
+        Inherits ItemSet(Of FamilyType)
         Friend Sub New(items As IEnumerable(Of FamilyType))
-            mItems = items.ToList()
+            MyBase.New(items)
         End Sub
-        Public ReadOnly Property Size As Integer
-            Get
-                Return mItems.Count
-            End Get
-        End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return mItems.GetEnumerator()
-        End Function
     End Class
 
     ''' <summary>

@@ -385,7 +385,7 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
-    ''' <summary>What ElementSet, DocumentSet and ParameterSet share: their items in order, counted and enumerated.</summary>
+    ''' <summary>What the sets (ElementSet, DocumentSet, ParameterSet, FamilyParameterSet, ...) share: their items in order, counted and enumerated.</summary>
     Public MustInherit Class ItemSet(Of T)
         Implements IEnumerable
         Friend ReadOnly mItems As List(Of T)
@@ -414,6 +414,28 @@ Namespace Autodesk.Revit.DB
         Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
             Return mItems.GetEnumerator()
         End Function
+    End Class
+
+    ''' <summary>What ParameterSetIterator and FamilyParameterSetIterator share: MoveNext, then Current.</summary>
+    Public MustInherit Class ItemSetIterator(Of T)
+        Implements IEnumerator
+        Private ReadOnly mItems As List(Of T)
+        Private mIndex As Integer = -1
+        Friend Sub New(items As List(Of T))
+            mItems = items
+        End Sub
+        Public ReadOnly Property Current As Object Implements IEnumerator.Current
+            Get
+                Return mItems(mIndex)
+            End Get
+        End Property
+        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
+            mIndex += 1
+            Return mIndex < mItems.Count
+        End Function
+        Public Sub Reset() Implements IEnumerator.Reset
+            mIndex = -1
+        End Sub
     End Class
 
     Public Class ElementSet
