@@ -28,7 +28,46 @@ Module TestHost
 
     Public Sub CloseCountdowns()
         Countdowns().ForEach(Sub(f) f.Close())
+        FailOnUnanswered()
     End Sub
+
+    ''' <summary>
+    ''' A modal window that nothing drives would stop the whole test run: a watchdog closes one that stays open
+    ''' half a minute or more, and the next Answering or CloseCountdowns fails with its title and text.
+    ''' </summary>
+    Private ReadOnly Unanswered As New List(Of String)
+    Private ReadOnly Watchdog As New Threading.Timer(AddressOf CloseUnanswered, New HashSet(Of Form), 30000, 30000)
+
+    Private Sub CloseUnanswered(state As Object)
+        Try
+            Dim openBefore = DirectCast(state, HashSet(Of Form))
+            Dim open = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList()
+            For Each dialog In open.Where(AddressOf openBefore.Contains)
+                SyncLock Unanswered
+                    Unanswered.Add(Describe(dialog))
+                End SyncLock
+                dialog.BeginInvoke(Sub() dialog.DialogResult = DialogResult.Cancel)
+            Next
+            openBefore.Clear()
+            openBefore.UnionWith(open)
+        Catch ex As Exception ' the window list changed, or a window closed, while they were read: next time
+        End Try
+    End Sub
+
+    Private Sub FailOnUnanswered()
+        SyncLock Unanswered
+            If Unanswered.Count = 0 Then Return
+            Dim titles = String.Join("; ", Unanswered)
+            Unanswered.Clear()
+            Throw New Xunit.Sdk.XunitException("A window nobody answered was closed: " & titles)
+        End SyncLock
+    End Sub
+
+    ''' <summary>A window's title, with a message box's text after a colon.</summary>
+    Private Function Describe(dialog As Form) As String
+        Dim text = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return dialog.Text & If(text Is Nothing, "", ": " & CStr(text.GetValue(dialog)))
+    End Function
 
     ''' <summary>
     ''' Runs the action; each modal window it opens (a message box, a form's ShowDialog) is handed to drive
@@ -38,17 +77,22 @@ Module TestHost
     Public Function Answering(run As Action, Optional drive As Action(Of Form) = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim handled As New HashSet(Of Form)
+        Dim failure As Exception = Nothing
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
                 Dim dialog = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Modal AndAlso f.Visible AndAlso Not handled.Contains(f))
                 If dialog Is Nothing Then Return
                 handled.Add(dialog)
-                Dim text = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                seen.Add(dialog.Text & If(text Is Nothing, "", ": " & CStr(text.GetValue(dialog))))
+                seen.Add(Describe(dialog))
                 dialog.BeginInvoke(Sub()
-                                       If drive IsNot Nothing Then drive(dialog)
-                                       If dialog.Visible AndAlso dialog.DialogResult = DialogResult.None Then dialog.DialogResult = DialogResult.Cancel
+                                       Try
+                                           If drive IsNot Nothing Then drive(dialog)
+                                       Catch ex As Exception ' a failed check inside drive fails the test, and the window still closes
+                                           If failure Is Nothing Then failure = ex
+                                       Finally
+                                           If dialog.Visible AndAlso dialog.DialogResult = DialogResult.None Then dialog.DialogResult = DialogResult.Cancel
+                                       End Try
                                    End Sub)
             End Sub
         timer.Start()
@@ -57,6 +101,8 @@ Module TestHost
         Finally
             timer.Dispose()
         End Try
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
+        FailOnUnanswered()
         Return seen
     End Function
 
