@@ -3,8 +3,9 @@ Imports Autodesk.Revit.UI
 Imports RevitHost
 
 ' The tests share the licence state (Mono's registry), the current directory and the host's pick answers,
-' so they run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+' so they run one at a time, on one thread (a window's messages, and those Mono's synchronization context posts,
+' go to the thread that made it).
+<Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
 
 ' The small commands run as the ribbon runs them: the Bridge's Update<X> command in build/, which passes the
 ' licence gate and hands over to the tool in the 2025AddIns.dll beside it, on a model opened in the host.

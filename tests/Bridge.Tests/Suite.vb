@@ -3,8 +3,8 @@ Imports Autodesk.Revit.UI
 Imports RevitHost
 
 ' The tests share the licence state (Mono's registry), the settings file and one loaded Bridge, so they
-' run one at a time.
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+' run one at a time, on one thread (a window's messages go to the thread that made it).
+<Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
 
 ' The built Ribbon and Bridge installed as the per-user bundle with the suite's manifest (once: a process
 ' keeps the first Bridge it loads). Beside them stand a 2025AddIns.dll and a 2025ParameterXfmr.dll with

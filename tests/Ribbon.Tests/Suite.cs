@@ -6,8 +6,9 @@ using System.Linq;
 using RevitHost;
 using Xunit;
 
-// The tests share the user's settings files and one loaded Ribbon, so they run one at a time.
-[assembly: CollectionBehavior(DisableTestParallelization = true)]
+// The tests share the user's settings files and one loaded Ribbon, so they run one at a time, on one thread
+// (a window's messages go to the thread that made it).
+[assembly: CollectionBehavior(DisableTestParallelization = true, MaxParallelThreads = 1)]
 
 // The built Ribbon and Bridge installed as the per-user bundle with the suite's manifest (once: a process
 // keeps the first Ribbon it loads, as Revit does). Beside them stand a 2025AddIns.dll and a
