@@ -25,6 +25,7 @@ Partial Public Class DraftXL
         'Also, we declare a list of which threads still are running
 
         Dim ListOfWaitHandles As New List(Of System.Threading.WaitHandle)
+        Dim ListOfResults As New List(Of IAsyncResult)
 
         Dim ListOfRanges As New List(Of Microsoft.Office.Interop.Excel.Range)
 
@@ -72,8 +73,9 @@ Partial Public Class DraftXL
             'declare thread as WaitHandle
             Dim GetDrawingCommandsFromExcelRangeMultiThreadWorkerAsyncHandle As IAsyncResult =
                 GetDrawingCommandsFromExcelRangeMultiThreadWorker _
-                    .BeginInvoke(CurrentRange, True, GlobalXLImportOptions, AddressOf CurrentThreadIsDone,
+                    .BeginInvoke(CurrentRange, True, GlobalXLImportOptions, Nothing,
                                  GetDrawingCommandsFromExcelRangeMultiThreadWorker)
+            ListOfResults.Add(GetDrawingCommandsFromExcelRangeMultiThreadWorkerAsyncHandle)
             ' WaitAll accepts at most 64 handles. The cap of 8 keeps this list well below that.
             ListOfWaitHandles.Add(GetDrawingCommandsFromExcelRangeMultiThreadWorkerAsyncHandle.AsyncWaitHandle)
 
@@ -82,6 +84,9 @@ Partial Public Class DraftXL
 
         'Wait until all threads are finished
         System.Threading.WaitHandle.WaitAll(ListOfWaitHandles.ToArray())
+        ' A block's handle is set before a completion callback would run, so the blocks are collected
+        ' here: all are in the list before the worker completes, and a block's error ends the worker.
+        ListOfResults.ForEach(AddressOf CurrentThreadIsDone)
 
 
     End Function
@@ -103,8 +108,7 @@ Partial Public Class DraftXL
     End Sub
 
     ''' <summary>
-    ''' Runs on the delegate's thread, once per block, in the order the blocks finish rather than in
-    ''' row order.
+    ''' Runs on the worker's thread once every block is done, once per block, in row order.
     ''' </summary>
     Private Sub CurrentThreadIsDone(ar As IAsyncResult)
         'source: https://msdn.microsoft.com/en-us/library/hcf1s592(v=vs.100).aspx
@@ -124,8 +128,7 @@ Partial Public Class DraftXL
 
             'Add Drawing Commands to global list
             If ReceivedDrawingCommands IsNot Nothing Then
-                ' Blocks are appended whole, so commands from one block stay together, but the
-                ' blocks may be in any order.
+                ' Blocks are appended whole, in row order.
                 For Each DrawingCom As DrawingCommand In ReceivedDrawingCommands
                     GlobalListOfDrawingCommands.Add(DrawingCom)
                 Next
