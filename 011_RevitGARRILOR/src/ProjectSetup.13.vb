@@ -4,17 +4,6 @@ Imports Microsoft.Office.Interop
 Partial Public Class ProjectSetup
   Inherits System.Windows.Forms.Form
 
-  <DllImport("user32", EntryPoint:="SetForegroundWindow", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
-  Public Shared Function SetForegroundWindow(ByVal hWnd As Long) As Long
-  End Function
-
-  ''' <summary>
-  ''' This IntPtr overload is the one called with the handle from FindWindowByTitle.
-  ''' </summary>
-  <DllImport("user32", EntryPoint:="SetForegroundWindow", ExactSpelling:=True, SetLastError:=True, CharSet:=CharSet.Ansi)>
-  Public Shared Function SetForegroundWindow(ByVal hwnd As IntPtr) As Long
-  End Function
-
   Private Sub EditViewsToCreateInExcelButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditViewsToCreateInExcelButton.Click
     Try
       Dim ExcelFileName As String = SelectedTemplateTextBox.Text

@@ -262,7 +262,7 @@ Partial Public Class ProjectSetup
         Dim resolutiony As Double = 1
         Using formGraphics As Graphics = Me.CreateGraphics
             Dim dpiX As Double = formGraphics.DpiX
-            Dim dpiY As Double = formGraphics.DpiX
+            Dim dpiY As Double = formGraphics.DpiY
             If dpiX > 96 Or dpiY > 96 Then
                 resolutionx = dpiX / 96
                 resolutiony = dpiY / 96

@@ -16,10 +16,6 @@ Partial Public Class ProjectSetup
 
     'Excel Globals
 
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
-
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
-
     ''' <summary>
     ''' Finds the viewport for CurrentView on the sheet whose number is in column 2 of CurrentRow.
     ''' Returns Nothing when that cell is blank or "---", when no sheet has that number, or when no
@@ -96,7 +92,7 @@ Partial Public Class ProjectSetup
             'if using 120 or 144 dpi, adjust sizing
             Using graphics As System.Drawing.Graphics = Me.CreateGraphics
                 Dim currentDpiX As Double = graphics.DpiX
-                Dim currentDpiY As Double = graphics.DpiX
+                Dim currentDpiY As Double = graphics.DpiY
 
                 ' At 96 dpi or lower the scale stays 1.
                 If currentDpiX > 96 Or currentDpiY > 96 Then

@@ -19,10 +19,10 @@ Partial Class ProjectSetup
         Me.LinkedDependentViewsForReferenceDataGridView.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.LinkedDependentViewsForReferenceDataGridView.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.LinkedDependentViewsForReferenceDataGridView.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.LinkedDependentViewsForReferenceDataGridView.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.LinkedDependentViewsForReferenceDataGridView.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.LinkedDepViewName, Me.LinkedDepViewScopeBox, Me.LinkedDepViewScale, Me.LinkedDepViewDependency})
+        Me.LinkedDependentViewsForReferenceDataGridView.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.LinkedDependentViewsForReferenceDataGridView.Location = New System.Drawing.Point(18, 27)
         Me.LinkedDependentViewsForReferenceDataGridView.Name = "LinkedDependentViewsForReferenceDataGridView"
         Me.LinkedDependentViewsForReferenceDataGridView.RowHeadersVisible = False
@@ -178,11 +178,11 @@ Partial Class ProjectSetup
         Me.DependentNamesDataGridView.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle78
         Me.DependentNamesDataGridView.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.DependentNamesDataGridView.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         Me.DependentNamesDataGridView.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
         Me.DependentNamesDataGridView.BackgroundColor = System.Drawing.Color.FromArgb(CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer), CType(CType(224, Byte), Integer))
         Me.DependentNamesDataGridView.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DependentNamesDataGridView.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.DataGridViewTextBoxColumn2, Me.DependentViewExtentsColumn})
+        Me.DependentNamesDataGridView.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.AllCells
         DataGridViewCellStyle79.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle79.BackColor = System.Drawing.SystemColors.Window
         DataGridViewCellStyle79.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))

@@ -455,11 +455,10 @@ Partial Public Class ProjectSetup
                     idString = row.Cells(0).Value.ToString
                 End If
 
-                ' A row with no id value is skipped. An empty id ends the whole loop, so rows
-                ' after it are not applied.
+                ' A row with no id value, or an empty one, is skipped.
                 If idString Is Nothing = False Then
                     If idString = "" Then
-                        Exit For
+                        Continue For
                     End If
                 Else
                     Continue For

@@ -364,7 +364,7 @@ Partial Public Class ProjectSetup
                                 ' because only the plan UV position is used.
                                 Dim Angle As Double = Math.Atan2(Transform_translation.BasisX.Y, Transform_translation.BasisX.X)
                                 Dim AxisPoint As XYZ = Transform_translation.Origin
-                                Dim TransformRotate As Transform = Transform.CreateRotationAtPoint(XYZ.BasisZ, Angle, AxisPoint)
+                                Dim TransformRotate As Transform = Autodesk.Revit.DB.Transform.CreateRotationAtPoint(XYZ.BasisZ, Angle, AxisPoint)
                                 Dim NewPointInView As XYZ = New XYZ(Location.Point.X + Transform_translationPoint.X, Location.Point.Y + Transform_translationPoint.Y, 0.0)
                                 NewPointInView = TransformRotate.OfPoint(NewPointInView)
                                 ViewPoint = New UV(NewPointInView.X, NewPointInView.Y)
@@ -394,7 +394,7 @@ Partial Public Class ProjectSetup
                                 ' the link origin by the angle of its X axis.
                                 Dim Angle As Double = Math.Atan2(Transform_translation.BasisX.Y, Transform_translation.BasisX.X)
                                 Dim AxisPoint As XYZ = Transform_translation.Origin
-                                Dim TransformRotate As Transform = Transform.CreateRotationAtPoint(XYZ.BasisZ, Angle, AxisPoint)
+                                Dim TransformRotate As Transform = Autodesk.Revit.DB.Transform.CreateRotationAtPoint(XYZ.BasisZ, Angle, AxisPoint)
                                 Dim NewPointInView As XYZ = New XYZ(Location.Point.X + Transform_translationPoint.X, Location.Point.Y + Transform_translationPoint.Y, 0.0)
                                 NewPointInView = TransformRotate.OfPoint(NewPointInView)
                                 ViewPoint = New UV(NewPointInView.X, NewPointInView.Y)

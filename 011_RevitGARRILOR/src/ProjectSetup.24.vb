@@ -6,9 +6,6 @@ Imports Autodesk.Revit.Attributes
 Partial Public Class ProjectSetup
     Inherits System.Windows.Forms.Form
 
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hWnd As Long) As Long
-    Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
-
     Private Sub ManageViewsDuplicateButton_Click(sender As Object, e As EventArgs) Handles ManageViewsDuplicateButton.Click
 
         Dim DuplicateViewList As List(Of Autodesk.Revit.DB.ElementId) = New List(Of Autodesk.Revit.DB.ElementId)
@@ -158,6 +155,9 @@ Partial Public Class ProjectSetup
             ManageViewsDataGridView.Rows.Clear()
 
             DoneInitializing = True
+            ' Mono raises CellValueChanged while Rows.Add fills in a row's values (Windows does not), so the flag
+            ' stays off until the rows are in and the listed values are not marked as edits.
+            DoneInitializing = False
             For Each MyViewListItem As ViewInfoToManage In AllViewsToManage
                 ' The match is a case-insensitive substring test on the view name. Empty search
                 ' text lists every view.
@@ -166,6 +166,7 @@ Partial Public Class ProjectSetup
                     ManageViewsDataGridView.Rows.Add(MyViewListItem.ID, MyViewListItem.Name, MyViewListItem.SheetNum, MyViewListItem.ScopeBox, MyViewListItem.Scale, MyViewListItem.Level, MyViewListItem.ViewType, MyViewListItem.Phase, MyViewListItem.PhaseFilter, MyViewListItem.X, MyViewListItem.Y, MyViewListItem.Title, MyViewListItem.ViewportType, MyViewListItem.ViewTitleLineLength, MyViewListItem.ViewTitleOffsetX, MyViewListItem.ViewTitleOffsetY)
                 End If
             Next
+            DoneInitializing = True
             ' Filtered rows are re-sorted by the name column so their order does not depend on the
             ' order of the list.
             ManageViewsDataGridView.Sort(ManageViewsDataGridView.Columns(1), System.ComponentModel.ListSortDirection.Ascending)

@@ -229,7 +229,7 @@ Partial Public Class ProjectSetup
         'Drawn By
         ManageSheetsDataGridView.Columns(4).HeaderText = LabelUtils.GetLabelFor(CType(-1007406, BuiltInParameter)) 'SheetDrawnBy
 
-        DoneInitializing = False
+        DoneInitializing = True
     End Sub
 
 

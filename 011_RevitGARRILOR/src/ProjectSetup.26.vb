@@ -447,8 +447,8 @@ Partial Public Class ProjectSetup
         End If
         DataGridInsertViewList.AutoResizeRows()
         DataGridInsertViewList.AutoResizeColumns()
-        ' The grid is sorted ascending on its first column in display order.
-        DataGridInsertViewList.Sort(DataGridInsertViewList.Columns.GetFirstColumn(DataGridViewElementStates.None), System.ComponentModel.ListSortDirection.Ascending)
+        ' The grid is sorted ascending on its first column (Columns(0): Mono's GetFirstColumn(None) gives Nothing).
+        DataGridInsertViewList.Sort(DataGridInsertViewList.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
     End Sub
 
     Private Sub AddToListButton_Click(sender As Object, e As EventArgs) Handles AddToListButton.Click
@@ -480,7 +480,7 @@ Partial Public Class ProjectSetup
 
         DataGridViewInsertViewsSelected.AutoResizeRows()
         DataGridViewInsertViewsSelected.AutoResizeColumns()
-        DataGridViewInsertViewsSelected.Sort(DataGridViewInsertViewsSelected.Columns.GetFirstColumn(DataGridViewElementStates.None), System.ComponentModel.ListSortDirection.Ascending)
+        DataGridViewInsertViewsSelected.Sort(DataGridViewInsertViewsSelected.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
 
         If CheckBoxConvertPathAndVersion.Checked Then ConvertInsertViewsDataGridPathsAndVersions(True)
 

@@ -389,7 +389,7 @@ Partial Public Class ProjectSetup
             Me.DataGridViewInsertViewsSelected.AutoResizeRows()
             Me.DataGridViewInsertViewsSelected.AutoResizeColumns()
             ' The list is kept sorted by its first column after rows change.
-            Me.DataGridViewInsertViewsSelected.Sort(DataGridViewInsertViewsSelected.Columns.GetFirstColumn(DataGridViewElementStates.None), ListSortDirection.Ascending)
+            Me.DataGridViewInsertViewsSelected.Sort(DataGridViewInsertViewsSelected.Columns(0), ListSortDirection.Ascending)
         End If
 
         MarkMissingFileRowsRed()
@@ -533,7 +533,7 @@ Partial Public Class ProjectSetup
         For Each row As DataGridViewRow In Me.DataGridInsertViewList.Rows
             row.Selected = True
         Next
-        Me.DataGridInsertViewList.Sort(DataGridInsertViewList.Columns.GetFirstColumn(DataGridViewElementStates.None), ListSortDirection.Ascending)
+        Me.DataGridInsertViewList.Sort(DataGridInsertViewList.Columns(0), ListSortDirection.Ascending)
 
     End Sub
 

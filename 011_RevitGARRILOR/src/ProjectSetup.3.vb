@@ -388,18 +388,19 @@ Need_To_Reopen:
 
     Private Sub ReleaseExcel()
         ' Each COM reference is released and set to Nothing, so calling this again is harmless.
+        ' Only a COM object can be released (the Excel stand-in's objects are managed).
         If Not mExcelWorkbook Is Nothing Then
-            Marshal.ReleaseComObject(mExcelWorkbook)
+            If Marshal.IsComObject(mExcelWorkbook) Then Marshal.ReleaseComObject(mExcelWorkbook)
             mExcelWorkbook = Nothing
         End If
 
         If Not mExcelWorksheet Is Nothing Then
-            Marshal.ReleaseComObject(mExcelWorksheet)
+            If Marshal.IsComObject(mExcelWorksheet) Then Marshal.ReleaseComObject(mExcelWorksheet)
             mExcelWorksheet = Nothing
         End If
 
         If Not mExcelApplication Is Nothing Then
-            Marshal.ReleaseComObject(mExcelApplication)
+            If Marshal.IsComObject(mExcelApplication) Then Marshal.ReleaseComObject(mExcelApplication)
             mExcelApplication = Nothing
         End If
 

@@ -103,7 +103,9 @@ Partial Public Class ProjectSetup
                         SecondCellText = ""
                     End If
 
+                    DoneInitializing = False
                     WorksetsDataGridView.Rows.Add(FirstCellText, SecondCellText)
+                    DoneInitializing = True
                     RowCounter += 1
                 End While
             Catch ex As Exception

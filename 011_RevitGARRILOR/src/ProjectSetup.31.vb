@@ -55,7 +55,8 @@ Partial Public Class ProjectSetup
       ' before they can be used.
       WebBrowser1.Navigate("about:blank")
 
-      WebBrowser1.Document.OpenNew(True)
+      ' Mono's WebBrowser has no Document: the page is then written nowhere.
+      If WebBrowser1.Document IsNot Nothing Then WebBrowser1.Document.OpenNew(True)
 
       htmlString = "<HTML>"
 
@@ -268,7 +269,7 @@ Partial Public Class ProjectSetup
       htmlString &= "</BODY></HTML>"
 
       'Writing html to the page
-      WebBrowser1.Document.Write(htmlString)
+      If WebBrowser1.Document IsNot Nothing Then WebBrowser1.Document.Write(htmlString)
 
       s2 = "A4"
       RefreshProjectViewsLists(False)

@@ -203,6 +203,9 @@ Partial Public Class ProjectSetup
         DoneInitializing = True
         ManageSheetsDiscardButton.BackColor = System.Drawing.Color.Empty
         ManageSheetsApplyChangesButton.BackColor = System.Drawing.Color.Empty
+        ' Mono raises CellValueChanged while Rows.Add fills in a row's values (Windows does not), so the flag
+        ' stays off until the rows are in and the listed values are not marked as edits.
+        DoneInitializing = False
         For Each SingleElement In MySheetList
             Dim ThisSheet As Autodesk.Revit.DB.ViewSheet = TryCast(SingleElement, Autodesk.Revit.DB.ViewSheet)
             If IsNothing(ThisSheet) = False Then
@@ -215,10 +218,10 @@ Partial Public Class ProjectSetup
                     Dim thissheetnum As String = ThisSheet.SheetNumber
                     Dim thissheetname As String = ThisSheet.Name
                     Dim IsPlaceholder As String = ""
-                    ' The custom sheet-number parameter is read as an integer. 1 shows "True" and
+                    ' "Appears In Sheet List" is read as an integer. 1 shows "True" and
                     ' any other value shows "False". A sheet without the parameter keeps "" in
                     ' that column.
-                    Dim DisciplineParam As Parameter = ThisSheet.Parameter(BuiltInParameter.SHEET_SHEETNUMBER_CUSTOM)
+                    Dim DisciplineParam As Parameter = ThisSheet.Parameter(BuiltInParameter.SHEET_SCHEDULED)
                     If IsNothing(DisciplineParam) = False Then
                         Select Case DisciplineParam.AsInteger
                             Case = 1
@@ -287,6 +290,7 @@ Partial Public Class ProjectSetup
 
             End If
         Next
+        DoneInitializing = True
         ManageSheetsDataGridView.Sort(ManageSheetsDataGridView.Columns.Item(1), System.ComponentModel.ListSortDirection.Ascending)
         ManageSheetsDataGridView.Refresh()
 

@@ -586,6 +586,9 @@ Partial Public Class ProjectSetup
 
         ' AllViewsToManage keeps every view. Only the rows shown here are filtered by the manage
         ' search text.
+        ' Mono raises CellValueChanged while Rows.Add fills in a row's values (Windows does not), so the flag
+        ' stays off until the rows are in and the listed values are not marked as edits.
+        DoneInitializing = False
         For Each ViewForDatagrid As ViewInfoToManage In AllViewsToManage
 
             If ViewForDatagrid.Name.ToLower.Contains(ManageViewsSearchTextBox.Text.ToLower) = True Or ManageViewsSearchTextBox.Text = "" Then
@@ -607,6 +610,7 @@ Partial Public Class ProjectSetup
                                                  ViewForDatagrid.ViewTitleOffsetY)
             End If
         Next
+        DoneInitializing = True
 
         For Each row As DataGridViewRow In SelectParentViewsDataGridView.Rows
             ' Selection is restored by name, so all rows sharing a previously selected name are

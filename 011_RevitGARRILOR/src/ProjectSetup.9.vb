@@ -107,9 +107,10 @@ Partial Public Class ProjectSetup
             Dim ele As Element
             Dim myview As View = MyDoc.ActiveView
             SetDataGridViewstoStaticTemprorarily()
+            ' DoneInitializing stays False while the list is filled, so the grid's CellEnter does not
+            ' start an edit on a row Mono has added but not yet filled (ending it would blank the cell).
             DoneInitializing = False
             ViewsToCreateDataGrid.Rows.Clear()
-            DoneInitializing = True
 
             ' By-project views are tied to the active view's level. Views without a level, such as
             ' sheets or schedules, give Nothing here, and the first level in the set is used
@@ -199,6 +200,7 @@ Partial Public Class ProjectSetup
                 Next
             Catch ex As Exception
             End Try
+            DoneInitializing = True
             ViewsToCreateDataGrid.Sort(ViewsToCreateDataGrid.Columns(0), ListSortDirection.Ascending)
             SetDataGridViewsBackToDynamic()
             ViewsToCreateDataGrid.Refresh()
@@ -280,10 +282,11 @@ Partial Public Class ProjectSetup
                     anum = "9"
                 ElseIf InStr(ele.Name, "tenth") <> 0 Then
                     anum = "10"
+                Else
+                    ' The level number is the upper-cased name with "LEVEL" removed and trimmed. For
+                    ' example, "Level 3" gives "3", and a name of just "Level" gives "" and then "X".
+                    anum = Trim(UCase(ele.Name).Replace("LEVEL", ""))
                 End If
-                ' The level number is the upper-cased name with "LEVEL" removed and trimmed. For
-                ' example, "Level 3" gives "3", and a name of just "Level" gives "" and then "X".
-                anum = Trim(UCase(ele.Name).Replace("LEVEL", ""))
                 If anum = "" Then anum = "X"
             Catch ex As Exception : anum = "X"
             End Try
@@ -349,7 +352,9 @@ Partial Public Class ProjectSetup
             For Each thisWorkset As Workset In WorksetCollector
                 ' Only user-created worksets are listed.
                 If thisWorkset.Kind = WorksetKind.UserWorkset Then
+                    DoneInitializing = False
                     WorksetsDataGridView.Rows.Add(thisWorkset.Id, thisWorkset.Name)
+                    DoneInitializing = True
                 End If
             Next
             If LinkedModelComboBox.Text <> "" Then

@@ -110,6 +110,53 @@ Public Module FileRoutines
     End Function
 
     ''' <summary>
+    ''' The name after the last backslash when that file exists (the path itself for an existing file
+    ''' in the current folder), else an empty string. ProjectSetup and ParameterXfmrForm use it.
+    ''' </summary>
+    Public Function ExtractFilename(ByVal filepath As String) As String
+        If filepath.Trim.EndsWith("\") Then Return String.Empty
+
+        Dim iLastDirSeparatorPosition = filepath.LastIndexOf("\"c)
+
+        If iLastDirSeparatorPosition = -1 Then
+            ' No directory separator found
+            Dim sCurrentDirFileName = Environment.CurrentDirectory & IO.Path.DirectorySeparatorChar & filepath
+            If System.IO.File.Exists(sCurrentDirFileName) Then Return filepath
+            Return String.Empty
+        Else
+            If IO.File.Exists(filepath) Then Return filepath.Substring(iLastDirSeparatorPosition + 1)
+            Return String.Empty
+        End If
+
+    End Function
+
+    ''' <summary>The folder part of the path, up to its last "\" or "/" (empty when it has none).</summary>
+    Public Function ExtractFolderFromPath(ByVal myFileName As String) As String
+
+        Dim i As Integer, X As Integer
+        Dim sChar As String, strFolder As String, sFilename As String
+
+        For i = 1 To Len(myFileName)
+            sChar = Mid(myFileName, i, 1)
+            If sChar = "\" Or sChar = "/" Then
+                X = i
+            End If
+        Next i
+
+        sFilename = ""
+        strFolder = ""
+
+        If X > 0 Then
+            strFolder = Mid(myFileName, 1, X)
+        Else
+            strFolder = ""
+        End If
+
+        Return strFolder
+
+    End Function
+
+    ''' <summary>
     ''' Appends one line, stamped with the date and time, to the log file (the file and its folder are
     ''' made when missing). A log that can't be written is passed over.
     ''' </summary>
@@ -294,7 +341,7 @@ Public Module FileRoutines
     End Sub
 
     Private Sub TranslateControl(ByVal MyControl As Control)
-        If Not (TypeOf MyControl Is TextBoxBase OrElse TypeOf MyControl Is ComboBox OrElse TypeOf MyControl Is ListControl) Then
+        If Not (TypeOf MyControl Is TextBoxBase OrElse TypeOf MyControl Is ComboBox OrElse TypeOf MyControl Is ListControl OrElse TypeOf MyControl Is WebBrowserBase) Then ' a browser's Text can't be set
             TranslateItemText(MyControl, MyControl.Text, Sub(t) MyControl.Text = t)
         End If
         Dim Grid As DataGridView = TryCast(MyControl, DataGridView)

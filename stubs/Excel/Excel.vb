@@ -597,7 +597,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         ''' <summary>One cell: its value (Nothing, String, Double, Boolean or Date). Several: a 1-based
-        ''' two-dimensional array. Setting puts the value in every cell (a text starting with "=" is a formula).</summary>
+        ''' two-dimensional array. Setting puts the value in every cell (a text starting with "=" is a formula); a
+        ''' two-dimensional array fills the cells from its first element, row by row.</summary>
         Public Property Value(Optional RangeValueDataType As Object = Nothing) As Object
             Get
                 If R1 = R2 AndAlso C1 = C2 Then Return ToObject(XCell)
@@ -610,6 +611,15 @@ Namespace Microsoft.Office.Interop.Excel
                 Return a
             End Get
             Set(v As Object)
+                Dim a = TryCast(v, Array)
+                If a IsNot Nothing AndAlso a.Rank = 2 Then
+                    For r = R1 To Math.Min(R2, R1 + a.GetLength(0) - 1)
+                        For c = C1 To Math.Min(C2, C1 + a.GetLength(1) - 1)
+                            X.Cell(r, c).Value = XLCellValue.FromObject(a.GetValue(r - R1 + a.GetLowerBound(0), c - C1 + a.GetLowerBound(1)))
+                        Next
+                    Next
+                    Return
+                End If
                 For Each c In CellList()
                     Dim xc = c.XCell
                     If TypeOf v Is String AndAlso CStr(v).StartsWith("=") Then
@@ -719,6 +729,16 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
             Set(v As Object)
                 XRange.Style.Alignment.WrapText = CBool(v)
+            End Set
+        End Property
+
+        ''' <summary>The cells' number format ("@" for text).</summary>
+        Public Property NumberFormat As Object
+            Get
+                Return XCell.Style.NumberFormat.Format
+            End Get
+            Set(v As Object)
+                XRange.Style.NumberFormat.Format = CStr(v)
             End Set
         End Property
 

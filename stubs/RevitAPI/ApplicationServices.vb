@@ -49,6 +49,8 @@ Namespace Autodesk.Revit.ApplicationServices
         Public Event DocumentChanged As EventHandler(Of DocumentChangedEventArgs)
         Public Event ApplicationInitialized As EventHandler(Of ApplicationInitializedEventArgs)
         Friend Event Idling As EventHandler(Of Autodesk.Revit.UI.Events.IdlingEventArgs)
+        Public Event FailuresProcessing As EventHandler(Of FailuresProcessingEventArgs)
+        Friend Event DialogBoxShowing As EventHandler(Of Autodesk.Revit.UI.Events.DialogBoxShowingEventArgs)
 
         ''' <summary>Opens a model file (the host's XML format, see ModelFile.vb) and raises DocumentOpened.</summary>
         Public Function OpenDocumentFile(fileName As String) As Document

@@ -36,6 +36,20 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
+    Public Class ElementMulticategoryFilter
+        Inherits ElementFilter
+        Private ReadOnly mCategories As HashSet(Of Long)
+        Public Sub New(categories As ICollection(Of BuiltInCategory))
+            mCategories = New HashSet(Of Long)(categories.Select(Function(c) CLng(c)))
+        End Sub
+        Public Sub New(categoryIds As ICollection(Of ElementId))
+            mCategories = New HashSet(Of Long)(categoryIds.Select(Function(c) c.Value))
+        End Sub
+        Friend Overrides Function Passes(el As Element) As Boolean
+            Return el.mCategory <> BuiltInCategory.INVALID AndAlso mCategories.Contains(CLng(el.mCategory))
+        End Function
+    End Class
+
     ''' <summary>Elements that no view owns (the collector's WhereElementIsViewIndependent).</summary>
     Friend Class ElementOwnerViewFilter
         Inherits ElementFilter

@@ -40,7 +40,8 @@ Namespace Autodesk.Revit.DB
         Friend mBackOrder As New List(Of ElementId)
         Public Sub SetElementOverrides(elementId As ElementId, overrideGraphicSettings As OverrideGraphicSettings)
             mDoc.Touch(Me)
-            mOverrides = New Dictionary(Of ElementId, OverrideGraphicSettings)(mOverrides) From {{elementId, overrideGraphicSettings}}
+            mOverrides = New Dictionary(Of ElementId, OverrideGraphicSettings)(mOverrides)
+            mOverrides(elementId) = overrideGraphicSettings ' a second override of the element replaces the first
         End Sub
         Public Function GetElementOverrides(elementId As ElementId) As OverrideGraphicSettings
             Dim o As OverrideGraphicSettings = Nothing

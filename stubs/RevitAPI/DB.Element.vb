@@ -117,6 +117,7 @@ Namespace Autodesk.Revit.DB
             If storage <> StorageType Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The parameter's storage type is " & StorageType.ToString() & ".")
             Element.Document.Touch(Element)
             mValue = value
+            If DirectCast(Definition, InternalDefinition).BuiltInParameter = BuiltInParameter.DATUM_TEXT Then Element.mName = CStr(value) ' a datum's (scope box's) name
             Return True
         End Function
         Public Function [Set](value As String) As Boolean

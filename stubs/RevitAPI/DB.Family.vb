@@ -219,9 +219,11 @@ Namespace Autodesk.Revit.DB
         Friend Sub Add(g As DefinitionGroup)
             mItems.Add(g)
         End Sub
-        Public Function Item(name As String) As DefinitionGroup
-            Return mItems.FirstOrDefault(Function(g) g.Name = name)
-        End Function
+        Default Public ReadOnly Property Item(name As String) As DefinitionGroup
+            Get
+                Return mItems.FirstOrDefault(Function(g) g.Name = name)
+            End Get
+        End Property
         Public Function Create(name As String) As DefinitionGroup
             If Item(name) IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The group """ & name & """ already exists.")
             Dim g As New DefinitionGroup(mFile, name, If(mItems.Count = 0, 1, mItems.Max(Function(x) x.Id) + 1))
@@ -258,9 +260,11 @@ Namespace Autodesk.Revit.DB
         Friend Sub New(file As DefinitionFile, group As DefinitionGroup)
             mFile = file : mGroup = group
         End Sub
-        Public Function Item(name As String) As Definition
-            Return mItems.FirstOrDefault(Function(d) d.Name = name)
-        End Function
+        Default Public ReadOnly Property Item(name As String) As Definition
+            Get
+                Return mItems.FirstOrDefault(Function(d) d.Name = name)
+            End Get
+        End Property
         ''' <summary>Adds a definition (a new GUID unless the options give one) and writes the file.</summary>
         Public Function Create(options As ExternalDefinitionCreationOptions) As Definition
             If mFile.Groups.mItems.Any(Function(g) g.Definitions.Item(options.Name) IsNot Nothing) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("A definition named """ & options.Name & """ already exists.")
@@ -888,7 +892,7 @@ Namespace Autodesk.Revit.DB
         End Property
         Public ReadOnly Property ParameterBindings As BindingMap
             Get
-                If mBindings Is Nothing Then mBindings = New BindingMap(Me)
+                If mBindings Is Nothing Then mBindings = New DefinitionBindingMap(Me) ' the project's bindings are by definition
                 Return mBindings
             End Get
         End Property

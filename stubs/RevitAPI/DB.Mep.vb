@@ -135,7 +135,7 @@ Namespace Autodesk.Revit.DB.Electrical
 
     ''' <summary>A circuit: the panel that feeds it and the elements on it.</summary>
     Public Class ElectricalSystem
-        Inherits Element
+        Inherits MEPSystem
         Friend mPanelId As ElementId = ElementId.InvalidElementId
         Friend mElementIds As New List(Of ElementId)
         Friend Sub New()
@@ -203,7 +203,7 @@ Namespace Autodesk.Revit.DB.Electrical
             End Get
         End Property
         Public Property CircuitPathMode As ElectricalCircuitPathMode = ElectricalCircuitPathMode.FarthestDevice
-        Public ReadOnly Property PathOffset As Double
+        Public Property PathOffset As Double
         Public ReadOnly Property BaseEquipment As FamilyInstance
             Get
                 Return TryCast(mDoc.GetElement(mPanelId), FamilyInstance)

@@ -11,6 +11,8 @@ Namespace Autodesk.Revit.DB
         OtherAir = 4
         UndefinedPipeSystemClass = 5
         OtherPipe = 6
+        SupplyHydronic = 7
+        ReturnHydronic = 8
     End Enum
 
     ''' <summary>Makes the linear elements: a line from p1 to p2 (or through the points) on the level, of the type.</summary>

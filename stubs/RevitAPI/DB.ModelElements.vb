@@ -127,7 +127,23 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Public Class CopyPasteOptions
+        Friend mHandler As IDuplicateTypeNamesHandler
+        Public Sub SetDuplicateTypeNamesHandler(handler As IDuplicateTypeNamesHandler)
+            mHandler = handler
+        End Sub
     End Class
+
+    Public Enum DuplicateTypeAction
+        Abort
+        UseDestinationTypes
+    End Enum
+
+    Public Class DuplicateTypeNamesHandlerArgs
+    End Class
+
+    Public Interface IDuplicateTypeNamesHandler
+        Function OnDuplicateTypeNamesFound(args As DuplicateTypeNamesHandlerArgs) As DuplicateTypeAction
+    End Interface
 
     Public Class WallType
         Inherits ElementType
@@ -593,6 +609,7 @@ Namespace Autodesk.Revit.DB
 
     Public Enum WorksetKind
         OtherWorkset = 0
+        Other = 0
         UserWorkset = 1
         FamilyWorkset = 2
         StandardWorkset = 3

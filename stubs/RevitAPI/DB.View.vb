@@ -138,7 +138,7 @@ Namespace Autodesk.Revit.DB
         End Property
         Public ReadOnly Property IsTemplate As Boolean
             Get
-                Return False
+                Return mIsTemplate
             End Get
         End Property
         Friend mHidden As New HashSet(Of ElementId)
@@ -203,9 +203,13 @@ Namespace Autodesk.Revit.DB
         Friend Overrides Sub ReadXml(x As Xml.Linq.XElement)
             Dim t = CStr(x.Attribute("viewType"))
             If t IsNot Nothing Then mViewType = CType([Enum].Parse(GetType(ViewType), t), ViewType)
+            mIsTemplate = ModelFile.IsTrue(x.Attribute("template"))
+            mPrimaryViewId = ModelFile.ParseId(CStr(x.Attribute("primary")))
         End Sub
         Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
             x.SetAttributeValue("viewType", mViewType.ToString())
+            If mIsTemplate Then x.SetAttributeValue("template", "true")
+            If mPrimaryViewId <> ElementId.InvalidElementId Then x.SetAttributeValue("primary", mPrimaryViewId.ToString())
         End Sub
     End Class
 
@@ -286,6 +290,7 @@ Namespace Autodesk.Revit.DB
                 Return TextOf(Parameter(BuiltInParameter.SHEET_NUMBER))
             End Get
             Set(value As String)
+                If String.IsNullOrEmpty(value) OrElse mDoc.Elements.Values.OfType(Of ViewSheet)().Any(Function(s) s IsNot Me AndAlso s.SheetNumber = value) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The sheet number is empty or already in use.")
                 SetOrAddText(Parameter(BuiltInParameter.SHEET_NUMBER), "Sheet Number", BuiltInParameter.SHEET_NUMBER, value)
             End Set
         End Property

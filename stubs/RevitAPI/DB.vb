@@ -158,10 +158,10 @@ Namespace Autodesk.Revit.DB
     Public Enum BuiltInCategory As Integer
         INVALID = -1
         OST_ProjectInformation = -5000001
-        OST_Levels = -5000002
+        OST_Levels = -2000240 ' Project Setup lists levels by this number
         OST_Views = -5000003
         OST_Sheets = -5000004
-        OST_Walls = -5000005
+        OST_Walls = -2000011 ' the Parameter Transformer's ray cast knows walls, floors and ceilings by these numbers
         OST_Rooms = -5000006
         OST_GenericModel = -5000007
         OST_ElectricalFixtures = -5000008
@@ -177,8 +177,8 @@ Namespace Autodesk.Revit.DB
         OST_ElectricalCircuit = -5000018
         OST_Viewports = -5000019
         OST_TextNotes = -5000020
-        OST_Floors = -5000021
-        OST_Ceilings = -5000022
+        OST_Floors = -2000032
+        OST_Ceilings = -2000038
         OST_Doors = -5000023
         OST_Windows = -5000024
         OST_ElectricalEquipment = -5000025
@@ -206,6 +206,32 @@ Namespace Autodesk.Revit.DB
         OST_GenericAnnotation = -5000105
         OST_RasterImages = -5000106
         OST_DetailComponents = -5000701 ' filled regions and detail items (DraftXL)
+        OST_Elev = -5001201 ' Project Setup
+        OST_MatchLine = -5001202
+        OST_Phases = -5001203
+        OST_ProjectBasePoint = -5001204
+        OST_Schedules = -5001205
+        OST_Sections = -5001206
+        OST_SharedBasePoint = -5001207
+        OST_Site = -5001208
+        OST_Viewers = -5001209
+        OST_ViewportBorders = -5001210
+        OST_LightingDevices = -5115001 ' ParameterXfmr
+        OST_PlumbingFixtures = -5115002
+        OST_ConduitRun = -5115003
+        OST_Reveals = -5115004
+        OST_SWallRectOpening = -5115005
+        OST_ArcWallRectOpening = -5115006
+        OST_ElecDistributionSys = -5115007
+        OST_DuctSystem = -5115008
+        OST_PipingSystem = -5115009
+        OST_CableTrayFitting = -5000900 ' ParameterXfmr
+        OST_ConduitFitting = -5000901
+        OST_DuctFitting = -5000902
+        OST_FlexDuctCurves = -5000903
+        OST_FlexPipeCurves = -5000904
+        OST_PipeFitting = -5000905
+        OST_RevisionClouds = -5000906
     End Enum
 
     ''' <summary>Built-in parameters (numbers of the stand-in's own; callers that cast numbers get them added).</summary>
@@ -249,6 +275,58 @@ Namespace Autodesk.Revit.DB
         TEXT_STYLE_ITALIC = -5107008
         TEXT_STYLE_UNDERLINE = -5107009
         TEXT_NOTE_KEEP_READABLE = -1006503 ' DraftXL sets it on each new note by this number
+        VIEW_PHASE = -1012102 ' Project Setup reads the active view's phase by this number
+        BASEPOINT_ANGLETON_PARAM = -5112001 ' Project Setup
+        BASEPOINT_EASTWEST_PARAM = -5112002
+        BASEPOINT_ELEVATION_PARAM = -5112003
+        BASEPOINT_NORTHSOUTH_PARAM = -5112004
+        DATUM_TEXT = -5112005
+        REVISION_CLOUD_REVISION_DATE = -5112006
+        REVISION_CLOUD_REVISION_DESCRIPTION = -5112007
+        REVISION_CLOUD_REVISION_ISSUED_BY = -5112008
+        REVISION_CLOUD_REVISION_ISSUED_TO = -5112009
+        REVISION_CLOUD_REVISION_NUM = -5112010
+        ROOM_PHASE = -5112011
+        SHOW_SKETCH_PLANE = -5112012
+        VIEWER_SHEET_NUMBER = -5112013
+        VIEWER_VOLUME_OF_INTEREST_CROP = -5112014
+        VIEWPORT_DETAIL_NUMBER = -5112015
+        VIEWPORT_SHEET_NUMBER = -5112016
+        VIEWPORT_VIEW_NAME = -5112017
+        VIEW_ASSOCIATED_PARENT_VIEW_ID = -5112018
+        VIEW_DEPENDENCY = -5112019
+        VIEW_DESCRIPTION = -5112020
+        VIEW_PHASE_FILTER = -5112021
+        VIEW_TEMPLATE = -5112022
+        WALL_ATTR_ROOM_BOUNDING = -5112023
+        ELEM_PARTITION_PARAM = -5116001 ' ParameterXfmr
+        SCHEDULES_SUMMARY_TABLE_STYLE = -5116002
+        ALL_MODEL_FAMILY_NAME = -5116003
+        PROJECT_REVISION_NUM_ON_SHEET = -5116004
+        SHEET_CURRENT_REVISION_ISSUED_BY = -5116005
+        INSTANCE_REFERENCE_LEVEL_PARAM = -5116006
+        SCHEDULE_LEVEL_PARAM = -5116007
+        RBS_START_LEVEL_PARAM = -5116008
+        FAMILY_BASE_LEVEL_PARAM = -5116009
+        FAMILY_TOP_LEVEL_PARAM = -5116010
+        VIEW_TEMPLATE_FOR_SCHEDULE = -5116011
+        VIEW_UNDERLAY_BOTTOM_ID = -5116012
+        RBS_FAMILY_CONTENT_DISTRIBUTION_SYSTEM = -5116013
+        RBS_FAMILY_CONTENT_SECONDARY_DISTRIBSYS = -5116014
+        RBS_ELEC_LOAD_CLASSIFICATION = -5116015
+        MATERIAL_ID_PARAM = -5116016
+        RBS_ELEC_CIRCUIT_NAME = -5116017
+        RBS_ELEC_CIRCUIT_RATING_PARAM = -5116018
+        RBS_ELEC_CIRCUIT_FRAME_PARAM = -5116019
+        VIEWPORT_SHEET_NAME = -5116020
+        RBS_DUCT_PIPE_SYSTEM_TYPE_PARAM = -5116021
+        FILLED_REGION_BACKGROUND_FILL_PATTERN_ID = -5109001 ' ParameterXfmr
+        FILLED_REGION_FILL_PATTERN_ID = -5109002
+        RBS_ELEC_MAX_POLE_BREAKERS = -5109003
+        TEXT_ALWAYS_USE_VIEW_DIRECTION_AS_UP = -5109004
+        VIEWER_REFERENCING_SHEET = -5109005
+        VIEW_ANALYSIS_DISPLAY_STYLE = -5109006
+        VIS_GRAPHICS_ANALYSIS_DISPLAY_STYLE = -5109007
     End Enum
 
     Public Enum CategoryType

@@ -52,6 +52,10 @@
 '   project parameters; FamilyDocument (family: the family's name) holding the family's own Model, as
 '   EditFamily opens it. ViewSchedule has scheduleCategory and Field children (parameter: an id, name);
 '   SharedParameterElement has guid.
+' - Sheets and views (DB.Sheets.vb): a View's template="true" (a view template) and primary (the id of the view
+'   it depends on); ViewSheet placeholder="true" and revisions (its additional Revision ids); Revision sequence
+'   and description; ProjectLocation eastWest, northSouth, elevation, angle; BasePoint (category
+'   OST_ProjectBasePoint or OST_SharedBasePoint) with its BASEPOINT_* parameters.
 ' Numbers are written with a decimal point. Saving writes all of this back.
 Imports System.Globalization
 Imports System.Xml.Linq

@@ -5,4 +5,20 @@ Namespace Autodesk.Revit.UI.Events
         Inherits EventArgs
     End Class
 
+    ''' <summary>A dialog the host is about to show; OverrideResult answers it without the user.</summary>
+    Public Class DialogBoxShowingEventArgs
+        Inherits EventArgs
+        Friend mResult As Integer = -1
+        Public Property DialogId As String = ""
+        Public Function OverrideResult(resultCode As Integer) As Boolean
+            mResult = resultCode
+            Return True
+        End Function
+    End Class
+
+    Public Class TaskDialogShowingEventArgs
+        Inherits DialogBoxShowingEventArgs
+        Public Property Message As String = ""
+    End Class
+
 End Namespace

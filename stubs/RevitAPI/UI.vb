@@ -99,6 +99,13 @@ Namespace Autodesk.Revit.UI
         Public Function OpenAndActivateDocument(fileName As String) As UIDocument
             Return New UIDocument(Application.OpenDocument(fileName, True))
         End Function
+        ''' <summary>Opens the model at the path (a cloud path names no file here, so it fails as a missing file).</summary>
+        Public Function OpenAndActivateDocument(modelPath As ModelPath, openOptions As OpenOptions, detachAndPrompt As Boolean) As UIDocument
+            Return OpenAndActivateDocument(ModelPathUtils.ConvertModelPathToUserVisiblePath(modelPath))
+        End Function
+        Public Function OpenAndActivateDocument(modelPath As ModelPath, openOptions As OpenOptions, detachAndPrompt As Boolean, openFromCloudCallback As IOpenFromCloudCallback) As UIDocument
+            Return OpenAndActivateDocument(modelPath, openOptions, detachAndPrompt)
+        End Function
 
         Public Custom Event Idling As EventHandler(Of Autodesk.Revit.UI.Events.IdlingEventArgs)
             AddHandler(value As EventHandler(Of Autodesk.Revit.UI.Events.IdlingEventArgs))
@@ -108,6 +115,17 @@ Namespace Autodesk.Revit.UI
                 RemoveHandler Application.Idling, value
             End RemoveHandler
             RaiseEvent(sender As Object, e As Autodesk.Revit.UI.Events.IdlingEventArgs)
+            End RaiseEvent
+        End Event
+
+        Public Custom Event DialogBoxShowing As EventHandler(Of Autodesk.Revit.UI.Events.DialogBoxShowingEventArgs)
+            AddHandler(value As EventHandler(Of Autodesk.Revit.UI.Events.DialogBoxShowingEventArgs))
+                AddHandler Application.DialogBoxShowing, value
+            End AddHandler
+            RemoveHandler(value As EventHandler(Of Autodesk.Revit.UI.Events.DialogBoxShowingEventArgs))
+                RemoveHandler Application.DialogBoxShowing, value
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As Autodesk.Revit.UI.Events.DialogBoxShowingEventArgs)
             End RaiseEvent
         End Event
     End Class
