@@ -8,8 +8,8 @@ Imports System.Math
 Partial Public Class ParameterXfmrForm
     Inherits System.Windows.Forms.Form
 
-    Private Const Version As Integer = 2024
-    Private Const Yearnum As Integer = 24
+    Private Const Version As Integer = 2025
+    Private Const Yearnum As Integer = 25
 
     Private ListOfLinkedModelElements As IList(Of Element)
 
@@ -334,7 +334,7 @@ Partial Public Class ParameterXfmrForm
         MyDoc = MyApp.ActiveUIDocument.Document
 
         'Only run in the supported Revit version
-        If MyApp.Application.VersionNumber <> 2024 Then
+        If MyApp.Application.VersionNumber <> 2025 Then
             MsgBox("This version of Revit appears to be unsupported by this application.  Please contact the supplier if you feel you have received this in error.", , "Version Exception")
             Me.Close()
         Else
@@ -347,7 +347,7 @@ Partial Public Class ParameterXfmrForm
 
             'Check Registration status, limit functionality if expired
             Dim IsStillRegistered As Boolean = True
-            ' The integer is converted to its string form, "24".
+            ' The integer is converted to its string form, "25".
             Dim appString As String = Yearnum
             Dim regstatus As Integer = mac.get_status(appString, True)
             ' Only statuses 1 and 2 keep full function. Any other value shows the label and

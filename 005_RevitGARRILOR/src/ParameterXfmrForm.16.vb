@@ -39,8 +39,6 @@ Partial Public Class ParameterXfmrForm
     Private mExcelWorkbook As Object
     Private mExcelWorksheet As Object
 
-    Declare Function SetForegroundWindow Lib "user32" Alias "SetForegroundWindow" (ByVal hWnd As Long) As Long
-    Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As IntPtr) As Long
 
 #Region "Excel Export and Import"
 

@@ -368,48 +368,6 @@ Partial Public Class ParameterXfmrForm
 #Region "MISC FUNCTIONS"
 
 #Region "File Helper Functions"
-    Private Function ExtractFilename(ByVal filepath As String) As String
-        If filepath.Trim.EndsWith("\") Then Return String.Empty
-
-        Dim iLastDirSeparatorPosition = filepath.LastIndexOf("\"c)
-
-        If iLastDirSeparatorPosition = -1 Then
-            ' No directory separator found
-            Dim sCurrentDirFileName = Environment.CurrentDirectory & IO.Path.DirectorySeparatorChar & filepath
-            If System.IO.File.Exists(sCurrentDirFileName) Then Return filepath
-            Return String.Empty
-        Else
-            If IO.File.Exists(filepath) Then Return filepath.Substring(iLastDirSeparatorPosition + 1)
-            Return String.Empty
-        End If
-
-    End Function
-
-    Private Function ExtractFolderFromPath(ByVal myFileName As String) As String
-
-        Dim i As Integer, X As Integer
-        Dim sChar As String, strFolder As String, sFilename As String
-
-        For i = 1 To Len(myFileName)
-            sChar = Mid(myFileName, i, 1)
-            If sChar = "\" Or sChar = "/" Then
-                X = i
-            End If
-        Next i
-
-        sFilename = ""
-        strFolder = ""
-
-        If X > 0 Then
-            strFolder = Mid(myFileName, 1, X)
-        Else
-            strFolder = ""
-        End If
-
-        Return strFolder
-
-    End Function
-
 #End Region
 
 #End Region

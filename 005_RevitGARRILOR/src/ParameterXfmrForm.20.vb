@@ -246,7 +246,7 @@ TryAgain1:
                 objWindow.Visible = VisibleMode
             Next
             Try
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(objWindow)
+                If System.Runtime.InteropServices.Marshal.IsComObject(objWindow) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWindow)
             Catch ex As Exception
             End Try
             ' Screen updating stays off during cell reads; FinalizeExcel turns it back on.
@@ -290,7 +290,7 @@ TryAgain1:
             End If
         Next
         Try
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oWorksheet)
+            If System.Runtime.InteropServices.Marshal.IsComObject(oWorksheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oWorksheet)
         Catch ex As Exception
         End Try
 
@@ -301,7 +301,7 @@ TryAgain1:
                 Exit For
             Next
             Try
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oWork)
+                If System.Runtime.InteropServices.Marshal.IsComObject(oWork) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oWork)
             Catch ex As Exception
             End Try
         End If
@@ -313,15 +313,15 @@ TryAgain1:
     ''' </summary>
     Private Sub ReleaseExcel()
         If mExcelWorkbook IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelWorkbook)
+            If System.Runtime.InteropServices.Marshal.IsComObject(mExcelWorkbook) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelWorkbook)
             mExcelWorkbook = Nothing
         End If
         If mExcelWorksheet IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelWorksheet)
+            If System.Runtime.InteropServices.Marshal.IsComObject(mExcelWorksheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelWorksheet)
             mExcelWorksheet = Nothing
         End If
         If mExcelApplication IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelApplication)
+            If System.Runtime.InteropServices.Marshal.IsComObject(mExcelApplication) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelApplication)
             mExcelApplication = Nothing
         End If
         ' The first collect queues the finalizers of released wrappers, the wait runs them,

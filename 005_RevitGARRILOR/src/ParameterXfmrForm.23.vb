@@ -391,7 +391,7 @@ Partial Public Class ParameterXfmrForm
                                     ' Takes the first floor type the collector returns. With no
                                     ' floor types, or no level, this throws. The outer catch then
                                     ' skips this location and no instance is made.
-                                    FoundFloor = Floor.Create(MyDoc, ListOfCurveLoops, MyFloorType.Id, CurrentLocationInfo0.CurrentLevel.Id)
+                                    FoundFloor = Autodesk.Revit.DB.Floor.Create(MyDoc, ListOfCurveLoops, MyFloorType.Id, CurrentLocationInfo0.CurrentLevel.Id)
 
                                     ' Shifts the 2 by 2 square 0.5 along X. The point stays inside
                                     ' the square, 0.5 from its +X edge.
@@ -609,7 +609,7 @@ Partial Public Class ParameterXfmrForm
                             Exit For
 
                         Next
-                        NewFloor = Floor.Create(MyDoc, ListOfCurveLoops, MyFloorType.Id, CurrentLocationInfo0.CurrentLevel.Id)
+                        NewFloor = Autodesk.Revit.DB.Floor.Create(MyDoc, ListOfCurveLoops, MyFloorType.Id, CurrentLocationInfo0.CurrentLevel.Id)
 
                         Dim MyBottomOffset As XYZ = New XYZ(0.5, 0, 0)
                         NewFloor.Location.Move(MyBottomOffset)

@@ -10,7 +10,6 @@ Imports System.IO
 Partial Public Class ParameterXfmrForm
     Inherits System.Windows.Forms.Form
 
-    Const Version As Int32 = 2024
     Dim ListOfParamsForUse() As String
 
     Private Sub ExportMultipleSchedulesToCSV()

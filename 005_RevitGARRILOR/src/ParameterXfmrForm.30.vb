@@ -163,7 +163,7 @@ Partial Public Class ParameterXfmrForm
             ' Pink on the recalc button marks placement locations as out of date. It is not set
             ' while the form is still initialising.
             If FinishedInitializing Then
-                ButtonRecalcLocations.BackColor = Color.LightPink
+                ButtonRecalcLocations.BackColor = System.Drawing.Color.LightPink
             End If
         End If
     End Sub
@@ -184,7 +184,7 @@ Partial Public Class ParameterXfmrForm
             CheckBoxAtPatheEnd.Enabled = Not RadioButtonPerimeter.Checked
             GroupBoxPerimeter.Enabled = RadioButtonPerimeter.Checked
             If FinishedInitializing Then
-                ButtonRecalcLocations.BackColor = Color.LightPink
+                ButtonRecalcLocations.BackColor = System.Drawing.Color.LightPink
             End If
         Else
             ' Leaving ray-cast mode re-enables everything so that the next mode starts from a
@@ -220,7 +220,7 @@ Partial Public Class ParameterXfmrForm
         If e.Action <> TreeViewAction.Unknown Then
             FinishedInitializing = False
 
-            FilterWholeSelectionButton.BackColor = Color.LightPink
+            FilterWholeSelectionButton.BackColor = System.Drawing.Color.LightPink
 
             If e.Node.Nodes.Count > 0 Then
                 'If the user checked the parent node, check all
@@ -381,7 +381,7 @@ Partial Public Class ParameterXfmrForm
         Z_UpCheckBox.Enabled = RadioButtonDirection.Checked
         Z_DnCheckBox.Enabled = RadioButtonDirection.Checked
         If FinishedInitializing Then
-            ButtonRecalcLocations.BackColor = Color.LightPink
+            ButtonRecalcLocations.BackColor = System.Drawing.Color.LightPink
         End If
     End Sub
 

@@ -147,7 +147,7 @@ Partial Public Class ParameterXfmrForm
             ' Builds one group per element end: the element itself, plus every placed element
             ' whose source GUID is listed for that end. For example, if A's start lists B and C,
             ' the group is [A, B, C].
-            For Each currentElement In ListOfElementsToConnect
+            For Each currentElement As ElementToConnect In ListOfElementsToConnect
                 Dim ElementsToConnect As New List(Of Element)
                 ElementsToConnect.Add(currentElement.ElementGettingConnected)
                 For Each elementGuid In currentElement.StartConnectedElementGUIDs

@@ -92,7 +92,7 @@ Partial Public Class ParameterXfmrForm
 
         If System.IO.File.Exists(FileToSearch) Then
             If FileToSearch.ToLower.EndsWith(".csv") Then
-                Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(MyFilePath)
+                Using MyReader As New Microsoft.VisualBasic.FileIO.TextFieldParser(CStr(FileToSearch))
                     MyReader.TextFieldType = FileIO.FieldType.Delimited
                     MyReader.Delimiters = New String() {","}
                     MyReader.HasFieldsEnclosedInQuotes = True

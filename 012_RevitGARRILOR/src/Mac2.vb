@@ -5,7 +5,7 @@ Imports System.Text
 Imports System.Windows.Forms
 Imports Microsoft.Win32
 
-Module Mac2
+Public Module Mac2
 
     Function GetMAC() As String
         GetMAC = ""
