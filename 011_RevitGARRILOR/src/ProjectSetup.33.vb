@@ -83,8 +83,9 @@ Partial Public Class ProjectSetup
     ''' <summary>
     ''' Applies the manage-views grid's changed (red) cells to the views in one transaction: name,
     ''' sheet (the view's viewport is moved to the sheet of that number, "" or "---" takes it off),
-    ''' scope box, scale, phase, phase filter, title on sheet and viewport type. A cell that fails
-    ''' stays red and is listed; the grid is then read again from the model.
+    ''' scope box, scale, phase, phase filter, title on sheet, viewport type, the viewport's X/Y (its
+    ''' point at the chosen alignment, in project units, as the grid reads it) and its title's line length
+    ''' and offset (feet). A cell that fails stays red and is listed; the grid is then read again from the model.
     ''' </summary>
     Private Sub ManageViewsApplyChangesButton_Click(sender As Object, e As EventArgs) Handles ManageViewsApplyChangesButton.Click
         Dim ListOfErrors As New List(Of String)
@@ -92,6 +93,8 @@ Partial Public Class ProjectSetup
                          Dim Found As Element = New FilteredElementCollector(MyDoc).OfClass(ClassType).FirstOrDefault(Function(x) x.Name = Name)
                          Return If(Found Is Nothing, ElementId.InvalidElementId, Found.Id)
                      End Function
+        Dim GT As New GeneralTools
+        Dim Align As String = If(GroupBox12.Controls.OfType(Of RadioButton).FirstOrDefault(Function(r) r.Checked)?.Name.Replace("Viewport", "").Replace("RadioButton", ""), "BottomLeft")
         Dim t As New Transaction(MyDoc, "Set View Parameter Values")
         t.Start()
         For Each Row As DataGridViewRow In ManageViewsDataGridView.Rows
@@ -118,6 +121,13 @@ Partial Public Class ProjectSetup
                         Case 8 : ThisView.Parameter(BuiltInParameter.VIEW_PHASE_FILTER).Set(ByName(GetType(PhaseFilter), Value))
                         Case 11 : ThisView.Parameter(BuiltInParameter.VIEW_DESCRIPTION).Set(Value)
                         Case 12 : ThisViewport.ChangeTypeId(ByName(GetType(ElementType), Value))
+                        Case 9, 10
+                            Dim AtNow As XYZ = GT.GetViewPositionOnSheetFromCrop(ThisView, ThisViewport, MyDoc.GetElement(ThisViewport.SheetId), Align, True, MyDoc)
+                            Dim Wanted As Double = ConvertProjectUnitsToFeet(CDbl(Value))
+                            GT.MoveAtoB(MyDoc, ThisViewport, AtNow, If(Cell.ColumnIndex = 9, New XYZ(Wanted, AtNow.Y, 0), New XYZ(AtNow.X, Wanted, 0)))
+                        Case 13 : ThisViewport.LabelLineLength = CDbl(Value)
+                        Case 14 : ThisViewport.LabelOffset = New XYZ(CDbl(Value), ThisViewport.LabelOffset.Y, 0)
+                        Case 15 : ThisViewport.LabelOffset = New XYZ(ThisViewport.LabelOffset.X, CDbl(Value), 0)
                     End Select
                     Cell.Style.ForeColor = Nothing
                 Catch ex As Exception
@@ -133,7 +143,7 @@ Partial Public Class ProjectSetup
             EV.CircuitsListBox.Items.AddRange(ListOfErrors.ToArray)
             EV.ShowDialog()
         End If
-        RefreshProjectViewsLists(False)
+        RefreshProjectViewsLists(ManageViewportLocationsCheckBox.Checked)
         MsgBox("Done setting parameters.", , "Modify Views")
     End Sub
 

@@ -610,6 +610,10 @@ Partial Public Class ProjectSetup
                                                  ViewForDatagrid.ViewTitleOffsetY)
             End If
         Next
+        ' Mono starts the edit (the grid edits on enter) on the first row before its values are in; the edit is
+        ' given the value and ended, else the sort below would write its empty text back as the view's name.
+        ManageViewsDataGridView.RefreshEdit()
+        ManageViewsDataGridView.EndEdit()
         DoneInitializing = True
 
         For Each row As DataGridViewRow In SelectParentViewsDataGridView.Rows

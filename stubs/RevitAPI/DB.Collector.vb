@@ -91,7 +91,7 @@ Namespace Autodesk.Revit.DB
             mDoc = document
         End Sub
 
-        ''' <summary>Elements seen in a view: those the view owns, and the model elements (not types, views or levels).</summary>
+        ''' <summary>Elements seen in a view: those the view owns, and the model elements (not types, views or levels), but for the categories the view hides.</summary>
         Public Sub New(document As Document, viewId As ElementId)
             mDoc = document
             If TypeOf document.GetElement(viewId) IsNot View Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The id is not a view's.")
@@ -105,6 +105,7 @@ Namespace Autodesk.Revit.DB
         End Sub
 
         Private Function InView(el As Element) As Boolean
+            If el.mCategory <> BuiltInCategory.INVALID AndAlso DirectCast(mDoc.GetElement(mViewId), View).mHidden.Contains(New ElementId(el.mCategory)) Then Return False ' its category is hidden there
             If el.mOwnerViewId <> ElementId.InvalidElementId Then Return el.mOwnerViewId = mViewId
             Dim schedule = TryCast(mDoc.GetElement(mViewId), ViewSchedule) ' a schedule lists the elements of its category
             If schedule IsNot Nothing AndAlso schedule.Definition.mCategory <> BuiltInCategory.INVALID AndAlso el.mCategory <> schedule.Definition.mCategory Then Return False

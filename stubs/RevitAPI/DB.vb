@@ -453,7 +453,8 @@ Namespace Autodesk.Revit.DB
             {BuiltInParameter.ALL_MODEL_TYPE_MARK, "Type Mark"}, {BuiltInParameter.INSTANCE_SCHEDULE_ONLY_LEVEL_PARAM, "Level"},
             {BuiltInParameter.RBS_ELEC_PANEL_NAME, "Panel Name"}, {BuiltInParameter.RBS_ELEC_PANEL_TOTALLOAD_PARAM, "Total Connected Load"},
             {BuiltInParameter.FAMILY_CONTENT_PART_TYPE, "Part Type"}, {BuiltInParameter.SHEET_SCHEDULED, "Appears In Sheet List"},
-            {BuiltInParameter.RBS_ELEC_CIRCUIT_PANEL_PARAM, "Panel"}, {BuiltInParameter.RBS_ELEC_CIRCUIT_NUMBER, "Circuit Number"}, {BuiltInParameter.PROJECT_AUTHOR, "Author"}}
+            {BuiltInParameter.RBS_ELEC_CIRCUIT_PANEL_PARAM, "Panel"}, {BuiltInParameter.RBS_ELEC_CIRCUIT_NUMBER, "Circuit Number"}, {BuiltInParameter.PROJECT_AUTHOR, "Author"},
+            {BuiltInParameter.RBS_ELEC_CIRCUIT_NAME, "Load Name"}, {BuiltInParameter.RBS_ELEC_CIRCUIT_RATING_PARAM, "Rating"}, {BuiltInParameter.RBS_ELEC_CIRCUIT_FRAME_PARAM, "Frame"}, {BuiltInParameter.ELEM_PARTITION_PARAM, "Workset"}}
         ''' <summary>The label of a built-in parameter: its known label, else its enum name in words ("" for a number with no name).</summary>
         Public Shared Function GetLabelFor(bip As BuiltInParameter) As String
             Dim s As String = Nothing

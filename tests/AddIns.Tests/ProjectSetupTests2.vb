@@ -268,6 +268,56 @@ Public Class ProjectSetupTests2
         Assert.Equal({"Minimize Annotation Crop"}, dialogs.Select(Function(d) d.Split(":"c)(0)))
     End Sub
 
+    ' Viewport locations: the grid shows a placed view's viewport X/Y (bottom left) and title offset; a moved viewport and
+    ' a changed title offset are applied and read back from the model; Reset Viewport Title puts the title back in place.
+    <Fact>
+    Public Sub ViewportPositionAndTitleOffsetAreApplied()
+        Dim host = OpenModel(Model.Replace("center=""1.5 1 0""/>", "center=""1.5 1 0""><Parameter bip=""VIEW_NAME"">Power L1</Parameter><Parameter bip=""VIEWPORT_VIEW_NAME"">Power L1</Parameter></Element>"))
+        Dim read As New List(Of String)
+        Dim dialogs = Drive(host, 4, Sub(f)
+                                         Dim grid = C(Of DataGridView)(f, "ManageViewsDataGridView")
+                                         C(Of CheckBox)(f, "ManageViewportLocationsCheckBox").Checked = True
+                                         Dim row = CellOf(grid, "Power L1", 1).OwningRow
+                                         read.Add(String.Join(" ", {9, 10, 14, 15}.Select(Function(i) row.Cells(i).Value)))
+                                         row.Cells(9).Value = "3"
+                                         row.Cells(14).Value = "0.5"
+                                         C(Of Button)(f, "ManageViewsApplyChangesButton").PerformClick()
+                                         row = CellOf(grid, "Power L1", 1).OwningRow
+                                         read.Add(String.Join(" ", {9, 10, 14, 15}.Select(Function(i) row.Cells(i).Value)))
+                                         Dim vp = New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(Viewport)).Cast(Of Viewport)().Single()
+                                         read.Add(vp.GetBoxCenter().X & " " & vp.LabelOffset.X)
+                                         grid.CurrentCell = row.Cells(1)
+                                         C(Of Button)(f, "ResetViewportButton").PerformClick()
+                                     End Sub)
+
+        Dim reset = New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(Viewport)).Cast(Of Viewport)().Single()
+        Assert.Equal({"1 0.5 0 0", "3 0.5 0.5 0", "3.5 0.5"}, read)
+        Assert.Equal("3.5 0", reset.GetBoxCenter().X & " " & reset.LabelOffset.X)
+        Assert.Equal({"Modify Views: Done setting parameters.", "Reset Viewport Title Position: Done resetting selected viewports.  Verify viewport title positions on sheets."}, dialogs)
+    End Sub
+
+    ' Discard Changes drops an edit and lists the model's views again, unmarked (the grid as the user has it: editing
+    ' on enter).
+    <Fact>
+    Public Sub DiscardListsModelViewsAgain()
+        Dim host = OpenModel(Model)
+        Dim listed As String = Nothing
+        Answering(Sub() Run(host, "UpdateCreateViewsAndSheets"),
+                  Sub(f)
+                      If f.Text <> "Project Setup" Then Return
+                      C(Of TabControl)(f, "TabControl1").SelectedIndex = 4
+                      Dim grid = C(Of DataGridView)(f, "ManageViewsDataGridView")
+                      grid.CurrentCell = CellOf(grid, "Level 2", 1)
+                      grid.EditingControl.Text = "Lighting L2"
+                      grid.CurrentCell = grid.Rows(0).Cells(2)
+                      C(Of Button)(f, "ManageViewsDiscardButton").PerformClick()
+                      listed = String.Join("|", Names(grid, 1)) & " " & grid.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.Cast(Of DataGridViewCell)()).Count(Function(c) c.Style.ForeColor = Drawing.Color.Red)
+                  End Sub)
+
+        Assert.Equal("Level 1|Level 2|Power L1 0", listed)
+        Assert.Equal({"Level 1", "Level 2", "Power L1"}, ViewNames(host))
+    End Sub
+
     ' Manage sheets in Excel: the grid goes to the workbook chosen; a name edited there comes back marked and is applied.
     <Fact>
     Public Sub ManagedSheetsRoundTripThroughExcel()

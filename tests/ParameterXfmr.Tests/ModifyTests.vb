@@ -130,6 +130,39 @@ Public Class ModifyTests
         Assert.Equal({"", ""}, Values(host, "Comments"))
     End Sub
 
+    ' Current View scope leaves out the lights, whose category the view hides; the pseudo-properties
+    ' Circuit.Load Name and Circuit.Rating write to the receptacles' circuit.
+    <Fact>
+    Public Sub CurrentViewScopeAndCircuitPseudoProperties()
+        Dim host = OpenPlant(Model.Replace("</Model>", "<Element id=""40"" class=""FamilyInstance"" category=""OST_ElectricalEquipment"" name=""LP1""><Location point=""0 9 4""/></Element>" &
+                                           "<Element id=""41"" class=""ElectricalSystem"" category=""OST_ElectricalCircuit"" name=""1"" panel=""40"" elements=""21 22""><Parameter name=""Load Name"">Spare</Parameter>" &
+                                           "<Parameter name=""Rating"" storage=""Double"">15</Parameter></Element></Model>"))
+        Dim doc = host.ActiveDocument
+        Using t As New Transaction(doc, "Hide lights")
+            t.Start()
+            doc.ActiveView.SetCategoryHidden(New ElementId(BuiltInCategory.OST_LightingFixtures), True)
+            t.Commit()
+        End Using
+        Dim shown As String = ""
+        RunForm(host, Sub(f)
+                          If f.Name <> "ParameterXfmrForm" Then Return
+                          Check(f, "RadioButton_CurrentView")
+                          UseCategories(f, "Lighting Fixtures", "Electrical Fixtures")
+                          shown = Count(f)
+                          Dim tabs = C(Of TabControl)(f, "TabControl1")
+                          tabs.SelectedTab = tabs.TabPages.Cast(Of TabPage).Single(Function(p) p.Text = "MODIFY")
+                          SetParameter(f, "Comments", "In view")
+                          SetParameter(f, "Circuit.Load Name", "Receptacles")
+                          SetParameter(f, "Circuit.Rating", "20")
+                      End Sub)
+
+        Assert.Equal("2 Elements in Filtered Selection", shown)
+        Assert.Equal({"In view", "In view", "", ""}, {Mark(host, 21, "Comments"), Mark(host, 22, "Comments"), Mark(host, 11, "Comments"), Mark(host, 12, "Comments")})
+        Dim circuit = DirectCast(doc.GetElement(New ElementId(41)), Autodesk.Revit.DB.Electrical.ElectricalSystem)
+        Assert.Equal("Receptacles", circuit.LoadName)
+        Assert.Equal(20.0, circuit.Rating)
+    End Sub
+
     Private Shared Function PointOf(host As RevitHost.HostSession, id As Integer) As Double()
         Dim p = DirectCast(host.ActiveDocument.GetElement(New ElementId(id)).Location, LocationPoint).Point
         Return {Math.Round(p.X, 6), Math.Round(p.Y, 6), Math.Round(p.Z, 6)}

@@ -71,6 +71,41 @@ Public Class PurgeTests
         Assert.Contains("(E101 - First Floor)", text)
     End Sub
 
+    ' In a workshared model a revision cloud's workset names its sheet (View "Sheet: A101 - Plan") or its view,
+    ' whose sheet parameters give the sheet; the rows go into the revision list template. A cloud of no sheet
+    ' is left out.
+    <Fact>
+    Public Sub SheetsWithRevisionsListedFromTheCloudsWorksets()
+        Dim cloud = Function(id As Integer, number As String, workset As Integer) String.Format("<Element id=""{0}"" class=""RevisionCloud"" category=""OST_RevisionClouds"" name=""Cloud"">" &
+            "<Parameter name=""Revision Number"">{1}</Parameter><Parameter name=""Issued by"">JD</Parameter><Parameter bip=""ELEM_PARTITION_PARAM"" name=""Workset"" storage=""Integer"">{2}</Parameter></Element>", id, number, workset)
+        Dim host = OpenPlant(Model.Replace("<Model ", "<Model central=""C:\central\Plant.rvt"" ").Replace("viewType=""FloorPlan""/>",
+            "viewType=""FloorPlan""><Parameter name=""Sheet Number"">E101</Parameter><Parameter name=""Sheet Name"">Lighting</Parameter></Element>").Replace("</Model>",
+            "<Element id=""70"" class=""ViewSheet"" category=""OST_Sheets"" name=""Plan""><Parameter bip=""SHEET_NUMBER"" name=""Sheet Number"">A101</Parameter></Element>" &
+            cloud(80, "1", 3) & cloud(81, "2", 4) & cloud(82, "3", 2) & "</Model>"))
+        Using t As New Transaction(host.ActiveDocument, "View worksets")
+            t.Start()
+            Workset.Create(host.ActiveDocument, "View ""Sheet: A101 - Plan""")
+            Workset.Create(host.ActiveDocument, "View ""Floor Plan: Level 1""")
+            t.Commit()
+        End Using
+        Dim list = Path.Combine(NewFolder(), "Revisions.xlsx")
+        Dim dialogs = RunForm(host, Sub(f)
+                                        If f.Name = "ParameterXfmrForm" Then
+                                            OpenPurge(f)
+                                            Click(f, "ListOfRevisedSheetsButton")
+                                        ElseIf f.Controls.OfType(Of Button).Any(Function(b) b.Text = "Save") Then
+                                            ChooseFile(f, list)
+                                        End If
+                                    End Sub)
+
+        Assert.Equal("Finished Export: Finished exporting to file: " & list, dialogs.Last())
+        Using book As New ClosedXML.Excel.XLWorkbook(list)
+            Dim sheet = book.Worksheet(1)
+            Dim rows = Enumerable.Range(2, 3).Select(Function(r) String.Join(",", Enumerable.Range(1, 8).Select(Function(c) sheet.Cell(r, c).GetString()))).ToArray()
+            Assert.Equal({"1,Cloud,,JD,,A101,Plan,70", "2,Cloud,,JD,,E101,Lighting,", ",,,,,,,"}, rows)
+        End Using
+    End Sub
+
     ' The current view's clashes between the chosen categories: the clashing elements selected and their faces
     ' coloured in the view.
     <Fact>
