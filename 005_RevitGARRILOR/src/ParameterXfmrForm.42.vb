@@ -133,21 +133,9 @@ Partial Public Class ParameterXfmrForm
         Return Point1
     End Function
 
-    ''' <summary>
-    ''' Plan distance from myPoint to the segment from LineStart to LineEnd, with Z ignored.
-    ''' </summary>
+    ''' <summary>Plan distance from myPoint to the segment from LineStart to LineEnd (RayTraceElementCreator's).</summary>
     Private Function DistanceFromPointToLineSegment(ByVal myPoint As XYZ, ByVal LineStart As XYZ, ByVal LineEnd As XYZ) As Double
-        Dim A As Double = LineStart.X
-        Dim B As Double = LineStart.Y
-        Dim C As Double = LineEnd.X
-        Dim D As Double = LineEnd.Y
-        Dim len_sq As Double = (C - A) * (C - A) + (D - B) * (D - B)
-        Dim param As Double = ((myPoint.X - A) * (C - A) + (myPoint.Y - B) * (D - B)) / len_sq
-        ' Beyond either end (or for a zero-length segment) the nearer end point gives the distance.
-        If Not (param >= 0 And param <= 1) Then
-            Return Math.Min(Math.Sqrt((myPoint.X - A) ^ 2 + (myPoint.Y - B) ^ 2), Math.Sqrt((myPoint.X - C) ^ 2 + (myPoint.Y - D) ^ 2))
-        End If
-        Return Math.Abs(((B - myPoint.Y) * (C - A) - (A - myPoint.X) * (D - B)) / len_sq) * Math.Sqrt(len_sq)
+        Return RayTraceElementCreator.DistanceFromPointToLineSegment(myPoint, LineStart, LineEnd)
     End Function
 
     Private Function GetSpaceFromXYZ(CurrentXYZ As XYZ) As Autodesk.Revit.DB.Mechanical.Space
@@ -230,16 +218,10 @@ Partial Public Class ParameterXfmrForm
         Return New XYZ(Clean(MyPoint.X), Clean(MyPoint.Y), Clean(MyPoint.Z))
     End Function
 
-    ''' <summary>
-    ''' Puts a single value at one UV point of the face, so the whole face takes one colour band
-    ''' from the view's display style.
-    ''' </summary>
+    ''' <summary>Colours the whole face with one value of the view's display style (QuickClashOptions').</summary>
     Private Sub ColorElementFace(ByVal ElementDoc As Document, ByVal FaceToColor As Face, ByVal ReceivedValue As Double, ByVal ViewToClash As View,
                                  ByVal MySpatialFieldManager As Analysis.SpatialFieldManager, ByVal AVFSchemaID As Integer)
-        Dim ptsuv As New List(Of UV) From {FaceToColor.GetBoundingBox().Min}
-        Dim valList As New List(Of Analysis.ValueAtPoint) From {New Analysis.ValueAtPoint(New List(Of Double) From {ReceivedValue})}
-        Dim idx As Integer = MySpatialFieldManager.AddSpatialFieldPrimitive(FaceToColor, Transform.Identity)
-        MySpatialFieldManager.UpdateSpatialFieldPrimitive(idx, New Analysis.FieldDomainPointsByUV(ptsuv), New Analysis.FieldValues(valList), AVFSchemaID)
+        QuickClashOptions.ColorElementFace(ElementDoc, FaceToColor, ReceivedValue, ViewToClash, MySpatialFieldManager, AVFSchemaID)
     End Sub
 
 #Region "Handlers"

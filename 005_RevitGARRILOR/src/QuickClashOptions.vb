@@ -1166,7 +1166,7 @@ Public Class QuickClashOptions
     ''' from the view's display style. ReceivedValue picks the band; see the 4, 14 and 24 passed by
     ''' the caller.
     ''' </summary>
-    Private Sub ColorElementFace(ByVal ElementDoc As Autodesk.Revit.DB.Document,
+    Friend Shared Sub ColorElementFace(ByVal ElementDoc As Autodesk.Revit.DB.Document,
                                  ByVal FaceToColor As Face, ByVal ReceivedValue As Double,
                                  ByVal ViewToClash As Autodesk.Revit.DB.View,
                                  ByVal MySpatialFieldManager As SpatialFieldManager,

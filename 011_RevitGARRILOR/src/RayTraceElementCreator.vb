@@ -2206,7 +2206,7 @@ Public Class RayTraceElementCreator
     ''' Example: segment (0,0)-(4,0) and point (2,3) give param 0.5 and distance 3. Point (6,3)
     ''' gives param 1.5, so the distance to (4,0) is used instead, √13 ≈ 3.61.
     ''' </summary>
-    Private Function DistanceFromPointToLineSegment(ByVal myPoint As Autodesk.Revit.DB.XYZ, ByVal LineStart As Autodesk.Revit.DB.XYZ, ByVal LineEnd As Autodesk.Revit.DB.XYZ) As Double
+    Public Shared Function DistanceFromPointToLineSegment(ByVal myPoint As Autodesk.Revit.DB.XYZ, ByVal LineStart As Autodesk.Revit.DB.XYZ, ByVal LineEnd As Autodesk.Revit.DB.XYZ) As Double
 
         Dim A As Double = LineStart.X
         Dim B As Double = LineStart.Y
