@@ -354,9 +354,9 @@ Partial Public Class ProjectSetup
         ' grid empty.
         CurrentListOfInsertViewsAvailable.Clear()
         Dim mycat1 As Autodesk.Revit.DB.ElementId = New Autodesk.Revit.DB.ElementId(BuiltInCategory.OST_Sheets) 'All Sheets
-        Dim mycat2 As Autodesk.Revit.DB.ElementId = New Autodesk.Revit.DB.ElementId(BuiltInCategory.OST_Elev)   'All Elevations
-        Dim mycat3 As Autodesk.Revit.DB.ElementId = New Autodesk.Revit.DB.ElementId(BuiltInCategory.OST_Sections) 'All Sections
-        ' The collector keeps only elements in the Sheets, Elevations or Sections categories.
+        Dim mycat2 As Autodesk.Revit.DB.ElementId = New Autodesk.Revit.DB.ElementId(BuiltInCategory.OST_Schedules) 'All Schedules
+        Dim mycat3 As Autodesk.Revit.DB.ElementId = New Autodesk.Revit.DB.ElementId(BuiltInCategory.OST_Views) 'All other Views
+        ' The collector keeps only elements in the Sheets, Schedules or Views categories, those Insert Views finds them in.
         Dim mycategories As Autodesk.Revit.DB.LogicalOrFilter = New Autodesk.Revit.DB.LogicalOrFilter(New ElementCategoryFilter(mycat1), New LogicalOrFilter(New ElementCategoryFilter(mycat2), New ElementCategoryFilter(mycat3)))
 
         If Not SourceDoc Is Nothing Then
@@ -366,7 +366,7 @@ Partial Public Class ProjectSetup
                 'Major Views and Perspective views
                 If TypeOf myelem Is Autodesk.Revit.DB.View Then
                     Dim myview As Autodesk.Revit.DB.View = TryCast(myelem, Autodesk.Revit.DB.View)
-                    If Not myview.IsTemplate And (myview.CanBePrinted = True) And (myview.ViewType = Autodesk.Revit.DB.ViewType.Elevation Or myview.ViewType = Autodesk.Revit.DB.ViewType.Section Or myview.ViewType = Autodesk.Revit.DB.ViewType.ThreeD Or myview.ViewType = Autodesk.Revit.DB.ViewType.DrawingSheet Or myview.ViewType = Autodesk.Revit.DB.ViewType.Detail) Then
+                    If Not myview.IsTemplate And (myview.CanBePrinted = True) And (myview.ViewType = Autodesk.Revit.DB.ViewType.Elevation Or myview.ViewType = Autodesk.Revit.DB.ViewType.Section Or myview.ViewType = Autodesk.Revit.DB.ViewType.ThreeD Or myview.ViewType = Autodesk.Revit.DB.ViewType.Detail) Then
                         CurrentListOfInsertViewsAvailable.Add(myview)
                     End If
                 End If

@@ -382,7 +382,7 @@ Public Class ProjectSetupTests2
         Dim folder = NewFolder()
         Dim presets = Path.Combine(folder, "Presets.txt")
         Dim source = Path.Combine(folder, "Details.xml")
-        File.WriteAllText(source, "<Model title=""Details""><Element id=""1"" class=""ViewSection"" category=""OST_Sections"" name=""Typical Detail"" viewType=""Section""/>" &
+        File.WriteAllText(source, "<Model title=""Details""><Element id=""1"" class=""ViewSection"" category=""OST_Views"" name=""Typical Detail"" viewType=""Section""/>" &
                           "<Element id=""2"" class=""ViewSheet"" category=""OST_Sheets"" name=""Notes""><Parameter bip=""SHEET_NUMBER"">G001</Parameter></Element></Model>")
         Dim available As List(Of String) = Nothing
         Dim dialogs = Drive(host, 6, Sub(f)
@@ -401,7 +401,7 @@ Public Class ProjectSetupTests2
                                          If f.Text = "Save As Preset" Then NamePreset(f, "Details")
                                      End Sub)
 
-        Assert.Equal({"G001: Notes DrawingSheet", "Typical Detail Section"}, available.Distinct())
+        Assert.Equal({"G001: Notes DrawingSheet", "Typical Detail Section"}, available)
         Assert.Equal({"InsertViewsPreset|Details|G001: Notes|DrawingSheet|" & source}, File.ReadAllLines(presets).Select(Function(l) l.Replace(vbTab, "|")))
         Assert.Equal({"E101 Power", "E102 Lighting (placeholder)", "G001 Notes"}, Sheets(host))
         Assert.Equal({"Open", "Open", "Save As Preset", "Finished Inserting Views"}, dialogs.Select(Function(d) d.Split(":"c)(0)))
