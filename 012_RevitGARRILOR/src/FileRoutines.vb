@@ -195,7 +195,8 @@ Public Module FileRoutines
         Dim Index As Integer = Lines.FindIndex(Function(l) l.TrimEnd(vbTab.ToCharArray()) = LineToRemove.TrimEnd(vbTab.ToCharArray()))
         If Index = -1 Then Exit Sub
         Lines.RemoveAt(Index)
-        System.IO.File.WriteAllLines(TaskFilePath, Lines)
+        ' Written back as UTF-16, as RFAutomationTaskTemplate writes and appends to the list.
+        System.IO.File.WriteAllLines(TaskFilePath, Lines, System.Text.Encoding.Unicode)
     End Sub
 
     ''' <summary>

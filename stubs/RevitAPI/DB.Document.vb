@@ -207,6 +207,8 @@ Namespace Autodesk.Revit.DB
 
         Public Function Close(saveModified As Boolean) As Boolean
             If OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The document has an open transaction.")
+            ' The active document is closed by the host's own window (HostSession.CloseDocument), not through the API.
+            If Application.ActiveDocument Is Me Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The active document can't be closed from the API.")
             If saveModified AndAlso IsModified AndAlso mPathName <> "" Then Save()
             Application.CloseDocument(Me)
             Return True

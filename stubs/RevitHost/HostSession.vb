@@ -126,7 +126,7 @@ Public Class HostSession
 
     Public Sub CloseDocument()
         Dim doc = ActiveDocument
-        doc.Close(False)
+        Application.CloseDocument(doc)
         Note("Closed " & doc.PathName)
     End Sub
 
