@@ -35,8 +35,9 @@ Public Class ReportViewer
 
         ' Clears WebBrowser control
         WebBrowser1.Navigate("about:blank")
-        WebBrowser1.Document.OpenNew(True)
-        WebBrowser1.Document.Write(ReceivedString)
+        ' Without a browser engine (Mono) Document stays Nothing: the page is then only set as DocumentText.
+        WebBrowser1.Document?.OpenNew(True)
+        WebBrowser1.Document?.Write(ReceivedString)
 
         ' Load HTML into WebBrowser control
         WebBrowser1.DocumentText = ReceivedString
@@ -46,13 +47,14 @@ Public Class ReportViewer
 
     Private Sub PrintButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintButton.Click
 
-        WebBrowser1.ShowPrintDialog()
+        ' Without a browser engine (Mono: no Document, and no print dialogs) there is no page to print.
+        If WebBrowser1.Document IsNot Nothing Then WebBrowser1.ShowPrintDialog()
 
     End Sub
 
     Private Sub PrintPreviewButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewButton.Click
 
-        WebBrowser1.ShowPrintPreviewDialog()
+        If WebBrowser1.Document IsNot Nothing Then WebBrowser1.ShowPrintPreviewDialog()
 
     End Sub
 

@@ -162,10 +162,11 @@ Public Class ReportViewer
     ''' printout.
     ''' </summary>
     Private Sub PrintButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintButton.Click
-        WebBrowser1.ShowPrintDialog()
+        ' Without a browser engine (Mono: no Document, and no print dialogs) there is no page to print.
+        If WebBrowser1.Document IsNot Nothing Then WebBrowser1.ShowPrintDialog()
     End Sub
     Private Sub PrintPreviewButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrintPreviewButton.Click
-        WebBrowser1.ShowPrintPreviewDialog()
+        If WebBrowser1.Document IsNot Nothing Then WebBrowser1.ShowPrintPreviewDialog()
     End Sub
 
     ''' <summary>

@@ -241,6 +241,12 @@ Namespace Autodesk.Revit.DB
 
     Partial Public Class View
         Friend mTemporaryTemplateId As ElementId = ElementId.InvalidElementId
+        ''' <summary>The template shown in temporary view properties mode (invalid when the mode is off).</summary>
+        Public ReadOnly Property TemporaryTemplateId As ElementId
+            Get
+                Return mTemporaryTemplateId
+            End Get
+        End Property
         Friend ReadOnly mCategoryOverrides As New Dictionary(Of ElementId, OverrideGraphicSettings)
         Public Function EnableTemporaryViewPropertiesMode(viewTemplateId As ElementId) As Boolean
             mTemporaryTemplateId = viewTemplateId

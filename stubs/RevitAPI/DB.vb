@@ -184,7 +184,8 @@ Namespace Autodesk.Revit.DB
         OST_ElectricalEquipment = -5000025
         OST_Conduit = -5000026
         OST_Wire = -5000027
-        OST_DuctCurves = -5000028
+        OST_DuctCurves = -2008000 ' Display Clashes knows ducts and structural framing by these numbers
+        OST_StructuralFraming = -2001320
         OST_PipeCurves = -5000029
         OST_PlaceHolderDucts = -5000130
         OST_PlaceHolderPipes = -5000131
