@@ -4,6 +4,7 @@ using System.Diagnostics;
 using System.Windows.Forms;
 using Autodesk.Revit.UI;
 using Autodesk.Revit.Attributes;
+using Properties = global::RFInstallManager.Properties;
 
 namespace Revit.GARRILOR
 {
@@ -75,7 +76,7 @@ namespace Revit.GARRILOR
             string UpdateAddIns = @"1.0.0.00";
             string UpdateBridge = @"1.0.0.00";
             string UpdateRibbonFiles = @"1.0.0.00";
-            string UpdateCodeAnalysis = @"1.0.0.00";
+            string UpdateCodeAnalysis = @"4.800.23.55801";
 
             try
             {
@@ -141,22 +142,18 @@ namespace Revit.GARRILOR
 
                    
                     FileToCheck = ContentsFolder + @"Contents\" + @"Microsoft.CodeAnalysis.CSharp.dll";
-                    // The Roslyn libraries are compared against their own fixed file version
-                    // instead of the version strings above.
-                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), @"4.900.224.12906") < 0)
+                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), UpdateCodeAnalysis) < 0)
                     {
                         try
                         {
                             System.IO.File.WriteAllBytes(FileToCheck, Properties.Resources.Microsoft_CodeAnalysis_CSharp);
-                            // Unlike the other entries, this records a fixed label as the value
-                            // instead of a version number.
-                            FileRoutines.WriteorCreateValueAndIni(UpdateIni, @"CodeAnalysis_CSharp", @"CurrentVersion_CodeAnalysis_CSharp");
+                            FileRoutines.WriteorCreateValueAndIni(UpdateIni, @"CodeAnalysis_CSharp", UpdateCodeAnalysis);
                         }
                         catch { }
                     }
 
                     FileToCheck = ContentsFolder + @"Contents\" + @"Microsoft.CodeAnalysis.dll";
-                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), @"4.900.224.12906") < 0)
+                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), UpdateCodeAnalysis) < 0)
                     {
                         try
                         {
@@ -192,16 +189,18 @@ namespace Revit.GARRILOR
 
                     System.IO.File.WriteAllText(ContentsFolder + @"Contents\Help\ZenvarexToolsForRevit2025Help.htm", Properties.Resources.ZenvarexToolsForRevit2025Help);
                     System.IO.File.WriteAllText(ContentsFolder + @"Contents\Help\Resources\appstore-combined.min.css", Properties.Resources.appstore_combined_min);
+                    // Bitmap.Save hands its path to the native image library unmapped, so it gets the system's separators.
+                    string HelpResources = (ContentsFolder + @"Contents\Help\Resources\").Replace('\\', Path.DirectorySeparatorChar);
                     // Bitmap.Save with only a path writes PNG data when the bitmap has no file
                     // format of its own, so the .jpg extensions may not match the contents.
-                    Properties.Resources.mqdefault_1_.Save(ContentsFolder + @"Contents\Help\Resources\mqdefault(1).jpg");
+                    Properties.Resources.mqdefault_1_.Save(HelpResources + @"mqdefault(1).jpg");
                     System.IO.File.WriteAllBytes(ContentsFolder + @"Contents\Help\Resources\ZenvarexToolsForRevitUserGuide.pdf", Properties.Resources.ZenvarexToolsForRevitUserGuide);
-                    Properties.Resources.mqdefault_3_.Save(ContentsFolder + @"Contents\Help\Resources\mqdefault(3).jpg");
-                    Properties.Resources.mqdefault_2_.Save(ContentsFolder + @"Contents\Help\Resources\mqdefault(2).jpg");
-                    Properties.Resources.mqdefault.Save(ContentsFolder + @"Contents\Help\Resources\mqdefault.jpg");
-                    Properties.Resources.resized_5c3ce96d_8238_4642_83b6_a7aa0b4a84c2_.Save(ContentsFolder + @"Contents\Help\Resources\resized_5c3ce96d-8238-4642-83b6-a7aa0b4a84c2_.png");
+                    Properties.Resources.mqdefault_3_.Save(HelpResources + @"mqdefault(3).jpg");
+                    Properties.Resources.mqdefault_2_.Save(HelpResources + @"mqdefault(2).jpg");
+                    Properties.Resources.mqdefault.Save(HelpResources + @"mqdefault.jpg");
+                    Properties.Resources.resized_5c3ce96d_8238_4642_83b6_a7aa0b4a84c2_.Save(HelpResources + @"resized_5c3ce96d-8238-4642-83b6-a7aa0b4a84c2_.png");
                     System.IO.File.WriteAllBytes(ContentsFolder + @"Contents\Help\Resources\RFT.ico", Properties.Resources.RFTico);
-                    Properties.Resources.ZenvaRexLogo_256.Save(ContentsFolder + @"Contents\Help\Resources\ZenvaRexLogo 256.png");
+                    Properties.Resources.ZenvaRexLogo_256.Save(HelpResources + @"ZenvaRexLogo 256.png");
 
 
                     // update the local settings file 
