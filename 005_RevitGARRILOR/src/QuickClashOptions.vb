@@ -650,9 +650,9 @@ Public Class QuickClashOptions
                             WherePasses(SolidFilter)
 
                         For Each IntersectingSolidElement In IntersectedElementCollector
-                            ' Skips the element finding itself. Every pair of elements in the same
-                            ' category is also skipped just below.
-                            If IntersectingSolidElement.Id = CurrentElement.Id Then
+                            ' Skips the element finding itself (same document and id). Every pair of
+                            ' elements in the same category is also skipped just below.
+                            If IntersectingSolidElement.Id = CurrentElement.Id AndAlso Docu.Equals(CurrentElement.Document) Then
                                 Continue For
                             End If
                             Try
@@ -1712,9 +1712,9 @@ Public Class QuickClashOptions
                 UserIDsLinkedModel = ""
             End If
 
-            ' IDs are joined with "; ", and an ID already present in the text is not added again.
+            ' IDs are joined with "; ", and an ID already in the list is not added again.
             For Each EIDIncurrentMod As ElementId In currentitem.InvolvedElementIDs
-                If ElementIDsCurrentModel.Contains(EIDIncurrentMod.ToString) = False Then
+                If Split(ElementIDsCurrentModel, "; ").Contains(EIDIncurrentMod.ToString) = False Then
                     If ElementIDsCurrentModel = "" Then
                         ElementIDsCurrentModel = EIDIncurrentMod.ToString
                     Else
@@ -1724,7 +1724,7 @@ Public Class QuickClashOptions
             Next
 
             For Each EIDIncurrentLinkMod As ElementId In currentitem.InvolvedLinkedElementIDs
-                If ElementIDsLinkedModel.Contains(EIDIncurrentLinkMod.ToString) = False Then
+                If Split(ElementIDsLinkedModel, "; ").Contains(EIDIncurrentLinkMod.ToString) = False Then
                     If ElementIDsLinkedModel = "" Then
                         ElementIDsLinkedModel = EIDIncurrentLinkMod.ToString
                     Else
@@ -1734,7 +1734,7 @@ Public Class QuickClashOptions
             Next
 
             For Each UserIDIncurrentMod As String In currentitem.InvolvedUserIDs
-                If UserIDsCurrentModel.Contains(UserIDIncurrentMod) = False Then
+                If Split(UserIDsCurrentModel, "; ").Contains(UserIDIncurrentMod) = False Then
                     If UserIDsCurrentModel = "" Then
                         UserIDsCurrentModel = UserIDIncurrentMod
                     Else
@@ -1743,7 +1743,7 @@ Public Class QuickClashOptions
                 End If
             Next
             For Each UserIDIncurrentLinkMod As String In currentitem.InvolvedLinkedUserIDs
-                If UserIDsLinkedModel.Contains(UserIDIncurrentLinkMod) = False Then
+                If Split(UserIDsLinkedModel, "; ").Contains(UserIDIncurrentLinkMod) = False Then
                     If UserIDsLinkedModel = "" Then
                         UserIDsLinkedModel = UserIDIncurrentLinkMod
                     Else

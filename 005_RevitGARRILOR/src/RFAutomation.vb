@@ -1523,6 +1523,7 @@ Public Class RFAutomation
                                             ' are not run, this task is neither logged as
                                             ' completed nor removed from the list, and the sync
                                             ' step is not reached.
+                                            StartColorFilters.RollBack()
                                             Exit Sub
                                         End If
                                         AllRFQuickClashes.MyMultiCategoryFilter = New ElementMulticategoryFilter(ListofBuiltInCats)

@@ -21,7 +21,8 @@ Public Class AutomationTests
     ' Two models with a task each (the RVT/NWC export; the sheets printed to one PDF, then synced), a task for another
     ' version and one whose model is missing: at the host's next start the notice is pressed, each model is opened and
     ' its task run, only the synced model is saved, the month's log tells each step, the done lines leave the list,
-    ' and the host is killed.
+    ' and the host is killed. The first model's Display Clashes, whose defaults name no category, is logged, left in the
+    ' list, and leaves no transaction open (the model closes: no error is logged).
     <Fact>
     Public Sub RFAutomationRunsTheTaskListAtTheHostsNextStartAndEndsTheHost()
         Dim home = NewFolder(), models = NewFolder(), out = NewFolder()
@@ -29,12 +30,14 @@ Public Class AutomationTests
         File.WriteAllText(tower, Model("Tower", "E-101"))
         File.WriteAllText(annex, Model("Annex", "E-201"))
         Dim export = Task(tower, "2025", "RVT/NWC Export", "1,,1,0,0,,1,1,1,0,,0," & out, "0")
+        Dim clash = Task(tower, "2025", "Display Clashes", "AllSheets,,0,AllSheetsCombined,0," & out & "/Clash.pdf,0,0", "0") ' its defaults name no category
         Dim print = Task(annex, "2025", "Print Sheets", "AllSheets,,0,AllSheetsCombined,0," & out & "/Set.pdf,UseSheetSize,Zoom,100,Center,Auto,High,Color,Vector,1,1,1,0,1,1,0,DPI600,0,0", "1")
         Dim other = Task(tower, "2024", "Open", "", "0")
         Dim gone = Task(Path.Combine(models, "Gone.xml"), "2025", "Open", "", "0")
         Dim tasks = Path.Combine(home, "BradeRia Files", "RFAutomation", "RFAutomationTaskList.txt")
         Directory.CreateDirectory(Path.GetDirectoryName(tasks))
-        File.WriteAllLines(tasks, {Header, export, print, other, gone}, Text.Encoding.Unicode) ' as RFAutomationTaskTemplate writes it
+        File.WriteAllLines(Path.Combine(home, "BradeRia Files", "RFSettings.ini"), {"[DefaultClashCategoryIDs]=-1"})
+        File.WriteAllLines(tasks, {Header, export, clash, print, other, gone}, Text.Encoding.Unicode) ' as RFAutomationTaskTemplate writes it
         Dim addins = Path.Combine(home, ".config", "Autodesk", "Revit", "Addins", "2025")
         Directory.CreateDirectory(addins)
         File.WriteAllText(Path.Combine(addins, "PressStartRFAutomation.addin"), "<RevitAddIns><AddIn Type=""Application""><Assembly>" & GetType(PressStartRFAutomation).Assembly.Location &
@@ -55,9 +58,10 @@ Public Class AutomationTests
         Assert.NotEqual(Model("Annex", "E-201"), File.ReadAllText(annex))
         Dim log = File.ReadAllLines(Path.Combine(home, "BradeRia Files", "RFAutomation", "Logs", Date.Now.Year & "-" & Date.Now.Month & "_RFAutomationLog.txt")).Select(Function(l) l.Substring(l.IndexOf(vbTab) + 1))
         Dim logged = Function(what As String, row As String) "[Revit 2025: " & what & "]" & vbTab & row & vbTab & vbTab
-        Assert.Equal({logged("STARTING TASK", export), logged("COMPLETED TASK", export), logged("STARTING TASK", print), "[Revit 2025: FINISHED PRINTING PDF TO FILE: " & out & "\Set.pdf]", logged("COMPLETED TASK", print),
+        Assert.Equal({logged("STARTING TASK", export), logged("COMPLETED TASK", export), logged("STARTING TASK", clash), "[Revit 2025: STARTING CLASH OPERATIONS]",
+                      "[Revit 2025: NO CATEGORIES TO CLASH AGAINST ARE SELECTED IN YOUR DEFAULTS.  OPEN THE DISPLAY CLASHES TOOL TO SET DEFAULTS.]", logged("STARTING TASK", print), "[Revit 2025: FINISHED PRINTING PDF TO FILE: " & out & "\Set.pdf]", logged("COMPLETED TASK", print),
                       "[Revit 2025: TASK ERROR]" & vbTab & "Model path not valid: " & Path.Combine(models, "Gone.xml"), logged("STARTING TASK", gone), logged("COMPLETED TASK", gone)}, log)
-        Assert.Equal({Header, other}, File.ReadAllLines(tasks, Text.Encoding.Unicode))
+        Assert.Equal({Header, clash, other}, File.ReadAllLines(tasks, Text.Encoding.Unicode))
     End Sub
 
     ' Without the program in the add-ins network folder (BradeRia.ini) the user is told; with it, it is copied into

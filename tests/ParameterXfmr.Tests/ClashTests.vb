@@ -45,15 +45,17 @@ Public Class ClashTests
         Return SpatialFieldManager.GetSpatialFieldManager(host.ActiveDocument.ActiveView)
     End Function
 
-    ' The current view: the duct and the beam each find the other, and the duct also a beam of a linked model (three
-    ' records of one clash type); the three elements' faces are coloured in the view through the RFClashDisplay
-    ' style, the view shows the chosen template for the while, and the report lists the view, the type and the
-    ' host's and the link's ids; Clear Clash Results In Current View takes the colours and the template off again.
+    ' The current view: the duct and the beam each find the other, the duct also a beam of a linked model with the
+    ' duct's own id, and the lower duct the link's beam 2 (four records of one clash type); the five elements' faces
+    ' are coloured in the view through the RFClashDisplay style, the view shows the chosen template for the while,
+    ' and the report lists the view, the type and the host's and the link's ids (2 though 20 is listed); Clear Clash
+    ' Results In Current View takes the colours and the template off again.
     <Fact>
     Public Sub ClashInTheCurrentViewFoundColouredReportedAndCleared()
         Dim linked = Path.Combine(NewFolder(), "Structure.xml")
-        File.WriteAllText(linked, "<Model title=""Structure""><Element id=""50"" class=""FamilyInstance"" category=""OST_StructuralFraming"" name=""W12x26"">" &
-                          "<Location start=""15 0 9"" end=""15 20 9""/><BoundingBox min=""14.5 0 8.5"" max=""15.5 20 9.5""/></Element></Model>")
+        File.WriteAllText(linked, "<Model title=""Structure""><Element id=""20"" class=""FamilyInstance"" category=""OST_StructuralFraming"" name=""W12x26"">" &
+                          "<Location start=""15 0 9"" end=""15 20 9""/><BoundingBox min=""14.5 0 8.5"" max=""15.5 20 9.5""/></Element>" &
+                          "<Element id=""2"" class=""FamilyInstance"" category=""OST_StructuralFraming"" name=""W12x26""><Location start=""5 10 1"" end=""5 20 1""/><BoundingBox min=""4.5 10 0.5"" max=""5.5 20 1.5""/></Element></Model>")
         Dim host = OpenPlant(ClashModel.Replace("</Model>", "<Element id=""40"" class=""RevitLinkType"" category=""OST_RvtLinks"" name=""Structure"" path=""" & linked & """/>" &
                                                  "<Element id=""41"" class=""RevitLinkInstance"" category=""OST_RvtLinks"" name=""Structure"" type=""40""/></Model>"))
         Dim report As String = Nothing
@@ -73,15 +75,15 @@ Public Class ClashTests
                                      End Sub)
 
         Assert.Equal({"Display Clashes", "RF Display Clashes Detailed Results", "Clear Clash Results: Finished clearing clash results in current view"}, dialogs)
-        Assert.Contains("CLASHES FOUND (3)", report)
-        Assert.Contains("<li>Level 1<ul><li>(3) <b>Duct Curves vs. Structural Framing</b><br> &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp <u>ElementIDs</u> In Current Model: 20; 31  [Linked ElementIDs: 50]<br>", report)
-        Assert.Equal(18, coloured)
+        Assert.Contains("CLASHES FOUND (4)", report)
+        Assert.Contains("<li>Level 1<ul><li>(4) <b>Duct Curves vs. Structural Framing</b><br> &nbsp &nbsp &nbsp &nbsp &nbsp &nbsp <u>ElementIDs</u> In Current Model: 20; 31; 21  [Linked ElementIDs: 20; 2]<br>", report)
+        Assert.Equal(30, coloured)
         Assert.Equal(4, template)
         Assert.Equal(0, Manager(host).PrimitiveCount)
         Assert.Equal(-1, host.ActiveDocument.ActiveView.TemporaryTemplateId.IntegerValue)
         Dim view = host.ActiveDocument.ActiveView
         Assert.Equal("RFClashDisplay", host.ActiveDocument.GetElement(view.Parameter(BuiltInParameter.VIEW_ANALYSIS_DISPLAY_STYLE).AsElementId()).Name)
-        Assert.Equal({20, 31}, Selected(host))
+        Assert.Equal({20, 21, 31}, Selected(host))
     End Sub
 
     ' Set As Defaults writes the checked categories' ids and the template to RFSettings.ini; the next run starts
