@@ -78,6 +78,10 @@ Module TestHost
         Dim seen As New List(Of String)
         Dim handled As New HashSet(Of Form)
         Dim failure As Exception = Nothing
+        ' Earlier runs' windows are finalized now, not while this run makes its own: Mono's engine-less WebBrowsers share
+        ' one "initialized" flag that a finalized one can clear, and a new one then has nothing to navigate with.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
