@@ -82,10 +82,6 @@ Public Class PLinkTests
             r.Cells(3).Value & " > " & r.Cells(6).Value, r.Cells(2).Value & ": " & r.Cells(3).Value & " | " & r.Cells(6).Value))).ToList()
     End Function
 
-    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
     ''' <summary>Selects a cell of the grid as a click does (the grid's CellMouseUp follows).</summary>
     Private Shared Sub ClickCell(grid As DataGridView, row As Integer, column As Integer)
         grid.ClearSelection()

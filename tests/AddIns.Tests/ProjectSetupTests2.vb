@@ -49,17 +49,6 @@ Public Class ProjectSetupTests2
         "<Element id=""32"" class=""Viewport"" category=""OST_Viewports"" name=""Power L1"" view=""31"" viewId=""7"" center=""1.5 1 0""/>", central:="\\server\Tower.rvt")
 
     ''' <summary>Answers a file dialog (Mono's own window) with the file.</summary>
-    Private Shared Sub ChooseFile(f As Form, chosen As String)
-        Dim box = AllControls(f).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
-        If box Is Nothing Then Return
-        box.Text = chosen
-        AllControls(f).OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
-    End Sub
-
-    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
-        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
-    End Function
-
     Private Shared Function Names(grid As DataGridView, column As Integer) As List(Of String)
         Return grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(column).Value)).ToList()
     End Function

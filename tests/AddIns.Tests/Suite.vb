@@ -12,26 +12,7 @@ Imports RevitHost
 Module Suite
 
     Public ReadOnly Bridge As String = Path.Combine(Root, "build", "2025Bridge.dll")
-    ''' <summary>
-    ''' This machine's drive root: on Mono a drive path ("C:\Revit\Common\BradeRia.ini") is taken from the
-    ''' current directory, so the tests point it at a folder of their own.
-    ''' </summary>
-    Public ReadOnly Machine As String = MakeMachine()
     Public ReadOnly User As String = Environment.UserName
-
-    Private Function MakeMachine() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "addins-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Environment.CurrentDirectory = folder
-        Return folder
-    End Function
-
-    ''' <summary>A new folder for a test's files.</summary>
-    Public Function NewFolder() As String
-        Dim folder = Path.Combine(Machine, Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Return folder
-    End Function
 
     ''' <summary>Writes the company settings (C:\Revit\Common\BradeRia.ini) with these "[Key]=Value" lines.</summary>
     Public Sub WriteSettings(ParamArray lines As String())

@@ -14,6 +14,41 @@ Module TestHost
         Return dir
     End Function
 
+    ''' <summary>
+    ''' This machine's drive root: on Mono a drive path ("C:\Revit\Common\BradeRia.ini") is taken from the
+    ''' current directory, so the tests point it at a folder of their own.
+    ''' </summary>
+    Public ReadOnly Machine As String = MakeMachine()
+
+    Private Function MakeMachine() As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "tests-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Environment.CurrentDirectory = folder
+        Return folder
+    End Function
+
+    ''' <summary>A new folder for a test's files.</summary>
+    Public Function NewFolder() As String
+        Dim folder = Path.Combine(Machine, Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Return folder
+    End Function
+
+    Public Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    ''' <summary>
+    ''' Answers Mono's file dialog with this path (its editable plain combo box is the file name); a window
+    ''' without one (a message box) is left as it is.
+    ''' </summary>
+    Public Sub ChooseFile(dialog As Form, file As String)
+        Dim box = AllControls(dialog).OfType(Of ComboBox)().FirstOrDefault(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown)
+        If box Is Nothing Then Return
+        box.Text = file
+        AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+    End Sub
+
     ''' <summary>A started host with no add-ins installed (the tests run the Bridge's commands).</summary>
     Public Function NewHost() As HostSession
         Dim host As New HostSession With {.ManifestFolders = New List(Of String)}
