@@ -106,15 +106,19 @@ Public Class PurgeTests
         End Using
     End Sub
 
+    ''' <summary>A light crossing a unit of mechanical equipment, and a second unit apart; the solid fill pattern.</summary>
+    Private Const Clashing As String =
+        "<Element id=""80"" class=""FamilyInstance"" category=""OST_LightingFixtures"" name=""x"" type=""10"" level=""1""><BoundingBox min=""0 0 8"" max=""2 2 9""/></Element>" &
+        "<Element id=""81"" class=""FamilyInstance"" category=""OST_MechanicalEquipment"" name=""x"" type=""30"" level=""1""><BoundingBox min=""1 1 8.5"" max=""3 3 9.5""/></Element>" &
+        "<Element id=""82"" class=""FamilyInstance"" category=""OST_MechanicalEquipment"" name=""x"" type=""30"" level=""1""><BoundingBox min=""5 5 8"" max=""6 6 9""/></Element>" &
+        "<Element id=""90"" class=""FillPatternElement"" name=""Solid fill""/>"
+
     ' The current view's clashes between the chosen categories: the clashing elements selected and their faces
     ' coloured in the view.
     <Fact>
     Public Sub ClashesOfTheCurrentViewAreSelectedAndColoured()
         Dim host = OpenPlant(Model.Replace("</Model>",
-            "<Element id=""80"" class=""FamilyInstance"" category=""OST_LightingFixtures"" name=""x"" type=""10"" level=""1""><BoundingBox min=""0 0 8"" max=""2 2 9""/></Element>" &
-            "<Element id=""81"" class=""FamilyInstance"" category=""OST_MechanicalEquipment"" name=""x"" type=""30"" level=""1""><BoundingBox min=""1 1 8.5"" max=""3 3 9.5""/></Element>" &
-            "<Element id=""82"" class=""FamilyInstance"" category=""OST_MechanicalEquipment"" name=""x"" type=""30"" level=""1""><BoundingBox min=""5 5 8"" max=""6 6 9""/></Element>" &
-            "<Element id=""90"" class=""FillPatternElement"" name=""Solid fill""/></Model>"))
+            Clashing & "</Model>"))
         Dim dialogs = RunForm(host, Sub(f)
                                         If f.Name = "ParameterXfmrForm" Then
                                             OpenPurge(f)
@@ -136,10 +140,7 @@ Public Class PurgeTests
     Public Sub ClashingElementsFoundAndCoordinatedInA3DView()
         Dim host = OpenPlant(Model.Replace("</Model>",
             "<Element id=""4"" class=""ViewFamilyType"" name=""3D View"" viewFamily=""ThreeDimensional""/>" &
-            "<Element id=""80"" class=""FamilyInstance"" category=""OST_LightingFixtures"" name=""x"" type=""10"" level=""1""><BoundingBox min=""0 0 8"" max=""2 2 9""/></Element>" &
-            "<Element id=""81"" class=""FamilyInstance"" category=""OST_MechanicalEquipment"" name=""x"" type=""30"" level=""1""><BoundingBox min=""1 1 8.5"" max=""3 3 9.5""/></Element>" &
-            "<Element id=""82"" class=""FamilyInstance"" category=""OST_MechanicalEquipment"" name=""x"" type=""30"" level=""1""><BoundingBox min=""5 5 8"" max=""6 6 9""/></Element>" &
-            "<Element id=""90"" class=""FillPatternElement"" name=""Solid fill""/></Model>"))
+            Clashing & "</Model>"))
         Dim dialogs = RunForm(host, Sub(f)
                                         If f.Name = "ParameterXfmrForm" Then
                                             UseCategories(f, "Lighting Fixtures")
