@@ -47,13 +47,7 @@ Namespace Autodesk.Revit.DB
         Public Function GetBoundarySegments(options As SpatialElementBoundaryOptions) As IList(Of IList(Of BoundarySegment))
             Dim loops As New List(Of IList(Of BoundarySegment))
             If mBox Is Nothing Then Return loops
-            Dim z = mBox.Min.Z
-            Dim c = {New XYZ(mBox.Min.X, mBox.Min.Y, z), New XYZ(mBox.Max.X, mBox.Min.Y, z), New XYZ(mBox.Max.X, mBox.Max.Y, z), New XYZ(mBox.Min.X, mBox.Max.Y, z)}
-            Dim segs As New List(Of BoundarySegment)
-            For i = 0 To 3
-                segs.Add(New BoundarySegment(New Line(c(i), c((i + 1) Mod 4)), ElementId.InvalidElementId))
-            Next
-            loops.Add(segs)
+            loops.Add(mBox.PlanOutline(mBox.Min.Z).Select(Function(c) New BoundarySegment(c, ElementId.InvalidElementId)).ToList())
             Return loops
         End Function
         Friend Function ContainsPoint(point As XYZ) As Boolean
@@ -204,7 +198,7 @@ Namespace Autodesk.Revit.DB.Electrical
         End Property
         Public Property CircuitPathMode As ElectricalCircuitPathMode = ElectricalCircuitPathMode.FarthestDevice
         Public Property PathOffset As Double
-        Public ReadOnly Property BaseEquipment As FamilyInstance
+        Public Overrides ReadOnly Property BaseEquipment As FamilyInstance
             Get
                 Return TryCast(mDoc.GetElement(mPanelId), FamilyInstance)
             End Get
@@ -242,7 +236,7 @@ Namespace Autodesk.Revit.DB.Electrical
     End Class
 
     Public Class Conduit
-        Inherits Element
+        Inherits MEPCurve
         Friend Sub New()
         End Sub
     End Class

@@ -88,7 +88,7 @@ Namespace Autodesk.Revit.DB.Mechanical
     End Class
 
     Public Class Duct
-        Inherits Element
+        Inherits MEPCurve
         Friend Sub New()
         End Sub
         Public Shared Function Create(document As Document, systemTypeId As ElementId, ductTypeId As ElementId, levelId As ElementId, startPoint As XYZ, endPoint As XYZ) As Duct
@@ -131,7 +131,7 @@ Namespace Autodesk.Revit.DB.Plumbing
     End Class
 
     Public Class Pipe
-        Inherits Element
+        Inherits MEPCurve
         Friend Sub New()
         End Sub
         Public Shared Function Create(document As Document, systemTypeId As ElementId, pipeTypeId As ElementId, levelId As ElementId, startPoint As XYZ, endPoint As XYZ) As Pipe
@@ -187,7 +187,7 @@ Namespace Autodesk.Revit.DB.Electrical
     End Class
 
     Public Class CableTray
-        Inherits Element
+        Inherits MEPCurve
         Friend Sub New()
         End Sub
         Public Shared Function Create(document As Document, cableTrayType As ElementId, startPoint As XYZ, endPoint As XYZ, levelId As ElementId) As CableTray

@@ -46,41 +46,20 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Public Class ConnectorSetIterator
-        Private ReadOnly mItems As IEnumerator
-        Friend Sub New(items As IEnumerable)
-            mItems = items.GetEnumerator()
-        End Sub
-        Public Function MoveNext() As Boolean
-            Return mItems.MoveNext()
-        End Function
-        Public ReadOnly Property Current As Object
-            Get
-                Return mItems.Current
-            End Get
-        End Property
-        Public Sub Reset()
-            mItems.Reset()
+        Inherits ItemSetIterator(Of Connector)
+        Friend Sub New(items As List(Of Connector))
+            MyBase.New(items)
         End Sub
     End Class
 
     Partial Public Class ConnectorSet
         Public Function ForwardIterator() As ConnectorSetIterator
-            Return New ConnectorSetIterator(Me)
+            Return New ConnectorSetIterator(mItems)
         End Function
     End Class
 
     Public Class ElementArray
         Inherits List(Of Element)
-        Public ReadOnly Property IsEmpty As Boolean
-            Get
-                Return Count = 0
-            End Get
-        End Property
-        Public ReadOnly Property Size As Integer
-            Get
-                Return Count
-            End Get
-        End Property
     End Class
 
     Partial Public Class LocationCurve
@@ -240,20 +219,15 @@ Namespace Autodesk.Revit.DB
     End Enum
 
     Partial Public Class View
-        Friend mTemporaryTemplateId As ElementId = ElementId.InvalidElementId
         ''' <summary>The template shown in temporary view properties mode (invalid when the mode is off).</summary>
-        Public ReadOnly Property TemporaryTemplateId As ElementId
-            Get
-                Return mTemporaryTemplateId
-            End Get
-        End Property
+        Public ReadOnly Property TemporaryTemplateId As ElementId = ElementId.InvalidElementId
         Friend ReadOnly mCategoryOverrides As New Dictionary(Of ElementId, OverrideGraphicSettings)
         Public Function EnableTemporaryViewPropertiesMode(viewTemplateId As ElementId) As Boolean
-            mTemporaryTemplateId = viewTemplateId
+            _TemporaryTemplateId = viewTemplateId
             Return True
         End Function
         Public Sub DisableTemporaryViewMode(mode As TemporaryViewMode)
-            If mode = TemporaryViewMode.TemporaryViewProperties Then mTemporaryTemplateId = ElementId.InvalidElementId
+            If mode = TemporaryViewMode.TemporaryViewProperties Then _TemporaryTemplateId = ElementId.InvalidElementId
         End Sub
         Public Sub SetCategoryOverrides(categoryId As ElementId, overrideGraphicSettings As OverrideGraphicSettings)
             mCategoryOverrides(categoryId) = overrideGraphicSettings
@@ -261,18 +235,9 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Partial Public Class RevisionCloud
-        Friend mCurves As New List(Of Curve)
-        Friend mRevisionId As ElementId = ElementId.InvalidElementId
         Public Shared Function Create(document As Document, view As View, revisionId As ElementId, curves As IList(Of Curve)) As RevisionCloud
-            Dim rc As New RevisionCloud With {.mCategory = BuiltInCategory.OST_RevisionClouds, .mOwnerViewId = view.Id, .mRevisionId = revisionId, .mName = "Revision Cloud"}
-            rc.mCurves.AddRange(curves)
-            Return DirectCast(document.AddElement(rc), RevisionCloud)
+            Return DirectCast(document.AddElement(New RevisionCloud With {.mCategory = BuiltInCategory.OST_RevisionClouds, .mOwnerViewId = view.Id, .mName = "Revision Cloud"}), RevisionCloud)
         End Function
-        Public ReadOnly Property RevisionId As ElementId
-            Get
-                Return mRevisionId
-            End Get
-        End Property
     End Class
 
     Partial Public Class Floor
@@ -421,24 +386,16 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Partial Public Class Settings
-        Private ReadOnly mElectricalSetting As New Autodesk.Revit.DB.Electrical.ElectricalSetting
-        Public ReadOnly Property ElectricalSetting As Autodesk.Revit.DB.Electrical.ElectricalSetting
-            Get
-                Return mElectricalSetting
-            End Get
-        End Property
+        Public ReadOnly Property ElectricalSetting As New Autodesk.Revit.DB.Electrical.ElectricalSetting
     End Class
 
     Public Class SaveOptions
-        Public Property Compact As Boolean
     End Class
     Public Class TransactWithCentralOptions
     End Class
     Public Class RelinquishOptions
         Public Sub New(relinquishEverything As Boolean)
-            Me.RelinquishEverything = relinquishEverything
         End Sub
-        Public Property RelinquishEverything As Boolean
         Public Property StandardWorksets As Boolean
         Public Property ViewWorksets As Boolean
         Public Property FamilyWorksets As Boolean
@@ -446,10 +403,6 @@ Namespace Autodesk.Revit.DB
         Public Property CheckedOutElements As Boolean
     End Class
     Public Class SynchronizeWithCentralOptions
-        Public Property Comment As String = ""
-        Public Property Compact As Boolean
-        Public Property SaveLocalBefore As Boolean
-        Public Property SaveLocalAfter As Boolean
         Public Sub SetRelinquishOptions(options As RelinquishOptions)
         End Sub
     End Class
@@ -598,13 +551,8 @@ End Namespace
 
 
 Namespace Autodesk.Revit.DB.Mechanical
-    ''' <summary>Linear MEP elements' end connectors; placeholders are ducts and pipes of the placeholder categories.</summary>
+    ''' <summary>Placeholders are ducts and pipes of the placeholder categories.</summary>
     Partial Public Class Duct
-        Public ReadOnly Property ConnectorManager As ConnectorManager
-            Get
-                Return New ConnectorManager(Me)
-            End Get
-        End Property
         Public ReadOnly Property IsPlaceholder As Boolean
             Get
                 Return mCategory = BuiltInCategory.OST_PlaceHolderDucts
@@ -615,11 +563,6 @@ End Namespace
 
 Namespace Autodesk.Revit.DB.Plumbing
     Partial Public Class Pipe
-        Public ReadOnly Property ConnectorManager As ConnectorManager
-            Get
-                Return New ConnectorManager(Me)
-            End Get
-        End Property
         Public ReadOnly Property IsPlaceholder As Boolean
             Get
                 Return mCategory = BuiltInCategory.OST_PlaceHolderPipes
@@ -629,20 +572,6 @@ Namespace Autodesk.Revit.DB.Plumbing
 End Namespace
 
 Namespace Autodesk.Revit.DB.Electrical
-    Partial Public Class CableTray
-        Public ReadOnly Property ConnectorManager As ConnectorManager
-            Get
-                Return New ConnectorManager(Me)
-            End Get
-        End Property
-    End Class
-    Partial Public Class Conduit
-        Public ReadOnly Property ConnectorManager As ConnectorManager
-            Get
-                Return New ConnectorManager(Me)
-            End Get
-        End Property
-    End Class
     Partial Public Class PanelScheduleSheetInstance
         Public ReadOnly Property Origin As XYZ
             Get
@@ -683,8 +612,6 @@ Namespace Autodesk.Revit.DB.Electrical
         Friend Sub New()
         End Sub
         Public ReadOnly Property VoltageLineToGround As VoltageType
-        Public ReadOnly Property VoltageLineToLine As VoltageType
-        Public ReadOnly Property NumWires As Integer = 4
     End Class
     Public Class VoltageType
         Inherits ElementType

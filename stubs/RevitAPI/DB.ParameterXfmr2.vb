@@ -1,23 +1,18 @@
 ' Stand-in for more of the host API's Autodesk.Revit.DB members that the Parameter Transformer's filter and
 ' modify paths read (ParameterXfmrForm .2-.14): MEP systems, groups, area and spatial element tags, tag texts,
 ' text note alignment and wrapping, a revision cloud's sketch, phase status and the rooms/spaces of an
-' instance by phase, a panel schedule's view and Viewport's parameter accessor.
+' instance by phase and a panel schedule's view.
 Imports Autodesk.Revit.DB.Architecture
 Imports Autodesk.Revit.DB.Electrical
 
 Namespace Autodesk.Revit.DB
 
     ''' <summary>The base of the MEP systems (ElectricalSystem): its base equipment (the panel).</summary>
-    Public Class MEPSystem
+    Public MustInherit Class MEPSystem
         Inherits Element
         Friend Sub New()
         End Sub
-        Public ReadOnly Property BaseEquipment As FamilyInstance
-            Get
-                Dim es = TryCast(Me, ElectricalSystem)
-                Return If(es Is Nothing, Nothing, es.BaseEquipment)
-            End Get
-        End Property
+        Public MustOverride ReadOnly Property BaseEquipment As FamilyInstance
     End Class
 
     ''' <summary>A room, space or area tag; its text is the element's name.</summary>
@@ -78,14 +73,7 @@ Namespace Autodesk.Revit.DB
     Partial Public Class RevisionCloud
         ''' <summary>The cloud's outline: the four sides of its box in plan.</summary>
         Public Function GetSketchCurves() As IList(Of Curve)
-            Dim curves As New List(Of Curve)
-            If mBox Is Nothing Then Return curves
-            Dim z = mBox.Min.Z
-            Dim pts = {New XYZ(mBox.Min.X, mBox.Min.Y, z), New XYZ(mBox.Max.X, mBox.Min.Y, z), New XYZ(mBox.Max.X, mBox.Max.Y, z), New XYZ(mBox.Min.X, mBox.Max.Y, z)}
-            For i = 0 To 3
-                curves.Add(Line.CreateBound(pts(i), pts((i + 1) Mod 4)))
-            Next
-            Return curves
+            Return If(mBox Is Nothing, New List(Of Curve), mBox.PlanOutline(mBox.Min.Z))
         End Function
     End Class
 
@@ -139,13 +127,6 @@ Namespace Autodesk.Revit.DB
             _FacingFlipped = Not _FacingFlipped
             _Mirrored = Not _Mirrored
         End Sub
-    End Class
-
-    Partial Public Class Viewport
-        ''' <summary>The built-in parameter, as the accessor of Element's Parameter(bip).</summary>
-        Public Shadows Function get_Parameter(bip As BuiltInParameter) As Parameter
-            Return Parameter(bip)
-        End Function
     End Class
 
     Partial Public Class View

@@ -137,9 +137,8 @@ Namespace Autodesk.Revit.DB
             Dim b = mView.mCropBox
             Dim l As New CurveLoop
             If b IsNot Nothing Then
-                Dim c = {New XYZ(b.Min.X, b.Min.Y, 0), New XYZ(b.Max.X, b.Min.Y, 0), New XYZ(b.Max.X, b.Max.Y, 0), New XYZ(b.Min.X, b.Max.Y, 0)}
-                For i = 0 To 3
-                    l.Append(New Line(c(i), c((i + 1) Mod 4)))
+                For Each c In b.PlanOutline(0)
+                    l.Append(c)
                 Next
             End If
             Return New List(Of CurveLoop) From {l}

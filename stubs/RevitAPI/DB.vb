@@ -152,6 +152,11 @@ Namespace Autodesk.Revit.DB
         Friend Function Copy() As BoundingBoxXYZ
             Return New BoundingBoxXYZ With {.Min = Min, .Max = Max, .Enabled = Enabled, .Transform = New Transform(Transform)}
         End Function
+        ''' <summary>The box's outline in plan at height z: four lines, round from Min.</summary>
+        Friend Function PlanOutline(z As Double) As List(Of Curve)
+            Dim c = {New XYZ(Min.X, Min.Y, z), New XYZ(Max.X, Min.Y, z), New XYZ(Max.X, Max.Y, z), New XYZ(Min.X, Max.Y, z)}
+            Return Enumerable.Range(0, 4).Select(Function(i) CType(New Line(c(i), c((i + 1) Mod 4)), Curve)).ToList()
+        End Function
     End Class
 
     ''' <summary>Built-in categories (numbers of the stand-in's own; callers that cast numbers get them added).</summary>
@@ -496,7 +501,7 @@ Namespace Autodesk.Revit.DB
         End Function
     End Class
 
-    ''' <summary>What ParameterSetIterator and FamilyParameterSetIterator share: MoveNext, then Current.</summary>
+    ''' <summary>What ParameterSetIterator, FamilyParameterSetIterator and ConnectorSetIterator share: MoveNext, then Current.</summary>
     Public MustInherit Class ItemSetIterator(Of T)
         Implements IEnumerator
         Private ReadOnly mItems As List(Of T)
