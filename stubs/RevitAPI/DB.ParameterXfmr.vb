@@ -100,10 +100,9 @@ Namespace Autodesk.Revit.DB
     End Class
 
     Partial Public Class XYZ
-        ''' <summary>The angle (0 to 2π) from this vector to the other, both projected on the plane, turning about its normal.</summary>
+        ''' <summary>The angle (0 to 2π) from this vector to the other, both projected on the plane, counterclockwise about its normal.</summary>
         Public Function AngleOnPlaneTo(right As XYZ, normal As XYZ) As Double
             Dim a = Math.Atan2(normal.DotProduct(CrossProduct(right)), DotProduct(right) - DotProduct(normal) * right.DotProduct(normal))
-            a = -a
             Return If(a < 0, a + 2 * Math.PI, a)
         End Function
     End Class
