@@ -246,7 +246,7 @@ TryAgain1:
                 objWindow.Visible = VisibleMode
             Next
             Try
-                If System.Runtime.InteropServices.Marshal.IsComObject(objWindow) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objWindow)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(objWindow)
             Catch ex As Exception
             End Try
             ' Screen updating stays off during cell reads; FinalizeExcel turns it back on.
@@ -290,7 +290,7 @@ TryAgain1:
             End If
         Next
         Try
-            If System.Runtime.InteropServices.Marshal.IsComObject(oWorksheet) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oWorksheet)
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(oWorksheet)
         Catch ex As Exception
         End Try
 
@@ -301,7 +301,7 @@ TryAgain1:
                 Exit For
             Next
             Try
-                If System.Runtime.InteropServices.Marshal.IsComObject(oWork) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oWork)
+                System.Runtime.InteropServices.Marshal.ReleaseComObject(oWork)
             Catch ex As Exception
             End Try
         End If

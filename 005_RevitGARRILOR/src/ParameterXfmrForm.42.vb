@@ -232,10 +232,7 @@ Partial Public Class ParameterXfmrForm
     ''' create and the open documents to ray cast in.
     ''' </summary>
     Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles TabControl1.SelectedIndexChanged
-        ListOfLevels = New ElementSet
-        For Each MyLevel As Element In New FilteredElementCollector(MyDoc).OfClass(GetType(Level))
-            ListOfLevels.Insert(MyLevel)
-        Next
+        ListOfLevels = New GeneralTools().GetElementSetFromCategory(MyDoc, BuiltInCategory.OST_Levels)
         If TabControl1.SelectedTab IsNot TabPage5 Then Exit Sub
         OriginalListOfLocationInformation.Clear()
         For Each SourceElement As Element In ElementsToModifyList
