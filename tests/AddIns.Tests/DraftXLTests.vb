@@ -28,10 +28,6 @@ Public Class DraftXLTests
         Return file
     End Function
 
-    Private Shared Function C(Of T As Control)(f As Form, name As String) As T
-        Return DirectCast(f.Controls.Find(name, True).Single(), T)
-    End Function
-
     Private Shared Function Statuses(f As Form) As List(Of String)
         Return C(Of DataGridView)(f, "DataGridView1").Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value) & " " & CStr(r.Cells(2).Value)).ToList()
     End Function

@@ -21,10 +21,6 @@ Public Class ProjectSetupTests
         Return Answering(Sub() Run(host, "UpdateCreateViewsAndSheets"), Sub(f) If f.GetType().Name = "ProjectSetup" Then drive(f))
     End Function
 
-    Private Shared Function C(Of T As Control)(f As Form, name As String) As T
-        Return DirectCast(f.Controls.Find(name, True).Single(), T)
-    End Function
-
     ''' <summary>Shows the tab (its buttons click only while shown), as the user picks it.</summary>
     Private Shared Sub Tab(f As Form, index As Integer)
         C(Of TabControl)(f, "TabControl1").SelectedIndex = index
@@ -46,6 +42,11 @@ Public Class ProjectSetupTests
         Dim sheetOf = Function(v As View) New FilteredElementCollector(doc).OfClass(GetType(Viewport)).Cast(Of Viewport)().Where(Function(p) p.ViewId = v.Id).Select(Function(p) DirectCast(doc.GetElement(p.SheetId), ViewSheet).SheetNumber).FirstOrDefault()
         Return New FilteredElementCollector(doc).OfClass(GetType(ViewPlan)).Cast(Of ViewPlan)().Where(Function(v) Not v.IsTemplate).Select(
             Function(v) v.Name & "|" & v.GenLevel.Name & "|" & v.ViewTemplateId.ToString() & "|" & sheetOf(v)).ToList()
+    End Function
+
+    ''' <summary>The dependents of the plan Level 1: name and scope box.</summary>
+    Private Shared Function Dependents(doc As Document) As List(Of String)
+        Return DirectCast(doc.GetElement(New ElementId(3)), View).GetDependentViewIds().Select(Function(i) doc.GetElement(i).Name & "|" & doc.GetElement(i).Parameter(BuiltInParameter.VIEWER_VOLUME_OF_INTEREST_CROP).AsElementId().ToString()).ToList()
     End Function
 
     <Fact>
@@ -139,7 +140,7 @@ Public Class ProjectSetupTests
                                      Tab(f, 1)
                                      Fill(C(Of DataGridView)(f, "SheetsToCreateDataGrid"), {"P201", "Power"})
                                      C(Of Button)(f, "EditListsButton").PerformClick()
-                                     Using wb As New XLWorkbook(f.Controls.Find("SelectedTemplateTextBox", True).Single().Text)
+                                     Using wb As New XLWorkbook(C(Of ComboBox)(f, "SelectedTemplateTextBox").Text)
                                          Dim ws = wb.Worksheet("Sheet1")
                                          Assert.Equal("P201 Power", ws.Cell("K5").GetString() & " " & ws.Cell("L5").GetString())
                                          ws.Cell("L5").Value = "Power Level 2"
@@ -173,13 +174,13 @@ Public Class ProjectSetupTests
                                      Dim boxes = C(Of CheckedListBox)(f, "ProjectScopeBoxesCheckedListBox")
                                      boxes.SetItemChecked(boxes.Items.IndexOf("Zone A"), True)
                                      C(Of Button)(f, "CreateDependentsFromScopeBoxButton").PerformClick()
-                                     made = DirectCast(doc.GetElement(New ElementId(3)), View).GetDependentViewIds().Select(Function(i) doc.GetElement(i).Name & "|" & doc.GetElement(i).Parameter(BuiltInParameter.VIEWER_VOLUME_OF_INTEREST_CROP).AsElementId().ToString()).ToList()
+                                     made = Dependents(doc)
                                      parents.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "Level 1").Cells(0).Selected = True
                                      C(Of Button)(f, "RemoveDependentsButton").PerformClick()
                                  End Sub)
 
         Assert.Equal({"Level 1 - Zone A|34"}, made)
-        Assert.Empty(DirectCast(doc.GetElement(New ElementId(3)), View).GetDependentViewIds())
+        Assert.Empty(Dependents(doc))
         Assert.Equal({"Project Setup", "Create Dependent Views: Finished creating dependent views.", "Remove Dependent Views: Finished Removing dependent views."}, dialogs)
     End Sub
 
@@ -380,7 +381,7 @@ Public Class ProjectSetupTests
 
         Dim zoneB = New FilteredElementCollector(doc).OfCategory(BuiltInCategory.OST_VolumeOfInterest).Single(Function(e) e.Name = "Zone B").Id
         Assert.Equal({"Zone B|[Scope Box]:Zone B"}, names)
-        Assert.Equal({"Level 1 - Zone B|" & zoneB.ToString()}, DirectCast(doc.GetElement(New ElementId(3)), View).GetDependentViewIds().Select(Function(i) doc.GetElement(i).Name & "|" & doc.GetElement(i).Parameter(BuiltInParameter.VIEWER_VOLUME_OF_INTEREST_CROP).AsElementId().ToString()))
+        Assert.Equal({"Level 1 - Zone B|" & zoneB.ToString()}, Dependents(doc))
     End Sub
 
 End Class

@@ -5,10 +5,6 @@ Imports ClosedXML.Excel
 ' here, the form opened by the ribbon's command and driven through its controls.
 Public Class ProjectSetupTests2
 
-    Private Shared Function C(Of T As Control)(f As Form, name As String) As T
-        Return DirectCast(f.Controls.Find(name, True).Single(), T)
-    End Function
-
     ''' <summary>
     ''' Opens Project Setup on the model, shows the tab and drives it (answer drives the other windows it opens);
     ''' gives the dialogs seen after the form.
@@ -48,7 +44,7 @@ Public Class ProjectSetupTests2
         "<Element id=""33"" class=""ViewSheet"" category=""OST_Sheets"" name=""Lighting"" placeholder=""true""><Parameter bip=""SHEET_NUMBER"">E102</Parameter></Element>" &
         "<Element id=""32"" class=""Viewport"" category=""OST_Viewports"" name=""Power L1"" view=""31"" viewId=""7"" center=""1.5 1 0""/>", central:="\\server\Tower.rvt")
 
-    ''' <summary>Answers a file dialog (Mono's own window) with the file.</summary>
+    ''' <summary>The column's values, the new row left out.</summary>
     Private Shared Function Names(grid As DataGridView, column As Integer) As List(Of String)
         Return grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(column).Value)).ToList()
     End Function
@@ -442,7 +438,7 @@ Public Class ProjectSetupTests2
         Dim listed As List(Of String) = Nothing
         Dim dialogs = Drive(host, 7, Sub(f)
                                          Dim grid = C(Of DataGridView)(f, "WorksetsDataGridView")
-                                         listed = grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(1).Value)).ToList()
+                                         listed = Names(grid, 1)
                                          grid.Rows(1).Cells(1).Value = "Lighting"
                                          grid.Rows.Add()
                                          grid.Rows(2).Cells(1).Value = "Power"
@@ -450,7 +446,7 @@ Public Class ProjectSetupTests2
                                      End Sub)
 
         Assert.Equal({"Shared Levels and Grids", "Workset1"}, listed)
-        Assert.Equal({"Shared Levels and Grids", "Lighting", "Power"}, New FilteredWorksetCollector(host.ActiveDocument).Select(Function(w) w.Name))
+        Assert.Equal({"Shared Levels and Grids", "Lighting", "Power"}, Worksets(host))
         Assert.Equal({"Modify Worksets: Done applying changes."}, dialogs)
     End Sub
 

@@ -6,7 +6,6 @@ Imports Autodesk.Revit.UI
 ' own, and what it leaves (outputs, models, log, task list) is read back.
 Public Class AutomationTests
 
-    Private Shared ReadOnly BridgeDll As String = Path.Combine(Root, "build", "2025Bridge.dll")
     Private Shared ReadOnly Header As String = String.Join(vbTab, {"ModelName", "CentralPath", "RevitVersion", "ProjectGUID", "ModelGUID", "Tool", "RFFunction", "FunctionParameters", "CSFilePath", "Creator", "OpenDetached", "BIM360CloudRegion", "SyncBeforeClose", "LeaveOpen"})
 
     Private Shared Function Model(title As String, sheet As String) As String

@@ -24,11 +24,7 @@ Public Class ClashTests
         "</Model>"
 
     Private Shared Function RunClash(host As HostSession, drive As Action(Of Form)) As List(Of String)
-        Try
-            Return Answering(Sub() host.RunCommand(BridgeDll, "Revit.GARRILOR.UpdateQuickClash"), drive)
-        Finally
-            CloseCountdowns()
-        End Try
+        Return RunForm(host, drive, "UpdateQuickClash")
     End Function
 
     ''' <summary>Customize mode (on the categories' tab) with only these categories checked.</summary>
@@ -91,8 +87,7 @@ Public Class ClashTests
     ' lighting fixtures and structural framing) without a template.
     <Fact>
     Public Sub DefaultsSavedReadByTheNextRunAndRestored()
-        Dim settings = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "BradeRia Files", "RFSettings.ini")
-        Directory.CreateDirectory(Path.GetDirectoryName(settings)) ' as the ribbon leaves it at start
+        Directory.CreateDirectory(Path.GetDirectoryName(Settings)) ' as the ribbon leaves it at start
         Dim host = OpenPlant(ClashModel)
         Dim saved As String() = Nothing
         Dim reread As New List(Of String), restored As New List(Of String)
@@ -103,7 +98,7 @@ Public Class ClashTests
                                        C(Of ComboBox)(f, "ViewTemplateComboBox").Text = "Coordination"
                                        Click(f, "SetAsDefaultsButton")
                                    End Sub)
-        saved = File.ReadAllLines(settings).Where(Function(l) l.StartsWith("[DefaultClash")).ToArray()
+        saved = File.ReadAllLines(Settings).Where(Function(l) l.StartsWith("[DefaultClash")).ToArray()
         Dim second = RunClash(host, Sub(f)
                                         If f.Name <> "QuickClashOptions" Then Return
                                         C(Of TabControl)(f, "TabControl1").SelectedIndex = 1

@@ -10,12 +10,7 @@ Public Class ExcelTests
         UseCategories(f, "Lighting Fixtures", "Electrical Fixtures")
         C(Of TabControl)(f, "TabControl1").SelectedTab = C(Of TabPage)(f, "TabPage3")
         Check(f, "RadioButtonSelectedParams")
-        Dim list = C(Of ListBox)(f, "ListBoxParams")
-        For Each name In names
-            list.ClearSelected()
-            list.SelectedItem = name
-            Click(f, "AddToListButton")
-        Next
+        AddEach(f, "ListBoxParams", "AddToListButton", names)
     End Sub
 
     <Fact>

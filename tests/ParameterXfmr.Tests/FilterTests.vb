@@ -31,31 +31,25 @@ Public MustInherit Class FormTests
             id, category, type, point, mark, more)
     End Function
 
-    Protected Shared ReadOnly BridgeDll As String = Path.Combine(Root, "build", "2025Bridge.dll")
-
     Protected Shared Function OpenPlant(Optional xml As String = Nothing) As HostSession
         Dim host = NewHost()
-        Dim folder = Path.Combine(Path.GetTempPath(), "px-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        File.WriteAllText(Path.Combine(folder, "Plant.xml"), If(xml, Model))
-        host.OpenDocument(Path.Combine(folder, "Plant.xml"))
+        Dim plant = Path.Combine(NewFolder(), "Plant.xml")
+        File.WriteAllText(plant, If(xml, Model))
+        host.OpenDocument(plant)
         Return host
     End Function
 
     ''' <summary>
-    ''' Runs the ribbon's command on the model; drive works the form (and gets every other window it opens,
-    ''' which is cancelled unless drive answers it). Gives back the windows' titles (a message box's text after a colon).
+    ''' Runs the ribbon's command (the form's, unless another is named) on the model; drive works the form (and gets
+    ''' every other window it opens, which is cancelled unless drive answers it). Gives back the windows' titles (a
+    ''' message box's text after a colon).
     ''' </summary>
-    Protected Shared Function RunForm(host As HostSession, drive As Action(Of Form)) As List(Of String)
+    Protected Shared Function RunForm(host As HostSession, drive As Action(Of Form), Optional command As String = "Updateparametermodifier") As List(Of String)
         Try
-            Return Answering(Sub() host.RunCommand(BridgeDll, "Revit.GARRILOR.Updateparametermodifier"), drive)
+            Return Answering(Sub() host.RunCommand(BridgeDll, "Revit.GARRILOR." & command), drive)
         Finally
             CloseCountdowns()
         End Try
-    End Function
-
-    Protected Shared Function C(Of T As Control)(f As Form, name As String) As T
-        Return DirectCast(f.Controls.Find(name, True).Single(), T)
     End Function
 
     Protected Shared Sub Click(f As Form, name As String)
@@ -77,11 +71,16 @@ Public MustInherit Class FormTests
     ''' <summary>Manual category mode with these categories added from the project's list.</summary>
     Protected Shared Sub UseCategories(f As Form, ParamArray names As String())
         Check(f, "OtherRadioButton")
-        Dim list = C(Of ListBox)(f, "CategoryListBox")
+        AddEach(f, "CategoryListBox", "AddCategoryToListButton", names)
+    End Sub
+
+    ''' <summary>Each name selected alone in the list and added with the button.</summary>
+    Protected Shared Sub AddEach(f As Form, list As String, button As String, names As String())
+        Dim box = C(Of ListBox)(f, list)
         For Each name In names
-            list.ClearSelected()
-            list.SelectedItem = name
-            Click(f, "AddCategoryToListButton")
+            box.ClearSelected()
+            box.SelectedItem = name
+            Click(f, button)
         Next
     End Sub
 
@@ -133,11 +132,10 @@ Public Class FilterTests
     ' sets the categories and runs its filter; the presets dialog deletes it.
     <Fact>
     Public Sub PresetSavedChosenAndDeleted()
-        Dim settings = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "BradeRia Files", "RFSettings.ini")
         Dim host = OpenPlant()
         RunForm(host, Sub(f)
                           If f.Name = "ManagePresets" Then
-                              f.Controls.Find("TemplateNameTextBox", True).Single().Text = "Big loads"
+                              C(Of Control)(f, "TemplateNameTextBox").Text = "Big loads"
                               C(Of CheckBox)(f, "RunFilterCheckBox").Checked = True
                               Click(f, "SavePresetButton")
                           ElseIf f.Name = "ParameterXfmrForm" Then
@@ -148,7 +146,7 @@ Public Class FilterTests
                               Click(f, "SaveAsPresetButton")
                           End If
                       End Sub)
-        Dim saved = File.ReadAllLines(settings).Single(Function(l) l.StartsWith("[ParameterTransformerPreset_Big loads]="))
+        Dim saved = File.ReadAllLines(Settings).Single(Function(l) l.StartsWith("[ParameterTransformerPreset_Big loads]="))
 
         Dim categories As String() = Nothing
         Dim filtered As Integer() = Nothing
@@ -173,13 +171,13 @@ Public Class FilterTests
         Assert.Equal({"Lighting Fixtures", "Mechanical Equipment"}, categories)
         Assert.Equal({12}, filtered)
         Assert.True(listed)
-        Assert.DoesNotContain(File.ReadAllLines(settings), Function(l) l.StartsWith("[ParameterTransformerPreset_Big loads]="))
+        Assert.DoesNotContain(File.ReadAllLines(Settings), Function(l) l.StartsWith("[ParameterTransformerPreset_Big loads]="))
     End Sub
 
     ' A linked model's elements join the set when links are included; Exclude Current Model leaves only them.
     <Fact>
     Public Sub LinkedModelJoinsTheSetAndTheCurrentModelCanBeLeftOut()
-        Dim annex = Path.Combine(Path.GetTempPath(), "px-" & Guid.NewGuid().ToString("N") & "-Annex.xml")
+        Dim annex = Path.Combine(NewFolder(), "Annex.xml")
         File.WriteAllText(annex, "<Model title=""Annex""><Element id=""1"" class=""Level"" category=""OST_Levels"" name=""Level 1"" elevation=""0""/>" &
                           "<Element id=""50"" class=""FamilySymbol"" category=""OST_LightingFixtures"" name=""Pendant"" family=""Light""/>" &
                           "<Element id=""51"" class=""FamilyInstance"" category=""OST_LightingFixtures"" name=""x"" type=""50"" level=""1""><Location point=""3 3 9""/></Element></Model>")
@@ -203,7 +201,7 @@ Public Class FilterTests
     ' working set.
     <Fact>
     Public Sub ElementsReadFromAnHtmlReport()
-        Dim report = Path.Combine(Path.GetTempPath(), "px-" & Guid.NewGuid().ToString("N") & ".html")
+        Dim report = Path.Combine(NewFolder(), "Report.html")
         File.WriteAllText(report, "<html><body><table><tr><td>Receptacle : Duplex : id 22</td></tr>" &
                           "<tr><td>Element ID</td><td>31</td></tr><tr><td>Walls : id 999</td></tr></table></body></html>")
         Dim host = OpenPlant()
@@ -256,7 +254,7 @@ Public Class FilterTests
                        Dim enabled As Boolean() = Nothing
                        Answering(Sub() entry.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, entry, {data, "RFProjects", New ElementSet()}),
                                  Sub(f)
-                                     If f.Name = "ParameterXfmrForm" Then enabled = {"ExportToExcelButton", "WriteParamFromXLButton", "button_runvaluechanger", "FilterSelectionButton", "RegLabel"}.Select(Function(n) If(n = "RegLabel", f.Controls.Find(n, True).Single().Visible, f.Controls.Find(n, True).Single().Enabled)).ToArray()
+                                     If f.Name = "ParameterXfmrForm" Then enabled = {"ExportToExcelButton", "WriteParamFromXLButton", "button_runvaluechanger", "FilterSelectionButton", "RegLabel"}.Select(Function(n) If(n = "RegLabel", C(Of Control)(f, n).Visible, C(Of Control)(f, n).Enabled)).ToArray()
                                  End Sub)
                        CloseCountdowns()
                        Return enabled

@@ -71,9 +71,8 @@ Public Class ModifyTests
                       End Sub)
 
         Assert.Equal({"Light 1", "Light 2"}, Values(host, "Mark"))
-        Dim moved = DirectCast(host.ActiveDocument.GetElement(New ElementId(11)).Location, LocationPoint)
-        Assert.Equal({20.0, 1.0, 9.0}, {Math.Round(moved.Point.X, 6), Math.Round(moved.Point.Y, 6), Math.Round(moved.Point.Z, 6)})
-        Assert.Equal(Math.PI / 2, moved.Rotation, 6)
+        Assert.Equal({20.0, 1.0, 9.0}, PointOf(host, 11))
+        Assert.Equal(Math.PI / 2, DirectCast(host.ActiveDocument.GetElement(New ElementId(11)).Location, LocationPoint).Rotation, 6)
         Assert.Equal(13, CInt(host.ActiveDocument.GetElement(New ElementId(12)).GetTypeId().IntegerValue))
     End Sub
 

@@ -38,6 +38,11 @@ Module TestHost
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(AllControls(x)))
     End Function
 
+    ''' <summary>The form's control of this name (at any depth).</summary>
+    Public Function C(Of T As Control)(f As Form, name As String) As T
+        Return DirectCast(f.Controls.Find(name, True).Single(), T)
+    End Function
+
     ''' <summary>
     ''' Answers Mono's file dialog with this path (its editable plain combo box is the file name); a window
     ''' without one (a message box) is left as it is.
