@@ -1,5 +1,6 @@
-' Stand-in for the host API's failure handling (Autodesk.Revit.DB): the failure messages a committing transaction
-' posts, their severity and resolutions, and the FailuresProcessing event's arguments.
+' Stand-in for the host API's failure handling (Autodesk.Revit.DB): failure messages, their severity and
+' resolutions, and the FailuresProcessing event's arguments. The stand-in's transactions post no failures, so
+' the event (RF Automation's handler) is never raised.
 Namespace Autodesk.Revit.DB
 
     Public Enum FailureSeverity
