@@ -43,14 +43,3 @@ Public Class UpdateCSRunner
         Return CType(c1, Result)
     End Function
 End Class
-''' <summary>
-''' Derives from MarshalByRefObject, so callers in another AppDomain reach an instance through a
-''' proxy.
-''' </summary>
-Class DavidsAssemblyProxy
-    Inherits MarshalByRefObject
-
-    Sub RunStuff()
-        MsgBox("going stuff")
-    End Sub
-End Class

@@ -235,6 +235,18 @@ Public Class UpdateCSRunner
     End Function
 End Class
 '#################################################################################################
+''' <summary>
+''' Derives from MarshalByRefObject, so callers in another AppDomain reach an instance through a
+''' proxy.
+''' </summary>
+Class DavidsAssemblyProxy
+    Inherits MarshalByRefObject
+
+    Sub RunStuff()
+        MsgBox("going stuff")
+    End Sub
+End Class
+'#################################################################################################
 <Autodesk.Revit.Attributes.Transaction(Autodesk.Revit.Attributes.TransactionMode.Manual),
 Autodesk.Revit.Attributes.Regeneration(Autodesk.Revit.Attributes.RegenerationOption.Manual),
 Autodesk.Revit.Attributes.Journaling(Autodesk.Revit.Attributes.JournalingMode.UsingCommandData)>
