@@ -238,9 +238,6 @@ Partial Public Class DraftXL
                         MyGeneralTools.MoveAtoB(MyDoc, MyTextNote, MyXYZ, MyTextElementToMove.TextNewLocation)
                     End If
                 End If
-                ' This move from TextOriginalLocation to TextNewLocation applies to every note, on
-                ' top of any alignment moves made above.
-                MyGeneralTools.MoveAtoB(MyDoc, MyDoc.GetElement(MyTextElementToMove.TextElementID), MyTextElementToMove.TextOriginalLocation, MyTextElementToMove.TextNewLocation)
             Next
             NewTransaction1.Commit()
             'Reset the view

@@ -87,6 +87,20 @@ Public Class DraftXLTests
         Dim entities = Enumerable.Range(0, lines.Length \ 2).Where(Function(i) lines(2 * i).Trim() = "0").Select(Function(i) lines(2 * i + 1)).ToList()
         Assert.Equal(4, entities.Where(Function(e) e = "MTEXT").Count())
         Assert.True(entities.Where(Function(e) e = "LINE").Count() >= 6)
+        ' Each text note sits in its cell where the DXF puts its text: at the MTEXT's X, between the MTEXT's Y (the
+        ' cell's top) and the next cell edge below it (the notes in feet, the DXF in inches).
+        Dim groups As New List(Of Dictionary(Of String, String))
+        For i = 0 To lines.Length - 2 Step 2
+            If lines(i).Trim() = "0" Then groups.Add(New Dictionary(Of String, String) From {{"0", lines(i + 1)}}) Else groups.Last()(lines(i).Trim()) = lines(i + 1)
+        Next
+        Dim edges = groups.Where(Function(g) g("0") = "LINE" AndAlso g("20") = g("21")).Select(Function(g) CDbl(g("20"))).ToList()
+        Dim notes = InView(Of TextNote)(doc, view)
+        For Each m In groups.Where(Function(g) g("0") = "MTEXT")
+            Dim note = notes.Single(Function(t) m("1").EndsWith(";" & t.Text & "}"))
+            Dim top = CDbl(m("20")), bottom = edges.Where(Function(y) y < top).Max()
+            Assert.Equal(CDbl(m("10")), note.Coord.X * 12, 6)
+            Assert.InRange(note.Coord.Y * 12, bottom, top)
+        Next
         Assert.Contains(book & vbTab & "MyTable" & vbTab & "Book_MyTable" & vbTab & dxf & vbTab, File.ReadAllText(HistoryFile(host)))
     End Sub
 
