@@ -11,7 +11,7 @@ Partial Public Class ProjectSetup
         Dim GT As New GeneralTools
         DoneInitializing = False
         For Each Row As DataGridViewRow In ManageSheetsDataGridView.Rows
-            Dim ThisSheet As Element = MyDoc.GetElement(New ElementId(CInt(Row.Cells(0).Value)))
+            Dim ThisSheet As Element = MyDoc.GetElement(New ElementId(CInt(Row.Cells(0).Value.ToString)))
             If ThisSheet IsNot Nothing Then Row.Cells("ColumnCustom").Value = GT.GetParameterOrPropertyValue(ThisSheet, ComboBoxSheetParams.Text, MyDoc, "Either", MyDoc)
         Next
         DoneInitializing = True

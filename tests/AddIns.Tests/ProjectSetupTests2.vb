@@ -145,14 +145,18 @@ Public Class ProjectSetupTests2
         Return New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(ViewSheet)).Cast(Of ViewSheet)().OrderBy(Function(v) v.SheetNumber).Select(Function(v) v.SheetNumber & " " & v.Name & If(v.IsPlaceholder, " (placeholder)", "")).ToList()
     End Function
 
-    ' Manage sheets: the sheets are listed (number, name, placeholder); a number and a name edited in the grid are applied.
+    ' Manage sheets: the sheets are listed (number, name, placeholder); a parameter chosen in the list fills the custom
+    ' column with each sheet's value; a number and a name edited in the grid are applied.
     <Fact>
     Public Sub ManagedSheetNumberAndNameAreApplied()
         Dim host = OpenModel(Model)
         Dim listed As List(Of String) = Nothing
+        Dim custom As List(Of String) = Nothing
         Dim dialogs = Drive(host, 5, Sub(f)
                                          Dim grid = C(Of DataGridView)(f, "ManageSheetsDataGridView")
                                          listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value) & " " & CStr(r.Cells(2).Value) & " " & CStr(r.Cells(3).Value)).ToList()
+                                         C(Of ComboBox)(f, "ComboBoxSheetParams").SelectedItem = "ElementID"
+                                         custom = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value) & " " & CStr(r.Cells("ColumnCustom").Value)).ToList()
                                          Dim row = CellOf(grid, "E101", 1).OwningRow
                                          row.Cells(1).Value = "E201"
                                          row.Cells(2).Value = "Power Plans"
@@ -160,6 +164,7 @@ Public Class ProjectSetupTests2
                                      End Sub)
 
         Assert.Equal({"E101 Power False", "E102 Lighting True"}, listed)
+        Assert.Equal({"E101 31", "E102 33"}, custom)
         Assert.Equal({"E102 Lighting (placeholder)", "E201 Power Plans"}, Sheets(host))
         Assert.Equal({"Modify Sheets: Done setting parameters."}, dialogs)
     End Sub
