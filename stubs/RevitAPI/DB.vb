@@ -165,7 +165,7 @@ Namespace Autodesk.Revit.DB
         OST_ProjectInformation = -5000001
         OST_Levels = -2000240 ' Project Setup lists levels by this number
         OST_Views = -5000003
-        OST_Sheets = -5000004
+        OST_Sheets = -2003100 ' Project Setup lists sheets by this number
         OST_Walls = -2000011 ' the Parameter Transformer's ray cast knows walls, floors and ceilings by these numbers
         OST_Rooms = -5000006
         OST_GenericModel = -5000007
