@@ -155,7 +155,7 @@ Namespace Autodesk.Revit.DB
             Return Delete(New List(Of ElementId) From {elementId})
         End Function
 
-        ''' <summary>Deletes the elements and those that depend on them (owned by a deleted view, of a deleted type, or tags of a deleted element).</summary>
+        ''' <summary>Deletes the elements and those that depend on them (owned by a deleted view, of a deleted type, tags of a deleted element, or viewports of a deleted view).</summary>
         Public Function Delete(elementIds As ICollection(Of ElementId)) As ICollection(Of ElementId)
             CheckModifiable()
             Dim gone As New List(Of ElementId)
@@ -165,7 +165,7 @@ Namespace Autodesk.Revit.DB
                 If Not Elements.ContainsKey(id.Value) Then Continue While
                 Elements.Remove(id.Value)
                 gone.Add(id)
-                For Each dependent In Elements.Values.Where(Function(e) e.mOwnerViewId = id OrElse e.mTypeId = id OrElse (TypeOf e Is IndependentTag AndAlso DirectCast(e, IndependentTag).mTagged.Contains(id))).ToList()
+                For Each dependent In Elements.Values.Where(Function(e) e.mOwnerViewId = id OrElse e.mTypeId = id OrElse (TypeOf e Is IndependentTag AndAlso DirectCast(e, IndependentTag).mTagged.Contains(id)) OrElse (TypeOf e Is Viewport AndAlso DirectCast(e, Viewport).mViewId = id)).ToList()
                     queue.Enqueue(dependent.Id)
                 Next
             End While

@@ -346,10 +346,15 @@ Namespace Autodesk.Revit.DB
             End Get
         End Property
 
-        ''' <summary>A copy of the element (values, place, box) added to the document as a new element.</summary>
+        ''' <summary>
+        ''' A copy of the element (values, place, box) added to the document as a new element; into another document
+        ''' it takes that document's type of the same class, family and name, or a copy of its own type.
+        ''' </summary>
         Friend Function CopyInto(document As Document) As Element
             Dim c = DirectCast(MemberwiseClone(), Element)
             c.mUniqueId = Guid.NewGuid().ToString()
+            Dim t = If(document Is mDoc, Nothing, TryCast(mDoc.GetElement(mTypeId), ElementType))
+            If t IsNot Nothing Then c.mTypeId = If(document.Elements.Values.OfType(Of ElementType)().FirstOrDefault(Function(e) e.GetType() Is t.GetType() AndAlso e.mFamilyName = t.mFamilyName AndAlso e.mName = t.mName), t.CopyInto(document)).Id
             c.mParams = New List(Of Parameter)
             If mLocation IsNot Nothing Then c.mLocation = DirectCast(ModelState.ShallowCopy(mLocation), Location)
             If mBox IsNot Nothing Then c.mBox = mBox.Copy()

@@ -95,13 +95,16 @@ Public Class ProjectSetupTests2
         Assert.Equal("Done Replacing Values", dialogs(0).Split(":"c)(0))
     End Sub
 
-    ' Delete removes the selected views once confirmed; Duplicate copies them under the names the options give.
+    ' Delete removes the selected views (and the viewport of the one on a sheet) once confirmed; Duplicate copies
+    ' them under the names the options give.
     <Fact>
     Public Sub SelectedViewsAreDeletedOrDuplicated()
         Dim host = OpenModel(Model)
         Dim dialogs = Drive(host, 4, Sub(f)
                                          Dim grid = C(Of DataGridView)(f, "ManageViewsDataGridView")
-                                         grid.CurrentCell = CellOf(grid, "Level 2", 1)
+                                         grid.ClearSelection()
+                                         CellOf(grid, "Level 2", 1).Selected = True
+                                         CellOf(grid, "Power L1", 1).Selected = True
                                          C(Of Button)(f, "ManageViewsDeleteButton").PerformClick()
                                          grid.CurrentCell = CellOf(grid, "Level 1", 1)
                                          C(Of Button)(f, "ManageViewsDuplicateButton").PerformClick()
@@ -114,7 +117,8 @@ Public Class ProjectSetupTests2
                                          End If
                                      End Sub)
 
-        Assert.Equal({"E-Level 1", "Level 1", "Power L1"}, ViewNames(host))
+        Assert.Equal({"E-Level 1", "Level 1"}, ViewNames(host))
+        Assert.Empty(New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(Viewport)))
         Assert.Equal({"Confirm Delete", "Delete Elements", "Duplicate 1 Selected Views", "Duplicate Selected Views"}, dialogs.Select(Function(d) d.Split(":"c)(0)))
     End Sub
 
@@ -368,7 +372,9 @@ Public Class ProjectSetupTests2
         Dim presets = Path.Combine(folder, "Presets.txt")
         Dim source = Path.Combine(folder, "Details.xml")
         File.WriteAllText(source, "<Model title=""Details""><Element id=""1"" class=""ViewSection"" category=""OST_Views"" name=""Typical Detail"" viewType=""Section""/>" &
-                          "<Element id=""2"" class=""ViewSheet"" category=""OST_Sheets"" name=""Notes""><Parameter bip=""SHEET_NUMBER"">G001</Parameter></Element></Model>")
+                          "<Element id=""2"" class=""ViewSheet"" category=""OST_Sheets"" name=""Notes""><Parameter bip=""SHEET_NUMBER"">G001</Parameter></Element>" &
+                          "<Element id=""3"" class=""FamilySymbol"" category=""OST_TitleBlocks"" name=""A0"" family=""Titleblock""/>" &
+                          "<Element id=""4"" class=""FamilyInstance"" category=""OST_TitleBlocks"" name=""A0"" type=""3"" view=""2""/></Model>")
         Dim available As List(Of String) = Nothing
         Dim dialogs = Drive(host, 6, Sub(f)
                                          C(Of Button)(f, "PresetsFileBrowseButton").PerformClick()
@@ -389,6 +395,11 @@ Public Class ProjectSetupTests2
         Assert.Equal({"G001: Notes DrawingSheet", "Typical Detail Section"}, available)
         Assert.Equal({"InsertViewsPreset|Details|G001: Notes|DrawingSheet|" & source}, File.ReadAllLines(presets).Select(Function(l) l.Replace(vbTab, "|")))
         Assert.Equal({"E101 Power", "E102 Lighting (placeholder)", "G001 Notes"}, Sheets(host))
+        ' The sheet's title block came with it, of a type the model holds: the source's family and type.
+        Dim doc = host.ActiveDocument
+        Dim block = New FilteredElementCollector(doc).OfCategory(BuiltInCategory.OST_TitleBlocks).WhereElementIsNotElementType().Single(Function(e) doc.GetElement(e.OwnerViewId).Name = "Notes")
+        Dim blockType = Assert.IsType(Of FamilySymbol)(doc.GetElement(block.GetTypeId()))
+        Assert.Equal({"Titleblock", "A0"}, {blockType.FamilyName, blockType.Name})
         Assert.Equal({"Open", "Open", "Save As Preset", "Finished Inserting Views"}, dialogs.Select(Function(d) d.Split(":"c)(0)))
     End Sub
 
