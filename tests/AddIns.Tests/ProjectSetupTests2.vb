@@ -159,7 +159,7 @@ Public Class ProjectSetupTests2
         Dim dialogs = Drive(host, 5, Sub(f)
                                          Dim grid = C(Of DataGridView)(f, "ManageSheetsDataGridView")
                                          listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value) & " " & CStr(r.Cells(2).Value) & " " & CStr(r.Cells(3).Value)).ToList()
-                                         C(Of ComboBox)(f, "ComboBoxSheetParams").SelectedItem = "ElementID"
+                                         C(Of ComboBox)(f, "ComboBoxSheetParams").SelectedItem = "SHEET_NUMBER"
                                          custom = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(1).Value) & " " & CStr(r.Cells("ColumnCustom").Value)).ToList()
                                          Dim row = CellOf(grid, "E101", 1).OwningRow
                                          row.Cells(1).Value = "E201"
@@ -168,7 +168,7 @@ Public Class ProjectSetupTests2
                                      End Sub)
 
         Assert.Equal({"E101 Power False", "E102 Lighting True"}, listed)
-        Assert.Equal({"E101 31", "E102 33"}, custom)
+        Assert.Equal({"E101 E101", "E102 E102"}, custom)
         Assert.Equal({"E102 Lighting (placeholder)", "E201 Power Plans"}, Sheets(host))
         Assert.Equal({"Modify Sheets: Done setting parameters."}, dialogs)
     End Sub
