@@ -91,7 +91,7 @@ Namespace Autodesk.Revit.DB
             mDoc = document
         End Sub
 
-        ''' <summary>Elements seen in a view: those the view owns, and the model elements (not types, views or levels), but for the categories the view hides.</summary>
+        ''' <summary>Elements seen in a view: those the view owns, and the model elements (not types, families, views or levels), but for the categories the view hides.</summary>
         Public Sub New(document As Document, viewId As ElementId)
             mDoc = document
             If TypeOf document.GetElement(viewId) IsNot View Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The id is not a view's.")
@@ -109,7 +109,7 @@ Namespace Autodesk.Revit.DB
             If el.mOwnerViewId <> ElementId.InvalidElementId Then Return el.mOwnerViewId = mViewId
             Dim schedule = TryCast(mDoc.GetElement(mViewId), ViewSchedule) ' a schedule lists the elements of its category
             If schedule IsNot Nothing AndAlso schedule.Definition.mCategory <> BuiltInCategory.INVALID AndAlso el.mCategory <> schedule.Definition.mCategory Then Return False
-            Return Not (TypeOf el Is ElementType OrElse TypeOf el Is View OrElse TypeOf el Is Level OrElse TypeOf el Is ProjectInfo) AndAlso el.mCategory <> BuiltInCategory.INVALID
+            Return Not (TypeOf el Is ElementType OrElse TypeOf el Is Family OrElse TypeOf el Is View OrElse TypeOf el Is Level OrElse TypeOf el Is ProjectInfo) AndAlso el.mCategory <> BuiltInCategory.INVALID
         End Function
 
         Private Function Items() As IEnumerable(Of Element)

@@ -451,6 +451,7 @@ Namespace Autodesk.Revit.DB
             mDoc.CheckModifiable()
             If Not mDoc.IsFamilyDocument Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The document is not a family document.")
             If name IsNot Nothing AndAlso Parameter(name) IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.ArgumentException("A parameter named """ & name & """ already exists.")
+            mDoc.Touch(mDoc.ProjectInformation) ' the family's data has no element here: so the change counts, and the commit marks the document modified
         End Sub
         Private Shared Function Copy(def As Definition, name As String, group As BuiltInParameterGroup) As Definition
             Dim d As New Definition(name) With {.mDataType = def.GetDataType(), .mGroup = group}

@@ -113,6 +113,35 @@ Public Class PSchedTests
         Assert.Equal(host.Application.SharedParametersFilename, spFile)
     End Sub
 
+    ' The folder run: each family file in the folder is opened, given the parameters, saved and closed.
+    <Fact>
+    Public Sub ParametersAppliedToAFolderOfFamiliesAreSavedInEachFile()
+        Dim host = Open(ProjectXml(), "Tower.xml")
+        Dim spFile = WriteSharedParameterFile(NewFolder())
+        host.Application.SharedParametersFilename = spFile
+        Dim folder = NewFolder()
+        IO.File.WriteAllText(Path.Combine(folder, "Receptacle.rfa"), FamilyXml())
+        IO.File.WriteAllText(Path.Combine(folder, "Switch.rfa"), FamilyXml().Replace("Receptacle", "Switch"))
+
+        Dim dialogs = RunScheduler(host, Sub(f)
+                                             BrowseSharedParameterFile(f, spFile)
+                                             AddToSelection(f, "Circuit Note")
+                                             Control(Of Button)(f, "ProcessFolderOfFamiliesButton").PerformClick()
+                                         End Sub,
+                                   Function(f)
+                                       If f.Text <> "Open" Then Return False
+                                       ChooseFile(f, Path.Combine(folder, "[CURRENT FOLDER]"))
+                                       Return True
+                                   End Function)
+
+        Assert.Contains("Parameter Scheduler: Done Setting Parameters", dialogs)
+        Assert.Empty(host.Application.Documents.Cast(Of Document)().Where(Function(d) d.IsFamilyDocument))
+        For Each file In {"Receptacle.rfa", "Switch.rfa"}
+            Dim saved = host.Application.OpenDocumentFile(Path.Combine(folder, file)).FamilyManager
+            Assert.Equal({"Circuit Note", "Width"}, saved.Parameters.Cast(Of FamilyParameter)().Select(Function(p) p.Definition.Name).OrderBy(Function(n) n))
+        Next
+    End Sub
+
     <Fact>
     Public Sub ASharedParameterAppliedToTheProjectIsBoundToTheChosenCategoryAsATypeParameter()
         Dim host = Open(ProjectXml(), "Tower.xml")
@@ -335,9 +364,10 @@ Public Class PSchedTests
         Assert.Equal({"Circuit Note|""A""|Tip", "Spare||"}, formulas)
     End Sub
 
-    ''' <summary>The test model with a wall type and a fixture schedule (Mark and a shared parameter's field).</summary>
+    ''' <summary>The test model with a wall type, the fixtures' family and a fixture schedule (Mark and a shared parameter's field).</summary>
     Private Shared Function ProjectXml() As String
         Return ModelXml("<Element id=""5"" class=""WallType"" category=""OST_Walls"" name=""Generic""/>" &
+            "<Element id=""7"" class=""Family"" category=""OST_ElectricalFixtures"" name=""Receptacle""/>" &
             "<Element id=""6"" class=""SharedParameterElement"" name=""Spare"" guid=""33333333-3333-3333-3333-333333333333""/>" &
             "<Element id=""30"" class=""ViewSchedule"" category=""OST_Views"" name=""Fixture Schedule"" scheduleCategory=""OST_ElectricalFixtures"">" &
             "<Field parameter=""-5100001"" name=""Mark""/><Field parameter=""6"" name=""Spare""/></Element>")
