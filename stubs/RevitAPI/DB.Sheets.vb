@@ -21,12 +21,13 @@ Namespace Autodesk.Revit.DB
         Friend mCropShape As IList(Of CurveLoop)
         ''' <summary>The annotation crop's offsets from the crop: bottom, top, left, right (feet on paper).</summary>
         Friend mAnnotationCropOffsets As Double() = {0.0208, 0.0208, 0.0208, 0.0208}
-        ''' <summary>A view's name is unique among the views of its type (templates apart).</summary>
+        ''' <summary>A view's name is not empty, and unique among the views of its type (templates apart).</summary>
         Public Overrides Property Name As String
             Get
                 Return mName
             End Get
             Set(value As String)
+                If value = "" Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The name can't be empty.")
                 If TypeOf Me IsNot ViewSheet AndAlso mDoc.Elements.Values.OfType(Of View)().Any(Function(v) v IsNot Me AndAlso v.mViewType = mViewType AndAlso v.mIsTemplate = mIsTemplate AndAlso v.mName = value) Then Throw New Autodesk.Revit.Exceptions.ArgumentException("The name """ & value & """ is already in use.")
                 MyBase.Name = value
             End Set

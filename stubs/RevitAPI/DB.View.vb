@@ -205,11 +205,15 @@ Namespace Autodesk.Revit.DB
             If t IsNot Nothing Then mViewType = CType([Enum].Parse(GetType(ViewType), t), ViewType)
             mIsTemplate = ModelFile.IsTrue(x.Attribute("template"))
             mPrimaryViewId = ModelFile.ParseId(CStr(x.Attribute("primary")))
+            If x.Attribute("scale") IsNot Nothing Then Scale = Integer.Parse(x.Attribute("scale").Value, Globalization.CultureInfo.InvariantCulture)
+            ViewTemplateId = ModelFile.ParseId(CStr(x.Attribute("viewTemplate")))
         End Sub
         Friend Overrides Sub WriteXml(x As Xml.Linq.XElement)
             x.SetAttributeValue("viewType", mViewType.ToString())
             If mIsTemplate Then x.SetAttributeValue("template", "true")
             If mPrimaryViewId <> ElementId.InvalidElementId Then x.SetAttributeValue("primary", mPrimaryViewId.ToString())
+            x.SetAttributeValue("scale", Scale)
+            If ViewTemplateId <> ElementId.InvalidElementId Then x.SetAttributeValue("viewTemplate", ViewTemplateId.ToString())
         End Sub
     End Class
 

@@ -22,8 +22,9 @@
 ' - Element: id (whole number, unique), class (the stand-in's class name: Element, ElementType, FamilySymbol,
 '   FamilyInstance, ProjectInfo, Level, Wall, Room, View, ViewPlan, View3D, ViewSheet), category (a
 '   BuiltInCategory name), name, type (id of its type element), level (id of its level), view (id of the view
-'   that owns it), uniqueId; all but id and class may be left out. Level has elevation, View viewType,
-'   types family (the family name).
+'   that owns it), uniqueId; all but id and class may be left out. Level has elevation, View viewType, scale
+'   (the n of 1:n, 96 when left out) and viewTemplate (the id of its view template), types family (the family
+'   name).
 ' - Location point is "x y z" in feet (with rotation), or start and end "x y z" for a line-based element;
 '   BoundingBox min and max likewise.
 ' - More classes (see DB.ModelElements.vb, DB.Mep.vb, DB.View.vb) with their own attributes: TextNote text;

@@ -50,8 +50,8 @@ Public Class DraftXLTests
     End Function
 
     ' Job 1: the named range becomes a drafting view (text notes, detail lines in the imported styles, the
-    ' filled header cells in the cells' colour) and a DXF; the history records it. With no range selected
-    ' the code's message refuses the draft.
+    ' filled header cells in the cells' colour, the view at the options' scale, 1:1, kept in the saved model)
+    ' and a DXF; the history records it. With no range selected the code's message refuses the draft.
     <Fact>
     Public Sub DraftsNamedRangeIntoDraftingViewAndDxf()
         Dim host = OpenModel(Model)
@@ -81,6 +81,8 @@ Public Class DraftXLTests
         Assert.Equal(2, regions.Count)
         Dim fill = view.GetElementOverrides(regions(0).Id).SurfaceForegroundPatternColor
         Assert.Equal({255, 255, 0}, {CInt(fill.Red), CInt(fill.Green), CInt(fill.Blue)})
+        host.SaveDocument()
+        Assert.Equal(1, DraftingView(host.Application.OpenDocumentFile(doc.PathName), "Book_MyTable").Scale)
         ' The DXF: group code and value pairs, a header naming AutoCAD 2000, the cells' edges and four texts.
         Dim lines = File.ReadAllLines(dxf)
         Assert.True(lines.Length Mod 2 = 0 AndAlso lines(1) = "SECTION" AndAlso lines(7) = "AC1015" AndAlso lines.Last() = "EOF")

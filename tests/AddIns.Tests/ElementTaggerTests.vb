@@ -44,19 +44,21 @@ Public Class ElementTaggerTests
         all.OfType(Of Button)().First(Function(b) b.Text = "OK" OrElse b.DialogResult = DialogResult.OK).PerformClick()
     End Sub
 
+    ' The plan is at 1:48 and the settings were made for 1:96 (the base scale typed in), so the offsets are halved.
     <Fact>
     Public Sub ApplyTagsPlacesTagsByOffsetsAndConditions()
-        Dim host = OpenModel(Model)
+        Dim host = OpenModel(Model.Replace("viewType=""FloorPlan""", "viewType=""FloorPlan"" scale=""48"""))
         Dim finished As Boolean
         Dim dialogs = Answering(Sub() Run(host, "UpdateElementTag"),
                                 Sub(f)
                                     SetSettings(f)
+                                    C(Of TextBox)(f, "TextBoxBaseScale").Text = "96"
                                     Click(f, "ButtonApplyTags")
                                     finished = Application.OpenForms.Cast(Of Form)().Any(Function(m) m.Text = "Finished Creating Tags")
                                 End Sub)
 
         Assert.Equal({"Element Tagger"}, dialogs)
-        Assert.Equal(Expected, Tags(host.ActiveDocument))
+        Assert.Equal({"11 in 3 20 at 2 2.5 0", "14 in 3 20 at 7.5 7 0"}, Tags(host.ActiveDocument))
         Assert.True(finished)
     End Sub
 

@@ -60,7 +60,7 @@ Public Class ProjectSetupTests
     End Sub
 
     ' Create sheets: sheets typed into the grid are made with the chosen title block (placeholders: none);
-    ' a number the model has already is listed as not made, and the others stay.
+    ' a number the model has already, or a sheet with no name, is listed as not made, and the others stay.
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
@@ -69,14 +69,14 @@ Public Class ProjectSetupTests
         Dim dialogs = Open(host, Sub(f)
                                      Tab(f, 1)
                                      C(Of CheckBox)(f, "PlaceHoldersOnlyCheckBox").Checked = placeholders
-                                     Fill(C(Of DataGridView)(f, "SheetsToCreateDataGrid"), {"A101", "Ground"}, {"E001", "Again"}, {"A102", "First"})
+                                     Fill(C(Of DataGridView)(f, "SheetsToCreateDataGrid"), {"A101", "Ground"}, {"E001", "Again"}, {"A102", "First"}, {"A103", ""})
                                      C(Of Button)(f, "CreateViewsSheetsButton").PerformClick()
                                  End Sub)
 
         Dim made = If(placeholders, "0", "1")
         Assert.Equal({"E001 Existing 0", "A101 Ground " & made, "A102 First " & made}, Sheets(host.ActiveDocument))
         Assert.Equal({False, placeholders, placeholders}, New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(ViewSheet)).Cast(Of ViewSheet)().Select(Function(s) s.IsPlaceholder))
-        Assert.Equal({"Project Setup", "Sheet Creation: The following sheets were not created because they either already exist or not enough information was supplied: " & vbCrLf & vbCrLf & "Sheet E001", "Sheet Creation: Done creating new sheets."}, dialogs)
+        Assert.Equal({"Project Setup", "Sheet Creation: The following sheets were not created because they either already exist or not enough information was supplied: " & vbCrLf & vbCrLf & "Sheet E001" & vbCrLf & "Sheet A103", "Sheet Creation: Done creating new sheets."}, dialogs)
     End Sub
 
     ' Create views: a plan with the template locked on and placed on its sheet, one without either; a name

@@ -186,15 +186,11 @@ Public Class ProjectSetupTests2
     End Sub
 
     ' View templates: Apply takes the chosen template's settings (its scale) into the selected view; Lock ties the
-    ' selected view to the template.
+    ' selected view to the template. Both outlast saving and reopening the model.
     <Fact>
     Public Sub TemplatesAreAppliedOrLockedToSelectedViews()
-        Dim host = OpenModel(Model)
+        Dim host = OpenModel(Model.Replace("template=""true""", "template=""true"" scale=""48"""))
         Dim doc = host.ActiveDocument
-        Dim t As New Transaction(doc, "Scale")
-        t.Start()
-        DirectCast(doc.GetElement(New ElementId(6)), View).Scale = 48
-        t.Commit()
         Dim dialogs = Drive(host, 4, Sub(f)
                                          Dim grid = C(Of DataGridView)(f, "ManageViewsDataGridView")
                                          grid.CurrentCell = CellOf(grid, "Level 1", 1)
@@ -208,9 +204,14 @@ Public Class ProjectSetupTests2
                                          AllControls(f).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
                                      End Sub)
 
-        Dim level1 = DirectCast(doc.GetElement(New ElementId(3)), View), level2 = DirectCast(doc.GetElement(New ElementId(5)), View)
-        Assert.Equal({48, -1}, {level1.Scale, level1.ViewTemplateId.IntegerValue})
-        Assert.Equal({96, 6}, {level2.Scale, level2.ViewTemplateId.IntegerValue})
+        host.SaveDocument()
+        Dim saved = host.Application.OpenDocumentFile(doc.PathName)
+
+        For Each d In {doc, saved}
+            Dim level1 = DirectCast(d.GetElement(New ElementId(3)), View), level2 = DirectCast(d.GetElement(New ElementId(5)), View)
+            Assert.Equal({48, -1}, {level1.Scale, level1.ViewTemplateId.IntegerValue})
+            Assert.Equal({96, 6}, {level2.Scale, level2.ViewTemplateId.IntegerValue})
+        Next
         Assert.Equal({"Select View Templates", "View Templates Complete", "Select View Templates"}, dialogs.Take(3).Select(Function(d) d.Split(":"c)(0)))
     End Sub
 
