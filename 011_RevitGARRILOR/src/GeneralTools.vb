@@ -248,9 +248,9 @@ Partial Public Class GeneralTools
                 Dim tempcField As Autodesk.Revit.DB.ExtensibleStorage.Field
                 tempcField = tempcSchema.GetField("RFSharedFilesPath")
                 Dim strUserProfilePath As String = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)
-                ' The value is stored in tokenized form so it resolves per user when read back.
-                If UserSelectedFolder.StartsWith(strUserProfilePath) Then UserSelectedFolder = UserSelectedFolder.Replace(strUserProfilePath, "%UserProfile%")
-                component.Set(Of String)(tempcField, UserSelectedFolder)
+                ' The value is stored in tokenized form so it resolves per user when read back;
+                ' the folder itself is returned.
+                component.Set(Of String)(tempcField, If(UserSelectedFolder.StartsWith(strUserProfilePath), UserSelectedFolder.Replace(strUserProfilePath, "%UserProfile%"), UserSelectedFolder))
                 MyDoc.ProjectInformation.SetEntity(component)
             Catch ex As Exception
                 MsgBox("Unable to store path information.  If this is the first time running the tools, try restarting Revit to correct the issue.  If you continue to receive this message, contact support.", MsgBoxStyle.OkOnly, "Unable To Store")

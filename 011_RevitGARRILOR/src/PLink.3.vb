@@ -435,13 +435,10 @@ Partial Public Class PLink
                     'Get the field references to save data
                     Dim fieldPLinkPath As Autodesk.Revit.DB.ExtensibleStorage.Field = Schema_Renamed.GetField("RFSharedFilesPath")
                     Dim UserProfileFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)
-                    ' The profile prefix becomes the %UserProfile% token, so other users resolve
-                    ' the path to their own profile. For example, "<profile>\Sync\Proj" becomes
-                    ' "%UserProfile%\Sync\Proj".
-                    If DirectoryPath.StartsWith(UserProfileFolder) = True Then
-                        DirectoryPath = DirectoryPath.Replace(UserProfileFolder, "%UserProfile%")
-                    End If
-                    IdMapStorage.Set(Of String)(fieldPLinkPath, DirectoryPath)
+                    ' The profile prefix is stored as the %UserProfile% token, so other users resolve
+                    ' the path to their own profile. For example, "<profile>\Sync\Proj" is stored as
+                    ' "%UserProfile%\Sync\Proj"; the folder itself is returned.
+                    IdMapStorage.Set(Of String)(fieldPLinkPath, If(DirectoryPath.StartsWith(UserProfileFolder), DirectoryPath.Replace(UserProfileFolder, "%UserProfile%"), DirectoryPath))
                     MyDoc.ProjectInformation.SetEntity(IdMapStorage)
 
                 Catch ex As Exception

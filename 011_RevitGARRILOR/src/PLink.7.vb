@@ -18,8 +18,6 @@ Partial Public Class PLink
     ''' when the form comes back from a pick, shows the picked elements.
     ''' </summary>
     Private Sub PLink_Load(sender As Object, e As EventArgs) Handles Me.Load
-        FilteredElement1List = New List(Of Element) : FilteredElement2List = New List(Of Element)
-        Parameter1ValueListMap = New List(Of ElementMap) : Parameter2ValueListMap = New List(Of ElementMap)
         AllParameterMaps = New List(Of ParameterMap) : OrigParameterMaps = New List(Of ParameterMap)
         AllElementMaps = New List(Of ElementMap) : OrigElementMaps = New List(Of ElementMap)
         AllMatchElementRules = New List(Of MatchElementsRule) : OrigMatchElementRules = New List(Of MatchElementsRule)

@@ -90,14 +90,13 @@ Partial Public Class PLink
     ''' Revit Element references stop being usable once the element is deleted or its document
     ''' closes, so IsValidObject should be checked before reuse.
     ''' </summary>
-    Dim FilteredElement1List As List(Of Element)
-    Dim FilteredElement2List As List(Of Element)
+    Dim FilteredElement1List As New List(Of Element)
+    Dim FilteredElement2List As New List(Of Element)
     ''' <summary>
-    ''' Class-level list fields start as Nothing, so each must be given a new list before Add or For
-    ''' Each is used on it.
+    ''' Made once with the form, so both sides stay filled when PLinker shows the form again.
     ''' </summary>
-    Dim Parameter1ValueListMap As List(Of ElementMap)
-    Dim Parameter2ValueListMap As List(Of ElementMap)
+    Dim Parameter1ValueListMap As New List(Of ElementMap)
+    Dim Parameter2ValueListMap As New List(Of ElementMap)
     ''' <summary>
     ''' Starts False, so any check made before setup finishes reads it as not yet initialized.
     ''' </summary>

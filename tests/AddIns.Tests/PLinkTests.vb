@@ -230,7 +230,8 @@ Public Class PLinkTests
         Assert.Equal("T5", Tag(host, 23))
     End Sub
 
-    ' T9 (25) has no air handler: Create/Place Matching Element places an AHU (at the point picked) and, on
+    ' T9 (25) has no air handler: Create/Place Matching Element on a category asks for a family and shows the
+    ' window again with both sides of the match grid; on a family it places an AHU (at the point picked) and, on
     ' the next Idling, writes T9 to it, then the window opens again.
     <Fact>
     Public Sub CreateMatchingElementPlacesItAndWritesTheValueOnIdling()
@@ -238,16 +239,26 @@ Public Class PLinkTests
         WriteMaps(host)
         host.PickAnswers.Enqueue(New XYZ(7, 7, 0))
         Dim reopened = False
-        RunLinker(host, Sub(f)
-                            SelectNode(f, "TreeView1", "[Mechanical Equipment] AHU")
-                            CType(Ctl(f, "Elem1ParameterComboBox"), ComboBox).SelectedItem = "Tag"
-                            SelectNode(f, "TreeView2", "Generic Model")
-                            CType(Ctl(f, "Elem2ParameterCombobox"), ComboBox).SelectedItem = "Tag"
-                            CType(Ctl(f, "CheckBoxShowMissingMatches"), CheckBox).Checked = True
-                            Dim grid = CType(Ctl(f, "ParameterMatchesDataGridView"), DataGridView)
-                            ClickCell(grid, grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "").Index, 2)
-                            Click(f, "ButtonCreateMatchElement")
-                        End Sub)
+        Dim rows As New List(Of String)
+        Dim messages = RunLinker(host, Sub(f)
+                                           SelectNode(f, "TreeView1", "Mechanical Equipment")
+                                           CType(Ctl(f, "Elem1ParameterComboBox"), ComboBox).SelectedItem = "Tag"
+                                           SelectNode(f, "TreeView2", "Generic Model")
+                                           CType(Ctl(f, "Elem2ParameterCombobox"), ComboBox).SelectedItem = "Tag"
+                                           CType(Ctl(f, "CheckBoxShowMissingMatches"), CheckBox).Checked = True
+                                           Dim grid = CType(Ctl(f, "ParameterMatchesDataGridView"), DataGridView)
+                                           ClickCell(grid, grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "").Index, 2)
+                                           Click(f, "ButtonCreateMatchElement")
+                                       End Sub,
+                                       Sub(f)
+                                           SelectNode(f, "TreeView1", "[Mechanical Equipment] AHU")
+                                           Dim grid = CType(Ctl(f, "ParameterMatchesDataGridView"), DataGridView)
+                                           rows.AddRange(grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join("/", r.Cells.Cast(Of DataGridViewCell)().Take(4).Select(Function(c) CStr(c.Value)))))
+                                           If rows.Contains("//T9/25") Then ClickCell(grid, rows.IndexOf("//T9/25"), 2)
+                                           Click(f, "ButtonCreateMatchElement")
+                                       End Sub)
+        Assert.Equal({"21/T1/T1/23", "//T9/25"}, rows)
+        Assert.Equal({"Select a family in the Source TreeView above in order to create a new element.: Select a Family"}, messages)
         Dim placed = New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(FamilyInstance)).ToElements().Single(Function(e) e.Location IsNot Nothing AndAlso DirectCast(e.Location, LocationPoint).Point.IsAlmostEqualTo(New XYZ(7, 7, 0)))
 
         Answering(Sub() host.RaiseIdling(), Sub(f) reopened = (f.Name = "PLink"))
@@ -334,6 +345,7 @@ Public Class PLinkTests
     End Sub
 
     ' The settings folder stored in Project Information holds the maps file; Reset Path goes back to the model's folder.
+    ' Where neither is there, the folder the user picks is used at once and stored, under the profile as %UserProfile%.
     <Fact>
     Public Sub StoredSettingsFolderHoldsTheMapsUntilThePathIsReset()
         Dim folder = NewFolder()
@@ -345,8 +357,17 @@ Public Class PLinkTests
                             GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Ctl(f, "ResetPathLinkLabel"), {New LinkLabelLinkClickedEventArgs(Nothing)})
                             paths.Add(Ctl(f, "ProjectPathLabel").Text)
                         End Sub)
+        Dim profile = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) ' the tests' HOME
+        Dim picked = Path.Combine(profile, Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(picked)
+        Dim unreachable = OpenModel(ModelXml(central:="\\server\projects\Tower.rvt"))
+        Dim linker As Form = Nothing
+        Answering(Sub() Run(unreachable, "UpdatePLinker"), Sub(f) If f.Name = "PLink" Then linker = f Else ChooseFile(f, picked & "/[CURRENT FOLDER]"))
+        paths.Add(Ctl(linker, "ProjectPathLabel").Text) ' it asks while it loads: its label is read once it has closed
+        Dim schema = ExtensibleStorage.Schema.Lookup(New Guid("DF0080CB-DA99-40DC-9415-E53F280AA1FD"))
 
-        Assert.Equal({folder & "\ParameterLinkerMaps_Tower.txt", MapsFile(host)}, paths.Select(Function(p) p.Replace("Project Linked Parameter Settings Saved To: ", "")))
+        Assert.Equal({folder & "\ParameterLinkerMaps_Tower.txt", MapsFile(host), picked & "\ParameterLinkerMaps_Tower.txt"}, paths.Select(Function(p) p.Replace("Project Linked Parameter Settings Saved To: ", "")))
+        Assert.Equal("%UserProfile%" & picked.Substring(profile.Length), unreachable.ActiveDocument.ProjectInformation.GetEntity(schema).Get(Of String)(schema.GetField("RFSharedFilesPath")))
     End Sub
 
 End Class
