@@ -1032,12 +1032,9 @@ Public Class PlinkUpdater
                 Dim fld As ExtensibleStorage.Field = ProjectTools.GetField("RFSharedFilesPath")
                 Dim eachUsersDocumentsPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)
                 ' A path under the choosing user's profile is stored with that prefix replaced.
-                ' For example, "<profile>\Shared" becomes "%UserProfile%\Shared", and
-                ' GetPLinkFilePath expands it for each user.
-                If ReturnPath.StartsWith(eachUsersDocumentsPath) Then
-                    ReturnPath = ReturnPath.Replace(eachUsersDocumentsPath, "%UserProfile%")
-                End If
-                ent.Set(Of String)(fld, ReturnPath)
+                ' For example, "<profile>\Shared" is stored as "%UserProfile%\Shared", and
+                ' GetPLinkFilePath expands it for each user; the folder itself is returned.
+                ent.Set(Of String)(fld, If(ReturnPath.StartsWith(eachUsersDocumentsPath), ReturnPath.Replace(eachUsersDocumentsPath, "%UserProfile%"), ReturnPath))
                 MyDoc.ProjectInformation.SetEntity(ent)
             Catch ex As Exception
                 MsgBox("Unable to store path information.  If this is the first time running the tools, try restarting Revit to correct the issue.  If you continue to receive this message, contact support.", MsgBoxStyle.OkOnly, "Unable To Store")
