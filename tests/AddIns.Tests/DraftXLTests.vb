@@ -86,15 +86,16 @@ Public Class DraftXLTests
         ' The DXF: group code and value pairs, a header naming AutoCAD 2000, the cells' edges and four texts.
         Dim lines = File.ReadAllLines(dxf)
         Assert.True(lines.Length Mod 2 = 0 AndAlso lines(1) = "SECTION" AndAlso lines(7) = "AC1015" AndAlso lines.Last() = "EOF")
-        Dim entities = Enumerable.Range(0, lines.Length \ 2).Where(Function(i) lines(2 * i).Trim() = "0").Select(Function(i) lines(2 * i + 1)).ToList()
-        Assert.Equal(4, entities.Where(Function(e) e = "MTEXT").Count())
-        Assert.True(entities.Where(Function(e) e = "LINE").Count() >= 6)
-        ' Each text note sits in its cell where the DXF puts its text: at the MTEXT's X, between the MTEXT's Y (the
-        ' cell's top) and the next cell edge below it (the notes in feet, the DXF in inches).
+        ' Each entity: its group codes and values, the first (code 0) naming it.
         Dim groups As New List(Of Dictionary(Of String, String))
         For i = 0 To lines.Length - 2 Step 2
             If lines(i).Trim() = "0" Then groups.Add(New Dictionary(Of String, String) From {{"0", lines(i + 1)}}) Else groups.Last()(lines(i).Trim()) = lines(i + 1)
         Next
+        Dim entities = groups.Select(Function(g) g("0")).ToList()
+        Assert.Equal(4, entities.Where(Function(e) e = "MTEXT").Count())
+        Assert.True(entities.Where(Function(e) e = "LINE").Count() >= 6)
+        ' Each text note sits in its cell where the DXF puts its text: at the MTEXT's X, between the MTEXT's Y (the
+        ' cell's top) and the next cell edge below it (the notes in feet, the DXF in inches).
         Dim edges = groups.Where(Function(g) g("0") = "LINE" AndAlso g("20") = g("21")).Select(Function(g) CDbl(g("20"))).ToList()
         Dim notes = InView(Of TextNote)(doc, view)
         For Each m In groups.Where(Function(g) g("0") = "MTEXT")
