@@ -1017,7 +1017,7 @@ Public Class PlinkUpdater
             ReturnPath = MyDirInfo.FullName
 
             ' Commit runs even when storing failed, and the chosen path is returned either way.
-            Dim t = New Transaction(MyDoc, "StoreProjectPath")
+            Dim t = New SubTransaction(MyDoc)
             t.Start()
             Try
                 Dim guid As New Guid("DF0080CB-DA99-40DC-9415-E53F280AA1FD")

@@ -13,8 +13,8 @@ Public Class PLinkTests
     End Function
 
     ''' <summary>An air handler (21, Tag T1) and two generic models (23 Tag T1, 25 Tag T9); each has a Note.</summary>
-    Private Shared Function Model(Optional more As String = "") As HostSession
-        Return OpenModel(ModelXml(more &
+    Private Shared Function Model(Optional more As String = "", Optional central As String = "") As HostSession
+        Return OpenModel(ModelXml(central:=central, more:=more &
             "<Element id=""20"" class=""FamilySymbol"" category=""OST_MechanicalEquipment"" name=""AHU-1"" family=""AHU""/>" & Instance(21, 20, "OST_MechanicalEquipment", "T1") &
             "<Element id=""22"" class=""FamilySymbol"" category=""OST_GenericModel"" name=""Box-1"" family=""Box""/>" & Instance(23, 22, "OST_GenericModel", "T1") &
             Instance(25, 22, "OST_GenericModel", "T9")))
@@ -205,6 +205,35 @@ Public Class PLinkTests
 
         Assert.StartsWith("Auto-Update Enabled", dialogs.Last())
         Assert.Equal({"T5", "T6", "T9"}, {pushed, Tag(host, 21), Tag(host, 25)})
+    End Sub
+
+    ' Where the model's folder can't be reached and no folder is stored (the form's own prompt was cancelled: it
+    ' uses its Documents fallback), the updater asks during the edit; the folder picked is stored with the model and
+    ' its maps file (here 21 to 25, not the form's 21 to 23) is synced in that edit and the next.
+    <Fact>
+    Public Sub AutoSyncAsksOnceForAFolderWhenTheModelsFolderCantBeReached()
+        Dim host = Model(central:="\\server\projects\Tower.rvt")
+        Dim profile = Environment.GetFolderPath(Environment.SpecialFolder.UserProfile) ' the tests' HOME
+        Dim picked = Path.Combine(profile, Guid.NewGuid().ToString("N"))
+        Dim fallback = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "BradeRia Files", "Parameter Linker Files")
+        Directory.CreateDirectory(picked)
+        Directory.CreateDirectory(fallback)
+        WriteMaps(host, 21, 23)
+        File.Copy(MapsFile(host), Path.Combine(fallback, "ParameterLinkerMaps_Tower.txt"), True)
+        WriteMaps(host, 21, 25)
+        File.Move(MapsFile(host), Path.Combine(picked, "ParameterLinkerMaps_Tower.txt"))
+        ' The form asks while it loads (the prompt is cancelled); auto-sync is turned on once it has shown.
+        Answering(Sub() Run(host, "UpdatePLinker"), Sub(f) If f.Name = "PLink" Then AddHandler f.Shown, Sub() EnableAutoSync(f))
+
+        Dim asked = Answering(Sub() SetTag(host, 21, "T5"), Sub(f) ChooseFile(f, picked & "/[CURRENT FOLDER]"))
+        Dim pushed = {Tag(host, 23), Tag(host, 25)}
+        Dim again = Answering(Sub() SetTag(host, 21, "T6"))
+        host.ActiveDocument.Save()
+
+        Assert.Equal({"Central Folder Not Accessible", "Set common folder path for storing project settings.  Choose one folder for all project users."}, asked.Select(Function(d) d.Split(":"c)(0)))
+        Assert.Empty(again)
+        Assert.Equal({"T1", "T5", "T6"}, pushed.Concat({Tag(host, 25)}))
+        Assert.Contains("%UserProfile%" & picked.Substring(profile.Length), File.ReadAllText(host.ActiveDocument.PathName))
     End Sub
 
     ' Mac2 takes a clock set back as tampering: the gate gives 3 and the Bridge opens the linker update-only.
