@@ -89,9 +89,9 @@ namespace Revit.GARRILOR
                     // files are upgraded.
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        // FileVersion can be null for a file with no version resource, making
-                        // ToString throw; the outer catch then skips all remaining DLL checks.
-                        if(String.Compare(System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate).FileVersion.ToString(),RibbonDLLVersion)<0) // if the installer version is newer than the current version then update current version
+                        // A file with no version resource reads as 0.0.0.0 and is replaced.
+                        System.Diagnostics.FileVersionInfo RibbonInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
+                        if(new Version(RibbonInfo.FileMajorPart, RibbonInfo.FileMinorPart, RibbonInfo.FileBuildPart, RibbonInfo.FilePrivatePart).CompareTo(new Version(RibbonDLLVersion))<0) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
@@ -112,7 +112,8 @@ namespace Revit.GARRILOR
                     FilePathToCheckForUpdate = PerUserInstallFolderToUse + "Contents\\2021Bridge.dll";// read the dll version of the per computer or user addin and update if needed
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        if(String.Compare(System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate).FileVersion.ToString(),BridgeDLLVersion)<0) // if the installer version is newer than the current version then update current version
+                        System.Diagnostics.FileVersionInfo BridgeInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
+                        if(new Version(BridgeInfo.FileMajorPart, BridgeInfo.FileMinorPart, BridgeInfo.FileBuildPart, BridgeInfo.FilePrivatePart).CompareTo(new Version(BridgeDLLVersion))<0) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
@@ -128,7 +129,8 @@ namespace Revit.GARRILOR
                     FilePathToCheckForUpdate = PerUserInstallFolderToUse + "Contents\\2021AddIns.dll";// read the dll version of the per computer or user addin and update if needed
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        if(String.Compare(System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate).FileVersion.ToString(),AddInsDLLVersion)<0) // if the installer version is newer than the current version then update current version
+                        System.Diagnostics.FileVersionInfo AddInsInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
+                        if(new Version(AddInsInfo.FileMajorPart, AddInsInfo.FileMinorPart, AddInsInfo.FileBuildPart, AddInsInfo.FilePrivatePart).CompareTo(new Version(AddInsDLLVersion))<0) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
@@ -144,7 +146,8 @@ namespace Revit.GARRILOR
                     FilePathToCheckForUpdate = PerUserInstallFolderToUse + "Contents\\2021ParameterXfmr.dll";// read the dll version of the per computer or user addin and update if needed
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        if(String.Compare(System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate).FileVersion.ToString(),ParameterXFMRDLLVersion)<0) // if the installer version is newer than the current version then update current version
+                        System.Diagnostics.FileVersionInfo ParameterXfmrInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
+                        if(new Version(ParameterXfmrInfo.FileMajorPart, ParameterXfmrInfo.FileMinorPart, ParameterXfmrInfo.FileBuildPart, ParameterXfmrInfo.FilePrivatePart).CompareTo(new Version(ParameterXFMRDLLVersion))<0) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
@@ -160,7 +163,8 @@ namespace Revit.GARRILOR
                     FilePathToCheckForUpdate = PerUserInstallFolderToUse + "Contents\\2021FormGraph.dll";// read the dll version of the per computer or user addin and update if needed
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        if(String.Compare(System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate).FileVersion.ToString(),FormGraphDLLVersion)<0) // if the installer version is newer than the current version then update current version
+                        System.Diagnostics.FileVersionInfo FormGraphInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
+                        if(new Version(FormGraphInfo.FileMajorPart, FormGraphInfo.FileMinorPart, FormGraphInfo.FileBuildPart, FormGraphInfo.FilePrivatePart).CompareTo(new Version(FormGraphDLLVersion))<0) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
