@@ -152,7 +152,7 @@ namespace Revit.GARRILOR
                     // not installed.
                     if (File.Exists(LocalFilePath))
                     {
-                        if (string.Compare(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString(), Version2023RibbonValue) < 0)
+                        if (new Version(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString()) < new Version(Version2023RibbonValue))
                         {
                             try
                             {
@@ -174,7 +174,7 @@ namespace Revit.GARRILOR
                     LocalFilePath = InstallFolder + "Contents\\" + VersionYear + "Bridge.dll";
                     if (File.Exists(LocalFilePath))
                     {
-                        if (string.Compare(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString(), Version2023Bridge) < 0)
+                        if (new Version(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString()) < new Version(Version2023Bridge))
                         {
                             try
                             {
@@ -191,7 +191,7 @@ namespace Revit.GARRILOR
                     LocalFilePath = InstallFolder + "Contents\\" + VersionYear + "AddIns.dll";
                     if (File.Exists(LocalFilePath))
                     {
-                        if (string.Compare(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString(), Version2023AddInsValue) < 0)
+                        if (new Version(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString()) < new Version(Version2023AddInsValue))
                         {
                             try
                             {
@@ -208,7 +208,7 @@ namespace Revit.GARRILOR
                     LocalFilePath = InstallFolder + "Contents\\" + VersionYear + "ParameterXfmr.dll";
                     if (File.Exists(LocalFilePath))
                     {
-                        if (string.Compare(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString(), Version2023ParamXfmrValue) < 0)
+                        if (new Version(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString()) < new Version(Version2023ParamXfmrValue))
                         {
                             try
                             {
@@ -226,7 +226,7 @@ namespace Revit.GARRILOR
                     LocalFilePath = InstallFolder + "Contents\\"+ VersionYear +"FormGraph.dll";
                     if (File.Exists(LocalFilePath))
                     {
-                        if (string.Compare(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString(), Version2023FormGraph) < 0)
+                        if (new Version(FileVersionInfo.GetVersionInfo(LocalFilePath).FileVersion.ToString()) < new Version(Version2023FormGraph))
                         {
                             try
                             {
