@@ -81,8 +81,9 @@ public class InstallTests
         finally { Directory.Delete(Plugin, true); }
     }
 
-    // Only what sorts below the embedded version is written again and recorded: here the AddIns (the SDK's
-    // default file version 1.0.0.0) and the C# compiler (an older Roslyn), recorded with their versions.
+    // Only what is below the embedded version is written again and recorded: here the C# compiler (an older Roslyn)
+    // and the compiler core (a build number with fewer digits), recorded with their versions. The AddIns at the SDK's
+    // default file version 1.0.0.0 is the embedded 1.0.0.00 and stays as it is.
     [Fact]
     public void AStaleLibraryInTheBundleIsReplacedAtStartAndRecordedWithItsVersion()
     {
@@ -92,13 +93,16 @@ public class InstallTests
             Start();
             Stale(Path.Combine(Contents, "2025AddIns.dll"), "1.0.0.0");
             Stale(Path.Combine(Contents, "Microsoft.CodeAnalysis.CSharp.dll"), "4.700.0.0");
+            Stale(Path.Combine(Contents, "Microsoft.CodeAnalysis.dll"), "4.800.23.9999");
+            var current = File.ReadAllBytes(Path.Combine(Contents, "2025AddIns.dll"));
             File.Delete(UpdatesIni);
 
             Start();
 
-            AssertInstalled("2025AddIns.dll");
+            Assert.Equal(current, File.ReadAllBytes(Path.Combine(Contents, "2025AddIns.dll")));
             AssertInstalled("Microsoft.CodeAnalysis.CSharp.dll");
-            Assert.Equal(new[] { "[2025AddIns]=1.0.0.00", "[CodeAnalysis_CSharp]=4.800.23.55801" }, File.ReadAllLines(UpdatesIni));
+            AssertInstalled("Microsoft.CodeAnalysis.dll");
+            Assert.Equal(new[] { "[CodeAnalysis_CSharp]=4.800.23.55801", "[CodeAnalysis]=4.800.23.55801" }, File.ReadAllLines(UpdatesIni));
         }
         finally { Directory.Delete(Plugin, true); }
     }

@@ -63,6 +63,12 @@ namespace Revit.GARRILOR
         /// This path is only checked for an existing manifest. Nothing is ever written here.
         /// </summary>
         private string PerComputerInstallFolder = AppDataPath + @"\Autodesk\ApplicationPlugins\" + @"ZenvarexToolsForRevit2025.bundle\Contents\";
+        private static bool IsOlderVersion(string file, string version)
+        {
+            FileVersionInfo info = FileVersionInfo.GetVersionInfo(file);
+            return new Version(info.FileMajorPart, info.FileMinorPart, info.FileBuildPart, info.FilePrivatePart).CompareTo(new Version(version)) < 0;
+        }
+
         private void LoadBradeRia(UIControlledApplication application)
         {
           
@@ -71,7 +77,7 @@ namespace Revit.GARRILOR
             // set update file info
             string UpdateParameterXfmr = @"1.0.0.00";
             // These are the versions of the embedded libraries. An installed file is replaced only
-            // when its version sorts below the value here, so each one must be raised along with
+            // when its version is below the value here, so each one must be raised along with
             // its resource.
             string UpdateAddIns = @"1.0.0.00";
             string UpdateBridge = @"1.0.0.00";
@@ -92,7 +98,7 @@ namespace Revit.GARRILOR
                     string FileToCheck = "";
                     FileToCheck = ContentsFolder + @"Contents\" + VersionYear + @"Ribbon.dll";
 
-                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), UpdateRibbonFiles) < 0)
+                    if (System.IO.File.Exists(FileToCheck) && IsOlderVersion(FileToCheck, UpdateRibbonFiles))
                     {
                         // Each library is updated on its own, so a locked or failed write leaves
                         // that file unchanged and the remaining checks still run.
@@ -106,7 +112,7 @@ namespace Revit.GARRILOR
 
                    
                     FileToCheck = ContentsFolder + @"Contents\" + VersionYear + @"Bridge.dll";
-                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), UpdateBridge) < 0)
+                    if (System.IO.File.Exists(FileToCheck) && IsOlderVersion(FileToCheck, UpdateBridge))
                     {
                         try
                         {
@@ -118,7 +124,7 @@ namespace Revit.GARRILOR
 
                     
                     FileToCheck = ContentsFolder + @"Contents\" + VersionYear + @"AddIns.dll";
-                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), UpdateAddIns) < 0)
+                    if (System.IO.File.Exists(FileToCheck) && IsOlderVersion(FileToCheck, UpdateAddIns))
                     {
                         try
                         {
@@ -130,7 +136,7 @@ namespace Revit.GARRILOR
 
                     
                     FileToCheck = ContentsFolder + @"Contents\" + VersionYear + @"ParameterXfmr.dll";
-                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), UpdateParameterXfmr) < 0)
+                    if (System.IO.File.Exists(FileToCheck) && IsOlderVersion(FileToCheck, UpdateParameterXfmr))
                     {
                         try
                         {
@@ -142,7 +148,7 @@ namespace Revit.GARRILOR
 
                    
                     FileToCheck = ContentsFolder + @"Contents\" + @"Microsoft.CodeAnalysis.CSharp.dll";
-                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), UpdateCodeAnalysis) < 0)
+                    if (System.IO.File.Exists(FileToCheck) && IsOlderVersion(FileToCheck, UpdateCodeAnalysis))
                     {
                         try
                         {
@@ -153,7 +159,7 @@ namespace Revit.GARRILOR
                     }
 
                     FileToCheck = ContentsFolder + @"Contents\" + @"Microsoft.CodeAnalysis.dll";
-                    if (System.IO.File.Exists(FileToCheck) && string.Compare(FileVersionInfo.GetVersionInfo(FileToCheck).FileVersion.ToString(), UpdateCodeAnalysis) < 0)
+                    if (System.IO.File.Exists(FileToCheck) && IsOlderVersion(FileToCheck, UpdateCodeAnalysis))
                     {
                         try
                         {
