@@ -112,7 +112,7 @@ namespace Revit.GARRILOR
                         // restored.
                         if (File.Exists(PathToDllPossiblyInUpdatesFolder))
                         {
-                            if (String.Compare(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString(), BuildOfRibbon) < 0)
+                            if (new Version(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString()) < new Version(BuildOfRibbon))
                             {
                                 try
                                 {
@@ -131,7 +131,7 @@ namespace Revit.GARRILOR
                         PathToDllPossiblyInUpdatesFolder = RFbasePath + "Contents\\" + VersionYear + "Bridge.dll";
                         if (File.Exists(PathToDllPossiblyInUpdatesFolder))
                         {
-                            if (String.Compare(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString(), BuildOfBridge) < 0)
+                            if (new Version(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString()) < new Version(BuildOfBridge))
                             {
                                 try
                                 {
@@ -145,7 +145,7 @@ namespace Revit.GARRILOR
                         PathToDllPossiblyInUpdatesFolder = RFbasePath + "Contents\\" + VersionYear + "AddIns.dll";
                         if (File.Exists(PathToDllPossiblyInUpdatesFolder))
                         {
-                            if (String.Compare(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString(), BuildOfAddins) < 0)
+                            if (new Version(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString()) < new Version(BuildOfAddins))
                             {
                                 try
                                 {
@@ -160,7 +160,7 @@ namespace Revit.GARRILOR
                         if (File.Exists(PathToDllPossiblyInUpdatesFolder))
                         {
 
-                            if (String.Compare(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString(), BuildOfParameterXfmr) < 0)
+                            if (new Version(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString()) < new Version(BuildOfParameterXfmr))
                             {
                                 try
                                 {
@@ -174,7 +174,7 @@ namespace Revit.GARRILOR
                         PathToDllPossiblyInUpdatesFolder = RFbasePath + "Contents\\" + VersionYear + "FormGraph.dll";
                         if (File.Exists(PathToDllPossiblyInUpdatesFolder))
                         {
-                            if (String.Compare(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString(), BuildOfFormGraph) < 0)
+                            if (new Version(FileVersionInfo.GetVersionInfo(PathToDllPossiblyInUpdatesFolder).FileVersion.ToString()) < new Version(BuildOfFormGraph))
                             {
                                 try
                                 {

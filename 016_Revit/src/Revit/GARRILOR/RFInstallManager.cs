@@ -95,9 +95,9 @@ namespace Revit.GARRILOR
                     // manifest found in the per-computer location alone updates nothing here.
                     if (File.Exists(destPath))
                     {
-                        // Replaces the library only when the installed version sorts lower than
+                        // Replaces the library only when the installed version is lower than
                         // the embedded one. Equal or higher versions are left alone.
-                        if (String.Compare(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString(), atm2024RibbonVersion) < 0)
+                        if (new Version(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString()) < new Version(atm2024RibbonVersion))
                         {
                             // write the new dll only if same name but newer version than old dll:
                             try
@@ -120,8 +120,8 @@ namespace Revit.GARRILOR
                     if (File.Exists(destPath))
                     {
                         // Same rule as the ribbon library: replace and record only when the
-                        // installed version sorts lower.
-                        if (String.Compare(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString(), atm2024BridgeVersion) < 0)
+                        // installed version is lower.
+                        if (new Version(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString()) < new Version(atm2024BridgeVersion))
                         {
                             // write the new dll only if same name but newer version than old dll:
                             try
@@ -141,8 +141,8 @@ namespace Revit.GARRILOR
                     if (File.Exists(destPath))
                     {
                         // Same rule as the ribbon library: replace and record only when the
-                        // installed version sorts lower.
-                        if (String.Compare(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString(), atm2024AddInsVersion) < 0)
+                        // installed version is lower.
+                        if (new Version(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString()) < new Version(atm2024AddInsVersion))
                         {
                             // write the new dll only if same name but newer version than old dll:
                             try
@@ -162,8 +162,8 @@ namespace Revit.GARRILOR
                     if (File.Exists(destPath))
                     {
                         // Same rule as the ribbon library: replace and record only when the
-                        // installed version sorts lower.
-                        if (String.Compare(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString(), atm2024ParameterXfmrVersion) < 0)
+                        // installed version is lower.
+                        if (new Version(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString()) < new Version(atm2024ParameterXfmrVersion))
                         {
                             // write the new dll only if same name but newer version than old dll:
                             try
@@ -182,7 +182,7 @@ namespace Revit.GARRILOR
                     destPath = PerUserInstallFolderLocal + "Contents\\2024FormGraph.dll";
                     if (File.Exists(destPath))
                     {
-                        if (String.Compare(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString(), atm2024FormGraphVersion) < 0)
+                        if (new Version(FileVersionInfo.GetVersionInfo(destPath).FileVersion.ToString()) < new Version(atm2024FormGraphVersion))
                         {
                             // write the new dll only if same name but newer version than old dll:
                             try
