@@ -1,7 +1,7 @@
 ' Stand-in for more of the host API's Autodesk.Revit.DB members that the Parameter Transformer's filter and
-' modify paths read (ParameterXfmrForm .2-.14): MEP systems, groups, area and spatial element tags, tag texts,
-' text note alignment and wrapping, a revision cloud's sketch, phase status and the rooms/spaces of an
-' instance by phase and a panel schedule's view.
+' modify paths read (the ParameterXfmrForm pieces that list, name, read, write, filter and count elements):
+' MEP systems, groups, area and spatial element tags, tag texts, text note alignment and wrapping, a revision
+' cloud's sketch, phase status and the rooms/spaces of an instance by phase and a panel schedule's view.
 Imports Autodesk.Revit.DB.Architecture
 Imports Autodesk.Revit.DB.Electrical
 
