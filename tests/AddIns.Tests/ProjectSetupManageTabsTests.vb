@@ -3,7 +3,7 @@ Imports ClosedXML.Excel
 
 ' Project Setup's tabs 5-8 (manage views and viewports, manage sheets, insert views, worksets), on a model made
 ' here, the form opened by the ribbon's command and driven through its controls.
-Public Class ProjectSetupTests2
+Public Class ProjectSetupManageTabsTests
 
     ''' <summary>
     ''' Opens Project Setup on the model, shows the tab and drives it (answer drives the other windows it opens);
