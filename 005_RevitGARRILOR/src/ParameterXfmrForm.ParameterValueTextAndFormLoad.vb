@@ -334,7 +334,7 @@ Partial Public Class ParameterXfmrForm
         MyDoc = MyApp.ActiveUIDocument.Document
 
         'Only run in the supported Revit version
-        If MyApp.Application.VersionNumber <> 2025 Then
+        If MyApp.Application.VersionNumber <> Version Then
             MsgBox("This version of Revit appears to be unsupported by this application.  Please contact the supplier if you feel you have received this in error.", , "Version Exception")
             Me.Close()
         Else
