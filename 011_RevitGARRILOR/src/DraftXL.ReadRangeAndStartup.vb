@@ -35,10 +35,10 @@ Partial Public Class DraftXL
         Dim AmountOfCoresToUse As Integer
         ' Uses at most 8 blocks, and never more blocks than rows, so each block can get at least
         ' one row.
-        If RowsTotal < 8 Then
+        If RowsTotal < NumberOfThreadsToUse Then
             AmountOfCoresToUse = RowsTotal
         Else
-            AmountOfCoresToUse = 8
+            AmountOfCoresToUse = NumberOfThreadsToUse
         End If
 
         Dim subRange As Microsoft.Office.Interop.Excel.Range
