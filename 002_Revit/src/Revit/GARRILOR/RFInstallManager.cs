@@ -53,6 +53,11 @@ namespace Revit.GARRILOR
             return Result.Succeeded;
         }
 
+        private static bool IsOlderVersion(string file, string version)
+        {
+            FileVersionInfo info = FileVersionInfo.GetVersionInfo(file);
+            return new Version(info.FileMajorPart, info.FileMinorPart, info.FileBuildPart, info.FilePrivatePart).CompareTo(new Version(version)) < 0;
+        }
         
         //***********************
         private void LoadBradeRia(UIControlledApplication application) {
@@ -90,8 +95,7 @@ namespace Revit.GARRILOR
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
                         // A file with no version resource reads as 0.0.0.0 and is replaced.
-                        System.Diagnostics.FileVersionInfo RibbonInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
-                        if(new Version(RibbonInfo.FileMajorPart, RibbonInfo.FileMinorPart, RibbonInfo.FileBuildPart, RibbonInfo.FilePrivatePart).CompareTo(new Version(RibbonDLLVersion))<0) // if the installer version is newer than the current version then update current version
+                        if(IsOlderVersion(FilePathToCheckForUpdate, RibbonDLLVersion)) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
@@ -112,8 +116,7 @@ namespace Revit.GARRILOR
                     FilePathToCheckForUpdate = PerUserInstallFolderToUse + "Contents\\2021Bridge.dll";// read the dll version of the per computer or user addin and update if needed
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        System.Diagnostics.FileVersionInfo BridgeInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
-                        if(new Version(BridgeInfo.FileMajorPart, BridgeInfo.FileMinorPart, BridgeInfo.FileBuildPart, BridgeInfo.FilePrivatePart).CompareTo(new Version(BridgeDLLVersion))<0) // if the installer version is newer than the current version then update current version
+                        if(IsOlderVersion(FilePathToCheckForUpdate, BridgeDLLVersion)) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
@@ -129,8 +132,7 @@ namespace Revit.GARRILOR
                     FilePathToCheckForUpdate = PerUserInstallFolderToUse + "Contents\\2021AddIns.dll";// read the dll version of the per computer or user addin and update if needed
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        System.Diagnostics.FileVersionInfo AddInsInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
-                        if(new Version(AddInsInfo.FileMajorPart, AddInsInfo.FileMinorPart, AddInsInfo.FileBuildPart, AddInsInfo.FilePrivatePart).CompareTo(new Version(AddInsDLLVersion))<0) // if the installer version is newer than the current version then update current version
+                        if(IsOlderVersion(FilePathToCheckForUpdate, AddInsDLLVersion)) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
@@ -146,8 +148,7 @@ namespace Revit.GARRILOR
                     FilePathToCheckForUpdate = PerUserInstallFolderToUse + "Contents\\2021ParameterXfmr.dll";// read the dll version of the per computer or user addin and update if needed
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        System.Diagnostics.FileVersionInfo ParameterXfmrInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
-                        if(new Version(ParameterXfmrInfo.FileMajorPart, ParameterXfmrInfo.FileMinorPart, ParameterXfmrInfo.FileBuildPart, ParameterXfmrInfo.FilePrivatePart).CompareTo(new Version(ParameterXFMRDLLVersion))<0) // if the installer version is newer than the current version then update current version
+                        if(IsOlderVersion(FilePathToCheckForUpdate, ParameterXFMRDLLVersion)) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
@@ -163,8 +164,7 @@ namespace Revit.GARRILOR
                     FilePathToCheckForUpdate = PerUserInstallFolderToUse + "Contents\\2021FormGraph.dll";// read the dll version of the per computer or user addin and update if needed
                     if(File.Exists(FilePathToCheckForUpdate))
                     {
-                        System.Diagnostics.FileVersionInfo FormGraphInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(FilePathToCheckForUpdate);
-                        if(new Version(FormGraphInfo.FileMajorPart, FormGraphInfo.FileMinorPart, FormGraphInfo.FileBuildPart, FormGraphInfo.FilePrivatePart).CompareTo(new Version(FormGraphDLLVersion))<0) // if the installer version is newer than the current version then update current version
+                        if(IsOlderVersion(FilePathToCheckForUpdate, FormGraphDLLVersion)) // if the installer version is newer than the current version then update current version
                         {
                             try
                             {
