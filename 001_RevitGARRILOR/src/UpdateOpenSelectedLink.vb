@@ -38,11 +38,13 @@ Public Class UpdateOpenSelectedLink
 
         Dim intSuccess As Autodesk.Revit.UI.Result
 
+        Dim InvokeArgs As Object() = New Object() {revit, message, elements}
         intSuccess = ObjAddins.GetType().InvokeMember("Execute", _
                                                       System.Reflection.BindingFlags.InvokeMethod, _
                                                       Nothing, _
                                                       ObjAddins, _
-                                                      New Object() {revit, message, elements})
+                                                      InvokeArgs)
+        message = CStr(InvokeArgs(1))
 
         Return intSuccess
 
