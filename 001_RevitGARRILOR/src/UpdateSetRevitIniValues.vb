@@ -38,11 +38,13 @@ Public Class UpdateSetRevitIniValues
 
         Dim intSuccess As Autodesk.Revit.UI.Result
 
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
         intSuccess = ObjAddins.GetType().InvokeMember("Execute", _
                                                       System.Reflection.BindingFlags.InvokeMethod, _
                                                       Nothing, _
                                                       ObjAddins, _
-                                                      New Object() {revit, message, elements})
+                                                      invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return intSuccess
 
