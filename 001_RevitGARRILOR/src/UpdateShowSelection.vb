@@ -40,11 +40,13 @@ Public Class UpdateShowSelection
 
         Dim intSuccess As Autodesk.Revit.UI.Result
 
+        Dim args As Object() = New Object() {revit, message, elements}
         intSuccess = ObjAddins.GetType().InvokeMember("Execute",
                                                       System.Reflection.BindingFlags.InvokeMethod,
                                                       Nothing,
                                                       ObjAddins,
-                                                      New Object() {revit, message, elements})
+                                                      args)
+        message = CStr(args(1))
 
         Return intSuccess
 
