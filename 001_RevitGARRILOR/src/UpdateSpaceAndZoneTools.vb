@@ -38,7 +38,9 @@ Public Class UpdateSpaceAndZoneTools
         Dim o = C.CreateInstance(ClassName)
         Dim pComm = o.GetType() 'the class is the hidden type they want and i'm getting around trans scoping
         ' The returned object must convert to Result, or the CType below throws.
-        Dim c1 = pComm.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, o, New Object() {revit, message, elements})
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim c1 = pComm.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, o, args)
+        message = CType(args(1), String)
         Return CType(c1, Result)
     End Function
 End Class
