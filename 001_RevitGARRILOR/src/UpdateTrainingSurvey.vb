@@ -40,5 +40,6 @@ Public Class UpdateTrainingSurvey
         ' The callee's Result comes back boxed; CInt turns it into the Integer assigned to
         ' Execute.
         Execute = CInt(commandName.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, commandName, args))
+        message = CStr(args(1))
     End Function
 End Class
