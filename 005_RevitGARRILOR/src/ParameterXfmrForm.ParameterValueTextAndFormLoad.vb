@@ -283,7 +283,7 @@ Partial Public Class ParameterXfmrForm
                                     If psVal.StartsWith("'") = False Then
                                         psVal = "'" + psVal
                                     End If
-                                ElseIf System.Text.RegularExpressions.Regex.IsMatch(psnew.Substring(0, 1), "^[0-9 ]+$") = True And (psVal.ToUpper.Contains("E") Or ParameterToReturn.Definition.Name.ToLower = materialvolumetext.ToLower() Or ParameterToReturn.Definition.Name.ToLower = materialareatext.ToLower()) Then
+                                ElseIf psnew.Length > 0 AndAlso System.Text.RegularExpressions.Regex.IsMatch(psnew.Substring(0, 1), "^[0-9 ]+$") = True And (psVal.ToUpper.Contains("E") Or ParameterToReturn.Definition.Name.ToLower = materialvolumetext.ToLower() Or ParameterToReturn.Definition.Name.ToLower = materialareatext.ToLower()) Then
                                     If psVal.StartsWith("'") = False Then
                                         psVal = "'" + psVal
                                     End If
@@ -388,10 +388,10 @@ Partial Public Class ParameterXfmrForm
             ListOfLinkedDocs = GetLinkedDocuments(MyDoc)
             For Each ModelDoc As Document In ListOfLinkedDocs
                 Dim ModelName As String = GetDocCentralName(ModelDoc)
-                Me.CheckedListBoxLinks.Items.Add(ModelName)
+                Dim LinkIndex As Integer = Me.CheckedListBoxLinks.Items.Add(ModelName)
 
                 'Select Link Models by Default
-                Me.CheckedListBoxLinks.SetItemChecked(CheckedListBoxLinks.Items.IndexOf(ModelName), True)
+                Me.CheckedListBoxLinks.SetItemChecked(LinkIndex, True)
                 ComboBoxMoveClosestModel.Items.Add(ModelName)
             Next
             ComboBoxMoveClosestModel.Text = "<Current Model>"
