@@ -152,6 +152,8 @@ Partial Public Class ParameterXfmrForm
     End Sub
     Private Sub RunParameterFilter()
         Dim CentralModelPathNameForSelection As String
+        MyApp = RevitData.Application
+        MyDoc = MyApp.ActiveUIDocument.Document
         If MyDoc.IsWorkshared Then
             Dim l_WorkSharedDocCentralModelPathStorage As Autodesk.Revit.DB.ModelPath = MyDoc.GetWorksharingCentralModelPath()
             If Not l_WorkSharedDocCentralModelPathStorage Is Nothing Then
