@@ -393,11 +393,11 @@ Partial Public Class ParameterXfmrForm
             messagetext = messagetext & "Project Worksets (IDs: Names)"
 
             Dim worksetcollector = New FilteredWorksetCollector(MyDoc)
-            worksetcollector.OfKind(CType(4, WorksetKind))
+            worksetcollector.OfKind(WorksetKind.UserWorkset)
             For Each currentWorkset As Workset In worksetcollector
                 ' Only worksets of this kind are listed. The check repeats the kind filter applied
                 ' to the collector.
-                If currentWorkset.Kind = CType(4, WorksetKind) Then
+                If currentWorkset.Kind = WorksetKind.UserWorkset Then
                     messagetext = messagetext & vbNewLine & "    " & currentWorkset.Id.ToString & ": " & currentWorkset.Name
                 End If
             Next
