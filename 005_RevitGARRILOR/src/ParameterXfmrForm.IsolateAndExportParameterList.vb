@@ -10,6 +10,8 @@ Partial Public Class ParameterXfmrForm
         'compare and filter items selected in the active model only that match family and available types in list
         'user can then use this list and run other buttons to modify item info and parameters of active model elements
 
+        MyApp = RevitData.Application
+        MyDoc = MyApp.ActiveUIDocument.Document
         Dim CentralPath As String
         ' Active-model path used to tell linked elements apart: the central path when workshared,
         ' otherwise the file path.
