@@ -355,8 +355,10 @@ Partial Public Class ParameterXfmrForm
         '7/17/2024 create geometry file option when transferring an element set to a parameter array
         If ExportGeometryFile = True Then
             Dim MyGeometryFile As String
-            If MyFilePath <> "" Then MyGeometryFile = MyFilePath.Substring(0, MyFilePath.Length - 5) & "Geometry.txt"
-            WriteTextFileFromStringList(MyGeometryFile, GeometryExportList, "ElementID" & vbTab & "Family" & vbTab & "Type" & vbTab & "LineType" & vbTab & "StartX" & vbTab & "StartY" & vbTab & "StartZ" & vbTab & "EndX" & vbTab & "EndY" & vbTab & "EndZ" & vbTab & "CenterX" & vbTab & "CenterY" & vbTab & "CenterZ" & vbTab & "Radius" & vbTab & "Length" & vbTab & "RadiusX" & vbTab & "RadiusY")
+            If MyFilePath <> "" Then
+                MyGeometryFile = MyFilePath.Substring(0, MyFilePath.Length - IO.Path.GetExtension(MyFilePath).Length) & "Geometry.txt"
+                WriteTextFileFromStringList(MyGeometryFile, GeometryExportList, "ElementID" & vbTab & "Family" & vbTab & "Type" & vbTab & "LineType" & vbTab & "StartX" & vbTab & "StartY" & vbTab & "StartZ" & vbTab & "EndX" & vbTab & "EndY" & vbTab & "EndZ" & vbTab & "CenterX" & vbTab & "CenterY" & vbTab & "CenterZ" & vbTab & "Radius" & vbTab & "Length" & vbTab & "RadiusX" & vbTab & "RadiusY")
+            End If
         End If
 
         Return outArray

@@ -77,6 +77,22 @@ Public Class ExcelTests
         Assert.Equal({"L1", "L2", "R9", "R2"}, {Mark(host, 11), Mark(host, 12), Mark(host, 21), Mark(host, 22)})
     End Sub
 
+    ' Geometry.Edges goes to a side file named after the .csv, its extension replaced.
+    <Fact>
+    Public Sub CsvExportWritesTheGeometryFileBesideIt()
+        Dim host = OpenPlant()
+        Dim folder = NewFolder()
+        RunForm(host, Sub(f)
+                          If f.Name = "ParameterXfmrForm" Then
+                              ChooseParameters(f, "Mark", "Geometry.Edges")
+                              Click(f, "ExportToCSVButton")
+                          ElseIf f.Text = "Save As" Then
+                              ChooseFile(f, Path.Combine(folder, "Export.csv"))
+                          End If
+                      End Sub)
+        Assert.Equal({"Export.csv", "ExportGeometry.txt"}, Directory.GetFiles(folder).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n))
+    End Sub
+
     ' A schedule's elements, then the elements a .csv names by ElementID, become the selection.
     <Fact>
     Public Sub ScheduleAndFileElementsBecomeTheSelection()
