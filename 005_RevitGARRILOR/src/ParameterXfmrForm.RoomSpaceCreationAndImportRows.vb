@@ -48,11 +48,10 @@ Partial Public Class ParameterXfmrForm
                     Dim Dis As Double = -1
                     For Each CurrentLevel As Level In ListOfLevels
                         ' The first level is taken unconditionally, so some level is always chosen
-                        ' when ListOfLevels is not empty. Its distance becomes the value later
-                        ' levels must beat.
-                        If Dis = -1 Then
+                        ' when ListOfLevels is not empty. It is replaced by the first level found
+                        ' at or below the point.
+                        If TempLevel Is Nothing Then
                             TempLevel = CurrentLevel
-                            Dis = CurrentLocationInfo.StartPoint.Z - CurrentLevel.ProjectElevation
                         End If
                         ' Z is rounded to 4 places so a point a hair under a level counts as on
                         ' it. Example: 9.99999 rounds to 10.0, so a level at 10 qualifies.
@@ -104,9 +103,8 @@ Partial Public Class ParameterXfmrForm
                     Dim TempLevel As Level = Nothing
                     Dim Dis As Double = -1
                     For Each CurrentLevel As Level In ListOfLevels
-                        If Dis = -1 Then
+                        If TempLevel Is Nothing Then
                             TempLevel = CurrentLevel
-                            Dis = CurrentLocationInfo.StartPoint.Z - CurrentLevel.ProjectElevation
                         End If
                         If CurrentLevel.ProjectElevation <= Math.Round(CurrentLocationInfo.StartPoint.Z, 4) Then
                             If Dis = -1 Then
@@ -183,7 +181,7 @@ Partial Public Class ParameterXfmrForm
         ParamIndex = 0
 
         For Each CurrentParameter As String In ParameterNamesToWrite
-            If (CurrentParameter.ToLower = "type") Or (CurrentParameter.ToLower = TypeParamText) Then
+            If (CurrentParameter.ToLower = "type") Or (CurrentParameter.ToLower = TypeParamText.ToLower) Then
                 Exit For
             End If
             ParamIndex += 1
@@ -198,7 +196,7 @@ Partial Public Class ParameterXfmrForm
         ParamIndex = 0
 
         For Each CurrentParameter As String In ParameterNamesToWrite
-            If (CurrentParameter.ToLower = "category") Or (CurrentParameter.ToLower = CategoryParamText) Then
+            If (CurrentParameter.ToLower = "category") Or (CurrentParameter.ToLower = CategoryParamText.ToLower) Then
                 Exit For
             End If
             ParamIndex += 1
