@@ -45,7 +45,10 @@ Partial Public Class ParameterXfmrForm
         FinishedLabel.Visible = True
         FinishedLabel.Text = "Please Wait...Analyzing CSV File"
         Dim ParamCounter As Integer = 0
+        Erase AllParametersFromExcel
+        Erase ParameterNamesToWrite
 
+        Try
         Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(MyFilePath)
             parser.TextFieldType = FileIO.FieldType.Delimited
             parser.SetDelimiters(",")
@@ -118,9 +121,18 @@ Partial Public Class ParameterXfmrForm
                     End If
                 Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                     Dim ToBla As String = ""
+                    If SkippingItemsCounter <= 10000 Then
+                        SkippingItemStrings(SkippingItemsCounter) = "Row could not be read: " & ex.Message
+                        SkippingItemsCounter += 1
+                    End If
                 End Try
             End While
         End Using
+        Catch
+            t.RollBack()
+            t.Dispose()
+            Throw
+        End Try
 
         FinishedLabel.Visible = False
         ' The text is set while the label is hidden, so it reads "Finished!" once the label is
@@ -263,6 +275,7 @@ Partial Public Class ParameterXfmrForm
                                     Dim MustWrite As Boolean = True
                                     For j = 0 To ParameterNamesToWrite.Length - 1
                                         Dim ValueToWrite As String = GetSpecificValueFromString(AllParametersFromExcel(i).ValuesToWrite, j, "|" & vbTab)
+                                        Dim RetriedWrite As Boolean = False
 ' Retry point: once a missing parameter has been created and bound, control jumps back here to
 ' write the same value again for the same element and column.
 errorTest:
@@ -270,7 +283,7 @@ errorTest:
                                         ' The create-and-retry path starts only on this exact
                                         ' text, so it must match what WriteElementParameters
                                         ' returns word for word.
-                                        If ProblemString = "Parameter matching criteria could not be found on one or more elements." Then
+                                        If ProblemString = "Parameter matching criteria could not be found on one or more elements." AndAlso RetriedWrite = False Then
                                             Dim NameOfProblemParam As String = ParameterNamesToWrite(j)
                                             Dim MustCreate As Boolean = False
                                             'check if this parameter is in the list of parameters to create
@@ -295,7 +308,8 @@ errorTest:
                                                 ' GetOrCreateSharedParamsFile opens the temp file
                                                 ' instead of creating its own.
                                                 Dim originalPath As String = app.SharedParametersFilename
-                                                Dim tempFileForShared As String = Path.GetTempFileName() & ".txt"
+                                                Dim tempBaseForShared As String = Path.GetTempFileName()
+                                                Dim tempFileForShared As String = tempBaseForShared & ".txt"
 
                                                 Using fileStream As FileStream = File.Create(tempFileForShared)
                                                     'empty temp file created
@@ -312,6 +326,7 @@ errorTest:
                                                 'Set shared params file path back to what it was
                                                 app.SharedParametersFilename = originalPath
                                                 File.Delete(tempFileForShared)
+                                                File.Delete(tempBaseForShared)
 
                                                 If paramsWereCreated = False Then
                                                     ' If binding fails, only this column is skipped for
@@ -330,6 +345,7 @@ errorTest:
                                                     ParameterNamesAdded(ParameterAddedCounter) = NameOfProblemParam
                                                     ParameterAddedCounter += 1
                                                 End If
+                                                RetriedWrite = True
                                                 GoTo errorTest
                                             Else
                                                 ' A missing parameter that was not picked for

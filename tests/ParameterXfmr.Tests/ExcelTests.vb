@@ -162,4 +162,27 @@ Public Class ExcelTests
         Assert.Null(host.ActiveDocument.GetElement(New ElementId(31)).LookupParameter("Install Note"))
     End Sub
 
+    ' A column to be made that differs only in case from a bound parameter is bound once; the value it still can't
+    ' take is listed and the import ends.
+    <Fact>
+    Public Sub ColumnNamedLikeABoundParameterEndsTheImport()
+        Dim host = OpenPlant(Model.Replace("</Model>", "<Binding name=""Install Note"" spec=""TEXT"" kind=""Instance"" categories=""OST_LightingFixtures""/></Model>"))
+        Dim csv = Path.Combine(NewFolder(), "Notes.csv")
+        File.WriteAllLines(csv, {"ElementID,Linked Model Path,install note", "11,,Above desk"})
+        Dim dialogs = RunForm(host, Sub(f)
+                                        If f.Name = "ParameterXfmrForm" Then
+                                            ChooseParameters(f)
+                                            Check(f, "EnableParamCreateCheckBox")
+                                            Click(f, "WriteParamFromXLButton")
+                                        ElseIf f.Text = "Select File to Import" Then
+                                            ChooseFile(f, csv)
+                                        ElseIf f.Name = "ParameterToCreateSelector" Then
+                                            C(Of CheckedListBox)(f, "CheckedListBox1").SetItemChecked(0, True)
+                                            Click(f, "ProceedButton")
+                                        End If
+                                    End Sub)
+        Assert.Contains("Errors", dialogs)
+        Assert.Contains(dialogs, Function(d) d.StartsWith("Parameter Transformer Import/Export: Finished writ"))
+    End Sub
+
 End Class
