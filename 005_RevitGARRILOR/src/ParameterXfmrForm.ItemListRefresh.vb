@@ -1268,7 +1268,8 @@ Partial Public Class ParameterXfmrForm
                         'MODIFICATION TO FILTERS
                         'Add wall openings to filter (does not appear under System family category...)
                         If CategoriesToUseListBox.Items.Contains("Wall Openings") Then
-                            Dim LogicalAndFilterRevisions As New LogicalAndFilter(New ElementCategoryFilter(BuiltInCategory.OST_SWallRectOpening), nametypeFilter)
+                            Dim ComboFilterRevisionInstances As New LogicalOrFilter(New ElementCategoryFilter(BuiltInCategory.OST_SWallRectOpening), New ElementCategoryFilter(BuiltInCategory.OST_ArcWallRectOpening))
+                            Dim LogicalAndFilterRevisions As New LogicalAndFilter(ComboFilterRevisionInstances, nametypeFilter)
 
                             If LogicalAndFilter43B Is Nothing Then
                                 Dim LogicalOrFilterRevisions As New LogicalOrFilter(LogicalAndFilterRevisions, LogicalAndFilterRevisions)
