@@ -133,6 +133,8 @@ Partial Public Class ParameterXfmrForm
     'routines to launch and release the files in excel
     '--------------------------------------------------------------------------------
 
+    Private mExcelAttached As Boolean = False
+
     Private Sub InitializeExcel(ByVal strXlsFile As String, ByVal VisibleMode As Boolean, ByVal WindowState As Microsoft.Office.Interop.Excel.XlWindowState, Optional ByVal OpenReadOnly As Boolean = False)
         Dim bAttemptedOpen As Boolean = False
 restart:
@@ -159,6 +161,7 @@ restart:
                                 If rx.DisplayName.Contains(WorkbookName) Then
                                     mExcelWorkbook = System.Runtime.InteropServices.Marshal.BindToMoniker(WorkbookName)
                                     mExcelApplication = mExcelWorkbook.Parent
+                                    mExcelAttached = True
                                     GetFileOpen = True
                                     Exit For
                                 End If
@@ -171,6 +174,7 @@ restart:
                                         WorkbookName = rx.DisplayName
                                         mExcelWorkbook = rx.BoundObject
                                         mExcelApplication = mExcelWorkbook.Parent
+                                        mExcelAttached = True
                                         GetFileOpen = True
                                         Exit For
                                     End If
@@ -290,7 +294,7 @@ TryAgain1:
             End If
         Next
         Try
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oWorksheet)
+            If oWorksheet IsNot mExcelWorksheet Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oWorksheet)
         Catch ex As Exception
         End Try
 
@@ -301,7 +305,7 @@ TryAgain1:
                 Exit For
             Next
             Try
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oWork)
+                If oWork IsNot mExcelWorksheet Then System.Runtime.InteropServices.Marshal.ReleaseComObject(oWork)
             Catch ex As Exception
             End Try
         End If
@@ -324,6 +328,7 @@ TryAgain1:
             If System.Runtime.InteropServices.Marshal.IsComObject(mExcelApplication) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(mExcelApplication)
             mExcelApplication = Nothing
         End If
+        mExcelAttached = False
         ' The first collect queues the finalizers of released wrappers, the wait runs them,
         ' and the second pass reclaims what they freed, so no reference keeps Excel running.
         GC.Collect()
@@ -333,8 +338,8 @@ TryAgain1:
     End Sub
 
     ''' <summary>
-    ''' Only an IOException from an exclusive read-write open counts as locked; other exceptions
-    ''' are not caught here.
+    ''' Only an IOException from an exclusive read-write open counts as locked; denied write
+    ''' access counts as not locked, and other exceptions are not caught here.
     ''' </summary>
     Protected Overridable Function IsFileLocked(ByVal file As System.IO.FileInfo) As Boolean
         Dim stream As System.IO.FileStream = Nothing
@@ -343,6 +348,8 @@ TryAgain1:
         Catch ex As System.IO.IOException
             Dim msg As String = ""
             Return True
+        Catch ex As System.UnauthorizedAccessException
+            Return False
         Finally
             If stream IsNot Nothing Then stream.Close()
         End Try
@@ -374,10 +381,12 @@ TryAgain1:
         Catch ex As Exception
             Dim m As String = ""
         End Try
-        ' Alerts are off, so Quit closes without a save prompt. When the workbook was attached
-        ' from a running instance, this quits that instance too.
-        mExcelApplication.DisplayAlerts = False
-        mExcelApplication.Quit()
+        ' Alerts are off, so Quit closes without a save prompt. An instance attached from a
+        ' running spreadsheet is left open with its workbooks.
+        If Not mExcelAttached Then
+            mExcelApplication.DisplayAlerts = False
+            mExcelApplication.Quit()
+        End If
 
         ReleaseExcel()
 
