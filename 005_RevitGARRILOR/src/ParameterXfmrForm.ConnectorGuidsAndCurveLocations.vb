@@ -68,8 +68,8 @@ Partial Public Class ParameterXfmrForm
     ''' <summary>
     ''' Looks one hop out from ConnectedElement and collects the UniqueId of every connected owner
     ''' whose type is SourceTypeID. Only family instances with an MEP model are searched; any other
-    ''' element yields an empty list. If reading the connector manager throws, Nothing is returned
-    ''' instead of a list.
+    ''' element yields an empty list. If reading the connector manager throws, an empty list is
+    ''' returned as well.
     ''' </summary>
     Private Function GetAllGUIDsConnectedToElement(ConnectedElement As Element, SourceTypeID As ElementId) As List(Of String)
 
@@ -90,7 +90,7 @@ Partial Public Class ParameterXfmrForm
                     MyConnector = MyMEPModel.ConnectorManager
 
                 Catch ex As Exception
-                    Return Nothing
+                    Return ReturnList
 
                 End Try
 
