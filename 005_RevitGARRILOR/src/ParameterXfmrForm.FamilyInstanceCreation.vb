@@ -82,7 +82,7 @@ Partial Public Class ParameterXfmrForm
                             ElevationDiff = CurrentLocationInfo.StartPoint.Z - FoundLevel.ProjectElevation
                         Else
                             'lower than start point so take it if it is closer
-                            If CurrentLocationInfo.StartPoint.Z - FoundLevel.ProjectElevation < ElevationDiff Then
+                            If templvl.ProjectElevation > Math.Round(CurrentLocationInfo.StartPoint.Z, 4) Or CurrentLocationInfo.StartPoint.Z - FoundLevel.ProjectElevation < ElevationDiff Then
                                 templvl = FoundLevel
                                 ElevationDiff = CurrentLocationInfo.StartPoint.Z - FoundLevel.ProjectElevation
                             End If

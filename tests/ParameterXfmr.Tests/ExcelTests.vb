@@ -140,6 +140,26 @@ Public Class ExcelTests
         Assert.Equal("N1", Mark(host, made.Id.IntegerValue))
     End Sub
 
+    ' With no level named, the new element goes on the nearest level at or below its point, whatever the levels' order.
+    <Fact>
+    Public Sub NewRowGoesOnTheLevelBelowItsPoint()
+        Dim host = OpenPlant(Model.Replace("elevation=""0""/>", "elevation=""20""/><Element id=""2"" class=""Level"" category=""OST_Levels"" name=""Ground"" elevation=""0""/>"))
+        Dim csv = Path.Combine(NewFolder(), "New.csv")
+        File.WriteAllLines(csv, {"ElementID,Linked Model Path,Category,Family,Type,LocationType,Location.X,Location.Y,Location.Z",
+                                 "<new>,,Electrical Fixtures,Receptacle,Duplex,POINT,3,4,5"})
+        RunForm(host, Sub(f)
+                          If f.Name = "ParameterXfmrForm" Then
+                              ChooseParameters(f)
+                              Check(f, "ImportDataNotInFilterCheckBox")
+                              Click(f, "WriteParamFromXLButton")
+                          ElseIf f.Text = "Select File to Import" Then
+                              ChooseFile(f, csv)
+                          End If
+                      End Sub)
+        Dim made = New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(FamilyInstance)).Cast(Of FamilyInstance)().Single(Function(e) e.Id.IntegerValue > 31)
+        Assert.Equal(2, made.LevelId.IntegerValue)
+    End Sub
+
     ' A column no element has becomes a shared parameter of the elements' categories when it is ticked to be made.
     <Fact>
     Public Sub MissingParameterIsMadeWhereTheImportAsks()
