@@ -1,6 +1,7 @@
 Imports Autodesk.Revit.UI
 Imports Autodesk.Revit.DB
 Imports System.IO
+Imports System.Linq
 Imports Autodesk.Revit.DB.Architecture
 Imports Autodesk.Revit.DB.Electrical
 Imports Autodesk.Revit.DB.Mechanical
@@ -46,11 +47,20 @@ Partial Public Class ParameterXfmrForm
                         Exit For
                     End If
                 Next
-                ' Duplicate needs a name not already used by a type of this class. If the call
-                ' throws, the Catch returns Nothing and no region is created.
-                MatchingFilledRegionType = DirectCast(FirstFilledRegionType.Duplicate("RF_Solid"), FilledRegionType)
+                ' Duplicate needs a name not already used by a type of this class, so an existing
+                ' type of that name is reused. If the call throws, the Catch returns Nothing and no
+                ' region is created.
+                For Each CurrentFilledRegionType As FilledRegionType In AllTypesColl
+                    If CurrentFilledRegionType.Name = "RF_Solid" Then
+                        MatchingFilledRegionType = CurrentFilledRegionType
+                        Exit For
+                    End If
+                Next
+                If MatchingFilledRegionType Is Nothing Then
+                    MatchingFilledRegionType = DirectCast(FirstFilledRegionType.Duplicate("RF_Solid"), FilledRegionType)
+                End If
 
-                Dim FillPatternElement As Element = MyDoc.GetElement(New ElementId(20))
+                Dim FillPatternElement As Element = New FilteredElementCollector(MyDoc).OfClass(GetType(Autodesk.Revit.DB.FillPatternElement)).Cast(Of Autodesk.Revit.DB.FillPatternElement)().FirstOrDefault(Function(fp) fp.GetFillPattern().IsSolidFill)
                 ' The pattern is applied only when that element exists and is a
                 ' FillPatternElement. The same pattern is set for both foreground and background.
                 If FillPatternElement IsNot Nothing Then

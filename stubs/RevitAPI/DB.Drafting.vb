@@ -151,6 +151,14 @@ Namespace Autodesk.Revit.DB
         Inherits Element
         Friend Sub New()
         End Sub
+        Public Function GetFillPattern() As FillPattern
+            Return New FillPattern With {.IsSolidFill = mName IsNot Nothing AndAlso mName.IndexOf("Solid fill", StringComparison.OrdinalIgnoreCase) >= 0}
+        End Function
+    End Class
+
+    ''' <summary>A pattern's definition; the host's solid fill is the pattern named "Solid fill".</summary>
+    Public Class FillPattern
+        Public Property IsSolidFill As Boolean
     End Class
 
     Partial Public Class FilledRegion
