@@ -139,6 +139,7 @@ Partial Public Class ParameterXfmrForm
             Dim counter As Integer = 0
             For Each itm As String In ListBoxSchedules.SelectedItems
                 counter = counter + 1
+                mySchedule = Nothing
                 Dim TemplateFieldList As IList(Of String) = New List(Of String)
                 Dim myCollector As New DB.FilteredElementCollector(MyDoc)
                 Dim allVS As ICollection(Of Element)
@@ -219,6 +220,9 @@ Partial Public Class ParameterXfmrForm
                         MsgBox("Unable to load schedule: " & itm, MsgBoxStyle.OkOnly, "Schedule not found.")
                         Continue For
                     End If
+                Else
+                    MsgBox("Unable to load schedule: " & itm, MsgBoxStyle.OkOnly, "Schedule not found.")
+                    Continue For
                 End If
                 ' Each schedule is written to the chosen folder as "<schedule name>.xlsx".
                 ' LastUsedExportFilePath makes the next run without the project path start in this
@@ -396,6 +400,7 @@ Partial Public Class ParameterXfmrForm
                         ExcelCancelButton.Visible = False
                         ProgressBar1.Value = 0
                         Me.Refresh()
+                        FinalizeExcel()
                         Exit For
                     End If
                 Catch ex As Exception
@@ -406,8 +411,14 @@ Partial Public Class ParameterXfmrForm
                     End Try
                     ' On a write error the workbook is still saved and closed, keeping whatever
                     ' was written before the failure.
-                    mExcelWorkbook.Save()
-                    mExcelWorkbook.Close()
+                    Try
+                        mExcelWorkbook.Save()
+                    Catch ex2 As Exception
+                    End Try
+                    Try
+                        mExcelWorkbook.Close()
+                    Catch ex2 As Exception
+                    End Try
                 End Try
                 FinalizeExcel()
             Next
