@@ -155,6 +155,7 @@ Partial Public Class ParameterXfmrForm
             Dim CounterIntiger As Int32 = 0
             For Each ChosenSchedule As String In ListBoxSchedules.SelectedItems
                 CounterIntiger += 1
+                SelectedSchedule = Nothing
                 Dim MySchedFieldNames As IList(Of String) = New List(Of String)
 
                 'Collect fields from schedule.
@@ -257,6 +258,9 @@ Partial Public Class ParameterXfmrForm
                     '
                     If UnidentifiedFieldList <> "" Then
                     End If
+                Else
+                    MsgBox("Unable to load schedule: " & ChosenSchedule, MsgBoxStyle.OkOnly, "Schedule not found.")
+                    Continue For
                 End If
                 'Now that I have the file path ready, I should run my code.
                 Me.MyFilePath = MyFilePath & ChosenSchedule & ".csv"
@@ -316,7 +320,7 @@ Partial Public Class ParameterXfmrForm
                     ' This sizes the array as one row per element and fields + 2 columns, matching
                     ' the two fixed header columns plus one per field. For example, 3 fields give
                     ' columns 0 to 4. The array returned by the next call then replaces it, so the
-                    ' writer follows that array's bounds.
+                    ' writer follows that array's bounds, or the counted rows for one per type.
                     ReDim MyTransferArray(0 To ElementsToModifyList.Count - 1, 0 To (EditingArray.Count + 1))
                     MyTransferArray = TransferElementSetToParameterArray(ElementsToModifyList)
 
@@ -341,12 +345,13 @@ Partial Public Class ParameterXfmrForm
 ' Retry target. On OK after a write error, the whole file is reopened and rewritten from the
 ' header. There is no retry limit; only Cancel stops it.
 NewSave1:
+                    Dim outFile As StreamWriter = Nothing
                     Try
 
                         'Write the .csv file.  
                         Dim MyCSVFile As String = ""
                         Dim TextLine As String
-                        Dim outFile As StreamWriter = New StreamWriter(Me.MyFilePath)
+                        outFile = New StreamWriter(Me.MyFilePath)
 
                         'Write the header file
                         TextLine = Chr(34) & "ElementID" & Chr(34) & "," & Chr(34) & "Linked Model Path" & Chr(34)
@@ -355,7 +360,7 @@ NewSave1:
                         Next
                         outFile.WriteLine(TextLine)
 
-                        For Index As Integer = MyTransferArray.GetLowerBound(0) To MyTransferArray.GetUpperBound(0)
+                        For Index As Integer = MyTransferArray.GetLowerBound(0) To If(ExportOneInstancePerTypeCheckBox.Checked, CountRows - 1, MyTransferArray.GetUpperBound(0))
                             'Loop through all columns.  
                             For Index2 = MyTransferArray.GetLowerBound(1) To MyTransferArray.GetUpperBound(1)
 
@@ -379,7 +384,12 @@ NewSave1:
                         outFile.Close()
 
                     Catch ex As Exception
-
+                        If outFile IsNot Nothing Then
+                            Try
+                                outFile.Close()
+                            Catch
+                            End Try
+                        End If
 
                         Dim userResult As DialogResult = MessageBox.Show("Unable to write to .csv file.  Verify that the file is closed and in a folder you have write access to then click OK to continue." & vbCrLf & vbCrLf & "Error result: " & ex.Message, "File Not Accessible", MessageBoxButtons.OKCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
@@ -521,6 +531,7 @@ NewSave1:
             ElementsToModifyList.Clear()
 
             For Each ChosenSchedule As String In ListBoxSchedules.SelectedItems
+                SelectedSchedule = Nothing
                 Dim collector24 As New FilteredElementCollector(Me.MyDoc)
                 Dim filter4 As New ElementClassFilter(GetType(ViewSchedule))
                 Dim ScheduleSheets As ICollection(Of Element) = collector24.WherePasses(filter4).ToElements
