@@ -364,9 +364,12 @@ Partial Public Class ParameterXfmrForm
                     Dim testing As String = ""
                 End Try
             Next
-            ' This message appears while the transaction is still open, before Commit.
-            MsgBox("Completed Purge.", , "Completed Purge")
-            t.Commit()
+            ' This message appears only after Commit reports the changes as committed.
+            If t.Commit() = TransactionStatus.Committed Then
+                MsgBox("Completed Purge.", , "Completed Purge")
+            Else
+                MsgBox("Purge was not committed.", , "Error")
+            End If
         Catch ex As System.Exception
             MsgBox(ex.Message, , "Error")
             t.RollBack()
