@@ -410,6 +410,7 @@ Partial Public Class ParameterXfmrForm
         Dim ValuesQuantity As Integer = 0
         Dim NewNum As Integer
         Dim OriginalElementValuesReference() As String
+        Try
         ' Numbering starts at the typed value because the counters are pre-decremented here and
         ' incremented before use. A start of 5 gives 4 here and 5 on the first element. Everything
         ' after Else on this line belongs to the Else branch. With an empty box, NewNum keeps its
@@ -418,7 +419,7 @@ Partial Public Class ParameterXfmrForm
         ReDim Preserve OriginalElementValuesReference(1)
         For Each currentElement In ElementsToModifyList
             If IncludeLinkedFilesCheckBox.Checked Then
-                Dim docname2 As String
+                Dim docname2 As String = Nothing
                 If currentElement.Document.IsWorkshared Then 'used for checking linked files
                     If currentElement.Document.GetWorksharingCentralModelPath() IsNot Nothing Then docname2 = ModelPathUtils.ConvertModelPathToUserVisiblePath(currentElement.Document.GetWorksharingCentralModelPath())
                 End If
@@ -493,7 +494,7 @@ Partial Public Class ParameterXfmrForm
                     If CheckBox_ForceZeros.Checked Then
                         If Val(TextBox_digits.Text) > 0 Then
                             Dim i As Integer
-                            For i = 1 To CInt(TextBox_digits.Text)
+                            For i = 2 To CInt(TextBox_digits.Text)
                                 ' Zero padding adds one "0" for each power of ten the number is
                                 ' below, up to the digit count. With 3 digits, 7 gives "007", 42
                                 ' gives "042" and 0 gives "000". A number that already has more
@@ -548,7 +549,7 @@ skip_type:
                     If CheckBox_ForceZeros.Checked Then
                         If Val(TextBox_digits.Text) > 0 Then
                             Dim i As Integer
-                            For i = 1 To CInt(TextBox_digits.Text)
+                            For i = 2 To CInt(TextBox_digits.Text)
                                 If instance_number < (10 ^ (i - 1)) Then NewInstanceValue = "0" & NewInstanceValue
                             Next
                         End If
@@ -618,6 +619,10 @@ skip_type:
             End Try
         Next
         t1.Commit()
+        Finally
+            If t1.GetStatus() = TransactionStatus.Started Then t1.RollBack()
+            t1.Dispose()
+        End Try
 
         ' Writing a parameter whose name contains "name" can change what the item list shows, so
         ' the list is rebuilt after the commit.
