@@ -47,6 +47,7 @@ Partial Public Class ParameterXfmrForm
 
         'Launch the managepresets form
         ManagePresetsForm.ShowDialog()
+        ManagePresetsForm.Dispose()
         ' The preset list is reloaded however the dialog was closed, because presets may have been
         ' added, renamed or deleted.
         RefreshPresetsCombobox()
@@ -58,6 +59,7 @@ Partial Public Class ParameterXfmrForm
         ' background.
         ManagePresetsForm.TemplateNameTextBox.BackColor = Nothing
         ManagePresetsForm.ShowDialog()
+        ManagePresetsForm.Dispose()
         RefreshPresetsCombobox()
     End Sub
 
@@ -310,6 +312,7 @@ Partial Public Class ParameterXfmrForm
             ModelElements = collector.WherePasses(andFilter).ToElements()
         Catch ex As Exception
             MsgBox("Unable to filter selected category.")
+            Exit Sub
         End Try
 
         Dim FamilyTypes As String() = Nothing
