@@ -26,7 +26,7 @@ Partial Public Class ParameterXfmrForm
     ''' </summary>
     Private Sub ButtonCreateAtLocations_Click(sender As System.Object, e As System.EventArgs) Handles ButtonCreateAtLocations.Click
 
-        Dim tx As New Transaction(MyDoc, "Parameter Transformer - Create Elements")
+        Using tx As New Transaction(MyDoc, "Parameter Transformer - Create Elements")
         tx.Start()
 
         Dim ListOfElementsWithTypeInfo As New List(Of ElementWithTypeInfo)
@@ -103,7 +103,7 @@ Partial Public Class ParameterXfmrForm
                     Dim ElementDoc = GetDocumentFromDocumentName(MyLocationInfo.SourceElementDocumentName)
                     ' Only sources in the active document are queued, so elements from other
                     ' documents are never deleted here.
-                    If ElementDoc.PathName = MyDoc.PathName Then
+                    If ElementDoc.PathName = MyDoc.PathName AndAlso Not ListOfElementIds.Contains(MyLocationInfo.SourceElementID) Then
                         ListOfElementIds.Add(MyLocationInfo.SourceElementID)
                     End If
                 End If
@@ -136,6 +136,7 @@ Partial Public Class ParameterXfmrForm
         ' Committing here means a failure in the connection transaction cannot undo the created
         ' elements.
         tx.Commit()
+        End Using
 
 
         If ListOfElementsToConnect.Count > 0 Then
