@@ -188,7 +188,7 @@ Partial Public Class ParameterXfmrForm
                     ' ListOfLevels is always taken as the seed, whatever its elevation.
                     If Distance = -1 Then
                         ClosestLevel = XMLevel
-                        Distance = NewLocation.Z - XMLevel.ProjectElevation
+                        Distance = Double.MaxValue
                     End If
 
                     ' The start Z is rounded to 4 decimals, so a point a hair below a level still
