@@ -35,21 +35,30 @@ Partial Public Class ParameterXfmrForm
             'vector for the sketchplane.
             If Math.Abs(linearEnd.X - linearStart.X) < 0.001 Then
                 ' The line keeps a constant X, so it lies in a plane parallel to YZ. The plane
-                ' normal is X, and the frame's X basis is turned to global Z.
+                ' normal is X, and the frame's X and Y bases are turned to global Y and global Z.
                 NewYaxis = XYZ.BasisX
-                sketchFrame.BasisX = XYZ.BasisZ
+                sketchFrame.BasisX = XYZ.BasisY
+                sketchFrame.BasisY = XYZ.BasisZ
             ElseIf Math.Abs(linearEnd.Y - linearStart.Y) < 0.001 Then
                 ' The line keeps a constant Y, so it lies in a plane parallel to XZ. The plane
-                ' normal is Y, and the frame's Y basis is turned to global Z.
+                ' normal is Y, and the frame's X and Y bases are turned to global Z and global X.
                 NewYaxis = XYZ.BasisY
-                sketchFrame.BasisY = XYZ.BasisZ
+                sketchFrame.BasisX = XYZ.BasisZ
+                sketchFrame.BasisY = XYZ.BasisX
             Else
+                ' The line changes in both X and Y, so it lies in a vertical plane along its plan
+                ' direction. The frame's X basis follows that direction, its Y basis is global Z,
+                ' and the plane normal is their cross product.
+                Dim planDirection As XYZ = New XYZ(linearEnd.X - linearStart.X, linearEnd.Y - linearStart.Y, 0).Normalize()
+                sketchFrame.BasisX = planDirection
+                sketchFrame.BasisY = XYZ.BasisZ
+                NewYaxis = planDirection.CrossProduct(XYZ.BasisZ)
             End If
         End If
         'this check should never be true, but just to protect the program
         If NewYaxis Is Nothing Then
-            ' Reached when the line is sloped and both its X and its Y change by 0.001 feet or
-            ' more. The caller then gets Nothing instead of a sketch plane.
+            ' Every branch above sets a normal, so this is not expected to be reached. If it is,
+            ' the caller gets Nothing instead of a sketch plane.
             Return Nothing
         End If
         'set the Z basis of the frame as the plane's normal vector:
@@ -103,6 +112,14 @@ Partial Public Class ParameterXfmrForm
         selected = DataGridViewLocations.SelectedCells
     End Sub
 
+    Private Sub DataGridViewLocations_SelectionChanged(sender As Object, e As System.EventArgs) Handles DataGridViewLocations.SelectionChanged
+        ' Selection changes made without a mouse button held, such as from the keyboard, are
+        ' captured here. While a button is held the capture is left to the mouse handlers.
+        If System.Windows.Forms.Control.MouseButtons = System.Windows.Forms.MouseButtons.None Then
+            selected = DataGridViewLocations.SelectedCells
+        End If
+    End Sub
+
     Private Sub DataGridViewLocations_CellValueChanged(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridViewLocations.CellValueChanged
         'this routine is called during startup, so don't mark changed cells until the form is finished initializing
         If Not FinishedInitializing Then
@@ -123,8 +140,9 @@ Partial Public Class ParameterXfmrForm
         Dim currentCell As System.Windows.Forms.DataGridViewCell
         Dim newValue As String
         Try
-            ' selected is captured on mouse down and mouse up. Until the first click on a cell it
-            ' is Nothing, and the outer Catch then ends this handler without copying anything.
+            ' selected is captured on mouse down, on mouse up and on selection changes made without
+            ' a mouse button held. Until it is first captured it is Nothing, and the outer Catch then
+            ' ends this handler without copying anything.
             If selected.Count > 1 Then
                 grid = CType(sender, System.Windows.Forms.DataGridView)
                 currentCell = grid.CurrentCell
