@@ -167,6 +167,7 @@ Partial Public Class ParameterXfmrForm
                 ' Cancel returns before any view is created in the document.
                 If SetBoundingBoxSelectorForm.StatusCancel = True Then
                     FinishedInitializing = False
+                    SetBoundingBoxSelectorForm.Dispose()
                     Exit Sub
                 Else
 ' Label for the one-view-per-level pass. The GoTo below jumps back here inside the same open
@@ -591,6 +592,7 @@ OneViewPerLevelLoopBegin:
                     ' active, and Exit For ends the outer level loop.
                     NewTransaction.Commit()
                     UIDoc.ActiveView = the3dView
+                    SetBoundingBoxSelectorForm.Dispose()
                     Exit For
                 End If
 
