@@ -121,6 +121,20 @@ Partial Public Class ParameterXfmrForm
             ' Only a fixture can be added to an existing circuit. A circuit object, or a target
             ' slot with no live circuit, goes through the rebuild path below.
             If Not DesignatedCS Is Nothing And TypeOf ReceivedElement IsNot ElectricalSystem Then
+                Dim fxi As FamilyInstance = TryCast(ReceivedElement, FamilyInstance)
+                If Not fxi Is Nothing AndAlso Not fxi.MEPModel Is Nothing Then
+                    Dim oldset As HashSet(Of ElectricalSystem) = CType(fxi.MEPModel.GetElectricalSystems, HashSet(Of ElectricalSystem))
+                    If Not oldset Is Nothing Then
+                        For Each oldcs In oldset
+                            If oldcs.Id <> DesignatedCS.Id AndAlso (oldcs.BaseEquipment Is Nothing OrElse oldcs.BaseEquipment.Id <> fxi.Id) Then
+                                oldcs.RemoveFromCircuit(NewCircuit)
+                                If oldcs.IsEmpty Then
+                                    MyDoc.Delete(oldcs.Id)
+                                End If
+                            End If
+                        Next
+                    End If
+                End If
                 DesignatedCS.AddToCircuit(NewCircuit)
             Else
                 For Each fix As Element In NewCircuit
