@@ -469,7 +469,7 @@ Partial Public Class ParameterXfmrForm
 TryAgain:
                 Try
                     Dim TextStr As String = ""
-                    Dim writer As New StreamWriter(MyFilePath)
+                    Using writer As New StreamWriter(MyFilePath)
 
                     ' Generate the header row
                     Dim headerRow As String = """ElementID"",""Linked Model Path"""
@@ -478,7 +478,7 @@ TryAgain:
                     Next
                     writer.WriteLine(headerRow)
 
-                    For row0 As Integer = MyTransferArray.GetLowerBound(0) To MyTransferArray.GetUpperBound(0)
+                    For row0 As Integer = MyTransferArray.GetLowerBound(0) To MyTransferArray.GetLowerBound(0) + ElementArrayCount - 1
                         For col0 As Integer = MyTransferArray.GetLowerBound(1) To MyTransferArray.GetUpperBound(1)
                             Dim textData As String = ""
                             If MyTransferArray(row0, col0) IsNot Nothing Then
@@ -494,6 +494,7 @@ TryAgain:
                     Next
                     writer.Flush()
                     writer.Close()
+                    End Using
                 Catch ex As Exception
                     ' Ask user to close file
                     Dim result10 = MessageBox.Show("Unable to write to .csv file.  Verify that the file is closed and in a folder you have write access to then click OK to continue." + vbNewLine + vbNewLine + "Error result: " & ex.Message, "File Not Accessible", MessageBoxButtons.OKCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)

@@ -93,6 +93,23 @@ Public Class ExcelTests
         Assert.Equal({"Export.csv", "ExportGeometry.txt"}, Directory.GetFiles(folder).Select(Function(p) Path.GetFileName(p)).OrderBy(Function(n) n))
     End Sub
 
+    ' With one instance per type, the .csv holds one row per type and no empty rows after them.
+    <Fact>
+    Public Sub OneInstancePerTypeCsvEndsAfterItsRows()
+        Dim host = OpenPlant()
+        Dim csv = Path.Combine(NewFolder(), "Types.csv")
+        RunForm(host, Sub(f)
+                          If f.Name = "ParameterXfmrForm" Then
+                              ChooseParameters(f, "Mark")
+                              Check(f, "ExportOneInstancePerTypeCheckBox")
+                              Click(f, "ExportToCSVButton")
+                          ElseIf f.Text = "Save As" Then
+                              ChooseFile(f, csv)
+                          End If
+                      End Sub)
+        Assert.Equal({"""11"","""",""L1""", """21"","""",""R1"""}, File.ReadAllLines(csv).Skip(1).ToArray())
+    End Sub
+
     ' A schedule's elements, then the elements a .csv names by ElementID, become the selection.
     <Fact>
     Public Sub ScheduleAndFileElementsBecomeTheSelection()
