@@ -740,7 +740,7 @@ Partial Public Class ParameterXfmrForm
                 ' gives a rotation of π/2.
                 Dim DeltaTheta As Double = (CDbl(ParamValueToSet) * Math.PI / 180) - BaseValue
                 If DeltaTheta > Math.PI Then
-                    DeltaTheta = (Math.Abs(DeltaTheta - (2 * Math.PI)))
+                    DeltaTheta = DeltaTheta - (2 * Math.PI)
                 End If
                 If DeltaTheta < 0.0001 And DeltaTheta > -0.0001 Then
                     'Rotation is too small and causes errors on commit, skip rotation
@@ -1098,6 +1098,7 @@ Partial Public Class ParameterXfmrForm
                                             ' move on to the next system.
                                             If ElectricalSystemLoop.BaseEquipment.Id <> FamilyInstanceComponent.Id Then
                                                 ElectricalSystemLoop.LoadName = ParamValueToSet
+                                                InstanceFound = True
                                                 Exit For
                                             End If
                                         End If
@@ -1124,6 +1125,7 @@ Partial Public Class ParameterXfmrForm
                                         If ElectricalSystemLoop.BaseEquipment IsNot Nothing Then
                                             If ElectricalSystemLoop.BaseEquipment.Id <> FamilyInstanceComponent.Id Then
                                                 ElectricalSystemLoop.Rating = ParamValueToSet
+                                                InstanceFound = True
                                                 Exit For
                                             End If
                                         End If
@@ -1137,6 +1139,7 @@ Partial Public Class ParameterXfmrForm
                         Dim ElectricalSystemComponent As ElectricalSystem = TryCast(currentElement, ElectricalSystem)
                         If ElectricalSystemComponent IsNot Nothing Then
                             ElectricalSystemComponent.Rating = ParamValueToSet
+                            InstanceFound = True
                         End If
                     End If
                 End If
@@ -1152,6 +1155,7 @@ Partial Public Class ParameterXfmrForm
                                         If ElectricalSystemLoop.BaseEquipment IsNot Nothing Then
                                             If ElectricalSystemLoop.BaseEquipment.Id <> FamilyInstanceComponent.Id Then
                                                 ElectricalSystemLoop.Frame = ParamValueToSet
+                                                InstanceFound = True
                                                 Exit For
                                             End If
                                         End If
@@ -1165,6 +1169,7 @@ Partial Public Class ParameterXfmrForm
                         Dim ElectricalSystemComponent As ElectricalSystem = TryCast(currentElement, ElectricalSystem)
                         If ElectricalSystemComponent IsNot Nothing Then
                             ElectricalSystemComponent.Frame = ParamValueToSet
+                            InstanceFound = True
                         End If
                     End If
                 End If

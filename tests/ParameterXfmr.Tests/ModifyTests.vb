@@ -76,6 +76,20 @@ Public Class ModifyTests
         Assert.Equal(13, CInt(host.ActiveDocument.GetElement(New ElementId(12)).GetTypeId().IntegerValue))
     End Sub
 
+    ' Rotation.Degrees 180 on a light whose hand points along -Y (three quarters of a turn away counter-clockwise)
+    ' turns it to 180 degrees.
+    <Fact>
+    Public Sub RotationDegreesPastHalfATurnEndsAtTheAngleWritten()
+        Dim host = OpenPlant(Model.Replace("point=""1 1 9""/>", "point=""1 1 9"" rotation=""-1.5707963267949""/>"))
+        RunForm(host, Sub(f)
+                          If f.Name <> "ParameterXfmrForm" Then Return
+                          Lights(f)
+                          SetParameter(f, "Rotation.Degrees", "180")
+                      End Sub)
+        Dim hand = DirectCast(host.ActiveDocument.GetElement(New ElementId(11)), FamilyInstance).HandOrientation
+        Assert.Equal({-1.0, 0.0}, {Math.Round(hand.X, 6), Math.Round(hand.Y, 6)})
+    End Sub
+
     ' Statistics of Load over the lights; move to the closest receptacle (none within the default 3 ft, then
     ' within 10 ft); delete the lights.
     <Fact>
