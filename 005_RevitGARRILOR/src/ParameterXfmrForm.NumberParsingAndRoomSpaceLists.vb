@@ -91,9 +91,10 @@ Partial Public Class ParameterXfmrForm
                 Try
                     Dim vinculo As RevitLinkInstance = TryCast(elemento, RevitLinkInstance)
                     If vinculo IsNot Nothing Then
-                        ' A link instance is matched by its name starting with the document title,
+                        ' A link instance is matched by the linked document it loads,
                         ' and the first match wins.
-                        If vinculo.Name.StartsWith(doc.Title) Then
+                        Dim linkdoc As Document = vinculo.GetLinkDocument()
+                        If linkdoc IsNot Nothing AndAlso linkdoc.Equals(doc) Then
                             myTransform = vinculo.GetTotalTransform()
                             Exit For
                         End If
