@@ -345,7 +345,7 @@ Partial Public Class ParameterXfmrForm
 
                     CheckedForElectricalConnectors = True
 
-                    If Array.IndexOf(ListOfParameters, LabelUtils.GetLabelFor(CType(-1140174, BuiltInParameter))) > -1 Then
+                    If Array.IndexOf(ListOfParameters, "Circuit." & LabelUtils.GetLabelFor(CType(-1140174, BuiltInParameter))) > -1 Then
                     Else
 
                         ReDim Preserve ListOfParameters(ArrayIterator)
@@ -354,7 +354,7 @@ Partial Public Class ParameterXfmrForm
 
                     End If
 
-                    If Array.IndexOf(ListOfParameters, LabelUtils.GetLabelFor(CType(-1140175, BuiltInParameter))) > -1 Then
+                    If Array.IndexOf(ListOfParameters, "Circuit." & LabelUtils.GetLabelFor(CType(-1140175, BuiltInParameter))) > -1 Then
                     Else
 
                         ReDim Preserve ListOfParameters(ArrayIterator)
