@@ -243,7 +243,9 @@ Partial Public Class ParameterXfmrForm
                     If TextBoxMoveClosestDistance.Text = "" Then
                         DistanceToMeasureTo = 0
                     Else
-                        DistanceToMeasureTo = CDbl(TextBoxMoveClosestDistance.Text)
+                        If Not Double.TryParse(TextBoxMoveClosestDistance.Text, DistanceToMeasureTo) Then
+                            Return ""
+                        End If
                         DistanceToMeasureTo = ConvertOtherUnitsToFeet((DistanceToMeasureTo), ComboBoxMoveClosestUnits.Text)
                     End If
 
@@ -626,7 +628,7 @@ Partial Public Class ParameterXfmrForm
                             ' The prefix is stripped, and the rest is read from the room by a
                             ' recursive call: "To Room: Number" reads "Number" from the room.
                             ' Other elements, and instances with no room, reach the final "".
-                            Dim ParameterNameOfNewElement As String = ParameterName.Replace("To Room: ", "")
+                            Dim ParameterNameOfNewElement As String = ParameterName.Substring("To Room: ".Length)
                             Dim ReturnValue = GetParameterOrPropertyValue(GoodRoom, ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
                             Return ReturnValue
                         End If
@@ -672,7 +674,7 @@ Partial Public Class ParameterXfmrForm
                     End If
                     Try
                         If GoodRoom IsNot Nothing Then
-                            Dim ParameterNameOfNewElement As String = ParameterName.Replace("From Room: ", "")
+                            Dim ParameterNameOfNewElement As String = ParameterName.Substring("From Room: ".Length)
                             Dim ReturnValue = GetParameterOrPropertyValue(GoodRoom, ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
                             Return ReturnValue
                         End If
@@ -768,7 +770,7 @@ Partial Public Class ParameterXfmrForm
                                     Dim fecol As Autodesk.Revit.DB.FilteredElementCollector = New Autodesk.Revit.DB.FilteredElementCollector(MyDoc)
                                     'go to the linked doc and containing category
                                     Dim AllRelinksFromCat As IList(Of Element) = fecol.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkInstance)).ToElements()
-                                    Dim TransformForLink As Autodesk.Revit.DB.Transform
+                                    Dim TransformForLink As Autodesk.Revit.DB.Transform = Nothing
                                     For Each linkedmodel As Element In AllRelinksFromCat
                                         Try
                                             Dim RvtliksnowLoaded As RevitLinkInstance = TryCast(linkedmodel, RevitLinkInstance)
@@ -831,7 +833,7 @@ Partial Public Class ParameterXfmrForm
                     If GoodRoom IsNot Nothing Then
                         Dim DocOfElement As Document
                         DocOfElement = GoodRoom.Document
-                        Dim ParameterNameOfNewElement As String = ParameterName.Replace("Room: ", "")
+                        Dim ParameterNameOfNewElement As String = ParameterName.Substring("Room: ".Length)
                         ' The room's own document is passed, which may be a linked one. The
                         ' apostrophe flag is forced to True here whatever the caller asked,
                         ' whereas the To Room, From Room and Space keys pass the caller's flag on.
@@ -907,7 +909,7 @@ Partial Public Class ParameterXfmrForm
                                 If GoodSpace IsNot Nothing Then
                                     Dim DocOfElement As Document
                                     DocOfElement = MyDoc
-                                    Dim ParameterNameOfNewElement As String = ParameterName.Replace("Space: ", "")
+                                    Dim ParameterNameOfNewElement As String = ParameterName.Substring("Space: ".Length)
                                     ' The space is fetched again from MyDoc by its id before the
                                     ' recursive read with the prefix removed.
                                     Dim ReturnValue = GetParameterOrPropertyValue(MyDoc.GetElement(GoodSpace.Id), ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
