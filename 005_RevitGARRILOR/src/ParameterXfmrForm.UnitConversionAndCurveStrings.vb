@@ -32,7 +32,7 @@ Partial Public Class ParameterXfmrForm
         ElseIf MyUnit = UnitTypeId.MetersCentimeters Then
             Return FeetInput * 0.3048
         ElseIf MyUnit = UnitTypeId.Feet Then
-            Return FeetInput * 12
+            Return FeetInput
         ElseIf MyUnit = UnitTypeId.FeetFractionalInches Then
             Return FeetInput
         ElseIf MyUnit = UnitTypeId.FractionalInches Then
@@ -64,7 +64,7 @@ Partial Public Class ParameterXfmrForm
         ElseIf MyUnit = UnitTypeId.MetersCentimeters Then
             Return FeetInput / 0.3048
         ElseIf MyUnit = UnitTypeId.Feet Then
-            Return FeetInput / 12
+            Return FeetInput
         ElseIf MyUnit = UnitTypeId.FeetFractionalInches Then
             Return FeetInput
         ElseIf MyUnit = UnitTypeId.FractionalInches Then

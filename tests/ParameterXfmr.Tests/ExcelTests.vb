@@ -177,6 +177,26 @@ Public Class ExcelTests
         Assert.Equal(2, made.LevelId.IntegerValue)
     End Sub
 
+    ' In a model whose lengths show in plain feet, a "<new>" row's location is read in feet.
+    <Fact>
+    Public Sub NewRowLocationIsReadInTheModelsFeet()
+        Dim host = OpenPlant(Model.Replace("<Model ", "<Model lengthUnit=""feet"" "))
+        Dim csv = Path.Combine(NewFolder(), "New.csv")
+        File.WriteAllLines(csv, {"ElementID,Linked Model Path,Category,Family,Type,LocationType,Location.X,Location.Y,Location.Z",
+                                 "<new>,,Electrical Fixtures,Receptacle,Duplex,POINT,3,4,0"})
+        RunForm(host, Sub(f)
+                          If f.Name = "ParameterXfmrForm" Then
+                              ChooseParameters(f)
+                              Check(f, "ImportDataNotInFilterCheckBox")
+                              Click(f, "WriteParamFromXLButton")
+                          ElseIf f.Text = "Select File to Import" Then
+                              ChooseFile(f, csv)
+                          End If
+                      End Sub)
+        Dim made = New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(FamilyInstance)).Cast(Of FamilyInstance)().Single(Function(e) e.Id.IntegerValue > 31)
+        Assert.Equal(New XYZ(3, 4, 0).ToString(), DirectCast(made.Location, LocationPoint).Point.ToString())
+    End Sub
+
     ' A column no element has becomes a shared parameter of the elements' categories when it is ticked to be made.
     <Fact>
     Public Sub MissingParameterIsMadeWhereTheImportAsks()
