@@ -105,6 +105,8 @@ Partial Public Class ParameterXfmrForm
                 DestElements = collector.WherePasses(filter).WhereElementIsNotElementType().ToElements()
             Catch ex As Exception
                 Dim a = ""
+                MsgBox("Unable to collect elements of the selected category: " & ex.Message, , "Collection Error")
+                Exit Sub
             End Try
         End If
 
@@ -121,6 +123,7 @@ Partial Public Class ParameterXfmrForm
         ' both input checks have passed.
         Dim MyTrans As New Autodesk.Revit.DB.Transaction(MyDoc, "Parameter Transformer: Move to Closest")
         MyTrans.Start()
+        Try
         Dim TempMaxDistance As Double
         If TextBoxMoveClosestDistance.Text = "" Then
             TempMaxDistance = 0
@@ -224,7 +227,19 @@ Partial Public Class ParameterXfmrForm
             End If
             Call MoveAtoB(MyDoc, Elem, CurPt, NewPt)
         Next
+        Catch ex As Exception
+            If MyTrans.GetStatus() = TransactionStatus.Started Then
+                MyTrans.RollBack()
+            End If
+            MyTrans.Dispose()
+            ProgressBar1.Visible = False
+            ProgressBar1.Value = 0
+            ExcelCancelButton.Visible = False
+            MsgBox("Unable to move elements: " & ex.Message, , "Move Error")
+            Exit Sub
+        End Try
         ProgressBar1.Visible = False
+        ExcelCancelButton.Visible = False
         ProgressBar1.Value = 0
         MyTrans.Commit()
         Dim MyString As String = "Done moving elements.  Verify new element locations in a plan view."
@@ -253,7 +268,7 @@ Partial Public Class ParameterXfmrForm
             _searchString = String.Empty
         End If
 
-        _searchString &= e.KeyChar
+        _searchString &= Char.ToLower(e.KeyChar)
 
         ' Keys typed within 1.5 s of each other build one prefix, and the first item whose
         ' lowercased text starts with it is selected. For example, typing "w" then "a" quickly
