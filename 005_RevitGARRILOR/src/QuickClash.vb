@@ -157,6 +157,7 @@ Public Class QuickClash
             MyDoc.Export(FolderNameOnly, ListOfSheetIDsToPrint, U)
 
         Catch ex As Exception
+            Throw
 
         End Try
 
