@@ -31,6 +31,7 @@ Public Class parametermodifier
     Dim objoutput As ParameterXfmrForm = New ParameterXfmrForm(revit)
 
     objoutput.ShowDialog()
+    objoutput.Dispose()
 
     Return Result.Succeeded
 
