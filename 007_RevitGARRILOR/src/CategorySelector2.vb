@@ -184,15 +184,15 @@ Public Class CategorySelector2
     End Function
 
     ''' <summary>
-    ''' Looks a name up across every open document, and the first match wins, so the Category
-    ''' returned need not come from SelectedDoc. Names of the form "Parent: Sub" match
+    ''' Looks a name up in SelectedDoc, and the first match wins, so the Category
+    ''' returned comes from SelectedDoc. Names of the form "Parent: Sub" match
     ''' subcategories. Returns Nothing when nothing matches.
     ''' </summary>
     Private Function GetCategoryFromString(ByVal CurrentCategory As String) As Category
 
         Dim CurrentCat As Category = Nothing
 
-        For Each MyDoc As Document In MyApp.Application.Documents
+        For Each MyDoc As Document In New Document() {SelectedDoc}
             For Each Category As Category In MyDoc.Settings.Categories
                 Try
                     If Category.Name = CurrentCategory Then
