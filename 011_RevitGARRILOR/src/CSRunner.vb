@@ -7,7 +7,7 @@ Public Class CSRunner : Implements Autodesk.Revit.UI.IExternalCommand
 
     Public Function Execute(ByVal revit As Autodesk.Revit.UI.ExternalCommandData, ByRef message As String, ByVal elements As Autodesk.Revit.DB.ElementSet) As Autodesk.Revit.UI.Result Implements Autodesk.Revit.UI.IExternalCommand.Execute
 
-        Dim controls As New CSharpRunner(revit, "RFProjects")
+        Using controls As New CSharpRunner(revit, "RFProjects")
 
         ' The open-path button is selected before the dialog is shown, so it has focus when the
         ' dialog appears.
@@ -92,6 +92,7 @@ Public Class CSRunner : Implements Autodesk.Revit.UI.IExternalCommand
             MsgBox("Compile Errors:" & errText, , "Compile Errors in C# Code")
         End If
 
+        End Using
     End Function
 
 End Class
