@@ -162,8 +162,8 @@ Public Class CSharpRunner
     End Sub
 
     Private Sub SaveAllTextBoxtoCSFile(MyFileName As String)
-        ' WriteAllLines ends every line, including the last, with a newline.
-        IO.File.WriteAllLines(MyFileName, CodeRichTextBox.Lines)
+        ' Lines are joined with newlines, so the editor's trailing newline becomes the file's last one.
+        IO.File.WriteAllText(MyFileName, String.Join(Environment.NewLine, CodeRichTextBox.Lines))
     End Sub
 
     Private Sub OpenCSPathButton_Click(sender As Object, e As EventArgs) Handles OpenCSPathButton.Click
