@@ -35,7 +35,7 @@ Public Class CircuitTagForSchedule : Implements Autodesk.Revit.UI.IExternalComma
         ' Cancel rolls back the transaction that was just started, so no parameter is written.
         If x = DialogResult.Cancel Then
             t.RollBack()
-            Exit Function
+            Return Autodesk.Revit.UI.Result.Cancelled
         End If
 
         ' The collector returns every electrical circuit, but only power circuits get a tag.
