@@ -42,8 +42,6 @@ Public Class CircuitTagPlacer
         Dim Horizontal As Double = Val(HorizontalOffset.Text)
         Dim Vertical As Double = Val(VerticalOffset.Text)
 
-        Me.Close()
-
         Dim t As Autodesk.Revit.DB.Transaction
         t = New Autodesk.Revit.DB.Transaction(MyDoc, "Circuit Tag Placement")
         Dim view As Autodesk.Revit.DB.View = MyUIDoc.Document.ActiveView
@@ -68,6 +66,8 @@ Public Class CircuitTagPlacer
                 MsgBox("Please select a tag type.", , "No Tag Type Selected")
                 Exit Sub
             End If
+
+            Me.Close()
 
             t.Start()
 
@@ -289,7 +289,7 @@ Continueon:
                 For Each elemID As Autodesk.Revit.DB.ElementId In revertedList
                     Dim ThisElem As Autodesk.Revit.DB.Element = MyDoc.GetElement(elemID)
                     If ThisElem IsNot Nothing Then
-                        If ThisElem.Category.Id.IntegerValue = Autodesk.Revit.DB.BuiltInCategory.OST_ElectricalFixtureTags Then
+                        If ThisElem.Category.Id.IntegerValue = Autodesk.Revit.DB.BuiltInCategory.OST_ElectricalFixtureTags AndAlso ThisElem.OwnerViewId.Equals(MyDoc.ActiveView.Id) Then
                             Return True
                         End If
                     End If
@@ -304,6 +304,8 @@ Continueon:
     End Function
 
     Private Sub CircuitTagPlacer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+
+        Dim t As Autodesk.Revit.DB.Transaction = Nothing
 
         Try
 
@@ -337,7 +339,6 @@ Continueon:
             Next
 
             If ThisFamilyLoaded = False Then
-                Dim t As Autodesk.Revit.DB.Transaction
                 t = New Autodesk.Revit.DB.Transaction(MyDoc, "Load Tag")
                 t.Start()
 
@@ -379,7 +380,10 @@ Continueon:
             Next
 
         Catch ex As Exception
-
+            If t IsNot Nothing AndAlso t.GetStatus() = Autodesk.Revit.DB.TransactionStatus.Started Then
+                t.RollBack()
+            End If
+            MsgBox("Error 3:  " & ex.Message.ToString)
         End Try
 
     End Sub

@@ -331,6 +331,10 @@ Namespace Autodesk.Revit.DB
             mState = Nothing
             mStatus = status
         End Sub
+
+        Public Function GetStatus() As TransactionStatus
+            Return mStatus
+        End Function
     End Class
 
     Public Class Transaction
