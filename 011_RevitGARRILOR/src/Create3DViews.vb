@@ -177,7 +177,7 @@ Imports System.Windows.Forms
                         Dim offset1 As Double = vr.GetOffset(PlanViewPlane.TopClipPlane)
                         Dim topLevel As Level = doc.GetElement(levelId)
                         Dim setOffset As Double = 0
-                        ' An unresolved top clip level falls back to the lowest level, 20 ft below
+                        ' An unresolved top clip level falls back to the highest level, 20 ft above
                         ' it. The -1 value marks that no level has been seen yet. Lengths here are
                         ' Revit internal feet.
                         If topLevel Is Nothing Then
@@ -185,32 +185,32 @@ Imports System.Windows.Forms
                             Dim levelHeight As Double = -1
                             For Each levelElement As Element In referenceCollector
                                 Dim levelReference As Level = TryCast(levelElement, Level)
-                                If levelHeight = -1 Or levelReference.ProjectElevation < levelHeight Then
+                                If levelHeight = -1 Or levelReference.ProjectElevation > levelHeight Then
                                     levelHeight = levelReference.ProjectElevation
                                     topLevel = levelReference
                                 End If
                             Next
                         End If
-                        z32 = topLevel.ProjectElevation + offset1 - setOffset * 20
+                        z32 = topLevel.ProjectElevation + offset1 + setOffset * 20
 
                         Dim levelId2 As ElementId = vr.GetLevelId(PlanViewPlane.BottomClipPlane)
                         Dim offset2 As Double = vr.GetOffset(PlanViewPlane.BottomClipPlane)
                         Dim bottomLevel As Level = doc.GetElement(levelId2)
                         Dim setOffset2 As Double = 0
-                        ' An unresolved bottom clip level falls back to the highest level, plus 20
-                        ' ft.
+                        ' An unresolved bottom clip level falls back to the lowest level, 20 ft
+                        ' below it.
                         If bottomLevel Is Nothing Then
                             setOffset2 = 1
                             Dim levelHeight2 As Double = -1
                             For Each levelElement2 As Element In referenceCollector
                                 Dim levelReference2 As Level = TryCast(levelElement2, Level)
-                                If levelHeight2 = -1 Or levelReference2.ProjectElevation > levelHeight2 Then
+                                If levelHeight2 = -1 Or levelReference2.ProjectElevation < levelHeight2 Then
                                     levelHeight2 = levelReference2.ProjectElevation
                                     bottomLevel = levelReference2
                                 End If
                             Next
                         End If
-                        z31 = bottomLevel.ProjectElevation + offset2 + setOffset2 * 20
+                        z31 = bottomLevel.ProjectElevation + offset2 - setOffset2 * 20
 
                         ' After this swap z31 is the larger value and z32 the smaller. This
                         ' matches Min.Z = z32 and Max.Z = z31 when the box is built.
