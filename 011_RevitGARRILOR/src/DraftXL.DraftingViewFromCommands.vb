@@ -86,7 +86,7 @@ Partial Public Class DraftXL
                     ' The pattern is applied only when this element exists and is a
                     ' FillPatternElement; otherwise the new type keeps whatever pattern the type
                     ' it was copied from had.
-                    Dim PatternElement As Element = MyDoc.GetElement(New ElementId(20))
+                    Dim PatternElement As Element = New FilteredElementCollector(MyDoc).OfClass(GetType(FillPatternElement)).Cast(Of FillPatternElement)().FirstOrDefault(Function(f) f.GetFillPattern().IsSolidFill)
                     If Not PatternElement Is Nothing Then
                         Dim FillPattern As FillPatternElement = TryCast(PatternElement, FillPatternElement)
                         If Not FillPattern Is Nothing Then
@@ -352,8 +352,9 @@ Partial Public Class DraftXL
                         Application.DoEvents()
                     End If
 
-                    ' These conversions are outside any Try, so a non-numeric field in a Line
-                    ' command ends the whole drafting pass instead of skipping that one line.
+                    ' A non-numeric field in a Line command is reported and that one line is
+                    ' skipped.
+                    Try
                     Dim LineFromX As Double = CDbl(TheCommand.Input1) / 12
                     Dim LineFromY As Double = CDbl(TheCommand.Input2) / 12
                     Dim LineToX As Double = CDbl(TheCommand.Input3) / 12
@@ -390,6 +391,10 @@ Partial Public Class DraftXL
                         End If
 
                     End If
+
+                    Catch ex As Exception
+                        TaskDialog.Show("Line Error", ex.Message)
+                    End Try
 
                 End If
             Next
@@ -446,7 +451,8 @@ Partial Public Class DraftXL
                     '-----------------------------------------------------------------------------------
                     MyDrawingCommand.TypeName = ThreeFields(0)
                     ' A line with fewer than 16 tab-separated fields throws IndexOutOfRange here
-                    ' and is reported and skipped; fields after the sixteenth are ignored.
+                    ' and is reported and skipped; a seventeenth field is read when present and
+                    ' fields after it are ignored.
                     MyDrawingCommand.Input1 = ThreeFields(1)
                     MyDrawingCommand.Input2 = ThreeFields(2)
                     MyDrawingCommand.Input3 = ThreeFields(3)
@@ -462,6 +468,7 @@ Partial Public Class DraftXL
                     MyDrawingCommand.Input13 = ThreeFields(13)
                     MyDrawingCommand.Input14 = ThreeFields(14)
                     MyDrawingCommand.Input15 = ThreeFields(15)
+                    If ThreeFields.Length > 16 Then MyDrawingCommand.Input16 = ThreeFields(16)
                     ListOfDrawingCommands.Add(MyDrawingCommand)
 
                 Catch ex As Exception
