@@ -63,14 +63,18 @@ Partial Public Class DraftXL
 
                         MyLocalFilePath = GetLocalDraftXLFilePath()
 
-                        ' If the local path equals MyFileName, nothing is written and only the
-                        ' message below is shown.
+                        ' If the local path equals MyFileName, nothing is written and no backup
+                        ' file is reported.
                         If MyLocalFilePath <> MyFileName Then
                             AddOrReplaceLineInTextFile(MyLocalFilePath, LineToWrite)
+                        Else
+                            MsgBox("Unable to Write History File for this Project to " + MyFileName + ".  Folder may be read-only.", , "Unable to Write History File")
+                            Exit Sub
                         End If
 
                     Catch ex2 As Exception
-
+                        MsgBox("Unable to Write History File for this Project to " + MyFileName + ".  Folder may be read-only." + vbCrLf + vbCrLf + ex2.Message, , "Unable to Write History File")
+                        Exit Sub
                     End Try
 
                     MsgBox("Unable to Write History File for this Project to " + MyFileName + ".  Folder may be read-only." + vbCrLf + vbCrLf + "Making backup history file: " + MyLocalFilePath, , "Unable to Write History File")
@@ -97,10 +101,14 @@ Partial Public Class DraftXL
 
                     If MyLocalFilePath <> MyFileName Then
                         AddOrReplaceLineInTextFile(MyLocalFilePath, LineToWrite)
+                    Else
+                        MsgBox("Unable to Write History File for this Project to " + MyFileName + ".  Folder may be read-only.", , "Unable to Write History File")
+                        Exit Sub
                     End If
 
                 Catch ex2 As Exception
-
+                    MsgBox("Unable to Write History File for this Project to " + MyFileName + ".  Folder may be read-only." + vbCrLf + vbCrLf + ex2.Message, , "Unable to Write History File")
+                    Exit Sub
                 End Try
 
                 MsgBox("Unable to Write History File for this Project to " + MyFileName + ".  Folder may be read-only." + vbCrLf + vbCrLf + "Making backup history file: " + MyLocalFilePath, , "Unable to Write History File")
@@ -293,8 +301,8 @@ Partial Public Class DraftXL
 
     ''' <summary>
     ''' Reduces the fractional digits by their greatest common divisor. For 0.125, the digits "125"
-    ''' over 1000, with gcd 125, give "1/8". For 1.5, the result is "1/2", because only the digits
-    ''' after the point are used.
+    ''' over 1000, with gcd 125, give "1/8". For 1.5, the result is "1 1/2", because a non-zero
+    ''' whole part is kept in front of the fraction.
     ''' </summary>
     Public Function GetFraction(d As Double) As String
 
@@ -316,7 +324,7 @@ Partial Public Class DraftXL
             End While
             Dim sign = d.ToString.Split(".")(0)
 
-            Return numerator / divisor_prev & "/" & divisor / divisor_prev
+            Return If(sign = "0", "", sign & " ") & numerator / divisor_prev & "/" & divisor / divisor_prev
 
         Catch ex As Exception
 
@@ -366,15 +374,15 @@ Partial Public Class DraftXL
 
 
     ''' <summary>
-    ''' Uses the same subcategory name as GetOrCreateThickLineStyle but weight 6. Whichever of the
-    ''' two creates "Imported_ThickLine" first fixes its weight, and the other reuses it.
+    ''' Like GetOrCreateThickLineStyle but uses its own subcategory, "Imported_ThickestLine", with
+    ''' weight 6.
     ''' </summary>
     Private Function GetOrCreateThickestLineStyle(MyDoc As Document) As GraphicsStyle
 
         Dim LineCat As Category = MyDoc.Settings.Categories.Item(BuiltInCategory.OST_Lines)
 
         For Each MyCategory As Category In LineCat.SubCategories
-            If MyCategory.Name = "Imported_ThickLine" Then
+            If MyCategory.Name = "Imported_ThickestLine" Then
                 Return MyCategory.GetGraphicsStyle(GraphicsStyleType.Projection)
             End If
 
@@ -382,7 +390,7 @@ Partial Public Class DraftXL
 
         ' NewSubcategory modifies the document and needs an open transaction, as do all creations
         ' in this class.
-        Dim NewSubCat As Category = MyDoc.Settings.Categories.NewSubcategory(LineCat, "Imported_ThickLine")
+        Dim NewSubCat As Category = MyDoc.Settings.Categories.NewSubcategory(LineCat, "Imported_ThickestLine")
         NewSubCat.SetLineWeight(6, GraphicsStyleType.Projection)
         Return NewSubCat.GetGraphicsStyle(GraphicsStyleType.Projection)
 
