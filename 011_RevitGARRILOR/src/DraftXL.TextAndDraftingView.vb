@@ -279,6 +279,10 @@ Partial Public Class DraftXL
         Catch ex As Exception
             ' This path also returns Nothing.
             MsgBox("Error creating drafting view.  Please send this message to support for more information. Error code: " & LocationReached & vbCrLf & ex.Message, vbOKOnly, "Error Creating View")
+            If mEditTransaction.HasStarted() AndAlso Not mEditTransaction.HasEnded() Then
+                mEditTransaction.RollBack()
+            End If
+            mEditTransaction.Dispose()
         End Try
     End Function
     ''' <summary>

@@ -335,6 +335,12 @@ Namespace Autodesk.Revit.DB
         Public Function GetStatus() As TransactionStatus
             Return mStatus
         End Function
+        Public Function HasStarted() As Boolean
+            Return mStatus <> TransactionStatus.Uninitialized
+        End Function
+        Public Function HasEnded() As Boolean
+            Return mStatus = TransactionStatus.Committed OrElse mStatus = TransactionStatus.RolledBack
+        End Function
     End Class
 
     Public Class Transaction
