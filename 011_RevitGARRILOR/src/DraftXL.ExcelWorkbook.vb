@@ -55,13 +55,12 @@ Partial Public Class DraftXL
                                     End If
                                 Next
 
-                                ' Any running workbook whose display name contains the bare file
-                                ' name matches here, so a same-named file from another folder can
-                                ' be the one attached.
+                                ' A running workbook whose display name contains the bare file
+                                ' name matches here only when its full path is the chosen file.
                                 If Not fileFound Then 'try for just the name
                                     Dim nameOnlyToLookFor As String = FileRoutines.NameOnlyFromFullPath(strXlsFile)
                                     For Each excelFile As FileRoutines.ExcelFile In fileList
-                                        If excelFile.DisplayName.Contains(nameOnlyToLookFor) Then
+                                        If excelFile.DisplayName.Contains(nameOnlyToLookFor) AndAlso String.Equals(CType(excelFile.BoundObject, Excel.Workbook).FullName, Path.GetFullPath(strXlsFile), StringComparison.OrdinalIgnoreCase) Then
                                             fileNameToLookFor = excelFile.DisplayName 'record the entire name
                                             mExcelWorkbook = excelFile.BoundObject
                                             mExcelApplication = mExcelWorkbook.Parent
@@ -120,7 +119,7 @@ Partial Public Class DraftXL
                         ' Any failure in the opening paths above ends up here, and it opens
                         ' read-only whatever OpenReadOnly says. The workbook may therefore come
                         ' back read-only even when that was not asked for.
-                        mExcelApplication = New Excel.Application 'CreateObject("Excel.Application")
+                        If mExcelApplication Is Nothing Then mExcelApplication = New Excel.Application 'CreateObject("Excel.Application")
                         mExcelWorkbook = mExcelApplication.Workbooks.Open(strXlsFile, ReadOnly:=True)
                     Catch ex2 As Exception
                         MsgBox("Unable to initialize Microsoft Excel on this computer.  Verify that Microsoft Excel is installed, run a repair on Excel/Office in the Windows control panel, or contact support if you continue to receive this error." & vbCrLf & vbCrLf & "Error: " & ex2.Message, , "Microsoft Excel Not Communicating")
@@ -148,12 +147,12 @@ Partial Public Class DraftXL
                     Dim mExcelWindow As Excel.Window
                     For Each mExcelWindow In mExcelWorkbook.Windows
                         mExcelWindow.Visible = VisibleMode
-                    Next
-                    Try
-                        ReleaseComObject(mExcelWindow)
-                    Catch ex As Exception
+                        Try
+                            ReleaseComObject(mExcelWindow)
+                        Catch ex As Exception
 
-                    End Try
+                        End Try
+                    Next
                     ' Turned back on by RefreshExcelFile after the lists are read.
                     mExcelApplication.ScreenUpdating = False
                 Catch ex As Exception 'Try again once (another process may have locked the Excel file), then prompt
@@ -249,6 +248,7 @@ Partial Public Class DraftXL
                 If File.Exists(ExcelFileNameTextBox.Text) Then
                     Dim ExcelWorkbookTemporaryPath As String = ExcelFileNameTextBox.Text
                     InitializeExcel(ExcelWorkbookTemporaryPath, True, Excel.XlWindowState.xlMinimized, CheckBoxOpenReadOnly.Checked)
+                    If mExcelWorkbook Is Nothing Then Exit Try
 
                     Try
                         mExcelApplication.WindowState = Excel.XlWindowState.xlMinimized

@@ -195,7 +195,7 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Class Workbook
         Friend ReadOnly Xl As XLWorkbook
-        Friend FullName As String
+        Public FullName As String
         Friend ActiveSheet As Worksheet
         Private ReadOnly _app As Application
         Private ReadOnly _sheets As New Dictionary(Of IXLWorksheet, Worksheet)
