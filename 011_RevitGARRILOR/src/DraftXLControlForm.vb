@@ -44,18 +44,27 @@ Partial Public Class DraftXL
 
                     'Find Sheet for Range, Set as Global
                     Dim MySheet As Microsoft.Office.Interop.Excel.Worksheet
+                    Dim MySheetFound As Boolean = False
                     ' Every sheet is checked, and the last one with a matching name wins. If none
                     ' matches, mExcelWorksheet keeps the sheet it held before.
                     For Each MySheet In mExcelWorkbook.Worksheets
                         If MySheet.Name = SheetName Then
                             mExcelWorksheet = MySheet
+                            MySheetFound = True
                         End If
                     Next
 
-                    Dim MyRange As Microsoft.Office.Interop.Excel.Range = mExcelWorksheet.Range(RangeName)
+                    Dim MyRange As Microsoft.Office.Interop.Excel.Range = Nothing
+                    If MySheetFound Then
+                        Try
+                            MyRange = mExcelWorksheet.Range(RangeName)
+                        Catch ex As Exception
+                        End Try
+                    End If
 
                     If MyRange Is Nothing Then
                         MsgBox("Error reading specified range", MsgBoxStyle.OkOnly, "Read error")
+                        CloseExcelWithoutSave()
                         Exit Sub
                     End If
                     Dim UseMultipleThreads As Boolean
@@ -115,18 +124,22 @@ Partial Public Class DraftXL
                     CloseExcelWithoutSave()
                 End If
 
+            Else
+                MsgBox("Source file not found: " & PathAndFile, MsgBoxStyle.OkOnly, "File Not Found")
+                Exit Sub
             End If
         Catch ex As Exception
             System.Windows.Forms.Application.DoEvents()
             MsgBox(ex.Message, MsgBoxStyle.OkOnly, "Error")
+            Exit Sub
         End Try
         System.Windows.Forms.Application.DoEvents()
 
         'Set Focus to DraftXL
         SetForegroundWindow(Me.Handle)
 
-        ' The list starts empty rather than Nothing, so a missing source file or an error caught
-        ' above still continues with zero commands. Only a reader that returns Nothing stops here.
+        ' The list starts empty rather than Nothing; a missing source file or an error caught
+        ' above has already left the routine. Only a reader that returns Nothing stops here.
         If MyListOfDrawingCommands Is Nothing Then
             ProgressBar1.Value = 0
             ProgressLabel.Text = ""
@@ -417,7 +430,7 @@ Partial Public Class DraftXL
         Try
             ' Obtain a data storage schema by its GUID.
             Dim gDelegateSchemaGUID As New System.Guid("DF0080CB-DA99-40DC-9415-E53F280AA1FD")
-            Dim delegateSchema As Autodesk.Revit.DB.ExtensibleStorage.Schema
+            Dim delegateSchema As Autodesk.Revit.DB.ExtensibleStorage.Schema = ExtensibleStorage.Schema.Lookup(gDelegateSchemaGUID)
 
             ' SchemaBuilder is used to access or create / modify a schema.
             Dim sb As New ExtensibleStorage.SchemaBuilder(gDelegateSchemaGUID)
@@ -428,7 +441,7 @@ Partial Public Class DraftXL
             Dim fb2 As ExtensibleStorage.FieldBuilder
             fb2 = sb.AddSimpleField("RFSharedFilesPath", GetType(String))
             sb.SetSchemaName("RFProjects")
-            delegateSchema = sb.Finish()
+            If delegateSchema Is Nothing Then delegateSchema = sb.Finish()
 
             Dim cableEntity As New ExtensibleStorage.Entity(delegateSchema)
             Dim fieldCenterPoint As ExtensibleStorage.Field

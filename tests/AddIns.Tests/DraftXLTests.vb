@@ -208,4 +208,21 @@ Public Class DraftXLTests
         Assert.Equal(4, InView(Of TextNote)(host.ActiveDocument, DraftingView(host.ActiveDocument, "Book_MyTable")).Count)
     End Sub
 
+    ' Job 5: Update Selected on a range whose workbook is gone says so and leaves its drafting view as it was.
+    <Fact>
+    Public Sub UpdatingARangeWhoseWorkbookIsGoneKeepsItsView()
+        Dim host = OpenModel(Model.Replace("</Model>", "<Element id=""40"" class=""ViewDrafting"" category=""OST_Views"" name=""Book_MyTable""/>" &
+            "<Element id=""41"" class=""TextNote"" category=""OST_TextNotes"" view=""40"" text=""Item""/></Model>"))
+        Dim book = Path.Combine(NewFolder(), "Book.xlsx")
+        File.WriteAllLines(HistoryFile(host), {HistoryLine(book, "MyTable", "Book_MyTable", New Date(2020, 1, 1))}, Text.Encoding.Unicode)
+        Dim dialogs = Answering(Sub() Run(host, "UpdateDXL"),
+                                Sub(f)
+                                    If f.Text <> "DraftXL" Then Return
+                                    C(Of DataGridView)(f, "DataGridView1").Rows(0).Selected = True
+                                    C(Of Button)(f, "UpdateSelectedButton").PerformClick()
+                                End Sub)
+        Assert.Equal({"Item"}, InView(Of TextNote)(host.ActiveDocument, DraftingView(host.ActiveDocument, "Book_MyTable")).Select(Function(t) t.Text))
+        Assert.Equal({"DraftXL", "File Not Found: Source file not found: " & book}, dialogs)
+    End Sub
+
 End Class
