@@ -10,7 +10,7 @@ Public Class ElecFixtureCktTagger
     Implements IExternalCommand
     ''' <summary>
     ''' Opens the circuit tag dialog with the command data. Any exception from the dialog is
-    ''' swallowed and Succeeded is still returned.
+    ''' reported through message and Failed is returned.
     ''' </summary>
     Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
 
@@ -18,7 +18,10 @@ Public Class ElecFixtureCktTagger
         Try
             Settings.ShowDialog()
         Catch ex As Exception
-
+            message = ex.Message
+            Return Result.Failed
+        Finally
+            Settings.Dispose()
         End Try
 
         Return Result.Succeeded
