@@ -123,6 +123,8 @@ Public Class ElementGenerator
          FilteredFamilies = FEC.WherePasses(lgf).ToElements
       Catch ex As Exception
          MsgBox("Unable to filter selected category.")
+         FamilyTypeComboBox.Text = ""
+         Exit Sub
       End Try
 
       Ct = 0
