@@ -406,6 +406,7 @@ PopulateMainForm:
             MyCol = filteredElementCollector.WherePasses(logicalAndFilter).ToElements
         Catch ex As Exception
             MsgBox("Unable to filter selected category.")
+            Exit Sub
         End Try
 
         'Loop through the collector to add all of the family types in that category to the ComboBox
