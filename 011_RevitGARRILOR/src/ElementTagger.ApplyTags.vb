@@ -96,7 +96,7 @@ Partial Public Class ElementTagger
 
                         curElementViewPair.Elem = curElem
                         curElementViewPair.View = CurView
-                        Dim curElemBoundingBoxInView As Autodesk.Revit.DB.BoundingBoxXYZ = curElem.BoundingBox(CurView)
+                        Dim curElemBoundingBoxInView As Autodesk.Revit.DB.BoundingBoxXYZ = BoundingBoxToHost(curElem.BoundingBox(CurView), curLinkInstance)
                         Dim IsOWithin As Boolean = False
                         If curElemBoundingBoxInView IsNot Nothing Then
                             ' A box with Min almost equal to Max has no extent, so such elements
@@ -205,7 +205,7 @@ Partial Public Class ElementTagger
 
                                 curElementViewPair.Elem = curElem
                                 curElementViewPair.View = CurView
-                                Dim curElemBoundingBoxInView As Autodesk.Revit.DB.BoundingBoxXYZ = curElem.BoundingBox(CurView)
+                                Dim curElemBoundingBoxInView As Autodesk.Revit.DB.BoundingBoxXYZ = BoundingBoxToHost(curElem.BoundingBox(CurView), curLinkInstance)
                                 Dim IsOWithin As Boolean = False
                                 If curElemBoundingBoxInView IsNot Nothing Then
                                     If Not curElemBoundingBoxInView.Min.IsAlmostEqualTo(curElemBoundingBoxInView.Max) Then
@@ -479,11 +479,13 @@ Partial Public Class ElementTagger
                             TempError = "2"
                             ObjectTag.HasLeader = curTagCreation.HasLeader
                             TempError = "3"
-                            ' Any LeaderType other than "Attached End" gives a free leader end.
-                            If curTagCreation.LeaderType = "Attached End" Then
-                                ObjectTag.LeaderEndCondition = LeaderEndCondition.Attached
-                            Else
-                                ObjectTag.LeaderEndCondition = LeaderEndCondition.Free
+                            If curTagCreation.HasLeader Then
+                                ' Any LeaderType other than "Attached End" gives a free leader end.
+                                If curTagCreation.LeaderType = "Attached End" Then
+                                    ObjectTag.LeaderEndCondition = LeaderEndCondition.Attached
+                                Else
+                                    ObjectTag.LeaderEndCondition = LeaderEndCondition.Free
+                                End If
                             End If
                         Catch ex As Exception
                             ' Errors are collected by message text, so many elements failing the
@@ -532,6 +534,28 @@ Partial Public Class ElementTagger
         mymsg2.Show()
 
     End Sub
+
+    Private Function BoundingBoxToHost(ByVal box As Autodesk.Revit.DB.BoundingBoxXYZ, ByVal linkInstance As Autodesk.Revit.DB.RevitLinkInstance) As Autodesk.Revit.DB.BoundingBoxXYZ
+        If box Is Nothing OrElse linkInstance Is Nothing Then
+            Return box
+        End If
+        Dim trf As Autodesk.Revit.DB.Transform = linkInstance.GetTotalTransform().Multiply(box.Transform)
+        Dim minX As Double = Double.MaxValue, minY As Double = Double.MaxValue, minZ As Double = Double.MaxValue
+        Dim maxX As Double = Double.MinValue, maxY As Double = Double.MinValue, maxZ As Double = Double.MinValue
+        For Each x As Double In {box.Min.X, box.Max.X}
+            For Each y As Double In {box.Min.Y, box.Max.Y}
+                For Each z As Double In {box.Min.Z, box.Max.Z}
+                    Dim p As Autodesk.Revit.DB.XYZ = trf.OfPoint(New Autodesk.Revit.DB.XYZ(x, y, z))
+                    minX = Math.Min(minX, p.X) : minY = Math.Min(minY, p.Y) : minZ = Math.Min(minZ, p.Z)
+                    maxX = Math.Max(maxX, p.X) : maxY = Math.Max(maxY, p.Y) : maxZ = Math.Max(maxZ, p.Z)
+                Next
+            Next
+        Next
+        Dim result As New Autodesk.Revit.DB.BoundingBoxXYZ()
+        result.Min = New Autodesk.Revit.DB.XYZ(minX, minY, minZ)
+        result.Max = New Autodesk.Revit.DB.XYZ(maxX, maxY, maxZ)
+        Return result
+    End Function
 
 
 End Class

@@ -62,6 +62,29 @@ Public Class ElementTaggerTests
         Assert.True(finished)
     End Sub
 
+    ' With links included, a linked receptacle is tagged where the link places it: the one the link moves into the
+    ' plan's extent, not the one whose own coordinates lie there.
+    <Fact>
+    Public Sub ApplyTagsTagsLinkedElementsWhereTheLinkPlacesThem()
+        Dim shell = Path.Combine(NewFolder(), "Shell.xml")
+        File.WriteAllText(shell, "<Model title=""Shell""><Element id=""1"" class=""Level"" category=""OST_Levels"" name=""Level 1"" elevation=""0""/>" &
+            "<Element id=""2"" class=""FamilySymbol"" category=""OST_ElectricalFixtures"" name=""Duplex"" family=""Receptacle""/>" &
+            "<Element id=""3"" class=""FamilyInstance"" category=""OST_ElectricalFixtures"" name=""Duplex"" type=""2"" level=""1""><Location point=""1 2 0""/><BoundingBox min=""0.5 1.5 0"" max=""1.5 2.5 1""/></Element>" &
+            "<Element id=""4"" class=""FamilyInstance"" category=""OST_ElectricalFixtures"" name=""Duplex"" type=""2"" level=""1""><Location point=""-95 2 0""/><BoundingBox min=""-95.5 1.5 0"" max=""-94.5 2.5 1""/></Element></Model>")
+        Dim host = OpenModel(Model.Replace("</Model>", "<Element id=""40"" class=""RevitLinkType"" category=""OST_RvtLinks"" name=""Shell"" path=""" & shell & """/>" &
+            "<Element id=""41"" class=""RevitLinkInstance"" category=""OST_RvtLinks"" name=""Shell"" type=""40""><Location point=""100 0 0""/></Element></Model>"))
+        Dim dialogs = Answering(Sub() Run(host, "UpdateElementTag"),
+                                Sub(f)
+                                    SetSettings(f)
+                                    C(Of CheckBox)(f, "CheckBoxIncludeLinks").Checked = True
+                                    Click(f, "ButtonApplyTags")
+                                End Sub)
+
+        Dim linked = New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(IndependentTag)).Cast(Of IndependentTag)().SelectMany(Function(t) t.GetTaggedElementIds()).Where(Function(l) l.LinkInstanceId.IntegerValue = 41)
+        Assert.Equal({"Element Tagger"}, dialogs)
+        Assert.Equal({4}, linked.Select(Function(l) l.LinkedElementId.IntegerValue))
+    End Sub
+
     ' The settings saved as a preset go to the templates file; on a new model the preset alone, read back
     ' from that file, makes the same tags.
     <Fact>
