@@ -36,7 +36,21 @@ Partial Public Class ElementTagger
             'If the view is a 3D view
             Dim My3DView As Autodesk.Revit.DB.View3D = TryCast(MyView, Autodesk.Revit.DB.View3D)
             If My3DView IsNot Nothing Then
-                Return My3DView.GetSectionBox
+                Dim SB As Autodesk.Revit.DB.BoundingBoxXYZ = My3DView.GetSectionBox
+                ' The section box corners are local to the box, so all eight are mapped into
+                ' model coordinates and the extent around them is returned.
+                Dim Corners As New List(Of Autodesk.Revit.DB.XYZ)
+                For Each CX As Double In New Double() {SB.Min.X, SB.Max.X}
+                    For Each CY As Double In New Double() {SB.Min.Y, SB.Max.Y}
+                        For Each CZ As Double In New Double() {SB.Min.Z, SB.Max.Z}
+                            Corners.Add(SB.Transform.OfPoint(New XYZ(CX, CY, CZ)))
+                        Next
+                    Next
+                Next
+                Dim ModelSB As New Autodesk.Revit.DB.BoundingBoxXYZ
+                ModelSB.Min = New XYZ(Corners.Min(Function(P) P.X), Corners.Min(Function(P) P.Y), Corners.Min(Function(P) P.Z))
+                ModelSB.Max = New XYZ(Corners.Max(Function(P) P.X), Corners.Max(Function(P) P.Y), Corners.Max(Function(P) P.Z))
+                Return ModelSB
             Else
                 Dim MyCrossSectionView As Autodesk.Revit.DB.ViewSection = TryCast(MyView, Autodesk.Revit.DB.ViewSection)
                 If MyCrossSectionView IsNot Nothing Then
@@ -76,11 +90,11 @@ Partial Public Class ElementTagger
                 TopLevelPlaceHolder = 1
                 Dim TempMinimumLevelElevation As Double = -1
                 ' ListOfLevels must be non-empty and hold only Level elements. Otherwise the
-                ' level stays Nothing and reading its elevation throws. The -1 marks that no
-                ' level has been seen yet.
+                ' level stays Nothing and reading its elevation throws. A level still Nothing
+                ' marks that no level has been seen yet.
                 For Each MyLevel As Autodesk.Revit.DB.Element In ListOfLevels
                     Dim MyLevel2 As Autodesk.Revit.DB.Level = TryCast(MyLevel, Autodesk.Revit.DB.Level)
-                    If TempMinimumLevelElevation = -1 Or MyLevel2.ProjectElevation < TempMinimumLevelElevation Then
+                    If TopLevel Is Nothing OrElse MyLevel2.ProjectElevation < TempMinimumLevelElevation Then
                         TempMinimumLevelElevation = MyLevel2.ProjectElevation
                         TopLevel = MyLevel2
                     End If
@@ -100,7 +114,7 @@ Partial Public Class ElementTagger
                 Dim TempMaximumLevelElevation As Double = -1
                 For Each MyLevel As Autodesk.Revit.DB.Element In ListOfLevels
                     Dim MyLevel2 As Autodesk.Revit.DB.Level = TryCast(MyLevel, Autodesk.Revit.DB.Level)
-                    If TempMaximumLevelElevation = -1 Or MyLevel2.ProjectElevation > TempMaximumLevelElevation Then
+                    If BottomLevel Is Nothing OrElse MyLevel2.ProjectElevation > TempMaximumLevelElevation Then
                         TempMaximumLevelElevation = MyLevel2.ProjectElevation
                         BottomLevel = MyLevel2
                     End If
@@ -219,11 +233,11 @@ Partial Public Class ElementTagger
         Dim BMaxZ As Double = Math.Max(BoundingBoxB.Min.Z, BoundingBoxB.Max.Z)
 
         'Test X
-        If (AMinX > BMinX And AMinX < BMaxX) Or (AMaxX > BMinX And AMaxX < BMaxX) Or (BMinX > AMinX And BMinX < AMaxX) Or (BMaxX > AMinX And BMaxX < AMaxX) Then
+        If (AMinX > BMinX And AMinX < BMaxX) Or (AMaxX > BMinX And AMaxX < BMaxX) Or (BMinX > AMinX And BMinX < AMaxX) Or (BMaxX > AMinX And BMaxX < AMaxX) Or (AMinX = BMinX And AMaxX = BMaxX) Then
             'Test Y
-            If (AMinY > BMinY And AMinY < BMaxY) Or (AMaxY > BMinY And AMaxY < BMaxY) Or (BMinY > AMinY And BMinY < AMaxY) Or (BMaxY > AMinY And BMaxY < AMaxY) Then
+            If (AMinY > BMinY And AMinY < BMaxY) Or (AMaxY > BMinY And AMaxY < BMaxY) Or (BMinY > AMinY And BMinY < AMaxY) Or (BMaxY > AMinY And BMaxY < AMaxY) Or (AMinY = BMinY And AMaxY = BMaxY) Then
                 'Test Z
-                If (AMinZ > BMinZ And AMinZ < BMaxZ) Or (AMaxZ > BMinZ And AMaxZ < BMaxZ) Or (BMinZ > AMinZ And BMinZ < AMaxZ) Or (BMaxZ > AMinZ And BMaxZ < AMaxZ) Then
+                If (AMinZ > BMinZ And AMinZ < BMaxZ) Or (AMaxZ > BMinZ And AMaxZ < BMaxZ) Or (BMinZ > AMinZ And BMinZ < AMaxZ) Or (BMaxZ > AMinZ And BMaxZ < AMaxZ) Or (AMinZ = BMinZ And AMaxZ = BMaxZ) Then
                     'Since they overlap on all three axes, then the bounding boxes overlap
                     Return True
                 Else
