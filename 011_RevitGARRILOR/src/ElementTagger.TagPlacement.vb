@@ -255,16 +255,21 @@ Partial Public Class ElementTagger
         If Not BBoxSorted Is Nothing Then
             ' Top means Max.Y and Left means Min.X in the element-aligned box. The top row uses
             ' Max.Z, the middle row the mid Z and the bottom row Min.Z. Each corner is shifted by
-            ' the link origin.
-            BoxTopLeft = New XYZ(BBoxSorted.Min.X + MasterTrans.X, BBoxSorted.Max.Y + MasterTrans.Y, BBoxSorted.Max.Z + MasterTrans.Z)
-            BoxTopCenter = New XYZ(((BBoxSorted.Min.X + BBoxSorted.Max.X) / 2) + MasterTrans.X, BBoxSorted.Max.Y + MasterTrans.Y, BBoxSorted.Max.Z + MasterTrans.Z)
-            BoxTopRight = New XYZ(BBoxSorted.Max.X + MasterTrans.X, BBoxSorted.Max.Y + MasterTrans.Y, BBoxSorted.Max.Z + MasterTrans.Z)
-            BoxMiddleLeft = New XYZ(BBoxSorted.Min.X + MasterTrans.X, ((BBoxSorted.Min.Y + BBoxSorted.Max.Y) / 2) + MasterTrans.Y, ((BBoxSorted.Min.Z + BBoxSorted.Max.Z) / 2) + MasterTrans.Z)
-            BoxMiddleCenter = New XYZ(((BBoxSorted.Min.X + BBoxSorted.Max.X) / 2) + MasterTrans.X, ((BBoxSorted.Min.Y + BBoxSorted.Max.Y) / 2) + MasterTrans.Y, ((BBoxSorted.Min.Z + BBoxSorted.Max.Z) / 2) + MasterTrans.Z)
-            BoxMiddleRight = New XYZ(BBoxSorted.Max.X + MasterTrans.X, ((BBoxSorted.Min.Y + BBoxSorted.Max.Y) / 2) + MasterTrans.Y, ((BBoxSorted.Min.Z + BBoxSorted.Max.Z) / 2) + MasterTrans.Z)
-            BoxBottomLeft = New XYZ(BBoxSorted.Min.X + MasterTrans.X, BBoxSorted.Min.Y + MasterTrans.Y, BBoxSorted.Min.Z + MasterTrans.Z)
-            BoxBottomCenter = New XYZ(((BBoxSorted.Min.X + BBoxSorted.Max.X) / 2) + MasterTrans.X, BBoxSorted.Min.Y + MasterTrans.Y, BBoxSorted.Min.Z + MasterTrans.Z)
-            BoxBottomRight = New XYZ(BBoxSorted.Max.X + MasterTrans.X, BBoxSorted.Min.Y + MasterTrans.Y, BBoxSorted.Min.Z + MasterTrans.Z)
+            ' the link origin and turned by the link rotation. Without relative rotation the corners
+            ' are also turned back by the element angle about the anchor.
+            Dim CornerTransform As Transform = LinkRotationTransform
+            If Not CurrentTagCreationProperty.RelativeToRotation AndAlso Not RotationTransform Is Nothing Then
+                CornerTransform = Transform.CreateRotationAtPoint(XYZ.BasisZ, PureElementRotation, PointOnElement).Multiply(LinkRotationTransform)
+            End If
+            BoxTopLeft = CornerTransform.OfPoint(New XYZ(BBoxSorted.Min.X + MasterTrans.X, BBoxSorted.Max.Y + MasterTrans.Y, BBoxSorted.Max.Z + MasterTrans.Z))
+            BoxTopCenter = CornerTransform.OfPoint(New XYZ(((BBoxSorted.Min.X + BBoxSorted.Max.X) / 2) + MasterTrans.X, BBoxSorted.Max.Y + MasterTrans.Y, BBoxSorted.Max.Z + MasterTrans.Z))
+            BoxTopRight = CornerTransform.OfPoint(New XYZ(BBoxSorted.Max.X + MasterTrans.X, BBoxSorted.Max.Y + MasterTrans.Y, BBoxSorted.Max.Z + MasterTrans.Z))
+            BoxMiddleLeft = CornerTransform.OfPoint(New XYZ(BBoxSorted.Min.X + MasterTrans.X, ((BBoxSorted.Min.Y + BBoxSorted.Max.Y) / 2) + MasterTrans.Y, ((BBoxSorted.Min.Z + BBoxSorted.Max.Z) / 2) + MasterTrans.Z))
+            BoxMiddleCenter = CornerTransform.OfPoint(New XYZ(((BBoxSorted.Min.X + BBoxSorted.Max.X) / 2) + MasterTrans.X, ((BBoxSorted.Min.Y + BBoxSorted.Max.Y) / 2) + MasterTrans.Y, ((BBoxSorted.Min.Z + BBoxSorted.Max.Z) / 2) + MasterTrans.Z))
+            BoxMiddleRight = CornerTransform.OfPoint(New XYZ(BBoxSorted.Max.X + MasterTrans.X, ((BBoxSorted.Min.Y + BBoxSorted.Max.Y) / 2) + MasterTrans.Y, ((BBoxSorted.Min.Z + BBoxSorted.Max.Z) / 2) + MasterTrans.Z))
+            BoxBottomLeft = CornerTransform.OfPoint(New XYZ(BBoxSorted.Min.X + MasterTrans.X, BBoxSorted.Min.Y + MasterTrans.Y, BBoxSorted.Min.Z + MasterTrans.Z))
+            BoxBottomCenter = CornerTransform.OfPoint(New XYZ(((BBoxSorted.Min.X + BBoxSorted.Max.X) / 2) + MasterTrans.X, BBoxSorted.Min.Y + MasterTrans.Y, BBoxSorted.Min.Z + MasterTrans.Z))
+            BoxBottomRight = CornerTransform.OfPoint(New XYZ(BBoxSorted.Max.X + MasterTrans.X, BBoxSorted.Min.Y + MasterTrans.Y, BBoxSorted.Min.Z + MasterTrans.Z))
         End If
 
         ' Pivot for the extra half turn below. It stays at (0,0,0) when the element has no
