@@ -26,7 +26,7 @@ Public Class FamilyLoadForm
             ' Explorer is started only for a folder that exists, so a missing folder gets a
             ' message instead of an Explorer error.
             If folder.Exists = True Then
-                Shell("C:\WINDOWS\explorer.exe " & """" + familiesNetworkPath1 + "", 1)
+                Shell("C:\WINDOWS\explorer.exe " & """" + familiesNetworkPath1 + """", 1)
             Else
                 MsgBox("Cannot locate family folder on network drive.")
             End If
