@@ -29,6 +29,7 @@ Public Class FamilyParamScheduler
         Dim PSched2 As New PSched2(revit)
 
         PSched2.ShowDialog()
+        PSched2.Dispose()
 
         Return Result.Succeeded
     End Function
