@@ -71,20 +71,28 @@ Public Class FreeMove
         Try
             MovePointStart = rvtApp.ActiveUIDocument.Selection.PickPoint(ObjSnapTypes, "Click to enter move start point")
 
-        Catch ex As Exception
+        Catch ex As Autodesk.Revit.Exceptions.OperationCanceledException
             Trans1.RollBack()
             MsgBox("User has canceled.", 0 + 0, "User Canceled")
             Return Result.Succeeded
+        Catch ex As Exception
+            Trans1.RollBack()
+            Trans1.Dispose()
+            Throw
         End Try
 
         Dim MovePointEnd As XYZ
         Try
             MovePointEnd = rvtApp.ActiveUIDocument.Selection.PickPoint(ObjSnapTypes, "Click to enter move end point")
 
-        Catch ex As Exception
+        Catch ex As Autodesk.Revit.Exceptions.OperationCanceledException
             Trans1.RollBack()
             MsgBox("User has canceled.", 0 + 0, "User Canceled")
             Return Result.Succeeded
+        Catch ex As Exception
+            Trans1.RollBack()
+            Trans1.Dispose()
+            Throw
         End Try
         Dim FiElements As Element
         Dim ElevationArray() As XYZ
@@ -149,7 +157,13 @@ Public Class FreeMove
                 If WireItem Is Nothing Then
 
 
-                    ElementTransformUtils.MoveElement(rvtDoc, FiElements.Id, ChangeFactor)
+                    Try
+                        ElementTransformUtils.MoveElement(rvtDoc, FiElements.Id, ChangeFactor)
+                    Catch ex As Exception
+                        Trans1.RollBack()
+                        Trans1.Dispose()
+                        Throw
+                    End Try
 
                 Else
                     Dim Wlocationitem As LocationCurve = TryCast(FiElements.Location, LocationCurve)
