@@ -182,12 +182,11 @@ Partial Public Class GeneralTools
 
             End If
 
-            ' Radius and Length are written with ToString and skip ConvertFeetToProjectUnits, so
-            ' these two columns stay in internal feet. Double.ToString follows the current
-            ' culture, so 1.5 may come out as 1,5.
-            Try : MyRadius = MyArc.Radius.ToString() : Catch ex As Exception : Dim stop1 As String = "" : End Try
+            ' Radius and Length go through ConvertFeetToProjectUnits, so these two columns use
+            ' the same project units as the coordinates.
+            Try : MyRadius = ConvertFeetToProjectUnits(MyArc.Radius, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
             ' Despite its name, TotalNumberOfPoints holds the curve length here.
-            Try : TotalNumberOfPoints = MyArc.Length.ToString() : Catch ex As Exception : Dim stop1 As String = "" : End Try
+            Try : TotalNumberOfPoints = ConvertFeetToProjectUnits(MyArc.Length, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
 
             If UseAbbreviated = True Then
                 ' Abbreviated arc row indexes: 0 type, 1-3 start, 4-6 end, 7-9 center, 10 radius,
@@ -306,11 +305,11 @@ Partial Public Class GeneralTools
 
             End If
 
-            ' Length, RadiusX and RadiusY are unconverted feet, formatted the same way as the arc
+            ' Length, RadiusX and RadiusY are converted to project units, the same way as the arc
             ' radius.
-            Try : TotalNumberOfPoints = MyEllipse.Length.ToString() : Catch ex As Exception : Dim stop1 As String = "" : End Try
-            Try : RadiusX = MyEllipse.RadiusX.ToString() : Catch ex As Exception : Dim stop1 As String = "" : End Try
-            Try : RadiusY = MyEllipse.RadiusY.ToString() : Catch ex As Exception : Dim stop1 As String = "" : End Try
+            Try : TotalNumberOfPoints = ConvertFeetToProjectUnits(MyEllipse.Length, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
+            Try : RadiusX = ConvertFeetToProjectUnits(MyEllipse.RadiusX, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
+            Try : RadiusY = ConvertFeetToProjectUnits(MyEllipse.RadiusY, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
 
             If UseAbbreviated = True Then
                 ' MyRadius is never assigned for an ellipse, so index 10 is always empty. The
