@@ -612,7 +612,7 @@ Partial Public Class GeneralTools
             End If
 
             If Not (EleRoom Is Nothing) Then
-                Dim PropToMine As String = ParameterName.Replace("Room: ", "")
+                Dim PropToMine As String = ParameterName.Substring("Room: ".Length)
                 ' The remaining name is looked up on the room within the room's own document,
                 ' which may be a linked one. UnitsDoc is passed through so values still use the
                 ' caller's units.
@@ -935,9 +935,7 @@ Partial Public Class GeneralTools
                 Dim eleSys = TryCast(currentElement, Electrical.ElectricalSystem)
                 If Not (eleSys Is Nothing) Then
                     Dim v As Double = eleSys.PathOffset
-                    If v <> 1 Then
-                        v = ConvertFeetToProjectUnits(eleSys.PathOffset, MyDoc)
-                    End If
+                    v = ConvertFeetToProjectUnits(eleSys.PathOffset, MyDoc)
                     critFeetFormat = v
                     Return critFeetFormat
                 End If
