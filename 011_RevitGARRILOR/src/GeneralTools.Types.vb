@@ -85,7 +85,7 @@ Partial Public Class GeneralTools
         ' Collecting all elements of type RevitLinkType
         Dim linkCollector As FilteredElementCollector = New FilteredElementCollector(MyCurrentDocument)
         ' Link types, not instances, are collected. Each is matched to the first open document
-        ' whose title starts its name.
+        ' whose title equals its name, ignoring the .rvt extension.
         Dim linkList As IList(Of Element) = linkCollector.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkType)).ToElements()
         For Each currentRevitLinkInstance As Element In linkList
             ' An error on one link skips only that link and keeps the rest.
@@ -93,7 +93,7 @@ Partial Public Class GeneralTools
                 Dim currentRevitLinkType As RevitLinkType = TryCast(currentRevitLinkInstance, RevitLinkType)
                 ' Looking for loaded Revit Links
                 For Each currentOpenDocument As Document In MyCurrentDocument.Application.Documents
-                    If currentRevitLinkType.Name.StartsWith(currentOpenDocument.Title) Then
+                    If String.Equals(StripRvtExtension(currentRevitLinkType.Name), StripRvtExtension(currentOpenDocument.Title), StringComparison.OrdinalIgnoreCase) Then
                         GetLinkedDocuments.Insert(currentOpenDocument)
                         Exit For
                     End If
@@ -101,6 +101,11 @@ Partial Public Class GeneralTools
             Catch ex As Exception
             End Try
         Next
+    End Function
+
+    Private Function StripRvtExtension(ByVal name As String) As String
+        If name.EndsWith(".rvt", StringComparison.OrdinalIgnoreCase) Then Return name.Substring(0, name.Length - 4)
+        Return name
     End Function
 
     Function MoveAtoB(ByVal myDoc As Document, ByVal currentElement As Element, ByVal myPoint1 As XYZ, ByVal myPoint2 As XYZ) As Boolean
