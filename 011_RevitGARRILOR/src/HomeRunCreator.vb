@@ -64,11 +64,11 @@ Public Class HomeRunCreator
         If boolOverride Then
             ' A blank entry leaves the offset at 0.
             If ho.OffsetX <> "" Then
-                xoffset = ho.OffsetX
+                Double.TryParse(ho.OffsetX, xoffset)
             End If
 
             If ho.OffsetY <> "" Then
-                yoffset = ho.OffsetY
+                Double.TryParse(ho.OffsetY, yoffset)
             End If
 
         End If
@@ -265,12 +265,13 @@ Public Class HomeRunCreator
                                     Dim RotAngle As Double = 0
                                     ' Snaps to the nearest 15 degrees. For example, 0.5 rad (28.6
                                     ' degrees) / (PI/12) = 1.91, which rounds to 2 and gives PI/6.
-                                    ' An exact multiple keeps RotAngle at 0 and the original
+                                    ' An exact multiple keeps its own angle and the original
                                     ' direction.
                                     If VectorAngle Mod SnapAngleObj <> 0 Then
                                         RotAngle = Math.Round(VectorAngle / SnapAngleObj) * SnapAngleObj
                                         newvector = New XYZ(Math.Cos(RotAngle), Math.Sin(RotAngle), 0)
                                     Else
+                                        RotAngle = VectorAngle
                                         newvector = New XYZ(finaldirvector.X, finaldirvector.Y, 0).Normalize
                                     End If
 

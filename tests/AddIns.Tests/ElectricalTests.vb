@@ -73,6 +73,23 @@ Public Class ElectricalTests
         Assert.Equal({"2.4 2 0.8 -0.771", "21.4 2 18.2 2"}, ends)
     End Sub
 
+    ' An offset typed with a foot mark is no number: it counts as 0, as a blank one does, and the home runs are made.
+    <Fact>
+    Public Sub HomeRunCreatorTakesAnOffsetThatIsNoNumberAsZero()
+        Dim host = OpenModel(Model())
+
+        Dim dialogs = Answering(Sub() Run(host, "UpdateHomeRunCreator"), Sub(f)
+                                                                              For Each box In f.Controls.Find("TextBoxOffsetX", True)
+                                                                                  box.Text = "1.4'"
+                                                                              Next
+                                                                              Driver("", DialogResult.None, "CheckBoxEnableOffset", "OKButton")(f)
+                                                                          End Sub)
+
+        Dim ends = New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(Wire)).Cast(Of Wire)().Select(Function(w) Math.Round(w.GetVertex(2).X, 3))
+        Assert.Equal({"Homerun Options", "Home Run Creator: Done creating homeruns"}, dialogs)
+        Assert.Equal({1.0, 20.0}, ends)
+    End Sub
+
     ' Merge takes fixture 14 off circuit 31 onto the chosen circuit 30; "Select New Panel for all" moves the
     ' selected light's circuit to the picked panel LP2, on its first free number.
     <Fact>
