@@ -57,7 +57,7 @@ Again:
 
                Dim FI As FamilyInstance = TryCast(el, FamilyInstance)
                Dim MEP As MEPModel = FI.MEPModel
-               Dim ecs As HashSet(Of ElectricalSystem) = MEP.GetElectricalSystems()
+               Dim ecs As HashSet(Of ElectricalSystem) = If(MEP Is Nothing, Nothing, MEP.GetElectricalSystems())
 
                If ecs Is Nothing Then
 
