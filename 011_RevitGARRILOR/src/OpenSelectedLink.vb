@@ -56,7 +56,7 @@ Public Class OpenSelectedLink
                     Dim full_file_path As String = ModelPathUtils.ConvertModelPathToUserVisiblePath(model_path)
                     ' InStr returns the match position, and any non-zero position counts as True
                     ' here.
-                    If InStr(full_file_path, selectedElement.Category.Name) Then
+                    If selectedElement.Category IsNot Nothing AndAlso InStr(full_file_path, selectedElement.Category.Name) Then
                         linkedAutoCADLayerPath = full_file_path
                         Exit For
                     End If
