@@ -216,6 +216,10 @@ Partial Public Class PLink
             For Each ElemMap In ElementMaps
                 OrigElementMaps.Add(ElemMap)
             Next
+            OrigMatchElementRules.Clear()
+            For Each ElemMapRule In MatchElementRules
+                OrigMatchElementRules.Add(ElemMapRule)
+            Next
             Dim fInfo2 As New FileInfo(fPath)
             ' The time of this form's own write is stored, so the next save does not mistake it
             ' for a newer change by someone else.
@@ -369,6 +373,7 @@ Partial Public Class PLink
             BradeRiaFilesPath = MyDocsPath & "\BradeRia Files\"
             My.Computer.FileSystem.CreateDirectory(BradeRiaFilesPath)
             ProjectPath = MyDocsPath & "\BradeRia Files\Parameter Linker Files\"
+            My.Computer.FileSystem.CreateDirectory(ProjectPath)
         End Try
 
 

@@ -373,6 +373,27 @@ Public Class PLinkTests
         Assert.Empty(MapLines(host))
     End Sub
 
+    ' After a rule is saved, another user adds a link to the maps file; the next save merges that link and
+    ' keeps the rule once.
+    <Fact>
+    Public Sub SavingAfterAnotherUsersChangeKeepsASavedRuleOnce()
+        Dim host = Model()
+        WriteMaps(host)
+        Inputs.Enqueue("By Tag")
+        RunLinker(host, Sub(f)
+                            SelectNode(f, "TreeView1", "Mechanical Equipment")
+                            CType(Ctl(f, "Elem1ParameterComboBox"), ComboBox).SelectedItem = "Tag"
+                            SelectNode(f, "TreeView2", "Generic Model")
+                            CType(Ctl(f, "Elem2ParameterCombobox"), ComboBox).SelectedItem = "Tag"
+                            Click(f, "ApplyRuleButton")
+                            File.AppendAllLines(MapsFile(host), {String.Join(vbTab, "ElementMap", "u21", "21", "Tower.xml", "Default-[Element1]", "u25", "25", "Tower.xml", "Default-[Element2]")}, Text.Encoding.Unicode)
+                            File.SetLastWriteTime(MapsFile(host), Now.AddMinutes(1))
+                            Click(f, "RemoveSelectedLinksButton")
+                        End Sub)
+
+        Assert.Equal({"ElementMap u21 21 Tower.xml Default-[Element1] u25 25 Tower.xml Default-[Element2]", "MatchElementsRule Tower.xml Mechanical Equipment   Tag = Tower.xml Generic Model"}, MapLines(host))
+    End Sub
+
     ' The settings folder stored in Project Information holds the maps file; Reset Path goes back to the model's folder.
     ' Where neither is there, the folder the user picks is used at once and stored, under the profile as %UserProfile%.
     <Fact>
