@@ -63,7 +63,7 @@ Partial Public Class PLink
             ' document. It is rebuilt for every linked document.
             Dim importInstances As IList(Of Element) = sc.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkInstance)).ToElements()
 
-            Dim MyTransform As Transform
+            Dim MyTransform As Transform = Nothing
             For Each ELem As Element In importInstances
                 Try
 
@@ -71,10 +71,10 @@ Partial Public Class PLink
                     Dim MyRevitLinkInstance As Autodesk.Revit.DB.RevitLinkInstance = TryCast(ELem, Autodesk.Revit.DB.RevitLinkInstance)
 
                     If Not MyRevitLinkInstance Is Nothing Then
-                        ' The first link instance whose name starts with the linked document's
-                        ' title supplies the transform. Names are matched as text, so with several
+                        ' The first link instance whose linked document is this document
+                        ' supplies the transform, so with several
                         ' instances of one link only the first one found is used.
-                        If MyRevitLinkInstance.Name.StartsWith(doc.Title) = True Then
+                        If doc.Equals(MyRevitLinkInstance.GetLinkDocument()) = True Then
                             MyTransform = MyRevitLinkInstance.GetTotalTransform
                             Exit For
                         End If
@@ -89,7 +89,7 @@ Partial Public Class PLink
 
             If Not MyTransform Is Nothing Then
                 ' Only the origin of the total transform is kept, so any rotation of the link is
-                ' lost. The linked room lookup further down subtracts the same kind of offset.
+                ' lost.
                 CurrentDocWithRooomSpaceLists2.DocumentTransform = New XYZ(MyTransform.Origin.X, MyTransform.Origin.Y, MyTransform.Origin.Z)
             Else
                 CurrentDocWithRooomSpaceLists2.DocumentTransform = XYZ.Zero
@@ -500,7 +500,7 @@ Partial Public Class PLink
                                         ' MyDoc is the open Document
                                         Dim importInstances As IList(Of Autodesk.Revit.DB.Element) = sc.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkInstance)).ToElements()
 
-                                        Dim MyTransform As Transform
+                                        Dim MyTransform As Transform = Nothing
                                         For Each ELem As Element In importInstances
                                             Try
 
@@ -508,7 +508,7 @@ Partial Public Class PLink
                                                 Dim MyRevitLinkInstance As Autodesk.Revit.DB.RevitLinkInstance = TryCast(ELem, Autodesk.Revit.DB.RevitLinkInstance)
 
                                                 If Not MyRevitLinkInstance Is Nothing Then
-                                                    If MyRevitLinkInstance.Name.StartsWith(doc.Title) = True Then
+                                                    If doc.Equals(MyRevitLinkInstance.GetLinkDocument()) = True Then
                                                         MyTransform = MyRevitLinkInstance.GetTotalTransform
                                                         Exit For
                                                     End If
@@ -523,12 +523,11 @@ Partial Public Class PLink
 
                                         Dim MyTranslatedXYZ As XYZ = Nothing
                                         If MyTransform Is Nothing = False And XYZLocation Is Nothing = False Then
-                                            ' Only the link's origin is subtracted; any rotation
-                                            ' in the link transform is ignored. Example: an
-                                            ' element at (12, 8, 0) with the link placed at (10,
+                                            ' The point is mapped through the inverse of the link
+                                            ' transform, so rotation is included. Example: an
+                                            ' element at (12, 8, 0) with an unrotated link placed at (10,
                                             ' 5, 0) gives (2, 3, 0) in link coordinates.
-                                            MyTranslatedXYZ = New XYZ(XYZLocation.X - MyTransform.Origin.X, XYZLocation.Y -
-                                                                      MyTransform.Origin.Y, XYZLocation.Z - MyTransform.Origin.Z)
+                                            MyTranslatedXYZ = MyTransform.Inverse.OfPoint(XYZLocation)
 
                                         End If
 
@@ -546,12 +545,10 @@ Partial Public Class PLink
                                                     ' them.
                                                     Dim XYZRoomLocation As XYZ = New XYZ(LocationPoint.Point.X, LocationPoint.Point.Y, LocationPoint.Point.Z)
 
-                                                    ' This compares points within a tolerance; it does
-                                                    ' not test containment. A linked room matches only
-                                                    ' when its location point coincides with the
-                                                    ' element's point. There is no Exit For, so if
+                                                    ' This tests whether the linked room contains
+                                                    ' the element's point. There is no Exit For, so if
                                                     ' several rooms match, the last one wins.
-                                                    If MyTranslatedXYZ.IsAlmostEqualTo(XYZRoomLocation) = True Then
+                                                    If MyRoom2.IsPointInRoom(MyTranslatedXYZ) = True Then
                                                         MyRoom = MyRoom2
 
                                                     End If

@@ -5,6 +5,9 @@ Namespace Autodesk.Revit.DB.Architecture
         Inherits SpatialElement
         Friend Sub New()
         End Sub
+        Public Function IsPointInRoom(point As XYZ) As Boolean
+            Return ContainsPoint(point)
+        End Function
     End Class
 
     Public Class RoomTagType
