@@ -285,7 +285,7 @@ Partial Public Class PLink
         Dim workingDirectory1 As String = ""
         If MyDoc.IsWorkshared = True Then
             If MyDoc.GetWorksharingCentralModelPath IsNot Nothing Then
-                workingDirectory1 = ModelPathUtils.ConvertModelPathToUserVisiblePath(MyDoc.GetWorksharingCentralModelPath)
+                workingDirectory1 = Path.GetDirectoryName(ModelPathUtils.ConvertModelPathToUserVisiblePath(MyDoc.GetWorksharingCentralModelPath))
             End If
         End If
         If workingDirectory1 <> "" Then
