@@ -3,6 +3,8 @@ Imports System.ComponentModel
 Partial Public Class PLink
     Inherits System.Windows.Forms.Form
 
+    Private ParameterMapsRefreshGeneration As Integer = 0
+
     ''' <summary>
     ''' Rebuilds FilteredElement2List from the model picked in Model2ComboBox, narrowed by the node
     ''' selected in TreeView2. It then refills both model 2 parameter combo boxes and redraws the
@@ -128,6 +130,8 @@ Partial Public Class PLink
     ''' 2 value 2 and 3 destination ID. The accept handlers read columns 0 and 3.
     ''' </summary>
     Private Sub RefreshParameterMapsDataGrid(ListToReset As String)
+        ParameterMapsRefreshGeneration = ParameterMapsRefreshGeneration + 1
+        Dim ThisRefreshGeneration As Integer = ParameterMapsRefreshGeneration
         ' With no parameter chosen on either side, only the rows are cleared. Both value lists
         ' keep their contents.
         If Elem1ParameterComboBox.Text = "" And Elem2ParameterCombobox.Text = "" Then
@@ -234,6 +238,8 @@ Partial Public Class PLink
                 If Count Mod 100 = 0 Then
                     ProgressBar1.Refresh()
                     Application.DoEvents()
+                    ' A newer refresh ran while messages were pumped and has rebuilt the lists and grid.
+                    If ThisRefreshGeneration <> ParameterMapsRefreshGeneration Then Exit Sub
                 End If
 
                 Dim PMatchFound As Boolean = False
@@ -305,6 +311,7 @@ Partial Public Class PLink
                     If Count Mod 100 = 0 Then
                         ProgressBar1.Refresh()
                         Application.DoEvents()
+                        If ThisRefreshGeneration <> ParameterMapsRefreshGeneration Then Exit Sub
                     End If
 
                     'Check to see if the current Parameter2 Value is already handled in the Parameter Matches Datagridview
@@ -344,6 +351,7 @@ Partial Public Class PLink
                 If Count Mod 100 = 0 Then
                     ProgressBar1.Refresh()
                     Application.DoEvents()
+                    If ThisRefreshGeneration <> ParameterMapsRefreshGeneration Then Exit Sub
                 End If
 
                 Dim PMatchFound As Boolean = False
