@@ -316,7 +316,7 @@ Public Class PLinker
                                 FilePathB = FilePathA
                                 ' IO declared statements
                                 Dim FsA As FileStream = New FileStream(FilePathB, FileMode.Create, FileAccess.Write)
-                                Dim SwA As StreamWriter = New StreamWriter(FsA, System.Text.Encoding.Unicode)
+                                Using SwA As StreamWriter = New StreamWriter(FsA, System.Text.Encoding.Unicode)
                                 ' writing statements in each column
                                 SwA.WriteLine("[ParameterNameToSet]=" & SetParameterstring)
                                 SwA.WriteLine("[ParameterValueToSet]=" & SetValuestring)
@@ -342,6 +342,7 @@ Public Class PLinker
 
 
                                 SwA.Close()
+                                End Using
 
                                 ' This only queues the placement, and Revit runs it after this
                                 ' command returns. The values to write therefore go through the
@@ -350,6 +351,8 @@ Public Class PLinker
                                 MyApp.ActiveUIDocument.PostRequestForElementTypePlacement(MySelectedElement)
                             Catch ex As Exception
                                 Dim FileAddText = "" ' nothing found
+                                RemoveHandler MyApp.Application.DocumentChanged, AddressOf PressEscTwice
+                                MsgBox("Unable to prepare placement of the new element." & vbCrLf & vbCrLf & ex.Message, 0, "Unable to Place Element")
                             End Try
                         End If
 
@@ -556,7 +559,7 @@ Public Class PLinker
         Dim uiapp As UIApplication = New UIApplication(MyApp)
 
         Dim AutodeskRevitWindowsHD As System.IntPtr
-        AutodeskRevitWindowsHD = FindWindowByTitle("Autodesk Revit")
+        AutodeskRevitWindowsHD = Process.GetCurrentProcess().MainWindowHandle
         ' remove the docchanged handler to prevent recursion
         RemoveHandler uiapp.Application.DocumentChanged, AddressOf PressEscTwice
         If AutodeskRevitWindowsHD <> IntPtr.Zero Then
