@@ -506,7 +506,7 @@ Partial Public Class PSched2
 
 
                     ' All removals share one transaction, which is committed once after the loop.
-                    Dim SPDeleteTrans As New Transaction(MyDoc, "Delete Parameters")
+                    Using SPDeleteTrans As New Transaction(MyDoc, "Delete Parameters")
                     SPDeleteTrans.Start()
 
                     '1. If they have any, delete from source-datagrid (instance, type, project parameters) .
@@ -547,6 +547,7 @@ Partial Public Class PSched2
                         Next
                     End If
                     SPDeleteTrans.Commit()
+                    End Using
 
                     ' Reloaded after the commit, so the grid shows what the family actually holds.
                     GetCurrentParameterListFromCurrentDoc()
