@@ -493,6 +493,7 @@ Partial Public Class PSched2
                 For Each item In rfaArray
                     If HasCancelled Then
                         HasCancelled = False
+                        rftArray = New FileInfo() {}
                         MsgBox("User Cancelled.", , "Cancelled")
                         Exit For
                     End If
@@ -517,6 +518,7 @@ Partial Public Class PSched2
                         End Try
 
                         ' Opens the family file as a separate document without showing it.
+                        ThisFamilyFileName = Nothing
                         ThisFamilyFileName = MyApp.Application.OpenDocumentFile(DoThisFamily)
                         If ThisFamilyFileName.IsFamilyDocument Then
                             SetFamilyDocumentParameters(ThisFamilyFileName, SelectedParameterList)
@@ -525,12 +527,15 @@ Partial Public Class PSched2
                         ' fails. Every other family is saved and closed after its parameters are
                         ' added.
                         If DoThisFamily <> MyApp.ActiveUIDocument.Document.PathName Then
+                            ThisFamilyFileName.Close(True)
+                        End If
+                    Catch Eep As Exception
+                        If ThisFamilyFileName IsNot Nothing AndAlso ThisFamilyFileName.IsValidObject AndAlso DoThisFamily <> MyApp.ActiveUIDocument.Document.PathName Then
                             Try
-                                ThisFamilyFileName.Close(True)
+                                ThisFamilyFileName.Close(False)
                             Catch ex As Exception
                             End Try
                         End If
-                    Catch Eep As Exception
                         MsgBox("Cannot complete changes.  Please verify that the family is editable or cancel and try again.  Error: " & Eep.Message)
                     End Try
 ' Skipped files land here too, so the bar still reaches Maximum, which counts every file found.
@@ -563,18 +568,21 @@ skipfile:
                         Catch ex As Exception
                             Dim o As String = ""
                         End Try
+                        ThisFamilyFileName = Nothing
                         ThisFamilyFileName = MyApp.Application.OpenDocumentFile(DoThisFamily)
                         If ThisFamilyFileName.IsFamilyDocument Then
                             SetFamilyDocumentParameters(ThisFamilyFileName, SelectedParameterList)
                         End If
                         If DoThisFamily <> MyApp.ActiveUIDocument.Document.PathName Then
-                            Try
-                                ThisFamilyFileName.Close(True)
-                            Catch ex As Exception
-                                Dim o As String = ""
-                            End Try
+                            ThisFamilyFileName.Close(True)
                         End If
                     Catch eep As Exception
+                        If ThisFamilyFileName IsNot Nothing AndAlso ThisFamilyFileName.IsValidObject AndAlso DoThisFamily <> MyApp.ActiveUIDocument.Document.PathName Then
+                            Try
+                                ThisFamilyFileName.Close(False)
+                            Catch ex As Exception
+                            End Try
+                        End If
                         MsgBox("Cannot complete changes.  Please verify that the family is editable or cancel and try again.  Error: " & eep.Message)
                     End Try
 skipfile2:
@@ -656,14 +664,19 @@ skipfile2:
                             inplacecount = True
                             GoTo nextelement
                         End Try
-                        SetFamilyDocumentParameters(ThisFamilyFileName, SelectedParameterList)
-                        Dim options As IFamilyLoadOptions = New LoadFamilyOption()
+                        Try
+                            SetFamilyDocumentParameters(ThisFamilyFileName, SelectedParameterList)
+                            Dim options As IFamilyLoadOptions = New LoadFamilyOption()
 
-                        ' The changed family is loaded back into the project, with
-                        ' LoadFamilyOption handling an existing family of the same name. The
-                        ' family document is then closed without saving, since the project already
-                        ' holds the changes.
-                        ThisFamilyFileName.LoadFamily(MyDoc, options)
+                            ' The changed family is loaded back into the project, with
+                            ' LoadFamilyOption handling an existing family of the same name. The
+                            ' family document is then closed without saving, since the project already
+                            ' holds the changes.
+                            ThisFamilyFileName.LoadFamily(MyDoc, options)
+                        Catch
+                            ThisFamilyFileName.Close(False)
+                            Throw
+                        End Try
 
                         ThisFamilyFileName.Close(False)
 
@@ -679,6 +692,10 @@ skipfile2:
                         End If
                     Catch oo As Exception
                         Dim o As String = ""
+                        If ThingToDo.Category IsNot Nothing Then
+                            DoneThisFamily.Add(ThingToDo.Category.Name)
+                            MsgBox("Cannot add parameters to category " & ThingToDo.Category.Name & ".  Error: " & oo.Message, , "Parameter Error")
+                        End If
                     End Try
                 End If
 ' Skipped in-place elements land here too, so the bar still reaches ElementSet.Size.

@@ -205,6 +205,13 @@ Namespace Autodesk.Revit.DB
             Return Close(True)
         End Function
 
+        ''' <summary>False once the document has been closed.</summary>
+        Public ReadOnly Property IsValidObject As Boolean
+            Get
+                Return Application.OpenDocuments.Contains(Me)
+            End Get
+        End Property
+
         Public Function Close(saveModified As Boolean) As Boolean
             If OpenTransaction IsNot Nothing Then Throw New Autodesk.Revit.Exceptions.InvalidOperationException("The document has an open transaction.")
             ' The active document is closed by the host's own window (HostSession.CloseDocument), not through the API.
