@@ -562,7 +562,7 @@ Partial Public Class PSched2
                     ScheduleTypeListBox.Items.Add(newname)
                 End If
                 'Remove the old name
-                If ScheduleTypeListBox.SelectedItem.ToString <> newname Then
+                If ScheduleTypeListBox.SelectedItem IsNot Nothing AndAlso ScheduleTypeListBox.SelectedItem.ToString <> newname Then
                     CurrentTemplateList.Remove(ScheduleTypeListBox.SelectedItem.ToString)
                     ScheduleTypeListBox.Items.Remove(ScheduleTypeListBox.SelectedItem.ToString)
                 End If
