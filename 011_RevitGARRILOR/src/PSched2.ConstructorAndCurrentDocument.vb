@@ -44,7 +44,7 @@ Partial Public Class PSched2
             ' domain and saved.
             If MyTemplatesFilePath = "" Then
 
-                If System.Environment.UserDomainName.ToUpper.Contains("GARNETRA") Or System.Environment.UserDomainName.ToUpper = "CORP" Then
+                If System.Environment.UserDomainName.ToUpper.Contains("GARNETRA") Or System.Environment.UserDomainName.ToUpper = "CORP" Or System.Environment.UserDomainName.ToUpper = "GLUMACSH" Then
                     If System.Environment.UserDomainName.ToUpper = "GLUMACSH" Then
                         MyTemplatesFilePath = "\\fileserver1.example\Data\GARNETRA RESOURCE\STANDARDS\Revit\Tools\Shared Parameters\ParameterSchedulerTemplates - GARNETRA.rfps"
                     Else
@@ -167,10 +167,16 @@ Partial Public Class PSched2
         SelectedParameterList.Add(ParamToWrite)
         ' The selected list, including the new parameter, is exported to a fresh temporary file
         ' before the grid is refreshed.
-        Dim tempFile As String = Path.GetTempFileName() & ".txt"
+        Dim tempBase As String = Path.GetTempFileName()
+        Dim tempFile As String = tempBase & ".txt"
         Using fs As System.IO.FileStream = File.Create(tempFile)
         End Using
-        ExportSelectedParametersToFile(tempFile, SelectedParameterList)
+        Try
+            ExportSelectedParametersToFile(tempFile, SelectedParameterList)
+        Finally
+            If File.Exists(tempFile) Then File.Delete(tempFile)
+            If File.Exists(tempBase) Then File.Delete(tempBase)
+        End Try
         TransferSelectedListToSelectedGrid(False)
     End Sub
 
