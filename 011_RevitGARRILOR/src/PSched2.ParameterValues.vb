@@ -516,6 +516,7 @@ Partial Public Class PSched2
             ' name strings.
             For Each ScheduleName In ListBoxSchedules.SelectedItems
                 ' now we have the schedule name, find the schedule and collect its parameters.
+                ViewSched = Nothing
                 Dim collectorWorksets As FilteredElementCollector = New FilteredElementCollector(MyDoc)
                 ' All schedules in the document are collected again for each selected name.
                 Dim Schedules As ICollection(Of Element) = collectorWorksets.WherePasses(New ElementClassFilter(GetType(ViewSchedule))).ToElements()
