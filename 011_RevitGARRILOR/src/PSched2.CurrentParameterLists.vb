@@ -41,6 +41,8 @@ Partial Public Class PSched2
     Private Sub GetCurrentParameterListFromCurrentDoc()
         CurrentParameterList.Clear()
         Me.NoFoundParametersLabel.Visible = False
+        Dim elemIDsSelectedAtStart As Collections.Generic.ICollection(Of ElementId) = Nothing
+        Dim TempTransaction As Transaction = Nothing
         Try
             Dim currentApplication As Autodesk.Revit.ApplicationServices.Application = MyDoc.Application
             If MyDoc.IsFamilyDocument Then
@@ -62,10 +64,10 @@ Partial Public Class PSched2
                 'Revit project params are strictly instance (element) -based; so no need to check for type
                 'look for project level param on Rooms category as example, then look at view levels of project param
                 'select element id's we want to restore once done with the reading of the element id' project parameters
-                Dim elemIDsSelectedAtStart As Collections.Generic.ICollection(Of ElementId) = MyUIDoc.Selection.GetElementIds()
+                elemIDsSelectedAtStart = MyUIDoc.Selection.GetElementIds()
 
                 'also need to be sure if we do not have project parameters outside the Revit Autodesk delivered bult-in ones
-                Dim TempTransaction As New Transaction(MyDoc, "TempParameter")
+                TempTransaction = New Transaction(MyDoc, "TempParameter")
                 ' Everything done inside this transaction is undone by the RollBack further down,
                 ' so the temporary wall and the changed bindings never stay in the project. The
                 ' loops between must not commit.
@@ -91,8 +93,8 @@ Partial Public Class PSched2
                 Dim EndPoint As New XYZ(5.0, 0.0, 0.0)
                 Dim AppCreate As Autodesk.Revit.Creation.Application = MyDoc.Application.Create
                 ' This needs at least one level in the project. With none, DefaultLevel stays
-                ' Nothing, and this line throws into the outer Catch, which only shows the
-                ' message.
+                ' Nothing, and this line throws into the outer Catch, which rolls back and shows
+                ' the message.
                 Dim invisibleWall As Wall = Wall.Create(MyDoc, Line.CreateBound(StartPoint, EndPoint), DefaultLevel.Id, False)
 
                 Dim bindingScopeNamesCollected As New List(Of String)
@@ -194,6 +196,10 @@ Partial Public Class PSched2
                 MyUIDoc.Selection.SetElementIds(elemIDsSelectedAtStart)
             End If
         Catch ex As Exception
+            If TempTransaction IsNot Nothing AndAlso TempTransaction.HasStarted() AndAlso Not TempTransaction.HasEnded() Then
+                TempTransaction.RollBack()
+                MyUIDoc.Selection.SetElementIds(elemIDsSelectedAtStart)
+            End If
             MsgBox(ex.Message)
         End Try
 
@@ -296,7 +302,11 @@ Partial Public Class PSched2
 
         Dim CurrentParamInfo As ParameterInfo
         'GUID
-        CurrentParamInfo.GUID = currentParam.GUID.ToString
+        If currentParam.IsShared Then
+            CurrentParamInfo.GUID = currentParam.GUID.ToString
+        Else
+            CurrentParamInfo.GUID = "<Not Shared>"
+        End If
 
         'DataType
         Dim ForgeDataType As ForgeTypeId = currentParam.Definition.GetDataType()
@@ -571,9 +581,9 @@ Partial Public Class PSched2
         ' Open the excel application
         If File.Exists(strXlsFile) Then
             Dim MyFileToTest As New FileInfo(strXlsFile)
-            ' Check whether the file is already open by another application.
-            Dim IsCurrentlyOpen As Boolean = IsFileLocked(MyFileToTest)
             Try
+                ' Check whether the file is already open by another application.
+                Dim IsCurrentlyOpen As Boolean = IsFileLocked(MyFileToTest)
                 If IsCurrentlyOpen Then
                     ' A locked workbook is taken as already open in Excel. BindToMoniker attaches
                     ' to that running workbook, and its Parent gives the Excel instance. Any

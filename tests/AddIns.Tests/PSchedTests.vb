@@ -171,6 +171,24 @@ Public Class PSchedTests
         Assert.Equal({"Mount Height"}, listed)
     End Sub
 
+    ' A project without levels can't list its own parameters (no temporary wall); the failed listing leaves no transaction open.
+    <Fact>
+    Public Sub AFailedListingOfTheProjectsParametersStillLetsParametersBeApplied()
+        Dim host = Open(ProjectXml().Replace("<Element id=""1"" class=""Level"" category=""OST_Levels"" name=""Level 1"" elevation=""0""/>", "").Replace("<Element id=""2"" class=""Level"" category=""OST_Levels"" name=""Level 2"" elevation=""10""/>", ""), "Tower.xml")
+        Dim spFile = WriteSharedParameterFile(NewFolder())
+        host.Application.SharedParametersFilename = spFile
+
+        Dim dialogs = RunScheduler(host, Sub(f)
+                                             Control(Of RadioButton)(f, "CurrentDocumentRadioButton").Checked = True
+                                             BrowseSharedParameterFile(f, spFile)
+                                             AddToSelection(f, "Mount Height")
+                                             Control(Of Button)(f, "ApplySelectedParametersButton").PerformClick()
+                                         End Sub, ChooseCategories("Electrical Fixtures"))
+
+        Assert.Contains("Parameter Scheduler: Done Setting Parameters", dialogs)
+        Assert.NotNull(host.ActiveDocument.GetElement(New ElementId(11)).LookupParameter("Mount Height"))
+    End Sub
+
     <Fact>
     Public Sub ATemplateSavedAndReopenedListsTheSameParameters()
         Dim host = Open(ProjectXml(), "Tower.xml")
