@@ -219,6 +219,7 @@ Restartpoint:
 
         If Not File.Exists(MyTemplatesFilePath) Then
             MsgBox("Unable to find schedules template: " + MyTemplatesFilePath, , "Missing Schedules Template")
+            WaitLabel.Visible = False
             Exit Sub
 
         End If
@@ -369,6 +370,19 @@ Restartpoint:
             End If
         Catch ex As Exception
             MsgBox(ex.Message)
+            Try
+                If mExcelApplication IsNot Nothing Then mExcelApplication.ScreenUpdating = True
+                If mExcelWorkbook IsNot Nothing Then mExcelWorkbook.Close(False)
+                mExcelWorkbook = Nothing
+                If mExcelApplication IsNot Nothing AndAlso mExcelApplication.Workbooks.Count = 0 Then
+                    mExcelApplication.Quit()
+                    mExcelApplication = Nothing
+                End If
+            Catch closeEx As Exception
+
+            End Try
+            WaitLabel.Visible = False
+            Exit Sub
         End Try
 
         Dim oldname As String = MyTemplatesFilePath
