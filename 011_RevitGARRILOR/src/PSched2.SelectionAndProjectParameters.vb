@@ -20,6 +20,7 @@ Partial Public Class PSched2
                 MaxWidth = itemWidth
             End If
         Next
+        g.Dispose()
         SPFilePathBox.DropDownWidth = MaxWidth
     End Sub
 
@@ -56,6 +57,9 @@ Partial Public Class PSched2
 
                 For Each ItemInList In CurrentParameterList
                     If ItemInList.Name = strName Then
+                        ' UserModifiable is forced to "1" here, so the CBool in
+                        ' GetNewGUIDForParamInfo sees a valid value.
+                        ItemInList.UserModifiable = "1" 'not allowed if doesn't exist already.
                         If MarkAsDelete Then
                             ItemInList.ParamToReplace = "*Delete This Parameter*"
                         Else
@@ -65,9 +69,6 @@ Partial Public Class PSched2
                             Dim NewGUID = GetNewGUIDForParamInfo(ItemInList)
                             ItemInList.GUID = NewGUID
                         End If
-                        ' UserModifiable is forced to "1" here, so the CBool in
-                        ' GetNewGUIDForParamInfo sees a valid value.
-                        ItemInList.UserModifiable = "1" 'not allowed if doesn't exist already.
                         SelectedParameterList.Add(ItemInList)
                         GoTo NextRow
                     End If
@@ -75,9 +76,9 @@ Partial Public Class PSched2
             End If
 
             For Each ItemInList In CurrentParameterList
-                ' Only the first GUID match is used, and a GUID already in the selected list is
-                ' never added twice.
-                If ItemInList.GUID = strGUID Then
+                ' Only the first GUID match is used (in template mode, the first of the selected
+                ' template), and a GUID already in the selected list is never added twice.
+                If ItemInList.GUID = strGUID AndAlso (Not ScheduleTemplatesRadioButton.Checked OrElse ItemInList.TemplateName = ScheduleTypeListBox.SelectedItem.ToString) Then
                     'make sure GUID hasn't already been added.
                     Dim GUIDAlreadyAdded As Boolean = False
                     For Each ItemInSelectedList In SelectedParameterList
@@ -110,7 +111,8 @@ NextRow:
         Dim strFilePath As String
         ' GetTempFileName creates its own file. Appending ".txt" gives a second path, which
         ' File.Create makes as an empty file.
-        strFilePath = Path.GetTempFileName & ".txt"
+        Dim strTempBasePath As String = Path.GetTempFileName
+        strFilePath = strTempBasePath & ".txt"
         Using MyOutputFile As FileStream = File.Create(strFilePath)
 
         End Using
@@ -152,8 +154,20 @@ NextRow:
             App.SharedParametersFilename = CurrentSharedFieldsFilePath
             MsgBox(ex.Message)
             Return ""
+        Finally
+            DeleteTempFile(strTempBasePath)
+            DeleteTempFile(strFilePath)
         End Try
     End Function
+
+    Private Sub DeleteTempFile(ByVal FilePath As String)
+        If String.IsNullOrEmpty(FilePath) Then Exit Sub
+        Try
+            File.Delete(FilePath)
+        Catch ex As IOException
+        Catch ex As UnauthorizedAccessException
+        End Try
+    End Sub
 
     Private Sub TransferSelectedListToSelectedGrid(ByVal HighlightAll As Boolean)
         ' This must stay paired with SetDataGridViewsBackToDynamic at the end of the method.
@@ -235,8 +249,8 @@ NextRow:
             ViewUserGuideButton.Visible = True
             WatchVideoButton.Visible = True
         End If
-        ' EndsWith is case-sensitive, so a path ending in ".XLSX" goes to the text reader.
-        If MyTemplatesFilePath.EndsWith("xlsx") Then
+        ' EndsWith ignores case here, so a path ending in ".XLSX" goes to the spreadsheet reader.
+        If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
             ReadExcelTemplateToArray()
         Else
             ReadTextTemplateToArray()
@@ -257,8 +271,8 @@ NextRow:
             ' The comparison ignores case, so the current shared parameter file is listed only
             ' once.
             If myitem.ToLower = MyDoc.Application.SharedParametersFilename.ToLower Then SharedParamsFileAlreadyInList = True
-            If myitem.ToLower = "" Then Me.SPFilePathBox.Items.Remove("")
         Next
+        If Me.SPFilePathBox.Items.Contains("") Then Me.SPFilePathBox.Items.Remove("")
         If SharedParamsFileAlreadyInList = False Then Me.SPFilePathBox.Items.Add(MyDoc.Application.SharedParametersFilename)
         'If current view is a schedule, switch to that tab
         Dim oSch As ViewSchedule = TryCast(MyDoc.GetElement(MyDoc.ActiveView.Id), ViewSchedule)
@@ -289,6 +303,10 @@ NextRow:
         ' parameters are bound.
         Dim MyTrans = New Transaction(MyDoc, "Parameter Scheduler")
         MyTrans.Start()
+        Dim CurrentSharedParamFileName As String = MyDoc.Application.SharedParametersFilename
+        Dim TempBaseFilePath As String = ""
+        Dim TempFilePath As String = ""
+        Try
         Dim CategoryList As IList(Of Category)
         ' Unchecked means one category choice for every parameter. Checked means one dialog per
         ' parameter, further down.
@@ -298,10 +316,9 @@ NextRow:
             CategoryList = MySelector.SelectedCategories
         End If
         'make a shared params file
-        Dim CurrentSharedParamFileName As String = MyDoc.Application.SharedParametersFilename
-        Dim TempFilePath As String
         'create a new, empty file so we can fill it
-        TempFilePath = Path.GetTempFileName & ".txt"
+        TempBaseFilePath = Path.GetTempFileName
+        TempFilePath = TempBaseFilePath & ".txt"
         Using MyOutputFile As FileStream = File.Create(TempFilePath)
 
         End Using
@@ -359,6 +376,15 @@ NextRow:
         MyDoc.Application.SharedParametersFilename = CurrentSharedParamFileName
         'commit transaction
         MyTrans.Commit()
+        Catch
+            If MyTrans.HasStarted() AndAlso Not MyTrans.HasEnded() Then MyTrans.RollBack()
+            Throw
+        Finally
+            MyDoc.Application.SharedParametersFilename = CurrentSharedParamFileName
+            MyTrans.Dispose()
+            DeleteTempFile(TempBaseFilePath)
+            DeleteTempFile(TempFilePath)
+        End Try
 
     End Sub
     ''' <summary>
@@ -371,8 +397,12 @@ NextRow:
 
         'make a shared params file
         Dim CurrentSharedParamFileName As String = MyDoc.Application.SharedParametersFilename
+        Dim TempBaseFilePath As String = ""
+        Dim TempFilePath As String = ""
+        Try
         'create a new, empty file so we can fill it
-        Dim TempFilePath As String = Path.GetTempFileName & ".txt"
+        TempBaseFilePath = Path.GetTempFileName
+        TempFilePath = TempBaseFilePath & ".txt"
         Using MyOutputFile As FileStream = File.Create(TempFilePath)
 
         End Using
@@ -418,6 +448,15 @@ NextRow:
         MyDoc.Application.SharedParametersFilename = CurrentSharedParamFileName
         'commit transaction
         MyTrans.Commit()
+        Catch
+            If MyTrans.HasStarted() AndAlso Not MyTrans.HasEnded() Then MyTrans.RollBack()
+            Throw
+        Finally
+            MyDoc.Application.SharedParametersFilename = CurrentSharedParamFileName
+            MyTrans.Dispose()
+            DeleteTempFile(TempBaseFilePath)
+            DeleteTempFile(TempFilePath)
+        End Try
 
 
     End Sub
