@@ -54,10 +54,11 @@ Partial Public Class PSched2
             ' Points the application at the transfer file so OpenSharedParameterFile reads the
             ' definitions just exported. The original path is restored before the commit.
             MyDoc.Application.SharedParametersFilename = TempTransferFilename
-            If Not File.Exists(TempTransferFilename) Then
 RETRY:
+            If Not File.Exists(TempTransferFilename) Then
                 MsgBox("Cannot locate shared parameter file at: " & TempTransferFilename)
                 If MessageBox.Show("Cannot access shared parameter file at:" & TempTransferFilename & vbCrLf & vbCrLf & "Try again?", "File Access", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.Yes Then GoTo RETRY
+                MyDoc.Application.SharedParametersFilename = strSharedParamFilename
                 t.RollBack()
                 Exit Sub
             End If
