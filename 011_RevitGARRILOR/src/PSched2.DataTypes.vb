@@ -206,7 +206,9 @@ Partial Public Class PSched2
                     ForgeNameToDataTypeDictionary.Add("INTEGER", spec)
                     ForgeDataTypeToNameDictionary.Add(spec, "INTEGER")
                 Else
-                    ForgeNameToDataTypeDictionary.Add("TEXT", spec)
+                    If ForgeNameToDataTypeDictionary.ContainsKey("TEXT") = False Then
+                        ForgeNameToDataTypeDictionary.Add("TEXT", spec)
+                    End If
                     ForgeDataTypeToNameDictionary.Add(spec, "TEXT")
                 End If
             End If
