@@ -188,6 +188,7 @@ Partial Public Class ProjectSetup
             Else
                 MsgBox("Failed to create new Excel File: " & MyFilePath & " from template." & vbCrLf & "Error: " & ex.ToString)
             End If
+            Exit Sub
         End Try
 
         SetupLevelMapper()
