@@ -103,6 +103,10 @@ Partial Public Class ProjectSetup
                     If TargetLevel Is Nothing And NewViewsToCreate(ViewSelected).ViewType <> "Drafting" Then
                         MsgBox("You have some views that are scheduled to be created on a level called '" & TargetLevelName & "'.  This level name cannot be found in your current project.  Check that your View List levels match existing level names and run the tool again.")
                         ViewTransaction.RollBack()
+                        ProgressBottomLabel.Text = "Idle..."
+                        ProgressBarBottom.Value = 0
+                        ProgressBottomLabel.Visible = False
+                        ProgressBarBottom.Visible = False
                         Exit Sub
                     End If
 
@@ -269,9 +273,9 @@ Partial Public Class ProjectSetup
                             If p.Definition.Name = "Underlay" Then
                                 Dim NewBottomLevel As New ElementId(-1)
                                 Try
-
-                                Catch ex As Exception
                                     p.Set(NewBottomLevel)
+                                Catch ex As Exception
+
                                 End Try
                             End If
                         Next
