@@ -90,6 +90,7 @@ Partial Public Class ProjectSetup
             ReleaseExcel()
         Catch ex As Exception
             MsgBox(ex.Message)
+            ReleaseExcel()
         End Try
     End Sub
 
