@@ -72,9 +72,10 @@ Partial Public Class ProjectSetup
           row += 1
         End While
       Catch ex As Exception
+        Throw
       End Try
-      ' The write loop's errors are swallowed above, so this saves whatever rows were written,
-      ' even a partial list.
+      ' The write loop's errors are passed on to the outer handler above, so a partial list is
+      ' not saved here.
       mExcelWorkbook.Save()
       mExcelApplication.ScreenUpdating = True
       For Each window As Excel.Window In mExcelWorkbook.Windows
@@ -92,6 +93,7 @@ Partial Public Class ProjectSetup
       SetForegroundWindow(hExcel)
       ReleaseExcel()
     Catch ex As Exception
+      ReleaseExcel()
       MsgBox(ex.Message)
     End Try
   End Sub
