@@ -41,6 +41,7 @@ Partial Public Class ProjectSetup
                             Else
                                 MsgBox("Failed to create new Excel File: " & MyFilePath & " from template." & vbCrLf & "Error: " & ex.ToString)
                             End If
+                            Exit Sub
                         End Try
                     End If
 
@@ -59,7 +60,7 @@ Partial Public Class ProjectSetup
                 Exit Sub
             End If
 
-            ' This is the chosen path even if writing the template copy failed above.
+            ' This is the chosen path; if writing the template copy failed above, the handler has already returned.
             Dim xlFilePath As String = $"{SelectedTemplateTextBox.Text}"
 
             ' Open Excel workbook.
