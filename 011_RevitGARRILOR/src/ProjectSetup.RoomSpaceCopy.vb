@@ -19,6 +19,7 @@ Partial Public Class ProjectSetup
         ' none of their own. It is committed even when a routine exits early, so a purge still
         ' takes effect.
         Dim t As Transaction = New Transaction(MyDoc, "Space Create")
+        CreateSpacesButton.Enabled = False
         t.Start()
 
         ProgressLabel.Text = ""
@@ -90,6 +91,7 @@ Partial Public Class ProjectSetup
         End If
 
         t.Commit()
+        CreateSpacesButton.Enabled = True
 
         ProgressLabel.Text = ""
         ProgressLabel.Visible = False
@@ -552,7 +554,19 @@ jumpNext:
                         newSpace2.SpaceType = oldSpace.SpaceType
                         errorLine = "E23"
                         If Not (oldSpace.UpperLimit Is Nothing) Then
-                            newSpace2.UpperLimit = oldSpace.UpperLimit
+                            Dim upperDef As Double = -1
+                            Dim upperLimitLevel As Level = Nothing
+                            For Each upperEle As Element In levelsList
+                                Dim upperLev As Level = TryCast(upperEle, Level)
+                                Dim upperDist As Double = Math.Abs(upperLev.ProjectElevation - (oldSpace.UpperLimit.ProjectElevation + bottomLeft.Z))
+                                If upperDef = -1 Or upperDist < upperDef Then
+                                    upperLimitLevel = upperLev
+                                    upperDef = upperDist
+                                End If
+                            Next upperEle
+                            If Not (upperLimitLevel Is Nothing) Then
+                                newSpace2.UpperLimit = upperLimitLevel
+                            End If
                         End If
 
                         errorLine = "E24"
@@ -579,8 +593,8 @@ jumpNext:
                         End If
 
                         errorLine = "E30"
-                        ' This tests the new space's own BaseHeatLoadOn, which is never copied
-                        ' from the source.
+                        ' BaseHeatLoadOn is copied from the source before it is tested.
+                        newSpace2.BaseHeatLoadOn = oldSpace.BaseHeatLoadOn
                         If newSpace2.BaseHeatLoadOn = CType(0, BaseLoadOn) Then
                             newSpace2.LatentHeatGainperPerson = oldSpace.LatentHeatGainperPerson
                             newSpace2.SensibleHeatGainperPerson = oldSpace.SensibleHeatGainperPerson
