@@ -86,11 +86,12 @@ Partial Public Class ProjectSetup
                             Dim lDoc As Document = Link.GetLinkDocument()
                             If lDoc IsNot Nothing Then
                                 Try
-                                    ' Links are matched by central model GUID. If reading it
+                                    ' Links are matched by central model GUID, and also by title
+                                    ' when that GUID is empty. If reading it
                                     ' throws, the Catch falls back to comparing document titles.
                                     ' The first matching instance wins and replaces the transform
                                     ' found by GetLinkTransform.
-                                    If lDoc.WorksharingCentralGUID = LinkedModel.WorksharingCentralGUID Then
+                                    If lDoc.WorksharingCentralGUID = LinkedModel.WorksharingCentralGUID AndAlso (lDoc.WorksharingCentralGUID <> System.Guid.Empty OrElse lDoc.Title = LinkedModel.Title) Then
                                         LinkTransform = Link.GetTotalTransform
                                         Dim rvtLnk As RevitLinkType = TryCast(MyDoc.GetElement(Link.GetTypeId()), RevitLinkType)
                                         pm = rvtLnk.GetPhaseMap()
@@ -116,6 +117,7 @@ Partial Public Class ProjectSetup
             Dim Gen As GeneralTools = New GeneralTools
 
             Dim MyCollectorSpaces As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_MEPSpaces, MyDoc)
+            Dim FailedSpaces As Integer = 0
             For Each MEPSpace As Element In MyCollectorSpaces
                 Dim CurrentMEPSpace As Space = TryCast(MEPSpace, Space)
 
@@ -160,10 +162,9 @@ Partial Public Class ProjectSetup
                         If Not MEPRoomPoint Is Nothing Then
                             'Find the room of the linked model at the space point
                             If CurrentLinkedRoom Is Nothing Then
-                                ' Only the link origin is passed, so the point is shifted by
-                                ' translation only and any rotation in LinkTransform is not
-                                ' applied.
-                                CurrentLinkedRoom = GetRoomFromXYZ(MEPRoomPoint, LinkedModel, LinkTransform.Origin, LinkedRooms, LinkPhases, LinkedPhaseID)
+                                ' The point is brought into link coordinates with the inverse
+                                ' of LinkTransform, so rotation is applied as well.
+                                CurrentLinkedRoom = GetRoomFromXYZ(LinkTransform.Inverse.OfPoint(MEPRoomPoint), LinkedModel, XYZ.Zero, LinkedRooms, LinkPhases, LinkedPhaseID)
                             End If
                         End If
 
@@ -182,12 +183,13 @@ Partial Public Class ProjectSetup
                     End If
                 Catch ex As Exception
                     Dim GenericMsg As String = ""
+                    FailedSpaces = FailedSpaces + 1
                 End Try
             Next
 
             ' All name and number changes form a single undoable transaction.
             UpdateSpaceTransaction.Commit()
-            MsgBox("Finished updating space names and numbers from linked room names and numbers.", MsgBoxStyle.OkOnly, "Refresh Space Names")
+            MsgBox("Finished updating space names and numbers from linked room names and numbers." & If(FailedSpaces > 0, vbNewLine & vbNewLine & FailedSpaces.ToString & " space(s) could not be updated.", ""), MsgBoxStyle.OkOnly, "Refresh Space Names")
         End If
     End Sub
     ''' <summary>

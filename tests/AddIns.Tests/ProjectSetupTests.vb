@@ -291,6 +291,27 @@ Public Class ProjectSetupTests
         Assert.Equal({"Project Setup", "Refresh Space Names: Finished updating space names and numbers from linked room names and numbers."}, dialogs)
     End Sub
 
+    ' Project setup: with the link turned a quarter about its origin, a space takes the name and number of the linked
+    ' room it stands in.
+    <Fact>
+    Public Sub SpaceNamesAreUpdatedFromTheRoomsOfATurnedLink()
+        Dim host = OpenWithLink()
+        Dim doc = host.ActiveDocument
+        Using t As New Transaction(doc, "Turn")
+            t.Start()
+            ElementTransformUtils.RotateElement(doc, New ElementId(41), Line.CreateBound(New XYZ(5, 0, 0), New XYZ(5, 0, 1)), Math.PI / 2)
+            ElementTransformUtils.MoveElement(doc, New ElementId(51), New XYZ(-5, -1, 0))
+            t.Commit()
+        End Using
+        Open(host, Sub(f)
+                       PickLink(f)
+                       C(Of Button)(f, "UpdateSpaceNamesButton").PerformClick()
+                   End Sub)
+
+        Dim space = doc.GetElement(New ElementId(51))
+        Assert.Equal("L1 Lab", space.Parameter(BuiltInParameter.ROOM_NUMBER).AsString() & " " & space.Parameter(BuiltInParameter.ROOM_NAME).AsString())
+    End Sub
+
     ' Project setup: batch copy brings the types of the title blocks the link uses (the whole family), and
     ' turns the project base point to the link's true north.
     <Fact>
