@@ -362,13 +362,13 @@ Partial Public Class ProjectSetup
         Dim i As Integer = 0
         For i = 0 To ManageSheetsDataGridView.RowCount - 1
             Dim checkingCell As DataGridViewCell = ManageSheetsDataGridView.Rows(i).Cells(1)
-            Dim checkingNumber As String = ManageSheetsDataGridView.Rows(i).Cells(1).Value.ToString()
+            Dim checkingNumber As String = Convert.ToString(ManageSheetsDataGridView.Rows(i).Cells(1).Value)
             If checkingCell.Style.ForeColor = Red Then
                 ' Only the first other row holding the number is renamed; the loop exits at the
                 ' first match.
                 For j = 0 To ManageSheetsDataGridView.RowCount - 1
                     If j <> i Then
-                        Dim idstring As String = ManageSheetsDataGridView.Rows(j).Cells(0).Value.ToString
+                        Dim idstring As String = Convert.ToString(ManageSheetsDataGridView.Rows(j).Cells(0).Value)
                         If idstring Is Nothing = False Then
                             If idstring = "" Then
                                 Continue For
@@ -450,7 +450,7 @@ Partial Public Class ProjectSetup
                 ProgressBarBottom.Refresh()
                 ' get id
 
-                Dim idString As String
+                Dim idString As String = Nothing
                 If row.Cells(0).Value Is Nothing = False Then
                     idString = row.Cells(0).Value.ToString
                 End If
@@ -612,6 +612,7 @@ Partial Public Class ProjectSetup
 
         Catch ex As Exception
             Dim strerror As String = ""
+            MsgBox("Unable to apply all changes: " & ex.Message)
         End Try
 
         ProgressBottomLabel.Text = "Idle..."
