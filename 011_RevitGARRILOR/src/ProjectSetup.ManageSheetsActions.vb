@@ -29,8 +29,9 @@ Partial Public Class ProjectSetup
             Next
         Else
             MsgBox("Select multiple sheets above first by click-and-drag, CTRL key, or SHIFT key.", MsgBoxStyle.OkOnly, "No Sheets Selected")
+            Exit Sub
         End If
-        ' This counts cells, not rows, and it runs even after the "No Sheets Selected" message.
+        ' This counts cells, not rows.
         If Me.ManageSheetsDataGridView.SelectedCells.Count < 2 Then
             MsgBox("Select additional rows above to include them in Find/Replace." & vbCrLf & vbCrLf & "Done replacing values on SELECTED rows.  Review changes above and click 'Apply Changes' to apply them to the model.", MsgBoxStyle.OkOnly, "Done Replacing Values - VERIFY SHEET SELECTION")
         Else
@@ -82,7 +83,11 @@ Partial Public Class ProjectSetup
             ' The grid is reloaded from the model, which drops any find and replace edits not yet
             ' applied.
             RefreshCurrentSheetsLists()
-            MsgBox("Completed delete.", MsgBoxStyle.OkOnly, "Delete Elements")
+            If totalfails > 0 Then
+                MsgBox("Completed delete. " & totalfails & " sheet(s) could not be deleted.", MsgBoxStyle.OkOnly, "Delete Elements")
+            Else
+                MsgBox("Completed delete.", MsgBoxStyle.OkOnly, "Delete Elements")
+            End If
         Else
             'do nothing
         End If
@@ -142,7 +147,11 @@ Partial Public Class ProjectSetup
 
         DeleteTransaction.Commit()
         RefreshCurrentSheetsLists()
-        MsgBox("Completed conversion.", MsgBoxStyle.OkOnly, "Convert Placeholder Sheets")
+        If totalfails > 0 Then
+            MsgBox("Completed conversion. " & totalfails & " sheet(s) could not be converted.", MsgBoxStyle.OkOnly, "Convert Placeholder Sheets")
+        Else
+            MsgBox("Completed conversion.", MsgBoxStyle.OkOnly, "Convert Placeholder Sheets")
+        End If
     End Sub
 
     ''' <summary>
@@ -153,6 +162,7 @@ Partial Public Class ProjectSetup
     Private Sub ResetViewportButton_Click(sender As Object, e As EventArgs) Handles ResetViewportButton.Click
         Dim MyTransaction As New Transaction(MyDoc, "Reset Viewport Title Position")
         MyTransaction.Start()
+        Dim totalfails As Integer = 0
         Dim progcats As Categories = MyDoc.Settings.Categories
         Dim GnlTools As New GeneralTools
 
@@ -196,6 +206,8 @@ Partial Public Class ProjectSetup
                 ' loop for all remaining views.
                 Dim thisView As View = CType(MyDoc.GetElement(thisViewTitleElementId), View)
                 If thisView IsNot Nothing Then
+                    Dim viewSubTransaction As New SubTransaction(MyDoc)
+                    viewSubTransaction.Start()
                     Try
 
                         Dim origPrimaryViewIfExists As ElementId = thisView.GetPrimaryViewId
@@ -203,6 +215,8 @@ Partial Public Class ProjectSetup
                         Dim origAnnoCrops As Boolean = True
                         Dim origViewTemplate As ElementId = Nothing
                         Dim origVP As Viewport = Nothing
+                        Dim origSiteHidden As Boolean = True
+                        Dim origPrimarySiteHidden As Boolean = True
 
                         ' get all viewport titles from the view if a matching sheet number exists
                         Dim vTitleName As String = ""
@@ -293,12 +307,15 @@ Partial Public Class ProjectSetup
                                     End If
                                     Try
                                         ' The Site category is hidden in the view and its primary
-                                        ' view, and nothing later in this method shows it again.
+                                        ' view, and is shown again after the viewport is recreated
+                                        ' wherever it was shown before.
                                         Dim annocropviscatego As Category = progcats(BuiltInCategory.OST_Site)
                                         If annocropviscatego IsNot Nothing Then
+                                            origSiteHidden = thisView.GetCategoryHidden(annocropviscatego.Id)
                                             thisView.SetCategoryHidden(annocropviscatego.Id, True)
                                             If origPrimaryViewIfExists <> noneElementId Then
                                                 Dim primaryView As View = MyDoc.GetElement(origPrimaryViewIfExists)
+                                                origPrimarySiteHidden = primaryView.GetCategoryHidden(annocropviscatego.Id)
                                                 primaryView.SetCategoryHidden(annocropviscatego.Id, True)
                                             End If
                                         End If
@@ -345,6 +362,18 @@ Partial Public Class ProjectSetup
                                             primaryView.AreAnnotationCategoriesHidden = False
                                         End If
                                     End If
+                                    Try
+                                        Dim annocropviscatego As Category = progcats(BuiltInCategory.OST_Site)
+                                        If annocropviscatego IsNot Nothing Then
+                                            If Not origSiteHidden Then thisView.SetCategoryHidden(annocropviscatego.Id, False)
+                                            If origPrimaryViewIfExists <> noneElementId AndAlso Not origPrimarySiteHidden Then
+                                                Dim primaryView As View = MyDoc.GetElement(origPrimaryViewIfExists)
+                                                primaryView.SetCategoryHidden(annocropviscatego.Id, False)
+                                            End If
+                                        End If
+                                    Catch ex As Exception
+                                        Dim yyyy = "" 'this is for adminship error
+                                    End Try
                                     Try 'this try statement is in case the user does not have permission to change the view template on that view
                                         If origViewTemplate <> noneElementId Then
                                             ' get primary view template again
@@ -361,8 +390,11 @@ Partial Public Class ProjectSetup
                                 End If
                             End If
                         End If
+                        viewSubTransaction.Commit()
                     Catch ex As Exception
                         Dim xxx = ""
+                        If viewSubTransaction.GetStatus() = TransactionStatus.Started Then viewSubTransaction.RollBack()
+                        totalfails = totalfails + 1
                     End Try
                 End If
             Next
@@ -382,7 +414,11 @@ Partial Public Class ProjectSetup
 
         ' The progress UI is reset before the commit, whether or not errors occurred.
         MyTransaction.Commit()
-        MsgBox("Done resetting selected viewports.  Verify viewport title positions on sheets.", MsgBoxStyle.OkOnly, "Reset Viewport Title Position")
+        If totalfails > 0 Then
+            MsgBox("Done resetting selected viewports. " & totalfails & " view(s) could not be reset and were left unchanged.  Verify viewport title positions on sheets.", MsgBoxStyle.OkOnly, "Reset Viewport Title Position")
+        Else
+            MsgBox("Done resetting selected viewports.  Verify viewport title positions on sheets.", MsgBoxStyle.OkOnly, "Reset Viewport Title Position")
+        End If
 
     End Sub
 

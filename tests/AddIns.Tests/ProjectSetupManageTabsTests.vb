@@ -291,6 +291,25 @@ Public Class ProjectSetupManageTabsTests
         Assert.Equal({"Modify Views: Done setting parameters.", "Reset Viewport Title Position: Done resetting selected viewports.  Verify viewport title positions on sheets."}, dialogs)
     End Sub
 
+    ' Reset Viewport Title with annotations off: the viewport is made again, and the view shows its annotations and
+    ' site as before.
+    <Fact>
+    Public Sub ResetViewportWithAnnotationsOffLeavesTheViewShowingAsBefore()
+        Dim host = OpenModel(Model.Replace("center=""1.5 1 0""/>", "center=""1.5 1 0""><Parameter bip=""VIEWPORT_VIEW_NAME"">Power L1</Parameter></Element>"))
+        Dim dialogs = Drive(host, 4, Sub(f)
+                                         C(Of CheckBox)(f, "CheckBoxAnnotationsOff").Checked = True
+                                         Dim grid = C(Of DataGridView)(f, "ManageViewsDataGridView")
+                                         grid.CurrentCell = CellOf(grid, "Power L1", 1)
+                                         C(Of Button)(f, "ResetViewportButton").PerformClick()
+                                     End Sub)
+
+        Dim doc = host.ActiveDocument
+        Dim view = DirectCast(doc.GetElement(New ElementId(7)), View)
+        Assert.Equal({False, False}, {view.AreAnnotationCategoriesHidden, view.GetCategoryHidden(doc.Settings.Categories.Item(BuiltInCategory.OST_Site).Id)})
+        Assert.Single(New FilteredElementCollector(doc).OfClass(GetType(Viewport)))
+        Assert.Equal({"Reset Viewport Title Position: Done resetting selected viewports.  Verify viewport title positions on sheets."}, dialogs)
+    End Sub
+
     ' Discard Changes drops an edit and lists the model's views again, unmarked (the grid as the user has it: editing
     ' on enter).
     <Fact>
