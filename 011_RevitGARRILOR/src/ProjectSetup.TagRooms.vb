@@ -51,8 +51,8 @@ Partial Public Class ProjectSetup
         If opt.StatusCancel = True Then
             Return
         End If
-        ' In room modes a room tag type must be chosen before continuing.
-        If opt.TagHostSpacesRadioButton.Checked = False And opt.RoomTagTypeComboBox.Text = "" Then
+        ' A tag type for the chosen mode must be selected before continuing.
+        If (opt.TagHostSpacesRadioButton.Checked = False And opt.RoomTagTypeComboBox.Text = "") Or (opt.TagHostSpacesRadioButton.Checked = True And opt.SpaceTagTypeComboBox.Text = "") Then
             MsgBox("Please select a tag type.", vbOKOnly, "No Tag Type Selected")
             Return
         End If
