@@ -425,6 +425,7 @@ Partial Public Class ProjectSetup
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            ReleaseExcel()
         End Try
 
     End Sub
