@@ -242,6 +242,7 @@ Partial Public Class ProjectSetup
         Dim myGeneralProcedures As New GeneralTools
 
         Dim ViewportWasCreated As Boolean = False
+        Dim ComputeErrors As String = ""
         Dim collector As ICollection(Of Element)
         ' All sheets are collected once here and searched for each view.
         collector = New FilteredElementCollector(MyDoc) _
@@ -338,6 +339,7 @@ Partial Public Class ProjectSetup
 
                     Dim TheView As Autodesk.Revit.DB.View = MyDoc.GetElement(TheId)
                     If TheView Is Nothing Then Continue For
+                    Dim t As Transaction = Nothing
                     Try
 
                         Dim TheViewPort As Viewport = Nothing
@@ -393,7 +395,7 @@ Partial Public Class ProjectSetup
                             ' The transaction is started only when CheckBoxAnnotationsOff is
                             ' checked and the view still shows annotations. In every other
                             ' case nothing is modified and no transaction is opened.
-                            Dim t As Transaction = New Transaction(MyDoc, "Viewport Annotations Settings")
+                            t = New Transaction(MyDoc, "Viewport Annotations Settings")
                             Dim AnnotationsAreAlreadyHidden As Boolean = True
                             Dim OldViewTemplate As ElementId = Nothing
 
@@ -515,12 +517,16 @@ Partial Public Class ProjectSetup
 
                         End If
                     Catch ex As Exception
-                        Dim x = ""
+                        If t IsNot Nothing Then
+                            If t.HasStarted() AndAlso Not t.HasEnded() Then t.RollBack()
+                            t.Dispose()
+                        End If
+                        ComputeErrors &= TheView.Name & ": " & ex.Message & vbCrLf
                     End Try
                 End If
             Next
         Catch ex As Exception
-            Dim x = ""
+            ComputeErrors &= ex.Message & vbCrLf
         End Try
 
         SetDataGridViewsBackToDynamic()
@@ -530,6 +536,7 @@ Partial Public Class ProjectSetup
         ProgressBarBottom.Value = 0
         ProgressBottomLabel.Visible = False
         ProgressBarBottom.Visible = False
+        If ComputeErrors <> "" Then MsgBox(ComputeErrors, Title:="Compute Selected Viewports")
 
         ' The done message is modeless, so computing does not wait for the user.
         Dim ModelessForm As ModelessMessage = New ModelessMessage("Done computing selected viewports." & vbCrLf & vbCrLf & "Note: This message can be ignored and will automatically close.", "Compute Selected Viewports", 0.75, 3)
