@@ -31,6 +31,9 @@ Partial Public Class ProjectSetup
             Dim ViewFromAllCheck = TryCast(ElementFromAllViews, View)
             ExistingListOfViews.Add(ViewFromAllCheck)
         Next
+        For Each ElementFromAllSheets As Element In New FilteredElementCollector(MyDoc).OfClass(GetType(ViewSheet)).ToElements()
+            ExistingListOfViews.Add(TryCast(ElementFromAllSheets, View))
+        Next
 
         Dim ListOfDocsWithViewsToCopyFrom As New List(Of DocumentWithViewsToCopy)
         Dim ListOfBadDocsNoLoad As New List(Of String)
@@ -120,7 +123,12 @@ Partial Public Class ProjectSetup
                             For Each ExistingView As View In ExistingListOfViews
                                 ' A view whose name and type already exist in the host is reported
                                 ' and skipped, not copied.
-                                If ExistingView.Name = ViewName And ExistingView.ViewType.ToString = ViewTypeName Then
+                                Dim ExistingViewName As String = ExistingView.Name
+                                Dim ExistingSheet = TryCast(ExistingView, ViewSheet)
+                                If Not ExistingSheet Is Nothing Then
+                                    ExistingViewName = ExistingSheet.SheetNumber & ": " & ExistingView.Name
+                                End If
+                                If ExistingViewName = ViewName And ExistingView.ViewType.ToString = ViewTypeName Then
                                     ViewIsDuplicate = True
                                     Exit For
                                 End If
@@ -156,7 +164,7 @@ Partial Public Class ProjectSetup
 
         End If
 
-        Dim MyTran As New Transaction(MyDoc, "Insert Views")
+        Using MyTran As New Transaction(MyDoc, "Insert Views")
         Dim MyTransform As Transform = Transform.Identity
         ' If the transaction does not start, nothing is copied, but the finished message still
         ' shows.
@@ -196,7 +204,8 @@ Partial Public Class ProjectSetup
                     If HasCancelled = True Then
                         MsgBox("User Cancelled.", , "User Cancelled")
                         ProgressCancelButton.Visible = False
-                        ' Exit For leaves only the current document's views. Views already copied
+                        ' Exit For leaves the current document's views, and the check after this
+                        ' loop stops the remaining documents. Views already copied
                         ' stay in the transaction and are committed.
                         Exit For
                     End If
@@ -261,7 +270,7 @@ Partial Public Class ProjectSetup
                                         ' or by the name with its last character dropped, for
                                         ' copies that came in with one extra trailing character.
                                         ' The view type must also match.
-                                        If (ViewMain.Name = ViewCopyCompare.Name Or ViewMain.Name.Substring(0, ViewMain.Name.Length - 1) = ViewCopyCompare.Name) And _
+                                        If Not ViewMain Is Nothing AndAlso (ViewMain.Name = ViewCopyCompare.Name Or ViewMain.Name.Substring(0, ViewMain.Name.Length - 1) = ViewCopyCompare.Name) AndAlso _
                                             ViewMain.ViewType = ViewCopyCompare.ViewType Then
                                             SameNameView = ViewCopyCompare
                                             Exit For
@@ -310,6 +319,9 @@ Partial Public Class ProjectSetup
                         End If
                     End If
                 Next
+                If HasCancelled = True Then
+                    Exit For
+                End If
             Next
 
             ProgressBottomLabel.Text = "Finishing..."
@@ -322,6 +334,7 @@ Partial Public Class ProjectSetup
 
             MyTran.Commit()
         End If
+        End Using
         MsgBox("Done inserting views.  Check your Project Browser for the newly created views." & vbNewLine & AllViewsErrorString, ,
                "Finished Inserting Views")
         ' The lists are refreshed so they include the newly inserted views.

@@ -428,6 +428,25 @@ Public Class ProjectSetupManageTabsTests
         Assert.Equal({"Open", "Open", "Save As Preset", "Finished Inserting Views"}, dialogs.Select(Function(d) d.Split(":"c)(0)))
     End Sub
 
+    ' Insert views: a sheet of another model that this model has already (same number and name) is reported, not copied again.
+    <Fact>
+    Public Sub ASheetTheModelHasIsNotInsertedAgain()
+        Dim host = OpenModel(Model)
+        Dim source = Path.Combine(NewFolder(), "Details.xml")
+        File.WriteAllText(source, "<Model title=""Details""><Element id=""2"" class=""ViewSheet"" category=""OST_Sheets"" name=""Power""><Parameter bip=""SHEET_NUMBER"">E101</Parameter></Element></Model>")
+        Dim dialogs = Drive(host, 6, Sub(f)
+                                         C(Of RadioButton)(f, "RadioButtonRVTFile").Checked = True
+                                         Dim list = C(Of DataGridView)(f, "DataGridInsertViewList")
+                                         list.ClearSelection()
+                                         list.Rows(0).Selected = True
+                                         C(Of Button)(f, "AddToListButton").PerformClick()
+                                         C(Of Button)(f, "ApplySelectedParametersButton").PerformClick()
+                                     End Sub, Sub(f) If f.Text = "Open" Then ChooseFile(f, source))
+
+        Assert.Equal({"E101 Power", "E102 Lighting (placeholder)"}, Sheets(host))
+        Assert.EndsWith("Existing View Skipped: E101: Power", dialogs.Last())
+    End Sub
+
     ' Presets: choosing a preset lists its views; a preset is renamed, a view deleted from it, a preset deleted
     ' (once confirmed); the file keeps each change (UTF-16, "%UserProfile%" for the home folder).
     <Fact>
