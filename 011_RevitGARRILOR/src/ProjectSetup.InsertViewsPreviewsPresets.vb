@@ -135,6 +135,7 @@ Partial Public Class ProjectSetup
 
                     For Each ThisElement In AllElementsOfThisType
                         Dim ThisElementAsView = TryCast(ThisElement, View)
+                        If ThisElementAsView Is Nothing Then Continue For
                         Dim ThisViewNameName = ThisElementAsView.Name
                         If ThisElementAsView.ViewType = ViewType.DrawingSheet Then
                             Dim ThisElementAsSheet = TryCast(ThisElementAsView, ViewSheet)
@@ -487,8 +488,8 @@ Partial Public Class ProjectSetup
 
         ' Selection changes made while the preset list is rebuilt must not trigger previews.
         DoneInitializing = False
-        ' Needs at least one preset selected in the list box.
-        SetListBoxesFromPresets(ListBoxInsertViewsPresets.SelectedItems(0).ToString)
+        ' The first selected preset stays selected; with none selected, the saved one is.
+        SetListBoxesFromPresets(If(ListBoxInsertViewsPresets.SelectedItems.Count > 0, ListBoxInsertViewsPresets.SelectedItems(0).ToString, ChosenName))
         DoneInitializing = True
 
         RefreshViewsListFromSelectedPreset()

@@ -447,6 +447,33 @@ Public Class ProjectSetupManageTabsTests
         Assert.EndsWith("Existing View Skipped: E101: Power", dialogs.Last())
     End Sub
 
+    ' Presets: a preset saved while no preset is selected is listed and selected.
+    <Fact>
+    Public Sub APresetSavedWithNoneSelectedIsListedAndSelected()
+        Dim host = OpenModel(Model)
+        Dim folder = NewFolder()
+        Dim presets = Path.Combine(folder, "Presets.txt")
+        Dim source = Path.Combine(folder, "Details.xml")
+        File.WriteAllText(source, "<Model title=""Details""><Element id=""1"" class=""ViewSection"" category=""OST_Views"" name=""Typical Detail"" viewType=""Section""/></Model>")
+        Dim selected As List(Of String) = Nothing
+        Drive(host, 6, Sub(f)
+                           C(Of Button)(f, "PresetsFileBrowseButton").PerformClick()
+                           Dim box = C(Of ListBox)(f, "ListBoxInsertViewsPresets")
+                           box.ClearSelected()
+                           C(Of RadioButton)(f, "RadioButtonRVTFile").Checked = True
+                           C(Of DataGridView)(f, "DataGridInsertViewList").Rows(0).Selected = True
+                           C(Of Button)(f, "AddToListButton").PerformClick()
+                           C(Of Button)(f, "SavePresetButton").PerformClick()
+                           selected = box.SelectedItems.Cast(Of String)().ToList()
+                       End Sub,
+                       Sub(f)
+                           If f.Text = "Open" Then ChooseFile(f, If(f.Controls.OfType(Of ComboBox)().Any(Function(c) c.Text.Contains("Revit")), source, presets))
+                           If f.Text = "Save As Preset" Then NamePreset(f, "Details")
+                       End Sub)
+
+        Assert.Equal({"Details"}, selected)
+    End Sub
+
     ' Presets: choosing a preset lists its views; a preset is renamed, a view deleted from it, a preset deleted
     ' (once confirmed); the file keeps each change (UTF-16, "%UserProfile%" for the home folder).
     <Fact>
