@@ -205,10 +205,10 @@ again1:
                                 Dim fname As String = FileRoutines.NameOnlyFromFullPath(strXlsFile)
 
                                 ' This is reached only when no display name held the full path.
-                                ' The first workbook whose display name contains the bare file
-                                ' name is taken.
+                                ' The first workbook whose file name is the bare file
+                                ' name (in any case) is taken.
                                 For Each rf As FileRoutines.ExcelFile In runningFiles
-                                    If rf.DisplayName.Contains(fname) = True Then
+                                    If String.Equals(FileRoutines.NameOnlyFromFullPath(rf.DisplayName), fname, StringComparison.OrdinalIgnoreCase) Then
                                         strFile = rf.DisplayName
                                         mExcelWorkbook = rf.BoundObject
                                         mExcelApplication = mExcelWorkbook.Parent()
@@ -347,7 +347,7 @@ Need_To_Reopen:
         Next
 
         Try
-            Marshal.ReleaseComObject(oSheet)
+            If oSheet IsNot mExcelWorksheet Then Marshal.ReleaseComObject(oSheet)
         Catch ex As Exception
         End Try
 
@@ -359,7 +359,7 @@ Need_To_Reopen:
             Next
 
             Try
-                Marshal.ReleaseComObject(oSheet)
+                If oSheet IsNot mExcelWorksheet Then Marshal.ReleaseComObject(oSheet)
             Catch ex As Exception
             End Try
 
@@ -378,11 +378,11 @@ Need_To_Reopen:
                 mExcelApplication.Quit()
             End If
 
-            Call ReleaseExcel()
-
         Catch ex As Exception
             Dim errmsg As String = ex.Message
             Dim mreason As String = errmsg
+        Finally
+            Call ReleaseExcel()
         End Try
     End Sub
 
@@ -435,6 +435,7 @@ Need_To_Reopen:
             tabTextBrush = New SolidBrush(System.Drawing.Color.Black)
             e.DrawBackground()
             g.FillRectangle(Brushes.WhiteSmoke, e.Bounds)
+            MyTextFont.Dispose()
             MyTextFont = New Font("Arial", 12, FontStyle.Regular, GraphicsUnit.Pixel)
         End If
 
@@ -443,7 +444,11 @@ Need_To_Reopen:
         StringF.LineAlignment = StringAlignment.Center
 
         ' Draw string. Center the text.
-        g.DrawString(t.Text, MyTextFont, tabTextBrush, CType(r, RectangleF), New StringFormat(StringF))
+        g.DrawString(t.Text, MyTextFont, tabTextBrush, CType(r, RectangleF), StringF)
+
+        StringF.Dispose()
+        tabTextBrush.Dispose()
+        MyTextFont.Dispose()
 
     End Sub
 
