@@ -19,6 +19,8 @@ Partial Public Class ProjectSetup
     ''' before, or that have no column A value, are marked red.
     ''' </summary>
     Private Sub WorksetsReloadFromExcelButton_Click(sender As Object, e As EventArgs) Handles WorksetsReloadFromExcelButton.Click
+        Dim ExcelIsOpen As Boolean = False
+        Dim GridsAreStatic As Boolean = False
         Try
             Dim DocumentsFolderPath As String = System.Environment.GetFolderPath(
                 System.Environment.SpecialFolder.MyDocuments)
@@ -34,6 +36,7 @@ Partial Public Class ProjectSetup
             End If
 
             InitializeExcel(WorksetsFilePath, True, Microsoft.Office.Interop.Excel.XlWindowState.xlMinimized, True)
+            ExcelIsOpen = True
 
             Dim Sheet1 As Microsoft.Office.Interop.Excel.Worksheet
             For Each ws As Microsoft.Office.Interop.Excel.Worksheet In mExcelWorkbook.Worksheets
@@ -50,6 +53,7 @@ Partial Public Class ProjectSetup
             End If
 
             SetDataGridViewstoStaticTemprorarily()
+            GridsAreStatic = True
 
             Dim RowCounter As Integer = 0
             Dim ColumnCounter As Integer = 0
@@ -133,12 +137,14 @@ Partial Public Class ProjectSetup
             ManageSheetsApplyChangesButton.BackColor = System.Drawing.Color.LightGreen
 
             SetDataGridViewsBackToDynamic()
+            GridsAreStatic = False
 
             mExcelApplication.ScreenUpdating = True
             For Each Window As Microsoft.Office.Interop.Excel.Window In mExcelWorkbook.Windows
                 Window.Visible = True
             Next
             CloseExcelWithoutSave()
+            ExcelIsOpen = False
 
             ' Brings the form back in front of Excel before the message is shown.
             Me.Activate()
@@ -146,6 +152,12 @@ Partial Public Class ProjectSetup
                    "You must click 'Apply Changes' to affect the Revit model.", , "Finished Reload")
         Catch ex As Exception
             MsgBox(ex.Message)
+            If GridsAreStatic Then
+                SetDataGridViewsBackToDynamic()
+            End If
+            If ExcelIsOpen Then
+                CloseExcelWithoutSave()
+            End If
         End Try
 
     End Sub
