@@ -362,6 +362,7 @@ Partial Public Class ProjectSetup
 
 
                                         If ComputeViewportLocations = True Then
+                                          Try
 
                                             'turn off annotations here
                                             If CheckBoxAnnotationsOff.Checked = True Then
@@ -478,6 +479,11 @@ Partial Public Class ProjectSetup
                                                     Trans.RollBack()
                                                 End If
                                             End If
+                                          Finally
+                                            If Trans.GetStatus() = TransactionStatus.Started Then
+                                                Trans.RollBack()
+                                            End If
+                                          End Try
 
                                         Else
                                             ' These placeholders are used only when a matching
@@ -555,7 +561,7 @@ Partial Public Class ProjectSetup
 
                     Dim ParentViewIDAsString As String = ""
                     If ParentViewParameter IsNot Nothing Then
-                        ParentViewIDAsString = ParentViewParameter.AsString
+                        ParentViewIDAsString = If(ParentViewParameter.AsString, "")
                     End If
 
 
@@ -660,7 +666,7 @@ Partial Public Class ProjectSetup
             Case UnitTypeId.MetersCentimeters
                 Return FeetInput * 0.3048
             Case UnitTypeId.Feet
-                Return FeetInput * 12.0
+                Return FeetInput
             Case UnitTypeId.FeetFractionalInches
                 Return FeetInput
             Case UnitTypeId.FractionalInches
@@ -695,7 +701,7 @@ Partial Public Class ProjectSetup
             Case UnitTypeId.MetersCentimeters
                 Return FeetInput / 0.3048
             Case UnitTypeId.Feet
-                Return FeetInput / 12.0
+                Return FeetInput
             Case UnitTypeId.FeetFractionalInches
                 Return FeetInput
             Case UnitTypeId.FractionalInches
