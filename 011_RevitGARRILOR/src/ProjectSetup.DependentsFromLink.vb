@@ -249,6 +249,7 @@ Partial Public Class ProjectSetup
             ' that an uncommitted edit in that cell still counts. A blank id skips the row.
             If Selectedrow.Cells(4).EditedFormattedValue = "" Then
             Else
+                Try
                 Dim CurrentViewElementId As ElementId = New ElementId(CType(Selectedrow.Cells(4).EditedFormattedValue, Integer))
                 Dim CurrentView As View = CType(MyDoc.GetElement(CurrentViewElementId), View)
                 ' The grid's name must still equal the view's current name, so a row whose view
@@ -306,9 +307,9 @@ Partial Public Class ProjectSetup
                                     'get linked doc
                                     Dim CurrentLinkedDoc As Document = GetDocumentFromDocumentName(LinkedModelComboBox.Text)
 
-                                    ' Views are collected as instances of the viewer category and
-                                    ' then cast to View. Elements that are not views are skipped.
-                                    Dim CurrentLinkedDocViews As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_Viewers, CurrentLinkedDoc)
+                                    ' Views are collected by the View class and then cast to
+                                    ' View. Elements that are not views are skipped.
+                                    Dim CurrentLinkedDocViews As ICollection(Of Element) = New FilteredElementCollector(CurrentLinkedDoc).OfClass(GetType(View)).ToElements()
                                     For Each CurrentLinkedDocView In CurrentLinkedDocViews
                                         Dim CurrentLinkedDocCastView As View = TryCast(CurrentLinkedDocView, View)
                                         If CurrentLinkedDocCastView IsNot Nothing Then
@@ -341,11 +342,12 @@ Partial Public Class ProjectSetup
                                                                     If linkedDoc IsNot Nothing Then
                                                                         Try
                                                                             ' The link instance is matched to the chosen linked
-                                                                            ' document by central GUID. If that comparison
-                                                                            ' throws, the catch falls back to comparing titles.
+                                                                            ' document by central GUID, or by title when it has
+                                                                            ' no central GUID. If that comparison throws, the
+                                                                            ' catch falls back to comparing titles.
                                                                             ' The first match supplies the transform, and later
                                                                             ' instances of the same link are ignored.
-                                                                            If linkedDoc.WorksharingCentralGUID = CurrentLinkedDoc.WorksharingCentralGUID Then
+                                                                            If (linkedDoc.WorksharingCentralGUID <> System.Guid.Empty AndAlso linkedDoc.WorksharingCentralGUID = CurrentLinkedDoc.WorksharingCentralGUID) OrElse (linkedDoc.WorksharingCentralGUID = System.Guid.Empty AndAlso linkedDoc.Title = CurrentLinkedDoc.Title) Then
                                                                                 TransformationMatrix = CType(linkedModel, Instance).GetTotalTransform
                                                                                 Exit For
                                                                             End If
@@ -395,7 +397,7 @@ Partial Public Class ProjectSetup
                                     'get linked doc
                                     Dim CurrentLinkedDoc As Document = GetDocumentFromDocumentName(LinkedModelComboBox.Text)
 
-                                    Dim CurrentLinkedDocViews As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_Viewers, CurrentLinkedDoc)
+                                    Dim CurrentLinkedDocViews As ICollection(Of Element) = New FilteredElementCollector(CurrentLinkedDoc).OfClass(GetType(View)).ToElements()
                                     For Each CurrentLinkedDocView In CurrentLinkedDocViews
                                         Dim CurrentLinkedDocCastView As View = TryCast(CurrentLinkedDocView, View)
                                         If CurrentLinkedDocCastView IsNot Nothing Then
@@ -433,7 +435,7 @@ Partial Public Class ProjectSetup
                                                                         Dim linkedDoc As Document = linkedModel.GetLinkDocument()
                                                                         If linkedDoc IsNot Nothing Then
                                                                             Try
-                                                                                If linkedDoc.WorksharingCentralGUID = CurrentLinkedDoc.WorksharingCentralGUID Then
+                                                                                If (linkedDoc.WorksharingCentralGUID <> System.Guid.Empty AndAlso linkedDoc.WorksharingCentralGUID = CurrentLinkedDoc.WorksharingCentralGUID) OrElse (linkedDoc.WorksharingCentralGUID = System.Guid.Empty AndAlso linkedDoc.Title = CurrentLinkedDoc.Title) Then
                                                                                     TransformationMatrix = CType(linkedModel, Instance).GetTotalTransform
                                                                                     Exit For
                                                                                 End If
@@ -479,10 +481,14 @@ Partial Public Class ProjectSetup
                                 End If
                             End If
                         Catch ex As Exception
-                            Dim stophere As String = ""
+                            Dim CropWarning As String = "Scope box or crop region could not be set for some dependent views."
+                            If Not WarningMessage.Contains(CropWarning) Then WarningMessage = (WarningMessage & vbNewLine & CropWarning).Trim()
                         End Try
                     Next
                 End If
+                Catch ex As Exception
+                    Dim stophere As String = ""
+                End Try
             End If
         Next
 
