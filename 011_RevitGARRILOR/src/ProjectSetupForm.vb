@@ -445,8 +445,9 @@ Partial Public Class ProjectSetup
                             Try
                                 ' The instance of the chosen link is found by central model GUID.
                                 ' If reading the GUID throws, the document titles are compared
-                                ' instead. The first match wins.
-                                If _subDoc.WorksharingCentralGUID = LinkedModelDoc.WorksharingCentralGUID Then
+                                ' instead. Models that are not workshared have an empty GUID and
+                                ' must also match by title. The first match wins.
+                                If _subDoc.WorksharingCentralGUID = LinkedModelDoc.WorksharingCentralGUID AndAlso (LinkedModelDoc.WorksharingCentralGUID <> System.Guid.Empty OrElse _subDoc.Title = LinkedModelDoc.Title) Then
                                     _Transform = DirectCast(_ril, Instance).GetTotalTransform()
                                     Exit For
                                 End If
