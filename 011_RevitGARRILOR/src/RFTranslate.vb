@@ -416,6 +416,8 @@ Public Class RFTranslate
 
             Return False
 
+        Finally
+            Client.Dispose()
         End Try
     End Function
 
