@@ -11,7 +11,7 @@ Public Class RaytraceCopyWindows
 
     ''' <summary>
     ''' Opens the element copy dialog in "RaytraceCopyWindows" mode. Any exception from the dialog
-    ''' is swallowed and Succeeded is always returned.
+    ''' is reported through message and Failed is returned.
     ''' </summary>
     Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
 
@@ -21,6 +21,8 @@ Public Class RaytraceCopyWindows
         Try
             RTCWINnDOOR.ShowDialog()
         Catch ex As Exception
+            message = ex.Message
+            Return Result.Failed
 
         End Try
 
