@@ -60,6 +60,7 @@ Public Class ReferenceDB
 
          Netdb = FileRoutines.GetValueFromIni("DatabasesNetworkPath") & "RevitReferenceDB.accde"
          If Dir(Netdb) <> "" Then
+            Try
             FileCopy(Netdb, db)
             If Dir(DBUpdate) = "" Then
                Dim FileName As String = DBUpdate
@@ -69,6 +70,9 @@ Public Class ReferenceDB
                sw.Close()
 
             End If
+            Catch ex As Exception
+               ' The local copy is in use; keep using the existing one
+            End Try
          End If
 
       End If
