@@ -190,6 +190,7 @@ Public Class ReportViewer
         Dim IssueStringList As New List(Of IssueStringPair)
         Dim CurrentIssueStringPair As New IssueStringPair
         Label1.Text = "Performing Model Review..."
+        MechModelComboBox.Enabled = False
         ' This must equal the number of ProgressBar1.Value += 1 steps below, one per check: 7
         ' electrical, 4 coordination, 2 mechanical, 2 production and 1 life-safety make 16. If a
         ' check is added without raising it, Value passes Maximum, and the ProgressBar rejects
@@ -606,8 +607,8 @@ Public Class ReportViewer
         ProgressBar1.Value += 1
         ProgressBar1.Refresh()
         ' DoEvents lets the window paint the bar and handle queued input while the checks run.
-        ' That input includes the checkbox and the model combo, so their handlers can run before
-        ' this method returns.
+        ' That input includes the checkbox, so its handler can run before this method returns;
+        ' the model combo stays disabled until the run ends.
         System.Windows.Forms.Application.DoEvents()
 
         '***********************************************************************************************************
@@ -2669,6 +2670,7 @@ Public Class ReportViewer
         '***********************************************************************************************
         '************   Wrap Up
         '***********************************************************************************************
+        MechModelComboBox.Enabled = True
         Label1.Visible = False
         ' The label and bar sit over the browser area and are added before it in the control
         ' order, so they would stay in front of the report if not hidden here.
