@@ -3,7 +3,7 @@
 ''' </summary>
 Public Class RoomTagOptions
 
-    Private StatusCancelVariable As Boolean = False
+    Private StatusCancelVariable As Boolean = True
     Private UseHostRoomsVariable As Boolean = False
     Private PurgeExistingTagsVariable As Boolean = False
 
@@ -46,7 +46,7 @@ Public Class RoomTagOptions
         ' Only the host rooms choice gives True; linked rooms and host spaces both read back as
         ' False.
         UseHostRoomsVariable = TagHostRoomsRadioButton.Checked
-        RoomTagFamilyAndTypeVariable = RoomTagTypeComboBox.Text
+        RoomTagFamilyAndTypeVariable = If(TagHostSpacesRadioButton.Checked, SpaceTagTypeComboBox.Text, RoomTagTypeComboBox.Text)
         Me.Close()
     End Sub
 

@@ -180,4 +180,19 @@ Public Class RayCastTests
         Assert.All(tags, Sub(t) Assert.Equal("Standard", t.Name))
     End Sub
 
+    ' RoomTagger: closing the tag options window, as Cancel, places no tag.
+    <Fact>
+    Public Sub RoomTaggerPlacesNoTagWhenTheOptionsWindowIsClosed()
+        Dim host = OpenLinked()
+
+        Dim dialogs = Answering(Sub() host.RunCommand(Path.Combine(Root, "build", "2025AddIns.dll"), "Revit.GARRILOR.RoomTagger"),
+                                Sub(f)
+                                    If f.Name = "SelectOpenDocument" Then Control(Of Button)(f, "OKButton").PerformClick()
+                                    If f.Name = "RoomTagOptions" Then f.Close()
+                                End Sub)
+
+        Assert.Equal({"Select Document", "Room/Space Tag Options"}, dialogs)
+        Assert.Empty(New FilteredElementCollector(host.ActiveDocument).OfClass(GetType(Architecture.RoomTag)).ToElements())
+    End Sub
+
 End Class
