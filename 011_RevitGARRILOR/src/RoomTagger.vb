@@ -19,8 +19,8 @@ Public Class RoomTagger
     Implements Autodesk.Revit.UI.IExternalCommand
 
     ''' <summary>
-    ''' Only opens the dialog in "RoomTag" mode. Any exception it throws is discarded and the
-    ''' command still reports success.
+    ''' Only opens the dialog in "RoomTag" mode. Any exception it throws is reported through
+    ''' message and the command returns Failed.
     ''' </summary>
     Public Function Execute(ByVal revit As Autodesk.Revit.UI.ExternalCommandData, ByRef message As String, ByVal elements As Autodesk.Revit.DB.ElementSet) As Autodesk.Revit.UI.Result Implements Autodesk.Revit.UI.IExternalCommand.Execute
 
@@ -31,6 +31,8 @@ Public Class RoomTagger
             ' Modal, so Revit waits until the dialog closes before this command returns.
             MySelect.ShowDialog()
         Catch ex As Exception
+            message = ex.Message
+            Return Result.Failed
         End Try
         Return Result.Succeeded
     End Function
