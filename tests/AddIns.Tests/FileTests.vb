@@ -46,6 +46,20 @@ Public Class FileTests
         Assert.Equal({"[Directories]", "ImportLineweightsNameDWG=X:\Revit 2012\Data\RGV.txt", "[Colors]", "WorksharingDisplayFrequency=61"}, File.ReadAllLines(ini, Text.Encoding.Unicode))
     End Sub
 
+    ' A network values file without the lineweights value leaves the user's setting as it is.
+    <Fact>
+    Public Sub SetRevitIniValuesKeepsTheLineweightsSettingTheNetworkLacks()
+        WriteSettings("[2025AddinsNetworkPath]=" & NewFolder() & "/")
+        Dim ini = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Autodesk", "Revit", "Autodesk Revit 2025", "Revit.ini")
+        Directory.CreateDirectory(Path.GetDirectoryName(ini))
+        File.WriteAllLines(ini, {"[Directories]", "ImportLineweightsNameDWG=old.txt", "[Colors]"})
+        Dim host = OpenModel(ModelXml())
+
+        Answering(Sub() Run(host, "UpdateSetRevitIniValues"), Sub(form) If form.Text = "Update Ini Files" Then form.DialogResult = DialogResult.OK)
+
+        Assert.Equal({"[Directories]", "ImportLineweightsNameDWG=old.txt", "[Colors]", "WorksharingDisplayFrequency=61"}, File.ReadAllLines(ini, Text.Encoding.Unicode))
+    End Sub
+
     ' The reference database is copied from the network folder into Documents\BradeRia Files, then opened.
     <Fact>
     Public Sub ReferenceDBCopiesTheDatabaseAndOpensTheCopy()
