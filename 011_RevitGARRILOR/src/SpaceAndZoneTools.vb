@@ -24,6 +24,8 @@ Public Class SpaceAndZoneTools
             form.ShowDialog()
         Catch ex As Exception
             MsgBox("Load Cancelled. " & ex.Message)
+        Finally
+            form.Dispose()
         End Try
         ' Success is returned even after an error in the form.
         Return Result.Succeeded
