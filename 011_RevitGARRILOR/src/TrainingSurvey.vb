@@ -29,7 +29,7 @@ Public Class TrainingSurvey
       If Dir(NetSurveyP) <> "" Then
       Else
          MsgBox("Unable to connect to network survey.")
-         Exit Function
+         Return Result.Failed
       End If
 
       If Dir(NetSurveyP) <> "" Then
