@@ -66,7 +66,10 @@ Public Class UpdateFreeMove
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -87,7 +90,10 @@ Public Class UpdateCircuitTagForSchedule
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -108,7 +114,10 @@ Public Class UpdateRaytraceMoveToClosestWall
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -129,7 +138,10 @@ Public Class UpdateRaytraceElementCreatorSub
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -150,7 +162,10 @@ Public Class UpdateOpenSelectedLink
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -172,7 +187,10 @@ Public Class UpdateReloadCADLink
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -193,7 +211,10 @@ Public Class UpdateOtherTool2
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -214,7 +235,10 @@ Public Class UpdateSetRevitIniValues
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -299,7 +323,10 @@ Public Class UpdateRaytraceMoveDown
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -320,7 +347,10 @@ Public Class UpdateRaytraceMoveUp
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 '*************************************************************************************************************************************************
@@ -341,7 +371,10 @@ Public Class UpdateCADLineWeightFile
         FileRoutines.GetFileUpdates(Path2025, NetworkPathName)
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(Path2025)
         Dim iExternalCommandObject = assembly.CreateInstance(ClassName)
-        Return iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        Dim commandResult As Object = iExternalCommandObject.GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, iExternalCommandObject, invokeArgs)
+        message = CStr(invokeArgs(1))
+        Return CType(commandResult, Result)
     End Function
 End Class
 #End Region
