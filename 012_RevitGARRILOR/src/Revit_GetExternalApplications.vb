@@ -49,7 +49,9 @@ Public Class UpdateEditKeynotes
         ' This call is late-bound. The class must expose a public Execute that accepts these three
         ' arguments in this order, or the call fails at run time. The returned object is converted
         ' to Result implicitly.
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         ' The add-in's own result goes back to Revit, so a Cancelled or Failed from it reaches the
         ' user.
@@ -89,7 +91,9 @@ Public Class UpdateRefreshKeynoteDB
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -123,7 +127,9 @@ Public Class UpdateOpenProjectFolder
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -195,7 +201,9 @@ Public Class UpdateRunRFAutomator
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -228,7 +236,9 @@ Public Class UpdateCSRunner
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -273,7 +283,9 @@ Public Class UpdatePowerSuite
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -306,7 +318,9 @@ Public Class UpdateRetrieveDBChanges
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -340,7 +354,9 @@ Public Class UpdateRemoveFromCkt
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -373,7 +389,9 @@ Public Class UpdateMergeCkts
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -406,7 +424,9 @@ Public Class UpdateWorksetMerge
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 
@@ -439,7 +459,9 @@ Public Class UpdateSpaceAndZoneTools
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
     End Function
@@ -471,7 +493,9 @@ Public Class UpdateRaytraceCopyWindows
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 

@@ -24,7 +24,8 @@ Public Class UpdateAshraeViewer
             myargs(0) = revit
             myargs(1) = message
             myargs(2) = elements
-            Return CType(myobj.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, myobj, myargs), Result)
+            Execute = CType(myobj.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, myobj, myargs), Result)
+            message = CStr(myargs(1))
         End If
     End Function
 

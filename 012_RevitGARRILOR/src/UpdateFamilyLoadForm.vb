@@ -25,7 +25,8 @@ Public Class UpdateFamilyLoadForm
         myargs(0) = revit
         myargs(1) = message
         myargs(2) = elements
-        Return CType(myobj.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, myobj, myargs), Result)
+        Execute = CType(myobj.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, myobj, myargs), Result)
+        message = CStr(myargs(1))
     End Function
 
 End Class

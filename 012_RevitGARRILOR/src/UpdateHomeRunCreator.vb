@@ -21,7 +21,8 @@ Public Class UpdateHomeRunCreator
         myargs(0) = revit
         myargs(1) = message
         myargs(2) = elements
-        Return CType(myobj.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, myobj, myargs), Result)
+        Execute = CType(myobj.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, myobj, myargs), Result)
+        message = CStr(myargs(1))
     End Function
 
 End Class

@@ -81,7 +81,9 @@ Public Class UpdateReferenceDB
         FileRoutines.GetFileUpdates(myPath, myNetworkPath)
         Dim myAssembly As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(myPath)
         Dim myAddIn As Object = myAssembly.CreateInstance([myClass])
-        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, New Object() {revit, message, elements})
+        Dim invokeArgs As Object() = New Object() {revit, message, elements}
+        ReturnValue = myAddIn.GetType.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, myAddIn, invokeArgs)
+        message = CStr(invokeArgs(1))
 
         Return ReturnValue
 

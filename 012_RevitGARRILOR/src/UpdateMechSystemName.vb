@@ -500,6 +500,7 @@ Public Class UpdateShowSelection : Implements IExternalCommand
         parameters(1) = commandName
         parameters(2) = elements
         Dim result As Result = instance.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, instance, parameters)
+        message = CStr(parameters(1))
         Return result
     End Function
 
@@ -537,6 +538,7 @@ Public Class UpdateCktNameAndRating : Implements IExternalCommand
         parameters(1) = commandName
         parameters(2) = elements
         Dim result As Result = instance.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, instance, parameters)
+        message = CStr(parameters(1))
         Return result
     End Function
 
