@@ -46,6 +46,7 @@ Public Class UpdateAshraeViewer
             args(2) = elements
 
             Execute = CInt(commandName.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, commandName, args))
+            message = CStr(args(1))
         End If
     End Function
 End Class

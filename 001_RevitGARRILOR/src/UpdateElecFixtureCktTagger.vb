@@ -37,8 +37,7 @@ Public Class UpdateElecFixtureCktTagger
         args(1) = message
         args(2) = elements
 
-        ' The callee gets a copy of message in args(1); anything it writes there is not copied
-        ' back into message.
         Execute = CInt(commandName.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, commandName, args))
+        message = CStr(args(1))
     End Function
 End Class

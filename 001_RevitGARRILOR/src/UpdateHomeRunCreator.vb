@@ -38,5 +38,6 @@ Public Class UpdateHomeRunCreator
         ' The boxed Result from the callee is converted to Integer, then back to Result when
         ' assigned.
         Execute = CInt(commandName.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, commandName, args))
+        message = CStr(args(1))
     End Function
 End Class

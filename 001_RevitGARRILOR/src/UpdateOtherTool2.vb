@@ -38,11 +38,13 @@ Public Class UpdateOtherTool2
 
         Dim intSuccess As Autodesk.Revit.UI.Result
 
+        Dim args As Object() = New Object() {revit, message, elements}
         intSuccess = ObjAddins.GetType().InvokeMember("Execute", _
                                                       System.Reflection.BindingFlags.InvokeMethod, _
                                                       Nothing, _
                                                       ObjAddins, _
-                                                      New Object() {revit, message, elements})
+                                                      args)
+        message = CStr(args(1))
 
         Return intSuccess
 

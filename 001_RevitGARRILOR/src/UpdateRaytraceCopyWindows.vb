@@ -30,6 +30,7 @@ Public Class UpdateRaytraceCopyWindows
         args(1) = message
         args(2) = elements
         Execute = utilityCmdInstanceObject.GetType().InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, utilityCmdInstanceObject, args)
+        message = CStr(args(1))
 
     End Function
 End Class

@@ -38,5 +38,6 @@ Public Class UpdateRaytraceMoveDown
         args(2) = elements
 
         Execute = CInt(commandName.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, commandName, args))
+        message = CStr(args(1))
     End Function
 End Class

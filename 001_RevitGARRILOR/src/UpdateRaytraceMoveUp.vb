@@ -36,7 +36,7 @@ Public Class UpdateRaytraceMoveUp
         args(1) = message
         args(2) = elements
 
-        ' Any message the callee sets stays in args(1) and is not copied back into message.
         Execute = CInt(commandName.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, commandName, args))
+        message = CStr(args(1))
     End Function
 End Class

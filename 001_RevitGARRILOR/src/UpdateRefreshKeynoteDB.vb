@@ -31,7 +31,9 @@ Public Class UpdateRefreshKeynoteDB
         ' Yields Nothing if the library lacks this class, and GetType below would then throw.
         Dim o = C.CreateInstance(ClassName)
         Dim pComm = o.GetType() 'the class is the hidden type they want and i'm getting around trans scoping
-        Dim c1 = pComm.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, o, New Object() {revit, message, elements})
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim c1 = pComm.InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, o, args)
+        message = CStr(args(1))
         Return CType(c1, Result)
 
     End Function
