@@ -92,7 +92,8 @@ Public Class UpdateEditKeynotes
         ' The call is late-bound. Any exception thrown inside the command arrives wrapped in a
         ' TargetInvocationException. The Object result is converted to Result implicitly, so
         ' the command must return a Result.
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -130,7 +131,8 @@ Public Class UpdateRefreshKeynoteDB
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -168,7 +170,8 @@ Public Class UpdateOpenProjectFolder
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -245,7 +248,8 @@ Public Class UpdateRunRFAutomator
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -284,7 +288,8 @@ Public Class UpdateCSRunner
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 
@@ -329,7 +334,8 @@ Public Class UpdatePowerSuite
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -367,7 +373,8 @@ Public Class UpdateRetrieveDBChanges
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -406,7 +413,8 @@ Public Class UpdateRemoveFromCkt
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -444,7 +452,8 @@ Public Class UpdateMergeCkts
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -482,7 +491,8 @@ Public Class UpdateWorksetMerge
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region
@@ -521,7 +531,8 @@ Public Class UpdateSpaceAndZoneTools
         myArgs(0) = revit
         myArgs(1) = message
         myArgs(2) = elements
-        Return myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        Execute = myCMDClass.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, myCMDClass, myArgs)
+        message = CStr(myArgs(1))
     End Function
 End Class
 #End Region

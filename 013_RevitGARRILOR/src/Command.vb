@@ -59,6 +59,7 @@ Public Class UpdateRaytraceMoveDown
         parameters(1) = message
         parameters(2) = elements
         result = MyInstance.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, MyInstance, parameters)
+        message = CStr(parameters(1))
 
         Return result
     End Function
@@ -116,6 +117,7 @@ Public Class UpdateRaytraceMoveUp
         parameters(1) = message
         parameters(2) = elements
         result = MyInstance.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, MyInstance, parameters)
+        message = CStr(parameters(1))
 
         Return result
     End Function
@@ -167,6 +169,7 @@ Public Class UpdateCADLineWeightFile : Implements IExternalCommand
         parameters(1) = message
         parameters(2) = elements
         result = MyInstance.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, MyInstance, parameters)
+        message = CStr(parameters(1))
 
         Return result
     End Function
@@ -218,6 +221,7 @@ Public Class UpdateElecFixtureCktTagger : Implements IExternalCommand
         parameters(1) = message
         parameters(2) = elements
         result = MyInstance.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, MyInstance, parameters)
+        message = CStr(parameters(1))
 
         Return result
     End Function
@@ -277,6 +281,7 @@ Public Class UpdateHomeRunCreator
         parameters(1) = message
         parameters(2) = elements
         result = MyInstance.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, MyInstance, parameters)
+        message = CStr(parameters(1))
 
         Return result
     End Function
@@ -336,6 +341,7 @@ Public Class UpdateTrainingSurvey
         parameters(1) = message
         parameters(2) = elements
         result = MyInstance.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, MyInstance, parameters)
+        message = CStr(parameters(1))
 
         Return result
     End Function
@@ -403,6 +409,7 @@ Public Class UpdateFamilyLoadForm : Implements IExternalCommand
         parameters(1) = message
         parameters(2) = elements
         result = MyInstance.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, MyInstance, parameters)
+        message = CStr(parameters(1))
 
         Return result
     End Function
@@ -577,6 +584,7 @@ Public Class UpdateAshraeViewer
             parameters(1) = message
             parameters(2) = elements
             result = MyInstance.GetType.InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, MyInstance, parameters)
+            message = CStr(parameters(1))
 
             Return result
         Else

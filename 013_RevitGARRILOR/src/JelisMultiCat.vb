@@ -36,6 +36,7 @@ Public Class UpdateShowSelection
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -76,6 +77,7 @@ Public Class UpdateCktNameAndRating
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -236,6 +238,7 @@ Public Class UpdateFreeMove
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -276,6 +279,7 @@ Public Class UpdateCircuitTagForSchedule
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -316,6 +320,7 @@ Public Class UpdateRaytraceMoveToClosestWall
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -357,6 +362,7 @@ Public Class UpdateRaytraceElementCreatorSub
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -398,6 +404,7 @@ Public Class UpdateOpenSelectedLink
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -439,6 +446,7 @@ Public Class UpdateReloadCADLink
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -480,6 +488,7 @@ Public Class UpdateOtherTool2
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function
@@ -521,6 +530,7 @@ Public Class UpdateSetRevitIniValues
 
             Dim returnValue As Result = Result.Failed
             returnValue = CType(revCmdInstance.[GetType]().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, revCmdInstance, myParameters), Result)
+            message = CStr(myParameters(1))
             Return returnValue
         End If
     End Function

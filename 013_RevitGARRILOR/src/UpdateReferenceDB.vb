@@ -22,7 +22,8 @@ Public Class UpdateReferenceDB
         Dim addinAsm As System.Reflection.Assembly = System.Reflection.Assembly.LoadFrom(addinDll)
         Dim membersAreRoutines As Object = addinAsm.CreateInstance(methodName)
         Dim oParams() As Object = {revit, message, elements}
-        Return membersAreRoutines.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod,
-                                                       Nothing, membersAreRoutines, oParams)
+        Execute = membersAreRoutines.GetType.InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod,
+                                                          Nothing, membersAreRoutines, oParams)
+        message = CStr(oParams(1))
     End Function
 End Class
