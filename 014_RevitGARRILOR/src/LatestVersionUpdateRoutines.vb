@@ -31,7 +31,9 @@ Public Class UpdateRaytraceMoveDown
         GetFileUpdates(UpdaterPath, NetworkDLLPath)
         objAssembly = System.Reflection.Assembly.LoadFrom(UpdaterPath)
         objInstance = objAssembly.CreateInstance(VSTRDisplayName)
-        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, New Object() {revit, message, elements}), Result)
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, args), Result)
+        message = CStr(args(1))
         Return cmdResult
 
 
@@ -61,7 +63,9 @@ Public Class UpdateRaytraceMoveUp
         GetFileUpdates(UpdaterPath, NetworkDLLPath)
         objAssembly = System.Reflection.Assembly.LoadFrom(UpdaterPath)
         objInstance = objAssembly.CreateInstance(VSTRDisplayName)
-        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, New Object() {revit, message, elements}), Result)
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, args), Result)
+        message = CStr(args(1))
         Return cmdResult
 
 
@@ -91,7 +95,9 @@ Public Class UpdateCADLineWeightFile
         GetFileUpdates(UpdaterPath, NetworkDLLPath)
         objAssembly = System.Reflection.Assembly.LoadFrom(UpdaterPath)
         objInstance = objAssembly.CreateInstance(VSTRDisplayName)
-        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, New Object() {revit, message, elements}), Result)
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, args), Result)
+        message = CStr(args(1))
         Return cmdResult
 
 
@@ -123,7 +129,9 @@ Public Class UpdateElecFixtureCktTagger
         GetFileUpdates(UpdaterPath, NetworkDLLPath)
         objAssembly = System.Reflection.Assembly.LoadFrom(UpdaterPath)
         objInstance = objAssembly.CreateInstance(VSTRDisplayName)
-        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, New Object() {revit, message, elements}), Result)
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, args), Result)
+        message = CStr(args(1))
         Return cmdResult
 
 
@@ -154,7 +162,9 @@ Public Class UpdateHomeRunCreator
         GetFileUpdates(UpdaterPath, NetworkDLLPath)
         objAssembly = System.Reflection.Assembly.LoadFrom(UpdaterPath)
         objInstance = objAssembly.CreateInstance(VSTRDisplayName)
-        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, New Object() {revit, message, elements}), Result)
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, args), Result)
+        message = CStr(args(1))
         Return cmdResult
 
 
@@ -186,7 +196,9 @@ Public Class UpdateTrainingSurvey
         GetFileUpdates(UpdaterPath, NetworkDLLPath)
         objAssembly = System.Reflection.Assembly.LoadFrom(UpdaterPath)
         objInstance = objAssembly.CreateInstance(VSTRDisplayName)
-        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, New Object() {revit, message, elements}), Result)
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, args), Result)
+        message = CStr(args(1))
         Return cmdResult
 
 
@@ -223,7 +235,9 @@ Public Class UpdateFamilyLoadForm
         GetFileUpdates(UpdaterPath, NetworkDLLPath)
         objAssembly = System.Reflection.Assembly.LoadFrom(UpdaterPath)
         objInstance = objAssembly.CreateInstance(VSTRDisplayName)
-        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, New Object() {revit, message, elements}), Result)
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, args), Result)
+        message = CStr(args(1))
         Return cmdResult
 
 
@@ -326,7 +340,9 @@ Public Class UpdateAshraeViewer
             Exit Function
         End If
         Dim objInstance As Object = objAssembly.CreateInstance(VSTRDisplayName)
-        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, New Object() {revit, message, elements}), Result)
+        Dim args As Object() = New Object() {revit, message, elements}
+        Dim cmdResult As Result = CType(objInstance.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, objInstance, args), Result)
+        message = CStr(args(1))
         Return cmdResult
     End Function
 End Class

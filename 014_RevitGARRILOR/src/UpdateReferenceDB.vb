@@ -28,6 +28,7 @@ Public Class UpdateReferenceDB : Implements Autodesk.Revit.UI.IExternalCommand
         objArgs(2) = elements
 
         Dim result As Autodesk.Revit.UI.Result = obj.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, obj, objArgs)
+        message = CStr(objArgs(1))
 
         Return result
     End Function

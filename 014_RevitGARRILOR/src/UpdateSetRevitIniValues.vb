@@ -18,6 +18,8 @@ Public Class UpdateSetRevitIniValues
         FileRoutines.GetFileUpdates(remfile, netfile)
         Dim targetAssembly As Assembly = Assembly.LoadFrom(remfile)
         Dim targetClass As Object = targetAssembly.CreateInstance(revcmd)
-        Return targetClass.GetType().InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, targetClass, New Object(2) {revit, message, elements})
+        Dim args As Object() = New Object(2) {revit, message, elements}
+        Execute = targetClass.GetType().InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, targetClass, args)
+        message = CStr(args(1))
     End Function
 End Class
