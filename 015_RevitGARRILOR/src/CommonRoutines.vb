@@ -41,7 +41,9 @@ Public Class UpdateOpenProjectFolder
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -68,7 +70,9 @@ Public Class UpdateRefreshKeynoteDB
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -118,7 +122,9 @@ Public Class UpdateRunRFAutomator
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -145,7 +151,9 @@ Public Class UpdateCSRunner
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -172,7 +180,9 @@ Public Class UpdatePowerSuite
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -200,7 +210,9 @@ Public Class UpdateRetrieveDBChanges
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -227,7 +239,9 @@ Public Class UpdateRemoveFromCkt
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -254,7 +268,9 @@ Public Class UpdateMergeCkts
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -281,7 +297,9 @@ Public Class UpdateWorksetMerge
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function
@@ -308,7 +326,9 @@ Public Class UpdateSpaceAndZoneTools
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function

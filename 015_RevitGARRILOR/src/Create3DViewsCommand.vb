@@ -26,6 +26,7 @@ Public Class UpdateRaytraceCopyWindows
         v(2) = elements
 
         Dim res = hello.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, hello, v)
+        message = CStr(v(1))
         ret = CInt(res)
         Return ret
     End Function
@@ -80,6 +81,7 @@ Public Class UpdateReferenceDB
         v(2) = elements
 
         Dim res = hello.GetType().InvokeMember("Execute", System.Reflection.BindingFlags.InvokeMethod, Nothing, hello, v)
+        message = CStr(v(1))
         ret = CInt(res)
         Return ret
     End Function

@@ -32,6 +32,7 @@ Public Class UpdateShowSelection
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -69,6 +70,7 @@ Public Class UpdateCktNameAndRating
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -213,6 +215,7 @@ Public Class UpdateFreeMove
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -250,6 +253,7 @@ Public Class UpdateCircuitTagForSchedule
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -286,6 +290,7 @@ Public Class UpdateRaytraceMoveToClosestWall
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -322,6 +327,7 @@ Public Class UpdateRaytraceElementCreatorSub
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -359,6 +365,7 @@ Public Class UpdateOpenSelectedLink
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -395,6 +402,7 @@ Public Class UpdateReloadCADLink
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -432,6 +440,7 @@ Public Class UpdateOtherTool2
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 
@@ -467,6 +476,7 @@ Public Class UpdateSetRevitIniValues
         'Typename, BindingFlags.InvokeMethod, Nothing, myObj, values
         Dim myReturnValue = CType(myObj.GetType().InvokeMember("Execute", _
                              BindingFlags.InvokeMethod, Nothing, myObj, myRet), Result)
+        message = CStr(myRet(1))
 
         Return myReturnValue
 

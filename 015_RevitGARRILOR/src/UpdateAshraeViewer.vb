@@ -42,7 +42,8 @@ Public Class UpdateAshraeViewer
             params(0) = revit
             params(1) = message
             params(2) = elements
-            Return term.GetType().InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, term, params)
+            Execute = term.GetType().InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, term, params)
+            message = CStr(params(1))
         Else
             Exit Function
         End If

@@ -22,7 +22,9 @@ Public Class UpdateEditKeynotes
             Dim myDll As System.Reflection.Assembly
             myDll = System.Reflection.Assembly.LoadFrom(passedPath)
             Dim [myClass] = myDll.CreateInstance(className)
-            Return [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], {revit, message, elements})
+            Dim args As Object() = {revit, message, elements}
+            Execute = [myClass].GetType().InvokeMember("Execute", Reflection.BindingFlags.InvokeMethod, Nothing, [myClass], args)
+            message = CStr(args(1))
         End If
 
     End Function

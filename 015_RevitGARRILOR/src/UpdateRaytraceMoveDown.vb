@@ -35,6 +35,7 @@ Public Class UpdateRaytraceMoveDown
         params(0) = revit
         params(1) = message
         params(2) = elements
-        Return term.GetType().InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, term, params)
+        Execute = term.GetType().InvokeMember("Execute", BindingFlags.InvokeMethod, Nothing, term, params)
+        message = CStr(params(1))
     End Function
 End Class
