@@ -117,7 +117,7 @@ Public Class CategorySelector2
   End Sub
 
   ''' <summary>
-  ''' Checked names are resolved by GetCategoryFromString across every open document. Names with no
+  ''' Checked names are resolved by GetCategoryFromString in SelectedDoc. Names with no
   ''' match are dropped without notice.
   ''' </summary>
   Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
@@ -181,13 +181,13 @@ Public Class CategorySelector2
   End Function
 
   ''' <summary>
-  ''' The first open document holding a matching name wins, even if it is not SelectedDoc.
+  ''' Names are looked up in SelectedDoc only.
   ''' Subcategories match as "Parent: Sub". Returns Nothing when no name matches.
   ''' </summary>
   Private Function GetCategoryFromString(ByVal CurrentCategory As String) As Category
     GetCategoryFromString = Nothing
 
-    For Each currdoc As Document In MyApp.Application.Documents
+    For Each currdoc As Document In New Document() {SelectedDoc}
       For Each cat As Category In currdoc.Settings.Categories
         Try
           If cat.Name = CurrentCategory Then
