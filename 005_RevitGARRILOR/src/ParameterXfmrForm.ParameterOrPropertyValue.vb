@@ -763,8 +763,8 @@ Partial Public Class ParameterXfmrForm
                             Dim elSpace As Autodesk.Revit.DB.Mechanical.Space = TryCast(currentElement, Autodesk.Revit.DB.Mechanical.Space)
                             If elSpace IsNot Nothing Then
                                 ' Linked rooms are tried only for spaces. For each linked
-                                ' document, the link instance whose name starts with the document
-                                ' title supplies the transform. Only its origin is subtracted,
+                                ' document, the link instance that loads that document supplies
+                                ' the transform. Only its origin is subtracted,
                                 ' which puts the point in the link's frame.
                                 For Each Linkdoc As Autodesk.Revit.DB.Document In ListOfLinkedDocs
                                     Dim fecol As Autodesk.Revit.DB.FilteredElementCollector = New Autodesk.Revit.DB.FilteredElementCollector(MyDoc)
@@ -775,8 +775,7 @@ Partial Public Class ParameterXfmrForm
                                         Try
                                             Dim RvtliksnowLoaded As RevitLinkInstance = TryCast(linkedmodel, RevitLinkInstance)
                                             If RvtliksnowLoaded IsNot Nothing Then
-                                                Dim bproperName = RvtliksnowLoaded.Name
-                                                If bproperName.StartsWith(Linkdoc.Title) Then
+                                                If Linkdoc.Equals(RvtliksnowLoaded.GetLinkDocument()) Then
                                                     TransformForLink = RvtliksnowLoaded.GetTotalTransform
                                                     Exit For
                                                 End If
