@@ -178,14 +178,14 @@ Imports System.Windows.Forms
                         Dim topLevel As Level = doc.GetElement(levelId)
                         Dim setOffset As Double = 0
                         ' An unresolved top clip level falls back to the highest level, 20 ft above
-                        ' it. The -1 value marks that no level has been seen yet. Lengths here are
-                        ' Revit internal feet.
+                        ' it. A level still Nothing marks that no level has been seen yet. Lengths
+                        ' here are Revit internal feet.
                         If topLevel Is Nothing Then
                             setOffset = 1
                             Dim levelHeight As Double = -1
                             For Each levelElement As Element In referenceCollector
                                 Dim levelReference As Level = TryCast(levelElement, Level)
-                                If levelHeight = -1 Or levelReference.ProjectElevation > levelHeight Then
+                                If topLevel Is Nothing OrElse levelReference.ProjectElevation > levelHeight Then
                                     levelHeight = levelReference.ProjectElevation
                                     topLevel = levelReference
                                 End If
@@ -204,7 +204,7 @@ Imports System.Windows.Forms
                             Dim levelHeight2 As Double = -1
                             For Each levelElement2 As Element In referenceCollector
                                 Dim levelReference2 As Level = TryCast(levelElement2, Level)
-                                If levelHeight2 = -1 Or levelReference2.ProjectElevation < levelHeight2 Then
+                                If bottomLevel Is Nothing OrElse levelReference2.ProjectElevation < levelHeight2 Then
                                     levelHeight2 = levelReference2.ProjectElevation
                                     bottomLevel = levelReference2
                                 End If
