@@ -16,7 +16,7 @@ Public Class OpenProjectFolder
         Dim centralFolderPath As String
         Dim GeneralToolSet As New GeneralTools
         centralFolderPath = GeneralToolSet.GetOrSetCentralSharedFilesFolderPath(ThisDoc)
-        Shell("C:\WINDOWS\explorer.exe """ & centralFolderPath & "", AppWinStyle.NormalFocus)
+        Shell("C:\WINDOWS\explorer.exe """ & centralFolderPath & """", AppWinStyle.NormalFocus)
         Return Result.Succeeded
     End Function
 
