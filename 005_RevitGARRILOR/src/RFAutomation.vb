@@ -685,7 +685,7 @@ Public Class RFAutomation
                         Dim centralFolderPath As String
                         Dim GeneralToolSet As New GeneralTools
                         centralFolderPath = GeneralToolSet.GetOrSetCentralSharedFilesFolderPath(ThisDoc)
-                        Shell("C:\WINDOWS\explorer.exe """ & centralFolderPath & "", AppWinStyle.NormalFocus)
+                        Shell("C:\WINDOWS\explorer.exe """ & centralFolderPath & """", AppWinStyle.NormalFocus)
 
                     ElseIf CurrentRFAutomationTask.Tool = "Run C# Code" Then
 
