@@ -2279,6 +2279,8 @@ Public Class RayTraceElementCreator
             TempElements = TempFEC.WherePasses(combinedFilter).ToElements()
         Catch ex As Exception
             MsgBox("Unable to filter selected category.")
+            FamilyTypeComboBox.Text = ""
+            Exit Sub
         End Try
 
         'For every element: cast, get and send the name to a string array
