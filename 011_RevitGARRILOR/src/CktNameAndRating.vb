@@ -28,6 +28,7 @@ Public Class CktNameAndRating
 
     If res = System.Windows.Forms.DialogResult.Cancel Then
       updt.RollBack()
+      Return Result.Cancelled
     Else
       For Each ec As Element In fc2
         Dim elecCkt As ElectricalSystem = TryCast(ec, ElectricalSystem)
