@@ -48,7 +48,7 @@ Public Class SelectedCircuits
                 If TypeOf selectedElement Is FamilyInstance Then
                     Dim fi As FamilyInstance = TryCast(selectedElement, FamilyInstance)
                     Dim mep As MEPModel = fi.MEPModel
-                    Dim eSystems As HashSet(Of electricalsystem) = mep.GetElectricalSystems()
+                    Dim eSystems As HashSet(Of electricalsystem) = If(mep Is Nothing, Nothing, mep.GetElectricalSystems())
                     If eSystems Is Nothing Then
                         Continue For
                     End If
@@ -128,7 +128,7 @@ Public Class SelectedCircuits
                 If TypeOf selectedElement Is FamilyInstance Then
                     Dim fi As FamilyInstance = TryCast(selectedElement, FamilyInstance)
                     Dim mep As MEPModel = fi.MEPModel
-                    Dim eSystems As HashSet(Of electricalsystem) = mep.GetElectricalSystems()
+                    Dim eSystems As HashSet(Of electricalsystem) = If(mep Is Nothing, Nothing, mep.GetElectricalSystems())
                     If eSystems Is Nothing Then
                         Continue For
                     End If
@@ -287,7 +287,7 @@ Public Class SelectedCircuits
             If TypeOf selectedElement Is FamilyInstance Then
                 Dim fi As FamilyInstance = TryCast(selectedElement, FamilyInstance)
                 Dim mep As MEPModel = fi.MEPModel
-                Dim eSystems As HashSet(Of electricalsystem) = mep.GetElectricalSystems()
+                Dim eSystems As HashSet(Of electricalsystem) = If(mep Is Nothing, Nothing, mep.GetElectricalSystems())
                 If eSystems Is Nothing Then
                     Continue For
                 End If
