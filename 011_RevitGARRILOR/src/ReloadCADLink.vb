@@ -55,7 +55,7 @@ Public Class ReloadCADLink
                     Dim full_file_path As String = ModelPathUtils.ConvertModelPathToUserVisiblePath(model_path)
                     ' The first reference whose path contains the category name is taken. Later
                     ' matches are ignored.
-                    If InStr(full_file_path, selectedElement.Category.Name) Then
+                    If selectedElement.Category IsNot Nothing AndAlso InStr(full_file_path, selectedElement.Category.Name) Then
                         Dim myImportInstance As Element = doc.GetElement(id)
                         ' The reference may not be a CADLinkType. It then counts as found below,
                         ' but nothing is reloaded and no message appears.
