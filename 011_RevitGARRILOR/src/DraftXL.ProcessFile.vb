@@ -102,7 +102,7 @@ Partial Public Class DraftXL
             ' path. It is only used as the starting folder of the DXF dialog.
             If MyDoc.IsWorkshared = True Then
                 If Not (MyDoc.GetWorksharingCentralModelPath Is Nothing) Then
-                    MyVELRANIAFile = ModelPathUtils.ConvertModelPathToUserVisiblePath(MyDoc.GetWorksharingCentralModelPath)
+                    MyVELRANIAFile = Path.GetDirectoryName(ModelPathUtils.ConvertModelPathToUserVisiblePath(MyDoc.GetWorksharingCentralModelPath))
                 End If
             End If
             Dim DraftXLFilePath As String = GetDraftXLFilePath()
