@@ -528,7 +528,7 @@ Partial Public Class GeneralTools
                             Try
                                 Dim RvtInstance As Autodesk.Revit.DB.RevitLinkInstance = TryCast(RvtElem, RevitLinkInstance)
                                 If Not RvtInstance Is Nothing Then
-                                    If RvtInstance.Name.StartsWith(d.Title) Then
+                                    If d.Equals(RvtInstance.GetLinkDocument()) Then
                                         myTransform = RvtInstance.GetTotalTransform()
                                         Exit For
                                     End If
@@ -548,10 +548,10 @@ Partial Public Class GeneralTools
                     Next
                     EleRoom = GetRoomFromXYZ(myLocXYZ, listDocs, currentElement)
 
-                    ' This fallback applies only to spaces. The element point is shifted into each
-                    ' link's coordinates by subtracting the link origin. A room is then matched
-                    ' when its location point is almost equal to that shifted point, not when the
-                    ' room contains it. There is no early exit, so the last matching room wins.
+                    ' This fallback applies only to spaces. The element point is mapped into each
+                    ' link's coordinates through the inverse of the link transform. A room is then
+                    ' matched when it contains that point. There is no early exit, so the last
+                    ' matching room wins.
                     If EleRoom Is Nothing Then
                         '20210412
                         'family is in linked models and we are dealing with a Space
@@ -567,7 +567,7 @@ Partial Public Class GeneralTools
                                     Try
                                         Dim RvtInstance As Autodesk.Revit.DB.RevitLinkInstance = TryCast(RvtElem, RevitLinkInstance)
                                         If Not RvtInstance Is Nothing Then
-                                            If RvtInstance.Name.StartsWith(d.Title) Then
+                                            If d.Equals(RvtInstance.GetLinkDocument()) Then
                                                 myTransformA = RvtInstance.GetTotalTransform()
                                                 Exit For
                                             End If
@@ -579,7 +579,7 @@ Partial Public Class GeneralTools
 
                                 Dim myLocXYZA As XYZ = Nothing
                                 If Not myTransformA Is Nothing And Not myLocXYZ Is Nothing Then
-                                    myLocXYZA = New XYZ(myLocXYZ.X - myTransformA.Origin.X, myLocXYZ.Y - myTransformA.Origin.Y, myLocXYZ.Z - myTransformA.Origin.Z)
+                                    myLocXYZA = myTransformA.Inverse.OfPoint(myLocXYZ)
                                 End If
 
                                 If Not (myLocXYZA Is Nothing) Then
@@ -596,7 +596,7 @@ Partial Public Class GeneralTools
                                             ' skipped.
                                             Dim ptA As LocationPoint = TryCast(clrm.Location, LocationPoint)
                                             Dim myLocXYZB As XYZ = New XYZ(ptA.Point.X, ptA.Point.Y, ptA.Point.Z)
-                                            If myLocXYZA.IsAlmostEqualTo(myLocXYZB) Then
+                                            If rmA.IsPointInRoom(myLocXYZA) Then
                                                 EleRoom = rmA
                                             End If
                                         Catch ex As Exception
