@@ -81,7 +81,7 @@ Partial Public Class PSched2
         ' file exists, for example "T.xlsx" becomes "T.rfps". The new value is written back as a
         ' full path, not in %UserProfile% form. If no .rfps file exists, the .xlsx path is kept
         ' and nothing is created.
-        If MyTemplatesFilePath.EndsWith(".xlsx") Then
+        If MyTemplatesFilePath.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
             If File.Exists(MyTemplatesFilePath.Substring(0, MyTemplatesFilePath.Length - 5) & ".rfps") Then
                 MyTemplatesFilePath = MyTemplatesFilePath.Substring(0, MyTemplatesFilePath.Length - 5) & ".rfps"
                 WriteorCreateValueAndIni(RFSettingsFile, "ParameterSchedulerTemplatePath", MyTemplatesFilePath)

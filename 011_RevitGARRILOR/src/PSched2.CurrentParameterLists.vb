@@ -669,7 +669,7 @@ Partial Public Class PSched2
             ' nothing is selected. An empty list leaves nothing selected.
             If Not LastReadTemplateFile = MyTemplatesFilePath Then
                 'File path changed, so must read the file selected from the dropdown
-                If MyTemplatesFilePath.EndsWith("xlsx") Then
+                If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                     ReadExcelTemplateToArray()
                 Else
                     ReadTextTemplateToArray()

@@ -504,7 +504,7 @@ Partial Public Class PSched2
         Else
             'Read Template File
             If LastReadTemplateFile <> MyTemplatesFilePath Then
-                If MyTemplatesFilePath.EndsWith("xlsx") Then
+                If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                     ReadExcelTemplateToArray()
                 Else
                     ReadTextTemplateToArray()

@@ -80,9 +80,9 @@ Partial Public Class PSched2
                 RefreshVisibilityFromRadionSelection()
 
                 If ScheduleTemplatesRadioButton.Checked Then
-                    ' The extension test is case-sensitive, and anything not ending in "xlsx" is
-                    ' read as a text template.
-                    If MyTemplatesFilePath.EndsWith("xlsx") Then
+                    ' The extension test ignores case, and anything not ending in "xlsx" is read as
+                    ' a text template.
+                    If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                         ReadExcelTemplateToArray()
                     Else
                         ReadTextTemplateToArray()
@@ -124,7 +124,7 @@ Partial Public Class PSched2
         FileRoutines.WriteorCreateValueAndIni(CustomTemplateIni, "ParameterSchedulerTemplatePath", _TemplateFileShort)
 
         If ScheduleTemplatesRadioButton.Checked Then
-            If MyTemplatesFilePath.EndsWith("xlsx") Then
+            If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                 ReadExcelTemplateToArray()
             Else
                 ReadTextTemplateToArray()
@@ -143,7 +143,7 @@ Partial Public Class PSched2
 
         'Do we need to redo the Arrays?
         If LastReadTemplateFile <> MyTemplatesFilePath Then
-            If MyTemplatesFilePath.EndsWith("xlsx") Then
+            If MyTemplatesFilePath.EndsWith("xlsx", StringComparison.OrdinalIgnoreCase) Then
                 ReadExcelTemplateToArray()
             Else
                 ReadTextTemplateToArray()
