@@ -577,6 +577,7 @@ Partial Public Class PSched2
                                 MessageBoxDefaultButton.Button1)
             If MyRT = DialogResult.No Then Return
 
+            If ScheduleTypeListBox.SelectedItem Is Nothing Then Exit Sub
             Dim tempname As String = ScheduleTypeListBox.SelectedItem.ToString
             If tempname = "" Then Exit Sub
 
