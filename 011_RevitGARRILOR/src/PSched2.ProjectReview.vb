@@ -116,7 +116,7 @@ Partial Public Class PSched2
         myTrans.Start()
         If ListBoxSchedules.SelectedIndex <> -1 Then
             For Each s As String In ListBoxSchedules.SelectedItems
-                Dim NamedSchedule As View
+                Dim NamedSchedule As View = Nothing
                 Dim collector As FilteredElementCollector = New FilteredElementCollector(MyDoc)
                 Dim filter As ElementFilter = New ElementClassFilter(GetType(ViewSchedule))
                 Dim viewList As ICollection(Of Element) = collector.WherePasses(filter).ToElements
