@@ -41,6 +41,7 @@ Partial Public Class ProjectSetup
                             Else
                                 MsgBox("Failed to create new Excel File: " & MyFilePath & " from template." & vbCrLf & "Error: " & ex.ToString)
                             End If
+                            Exit Sub
 
                         End Try
                     End If
