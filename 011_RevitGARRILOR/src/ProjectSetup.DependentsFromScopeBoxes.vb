@@ -183,9 +183,10 @@ ViewNameExists_Continue:
                     Dim myLinkDoc As Document = myRvig.GetLinkDocument
                     If myLinkDoc IsNot Nothing Then
                         Try
-                            ' A link is matched by its central model GUID; if that read or compare
-                            ' throws, the catch matches by document title instead.
-                            If myLinkDoc.WorksharingCentralGUID = myMod1Document.WorksharingCentralGUID Then
+                            ' A link is matched by its central model GUID, and by title too when that
+                            ' GUID is empty; if that read or compare throws, the catch matches by
+                            ' document title instead.
+                            If myLinkDoc.WorksharingCentralGUID = myMod1Document.WorksharingCentralGUID AndAlso (myLinkDoc.WorksharingCentralGUID <> System.Guid.Empty OrElse myLinkDoc.Title = myMod1Document.Title) Then
                                 myRotationTransform = myRvig.GetTotalTransform
                                 ' Atan2 of the link's X axis gives its turn about Z in radians; a
                                 ' BasisX of (0,1,0) gives pi/2, so the copies are turned 90

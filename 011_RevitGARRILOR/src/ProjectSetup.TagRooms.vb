@@ -116,8 +116,9 @@ Partial Public Class ProjectSetup
                 Dim LinkInstance As RevitLinkInstance
                 Dim MyDocument As Document = GetDocumentFromDocumentName(LinkedModel)
                 ' Finds the link instance in the host whose document matches this entry.
-                ' Worksharing central GUIDs are compared first, and titles are compared if reading
-                ' or comparing the GUID throws. LinkInstance stays Nothing when no link matches.
+                ' Worksharing central GUIDs are compared first, with titles too when the GUID is
+                ' empty, and titles alone if reading or comparing the GUID throws. LinkInstance stays
+                ' Nothing when no link matches.
                 Dim collector As FilteredElementCollector = New FilteredElementCollector(MyDoc)
                 Dim links As IList(Of Element) = collector.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkInstance)).ToElements
                 For Each element As Element In links
@@ -127,7 +128,7 @@ Partial Public Class ProjectSetup
                             Dim DocNow As Document = revitlink.GetLinkDocument()
                             If DocNow IsNot Nothing Then
                                 Try
-                                    If DocNow.WorksharingCentralGUID = MyDocument.WorksharingCentralGUID Then
+                                    If DocNow.WorksharingCentralGUID = MyDocument.WorksharingCentralGUID AndAlso (DocNow.WorksharingCentralGUID <> System.Guid.Empty OrElse DocNow.Title = MyDocument.Title) Then
                                         LinkInstance = revitlink
                                         Exit For
                                     End If
