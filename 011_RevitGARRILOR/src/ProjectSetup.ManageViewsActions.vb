@@ -260,6 +260,7 @@ Partial Public Class ProjectSetup
         Else
 
             MsgBox("Select multiple views above first by click-and-drag, CTRL key, or SHIFT key.", , "No Views Selected")
+            Exit Sub
 
         End If
 
