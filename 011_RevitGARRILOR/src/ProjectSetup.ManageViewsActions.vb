@@ -333,7 +333,11 @@ Partial Public Class ProjectSetup
             ' warns.
             RefreshProjectViewsLists(ManageViewportLocationsCheckBox.Checked)
 
-            MsgBox("Completed delete.", , "Delete Elements")
+            If xFailCount > 0 Then
+                MsgBox("Completed delete. " & xFailCount & " view(s) could not be deleted.", , "Delete Elements")
+            Else
+                MsgBox("Completed delete.", , "Delete Elements")
+            End If
 
         Else
             Exit Sub
