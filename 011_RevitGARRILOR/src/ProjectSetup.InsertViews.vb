@@ -166,6 +166,7 @@ Partial Public Class ProjectSetup
 
         Using MyTran As New Transaction(MyDoc, "Insert Views")
         Dim MyTransform As Transform = Transform.Identity
+        ApplySelectedParametersButton.Enabled = False
         ' If the transaction does not start, nothing is copied, but the finished message still
         ' shows.
         If MyTran.Start() = TransactionStatus.Started Then
@@ -335,6 +336,7 @@ Partial Public Class ProjectSetup
             MyTran.Commit()
         End If
         End Using
+        ApplySelectedParametersButton.Enabled = True
         MsgBox("Done inserting views.  Check your Project Browser for the newly created views." & vbNewLine & AllViewsErrorString, ,
                "Finished Inserting Views")
         ' The lists are refreshed so they include the newly inserted views.

@@ -161,6 +161,7 @@ Partial Public Class ProjectSetup
         Next
 
         Dim tx As New Transaction(MyDoc, "Minimize Annotation Crop")
+        ButtonMinAnnotationCrop.Enabled = False
         tx.Start()
         Dim report As String = ""
 
@@ -231,6 +232,7 @@ Partial Public Class ProjectSetup
         ' Commit runs whether or not the outer Catch was hit, so views changed before an error
         ' keep their new offsets.
         tx.Commit()
+        ButtonMinAnnotationCrop.Enabled = True
 
         Try
             If errormsgs.Count > 0 Then

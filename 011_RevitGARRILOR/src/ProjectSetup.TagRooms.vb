@@ -100,6 +100,7 @@ Partial Public Class ProjectSetup
 
         ' All deletions and new tags share this one transaction.
         Dim TagTransaction As Autodesk.Revit.DB.Transaction = New Autodesk.Revit.DB.Transaction(MyDoc, "Room/Space Tagger")
+        ManageViewsTagRoomsButton.Enabled = False
         TagTransaction.Start()
         Dim NumberOfTagsPlaced As Integer = 0
         Try
@@ -463,6 +464,7 @@ Partial Public Class ProjectSetup
         ' Commit runs after the catch, so tags deleted or placed before an error are kept and form
         ' a single undo step named "Room/Space Tagger".
         TagTransaction.Commit()
+        ManageViewsTagRoomsButton.Enabled = True
         MsgBox("Done tagging elements in the views selected.",, "Tag All")
     End Sub
 
