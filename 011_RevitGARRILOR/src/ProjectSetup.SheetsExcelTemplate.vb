@@ -169,7 +169,7 @@ Partial Public Class ProjectSetup
                     RowCounter = RowCounter + 1
                 Next
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
 
             ' first clear ALL Data from previous run

@@ -180,6 +180,7 @@ Partial Public Class ProjectSetup
                     Row = Row + 1
                 End While
             Catch ex As Exception
+                MsgBox(ex.Message)
             End Try
 
 
@@ -225,8 +226,8 @@ Partial Public Class ProjectSetup
                 End While
 
             Catch ex As Exception
-                ' Only this section reports its errors. An error in the view sections stops both
-                ' of them silently and leaves the rest of their rows unwritten.
+                ' As in the view sections, an error is reported and leaves the rest of the rows
+                ' unwritten.
                 MsgBox(ex.Message)
             End Try
 
