@@ -8,6 +8,7 @@ Partial Public Class ProjectSetup
     Inherits System.Windows.Forms.Form
 
     Private Sub ReloadRoomsFromExcelButton_Click(sender As Object, e As EventArgs) Handles ReloadRoomsFromExcelButton.Click
+        Dim ExcelIsOpen As Boolean = False
         Try
             Dim appdatafolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             ' CreateDirectory leaves an existing folder as it is, so this is safe to repeat on
@@ -27,6 +28,7 @@ Partial Public Class ProjectSetup
             DoneInitializing = True
 
             InitializeExcel(myfile, True, Excel.XlWindowState.xlMinimized, True)
+            ExcelIsOpen = True
 
             For Each ws In mExcelWorkbook.Worksheets
                 If ws.Name = "Sheet1" Then mainsheet = ws
@@ -80,6 +82,7 @@ Partial Public Class ProjectSetup
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            If ExcelIsOpen Then CloseExcelWithoutSave()
         End Try
     End Sub
 
