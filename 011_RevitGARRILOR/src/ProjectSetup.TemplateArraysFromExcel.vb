@@ -14,6 +14,7 @@ Partial Public Class ProjectSetup
         ' and "2.n" name the project or level sheet table and the zero-based row n. The view
         ' tables do not update it, so a failure there shows the last sheet value.
         Dim CurrentError As String = "0.0"
+        Dim ExcelIsOpen As Boolean = False
 
         Try
             SetDataGridViewstoStaticTemprorarily()
@@ -74,6 +75,7 @@ Partial Public Class ProjectSetup
             Dim ExcelPath As String = ExcelPathToUse
 
             InitializeExcel(ExcelPath, True, Excel.XlWindowState.xlMinimized, True)
+            ExcelIsOpen = True
 
             ' Excel sheet names are unique within a workbook, so at most one sheet matches
             ' "Sheet2". All table reads below use that sheet.
@@ -305,13 +307,14 @@ Partial Public Class ProjectSetup
             ' The workbook is only read here, so nothing is saved back to it.
             Call CloseExcelWithoutSave()
 
-            ' Pairs with the call at the top of the method. It is skipped only when an error
-            ' reaches the outer Catch.
+            ' Pairs with the call at the top of the method; the outer Catch makes it too.
             SetDataGridViewsBackToDynamic()
             Call Me.Activate()
 
         Catch ex As Exception
             MsgBox((("Unable to load templates using Microsoft Excel.  You will be unable to load or save templates until this is resolved.  Use the 'Reset to Preset...' button to verify that your template is not currupted or verify that Microsoft Excel is installed.  Contact support if you continue to receive this error.  Error ID:" & CurrentError) + vbCrLf + vbCrLf + "Error: " + ex.Message), MsgBoxStyle.OkOnly, "Microsoft Excel Missing")
+            If ExcelIsOpen Then CloseExcelWithoutSave()
+            SetDataGridViewsBackToDynamic()
         End Try
 
     End Sub
