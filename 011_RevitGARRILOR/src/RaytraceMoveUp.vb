@@ -10,8 +10,8 @@ Imports Autodesk.Revit.Attributes
 Public Class RaytraceMoveUp
     Implements IExternalCommand
     ''' <summary>
-    ''' Opens the document dialog in "Up" mode. Any exception from the dialog is swallowed and
-    ''' Succeeded is always returned.
+    ''' Opens the document dialog in "Up" mode. Any exception from the dialog is reported
+    ''' through message and Failed is returned.
     ''' </summary>
     Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
 
@@ -20,6 +20,8 @@ Public Class RaytraceMoveUp
         Try
             SelectDirectionToMove.ShowDialog()
         Catch ex As Exception
+            message = ex.Message
+            Return Result.Failed
 
         End Try
 
