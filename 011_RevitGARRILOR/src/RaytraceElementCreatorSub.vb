@@ -10,7 +10,7 @@ Public Class RaytraceElementCreatorSub
     Implements IExternalCommand
     ''' <summary>
     ''' Opens the element creator dialog with the command data. Any exception from the dialog is
-    ''' swallowed and Succeeded is always returned.
+    ''' reported through message and Failed is returned.
     ''' </summary>
     Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
 
@@ -19,6 +19,8 @@ Public Class RaytraceElementCreatorSub
         Try
             RTElemCreateSub.ShowDialog()
         Catch ex As Exception
+            message = ex.Message
+            Return Result.Failed
 
         End Try
 
