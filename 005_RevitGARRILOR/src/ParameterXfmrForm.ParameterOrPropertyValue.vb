@@ -990,10 +990,10 @@ Partial Public Class ParameterXfmrForm
                     GeometryExportList.AddRange(GetEdgeStringListOfObject(currentElement, MyDoc))
                     Dim GeoFilePath As String
                     If MyFilePath <> "" Then
-                        ' The last five characters of MyFilePath are cut before "Geometry.txt" is
-                        ' added, so "Export.xlsx" becomes "ExportGeometry.txt". With an empty
-                        ' MyFilePath the path stays Nothing, which VB joins as empty text.
-                        GeoFilePath = MyFilePath.Substring(0, MyFilePath.Length - 5) & "Geometry" & ".txt"
+                        ' MyFilePath's extension is cut before "Geometry.txt" is added, so
+                        ' "Export.xlsx" becomes "ExportGeometry.txt". With an empty MyFilePath the
+                        ' path stays Nothing, which VB joins as empty text.
+                        GeoFilePath = MyFilePath.Substring(0, MyFilePath.Length - IO.Path.GetExtension(MyFilePath).Length) & "Geometry" & ".txt"
                     End If
                     Return "<See file: " & GeoFilePath & " for geometry export.>"
                 ElseIf ParameterName.ToLower = "geometry.center.x" Then
