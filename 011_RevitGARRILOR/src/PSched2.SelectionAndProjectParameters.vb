@@ -376,9 +376,6 @@ NextRow:
         MyDoc.Application.SharedParametersFilename = CurrentSharedParamFileName
         'commit transaction
         MyTrans.Commit()
-        Catch
-            If MyTrans.HasStarted() AndAlso Not MyTrans.HasEnded() Then MyTrans.RollBack()
-            Throw
         Finally
             MyDoc.Application.SharedParametersFilename = CurrentSharedParamFileName
             MyTrans.Dispose()
@@ -448,9 +445,6 @@ NextRow:
         MyDoc.Application.SharedParametersFilename = CurrentSharedParamFileName
         'commit transaction
         MyTrans.Commit()
-        Catch
-            If MyTrans.HasStarted() AndAlso Not MyTrans.HasEnded() Then MyTrans.RollBack()
-            Throw
         Finally
             MyDoc.Application.SharedParametersFilename = CurrentSharedParamFileName
             MyTrans.Dispose()
