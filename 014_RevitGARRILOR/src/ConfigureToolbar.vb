@@ -17,9 +17,10 @@ Imports Autodesk.Revit.UI.Selection
 <Autodesk.Revit.Attributes.Journaling(Autodesk.Revit.Attributes.JournalingMode.NoCommandData)> _
 Public Class ConfigureToolbar : Implements Autodesk.Revit.UI.IExternalCommand
     Public Function Execute(ByVal revit As Autodesk.Revit.UI.ExternalCommandData, ByRef message As String, ByVal elements As Autodesk.Revit.DB.ElementSet) As Autodesk.Revit.UI.Result Implements Autodesk.Revit.UI.IExternalCommand.Execute
-        Dim oForm1 As RFOptionsForm = New RFOptionsForm
+        Using oForm1 As RFOptionsForm = New RFOptionsForm
 
-        oForm1.ShowDialog()
+            oForm1.ShowDialog()
+        End Using
 
     End Function
 End Class
