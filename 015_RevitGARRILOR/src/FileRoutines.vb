@@ -41,9 +41,7 @@ Public Class FileRoutines
 
         Try
             If strLastModified <> "" AndAlso strLastModified <> strLastModified2 Then 'if files not same date/time update
-                Dim objFileInfo As New FileInfo(strCopyToFileFile)
-                objFileInfo.Delete()
-                File.Copy(strCopyFromFolder, strCopyToFileFile)
+                File.Copy(strCopyFromFolder, strCopyToFileFile, True)
             End If
         Catch
             MsgBox("Error Coping File " & strCopyFromFolder & " to " & strCopyToFileFile)
