@@ -12,7 +12,8 @@ Public Class ConfigureToolbar
     Implements IExternalCommand
 
     Public Function Execute(revit As ExternalCommandData, ByRef message As String, elements As ElementSet) As Result Implements IExternalCommand.Execute
-        Dim RFOptions As New RFOptionsForm
-        RFOptions.ShowDialog()
+        Using RFOptions As New RFOptionsForm
+            RFOptions.ShowDialog()
+        End Using
     End Function
 End Class

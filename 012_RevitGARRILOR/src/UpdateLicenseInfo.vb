@@ -44,9 +44,10 @@ Public Class ConfigureToolbar
         Implements IExternalCommand.Execute
 
         Dim ReturnValue As Result
-        Dim myForm As New RFOptionsForm
+        Using myForm As New RFOptionsForm
 
-        myForm.ShowDialog()
+            myForm.ShowDialog()
+        End Using
 
         Return ReturnValue
     End Function

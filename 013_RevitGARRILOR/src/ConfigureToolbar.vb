@@ -12,7 +12,8 @@ Public Class ConfigureToolbar
     Implements IExternalCommand
 
     Public Function Execute(ByVal revit As ExternalCommandData, ByRef message As String, ByVal elements As ElementSet) As Result Implements IExternalCommand.Execute
-        Dim optionsForm As RFOptionsForm = New RFOptionsForm
-        optionsForm.ShowDialog()
+        Using optionsForm As RFOptionsForm = New RFOptionsForm
+            optionsForm.ShowDialog()
+        End Using
     End Function
 End Class

@@ -51,8 +51,9 @@ Public Class ConfigureToolbar
     Public Function Execute(ByVal revit As Autodesk.Revit.UI.ExternalCommandData, ByRef message As String, ByVal elements As Autodesk.Revit.DB.ElementSet) As Autodesk.Revit.UI.Result Implements Autodesk.Revit.UI.IExternalCommand.Execute
         Dim ret As Result
 
-        Dim RF As New RFOptionsForm
-        RF.ShowDialog()
+        Using RF As New RFOptionsForm
+            RF.ShowDialog()
+        End Using
         Return ret
     End Function
 
