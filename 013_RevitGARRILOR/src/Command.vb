@@ -550,7 +550,10 @@ Public Class UpdateAshraeViewer
         sNetworkDLLPath = cmdNetworkPath.GetNetworkPathForDll("ADNPlugin-RMEAshraeViewer.dll")
 
         If System.IO.File.Exists(sUpdaterPath) = False Then
-            FileCopy(sNetworkDLLPath, sUpdaterPath)
+            Try
+                FileCopy(sNetworkDLLPath, sUpdaterPath)
+            Catch ex As Exception
+            End Try
         End If
 
         If System.IO.File.Exists(sUpdaterPath) = True Then
