@@ -24,9 +24,13 @@ Public Class UpdateAshraeViewer
         Dim XCR As New CommonRoutines
         NetworkPath = XCR.GetNetworkPathForDll("ADNPlugin-RMEAshraeViewer.dll")
 
-        ' On first use the library is copied from the share; FileCopy throws if the share copy
-        ' cannot be read.
-        If Not File.Exists(AddinsPath) Then FileCopy(NetworkPath, AddinsPath)
+        ' On first use the library is copied from the share, when the share copy can be read.
+        If Not File.Exists(AddinsPath) Then
+            Try
+                FileCopy(NetworkPath, AddinsPath)
+            Catch ex As Exception
+            End Try
+        End If
 
         ' If the file is still absent, nothing is loaded and the result stays at 0.
         If File.Exists(AddinsPath) Then

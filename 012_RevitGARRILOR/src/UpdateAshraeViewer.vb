@@ -14,7 +14,10 @@ Public Class UpdateAshraeViewer
         Dim CurrentUpdateDLLPath As String = GetType(UpdateAshraeViewer).Assembly.Location.Replace("2025Bridge.dll", "ADNPlugin-RMEAshraeViewer.dll")
         Dim NetworkDLLPath As String = New CommonRoutines().GetNetworkPathForDll("ADNPlugin-RMEAshraeViewer.dll")
         If IO.File.Exists(CurrentUpdateDLLPath) = False Then
-            FileSystem.FileCopy(NetworkDLLPath, CurrentUpdateDLLPath)
+            Try
+                FileSystem.FileCopy(NetworkDLLPath, CurrentUpdateDLLPath)
+            Catch ex As Exception
+            End Try
         End If
         If IO.File.Exists(CurrentUpdateDLLPath) Then
             GetFileUpdates(CurrentUpdateDLLPath, NetworkDLLPath)

@@ -330,7 +330,10 @@ Public Class UpdateAshraeViewer
         NetworkDLLPath = Routines.GetNetworkPathForDll("ADNPlugin-RMEAshraeViewer.dll")
 
         If Not File.Exists(UpdaterPath) Then
-            FileCopy(NetworkDLLPath, UpdaterPath)
+            Try
+                FileCopy(NetworkDLLPath, UpdaterPath)
+            Catch ex As Exception
+            End Try
         End If
 
         If File.Exists(UpdaterPath) Then

@@ -27,7 +27,10 @@ Public Class UpdateAshraeViewer
         existsingFile = IO.File.Exists(updaterPath)
 
         If Not existsingFile Then
-            FileCopy(networkdllPath, updaterPath)
+            Try
+                FileCopy(networkdllPath, updaterPath)
+            Catch ex As Exception
+            End Try
         End If
 
         If IO.File.Exists(updaterPath) Then

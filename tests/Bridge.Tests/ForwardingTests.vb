@@ -32,6 +32,14 @@ Public Class ForwardingTests
         CloseCountdowns()
     End Sub
 
+    ' The third-party plug-in is not beside the Bridge and no share is named to copy it from.
+    <Fact>
+    Public Sub AshraeViewerWithoutItsPlugInLoadsNothing()
+        Dim host = NewHost()
+
+        Assert.Equal(Result.Succeeded, host.RunCommand(Bridge, "Revit.GARRILOR.UpdateAshraeViewer"))
+    End Sub
+
     Private Sub ForwardAll(host As RevitHost.HostSession, wrong As List(Of String))
         For Each line In Forwards
             Dim f = line.Split({" "c}, 4)
