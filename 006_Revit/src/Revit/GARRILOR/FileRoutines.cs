@@ -21,11 +21,11 @@ namespace Revit.GARRILOR
             var path = folderPath2 + "Updates" + VersionYear + ".ini";
             var fileStream = new FileStream(path, FileMode.Create, FileAccess.Write);
             var streamWriter = new StreamWriter(fileStream);
-            streamWriter.WriteLine("[2025ParameterXfmr]=1.0.0.04");
-            streamWriter.WriteLine("[2025AddIns]=1.0.0.05");
-            streamWriter.WriteLine("[2025Bridge]=1.0.0.01");
-            streamWriter.WriteLine("[2025FormGraph]=1.0.0.00");
-            streamWriter.WriteLine("[2025Ribbon]=1.0.0.01");
+            streamWriter.WriteLine("[" + VersionYear + "ParameterXfmr]=1.0.0.04");
+            streamWriter.WriteLine("[" + VersionYear + "AddIns]=1.0.0.05");
+            streamWriter.WriteLine("[" + VersionYear + "Bridge]=1.0.0.01");
+            streamWriter.WriteLine("[" + VersionYear + "FormGraph]=1.0.0.00");
+            streamWriter.WriteLine("[" + VersionYear + "Ribbon]=1.0.0.01");
             // The update check reads these two as well; without them every exit would prompt.
             streamWriter.WriteLine("[CodeAnalysis_CSharp]=1.0.0.00");
             streamWriter.WriteLine("[CodeAnalysis]=1.0.0.00");
