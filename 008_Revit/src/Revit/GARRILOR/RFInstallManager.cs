@@ -57,12 +57,12 @@ namespace Revit.GARRILOR
         /// Every library and help file is written under this per-user bundle folder, inside its
         /// Contents subfolder.
         /// </summary>
-        private string PerUserInstallFolder = UserAppDataPath + @"\Autodesk\Revit\Addins\" + VersionYear + @"\RushforthToolsForRevit2025.bundle\";
+        private string PerUserInstallFolder = UserAppDataPath + @"\Autodesk\Revit\Addins\" + VersionYear + @"\RushforthToolsForRevit" + VersionYear + @".bundle\";
 
         /// <summary>
         /// This path is only checked for an existing manifest. Nothing is ever written here.
         /// </summary>
-        private string PerComputerInstallFolder = AppDataPath + @"\Autodesk\ApplicationPlugins\" + @"ZenvarexToolsForRevit2025.bundle\Contents\";
+        private string PerComputerInstallFolder = AppDataPath + @"\Autodesk\ApplicationPlugins\" + @"ZenvarexToolsForRevit" + VersionYear + @".bundle\Contents\";
         private static bool IsOlderVersion(string file, string version)
         {
             FileVersionInfo info = FileVersionInfo.GetVersionInfo(file);
@@ -87,7 +87,7 @@ namespace Revit.GARRILOR
             try
             {
                 // if the addin file exists, we already have this installed. Check for addin updates. 
-                if (System.IO.File.Exists(PerComputerInstallFolder + @"ZenvarexToolsForRevit2025.addin") || System.IO.File.Exists(PerUserAddinFolder + @"ZenvarexToolsForRevit2025.addin"))
+                if (System.IO.File.Exists(PerComputerInstallFolder + @"ZenvarexToolsForRevit" + VersionYear + @".addin") || System.IO.File.Exists(PerUserAddinFolder + @"ZenvarexToolsForRevit" + VersionYear + @".addin"))
                 {
                     // The updates ini sits under My Documents, outside the bundle, so it remains
                     // after the bundle is removed.
@@ -191,9 +191,9 @@ namespace Revit.GARRILOR
                     // The manifest is written to the Addins year folder next to the bundle, not
                     // inside it. Its presence is what marks the install as done on the next
                     // startup.
-                    System.IO.File.WriteAllBytes(PerUserAddinFolder + @"ZenvarexToolsForRevit2025.addin", Properties.Resources.ZenvarexToolsForRevit2025);
+                    System.IO.File.WriteAllBytes(PerUserAddinFolder + @"ZenvarexToolsForRevit" + VersionYear + @".addin", Properties.Resources.ZenvarexToolsForRevit2025);
 
-                    System.IO.File.WriteAllText(ContentsFolder + @"Contents\Help\ZenvarexToolsForRevit2025Help.htm", Properties.Resources.ZenvarexToolsForRevit2025Help);
+                    System.IO.File.WriteAllText(ContentsFolder + @"Contents\Help\ZenvarexToolsForRevit" + VersionYear + @"Help.htm", Properties.Resources.ZenvarexToolsForRevit2025Help);
                     System.IO.File.WriteAllText(ContentsFolder + @"Contents\Help\Resources\appstore-combined.min.css", Properties.Resources.appstore_combined_min);
                     // Bitmap.Save hands its path to the native image library unmapped, so it gets the system's separators.
                     string HelpResources = (ContentsFolder + @"Contents\Help\Resources\").Replace('\\', Path.DirectorySeparatorChar);
