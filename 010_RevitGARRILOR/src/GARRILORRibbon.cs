@@ -597,19 +597,19 @@ namespace Revit.GARRILOR
                 ListFilePath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.MyDocuments);
 
 
-                string ParXfmrDLLPath = null;
-                string AddInsDLLPath = null;
-                string BridgeDLLPath = null;
-                string RibbonDLLPath = null;
-                string CodeAnalysisCSharpDLLPath = null;
-                string CodeAnalysisDLLPath = null;
+                string ParXfmrDLLVersion = null;
+                string AddInsDLLVersion = null;
+                string BridgeDLLVersion = null;
+                string RibbonDLLVersion = null;
+                string CodeAnalysisCSharpDLLVersion = null;
+                string CodeAnalysisDLLVersion = null;
 
-                string WebParXfmrDLLPath = null;
-                string WebAddInsDLLPath = null;
-                string WebBridgeDLLPath = null;
-                string WebRibbonDLLPath = null;
-                string WebCodeAnalysisCSharpDLLPath = null;
-                string WebCodeAnalysisDLLPath = null;
+                string WebParXfmrDLLVersion = null;
+                string WebAddInsDLLVersion = null;
+                string WebBridgeDLLVersion = null;
+                string WebRibbonDLLVersion = null;
+                string WebCodeAnalysisCSharpDLLVersion = null;
+                string WebCodeAnalysisDLLVersion = null;
 
                 ListFilePath = ListFilePath + @"\BradeRia Files\Updates\";
 
@@ -618,24 +618,24 @@ namespace Revit.GARRILOR
                 LocalUpdateIniFilePath = ListFilePath + "Updates" + VersionYear + ".ini";
                 if (System.IO.File.Exists(LocalUpdateIniFilePath))
                 {
-                    ParXfmrDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "ParameterXfmr", LocalUpdateIniFilePath);
-                    AddInsDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "AddIns", LocalUpdateIniFilePath);
-                    BridgeDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "Bridge", LocalUpdateIniFilePath);
-                    RibbonDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "Ribbon", LocalUpdateIniFilePath);
-                    CodeAnalysisCSharpDLLPath = FileRoutines.GetValueFromUpdateIni("CodeAnalysis_CSharp", LocalUpdateIniFilePath);
-                    CodeAnalysisDLLPath = FileRoutines.GetValueFromUpdateIni("CodeAnalysis", LocalUpdateIniFilePath);
+                    ParXfmrDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "ParameterXfmr", LocalUpdateIniFilePath);
+                    AddInsDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "AddIns", LocalUpdateIniFilePath);
+                    BridgeDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "Bridge", LocalUpdateIniFilePath);
+                    RibbonDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "Ribbon", LocalUpdateIniFilePath);
+                    CodeAnalysisCSharpDLLVersion = FileRoutines.GetValueFromUpdateIni("CodeAnalysis_CSharp", LocalUpdateIniFilePath);
+                    CodeAnalysisDLLVersion = FileRoutines.GetValueFromUpdateIni("CodeAnalysis", LocalUpdateIniFilePath);
                 }
                 else
                 {
                     // A new local updates ini is created first so that the reads below find values
                     // instead of a missing file.
                     FileRoutines.CreateNewUpdateIni();
-                    ParXfmrDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "ParameterXfmr", LocalUpdateIniFilePath);
-                    AddInsDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "AddIns", LocalUpdateIniFilePath);
-                    BridgeDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "Bridge", LocalUpdateIniFilePath);
-                    RibbonDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "Ribbon", LocalUpdateIniFilePath);
-                    CodeAnalysisCSharpDLLPath = FileRoutines.GetValueFromUpdateIni("CodeAnalysis_CSharp", LocalUpdateIniFilePath);
-                    CodeAnalysisDLLPath = FileRoutines.GetValueFromUpdateIni("CodeAnalysis", LocalUpdateIniFilePath);
+                    ParXfmrDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "ParameterXfmr", LocalUpdateIniFilePath);
+                    AddInsDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "AddIns", LocalUpdateIniFilePath);
+                    BridgeDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "Bridge", LocalUpdateIniFilePath);
+                    RibbonDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "Ribbon", LocalUpdateIniFilePath);
+                    CodeAnalysisCSharpDLLVersion = FileRoutines.GetValueFromUpdateIni("CodeAnalysis_CSharp", LocalUpdateIniFilePath);
+                    CodeAnalysisDLLVersion = FileRoutines.GetValueFromUpdateIni("CodeAnalysis", LocalUpdateIniFilePath);
                 }
 
                 string WebUpdateIniFilePath = null;
@@ -666,27 +666,27 @@ namespace Revit.GARRILOR
                 WebUpdatesVersion = "Temp";
                 if (System.IO.File.Exists(WebUpdateIniFilePath))
                 {
-                    WebParXfmrDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "ParameterXfmr", WebUpdateIniFilePath);
-                    WebAddInsDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "AddIns", WebUpdateIniFilePath);
-                    WebBridgeDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "Bridge", WebUpdateIniFilePath);
-                    WebRibbonDLLPath = FileRoutines.GetValueFromUpdateIni(VersionYear + "Ribbon", WebUpdateIniFilePath);
-                    WebCodeAnalysisCSharpDLLPath = FileRoutines.GetValueFromUpdateIni("CodeAnalysis_CSharp", WebUpdateIniFilePath);
-                    WebCodeAnalysisDLLPath = FileRoutines.GetValueFromUpdateIni("CodeAnalysis", WebUpdateIniFilePath);
+                    WebParXfmrDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "ParameterXfmr", WebUpdateIniFilePath);
+                    WebAddInsDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "AddIns", WebUpdateIniFilePath);
+                    WebBridgeDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "Bridge", WebUpdateIniFilePath);
+                    WebRibbonDLLVersion = FileRoutines.GetValueFromUpdateIni(VersionYear + "Ribbon", WebUpdateIniFilePath);
+                    WebCodeAnalysisCSharpDLLVersion = FileRoutines.GetValueFromUpdateIni("CodeAnalysis_CSharp", WebUpdateIniFilePath);
+                    WebCodeAnalysisDLLVersion = FileRoutines.GetValueFromUpdateIni("CodeAnalysis", WebUpdateIniFilePath);
                     // The concatenation of all six web version strings acts as one fingerprint of
                     // the published release. Storing it as the skip value suppresses the prompt
                     // until any component changes. If no web file was downloaded, it stays "Temp".
-                    WebUpdatesVersion = WebParXfmrDLLPath + WebAddInsDLLPath + WebBridgeDLLPath + WebRibbonDLLPath + WebCodeAnalysisCSharpDLLPath + WebCodeAnalysisDLLPath;
+                    WebUpdatesVersion = WebParXfmrDLLVersion + WebAddInsDLLVersion + WebBridgeDLLVersion + WebRibbonDLLVersion + WebCodeAnalysisCSharpDLLVersion + WebCodeAnalysisDLLVersion;
                 }
                 else
                 {
                     // Without a web file, every web version is the lowest value, so normally no
                     // component compares as newer and no prompt is shown.
-                    WebParXfmrDLLPath = "1.0.0.00";
-                    WebAddInsDLLPath = "1.0.0.00";
-                    WebBridgeDLLPath = "1.0.0.00";
-                    WebRibbonDLLPath = "1.0.0.00";
-                    WebCodeAnalysisCSharpDLLPath = "1.0.0.00";
-                    WebCodeAnalysisDLLPath = "1.0.0.00";
+                    WebParXfmrDLLVersion = "1.0.0.00";
+                    WebAddInsDLLVersion = "1.0.0.00";
+                    WebBridgeDLLVersion = "1.0.0.00";
+                    WebRibbonDLLVersion = "1.0.0.00";
+                    WebCodeAnalysisCSharpDLLVersion = "1.0.0.00";
+                    WebCodeAnalysisDLLVersion = "1.0.0.00";
 
                 }
 
@@ -709,19 +709,19 @@ namespace Revit.GARRILOR
 
                 // Versions are compared as strings, not parsed as version numbers. A component is
                 // listed only when the web value sorts after the local one.
-                if (string.Compare(WebParXfmrDLLPath, ParXfmrDLLPath) > 0)
+                if (string.Compare(WebParXfmrDLLVersion, ParXfmrDLLVersion) > 0)
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = VersionYear + "ParameterXfmr.dll";
                     acceptedValuesCounter++;
                 }
-                if (string.Compare(WebAddInsDLLPath, AddInsDLLPath) > 0)
+                if (string.Compare(WebAddInsDLLVersion, AddInsDLLVersion) > 0)
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = VersionYear + "AddIns.dll";
                     acceptedValuesCounter++;
                 }
-                if (string.Compare(WebBridgeDLLPath, BridgeDLLPath) > 0)
+                if (string.Compare(WebBridgeDLLVersion, BridgeDLLVersion) > 0)
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = VersionYear + "Bridge.dll";
@@ -729,7 +729,7 @@ namespace Revit.GARRILOR
                 }
 
                 bool RibbonUpdate = false;
-                if (string.Compare(WebRibbonDLLPath, RibbonDLLPath) > 0)
+                if (string.Compare(WebRibbonDLLVersion, RibbonDLLVersion) > 0)
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = VersionYear + "Ribbon.dll";
@@ -737,14 +737,14 @@ namespace Revit.GARRILOR
                     RibbonUpdate = true;
                 }
 
-                if (string.Compare(WebCodeAnalysisCSharpDLLPath, CodeAnalysisCSharpDLLPath) > 0)
+                if (string.Compare(WebCodeAnalysisCSharpDLLVersion, CodeAnalysisCSharpDLLVersion) > 0)
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = "Microsoft.CodeAnalysis.CSharp.dll";
                     acceptedValuesCounter++;
                 }
 
-                if (string.Compare(WebCodeAnalysisDLLPath, CodeAnalysisDLLPath) > 0)
+                if (string.Compare(WebCodeAnalysisDLLVersion, CodeAnalysisDLLVersion) > 0)
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = "Microsoft.CodeAnalysis.dll";
