@@ -573,9 +573,7 @@ namespace Revit.GARRILOR
 
             // For example, a model "Tower.rvt" under "P:\Jobs\" gives
             // "P:\Jobs\DraftXLProjectFiles_Tower.txt".
-            string FullBIM360IniFilePath = Dir + "DraftXLProjectFiles_" + CentralModelFilename + ".txt";
-
-            return FullBIM360IniFilePath;
+            return Dir + "DraftXLProjectFiles_" + CentralModelFilename + ".txt";
 
         }
 
