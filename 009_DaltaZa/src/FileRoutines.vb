@@ -7,10 +7,10 @@ Module FileRoutines
     Private Const VersionYear = "2025"
 
     Public Sub CreateNewUpdateIni()
-        Dim ProgramDataPath As String
-        ProgramDataPath = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\BradeRia Files\Updates\"
-        My.Computer.FileSystem.CreateDirectory(ProgramDataPath)
-        Dim path As String = ProgramDataPath & "Updates" & VersionYear & ".ini"
+        Dim UpdatesFolder As String
+        UpdatesFolder = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments) & "\BradeRia Files\Updates\"
+        My.Computer.FileSystem.CreateDirectory(UpdatesFolder)
+        Dim path As String = UpdatesFolder & "Updates" & VersionYear & ".ini"
         ' FileMode.Create truncates an existing list, so every stored version returns to 1.0.0.00.
         Dim fs As New System.IO.FileStream(path, System.IO.FileMode.Create, System.IO.FileAccess.Write)
         Dim sw As New System.IO.StreamWriter(fs)
