@@ -21,7 +21,7 @@ Public Class UpdateMultiTagMechHex : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.MultiTag"
+        Dim commandClassName As String = "Revit.GARRILOR.MultiTag"
         ' The main library must sit in the same folder as this bridge. Replace is case-sensitive
         ' and swaps every match, so the path only changes if the bridge file name holds exactly
         ' "2025Bridge.dll".
@@ -40,7 +40,7 @@ Public Class UpdateMultiTagMechHex : Implements IExternalCommand
         ' The string is a full type name, not only a namespace, and that type needs a public
         ' constructor with no arguments. If no such type exists, CreateInstance gives Nothing and
         ' the InvokeMember call below throws.
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         ' The three slots must match the order and types of the target's Execute: command data,
         ' task name, element set. The task name goes where Revit's own Execute has message.
         Dim parameters(2) As Object
@@ -70,7 +70,7 @@ Public Class UpdateMultiTagMechKey : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.MultiTag"
+        Dim commandClassName As String = "Revit.GARRILOR.MultiTag"
         Dim sourceFilePath As String = GetType(UpdateMultiTagMechKey).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "MechKey"
         Dim commonRoutines As New CommonRoutines()
@@ -79,7 +79,7 @@ Public Class UpdateMultiTagMechKey : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -104,7 +104,7 @@ Public Class UpdateMultiTagLight2 : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.MultiTag"
+        Dim commandClassName As String = "Revit.GARRILOR.MultiTag"
         Dim sourceFilePath As String = GetType(UpdateMultiTagLight2).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "Light2"
         Dim commonRoutines As New CommonRoutines()
@@ -113,7 +113,7 @@ Public Class UpdateMultiTagLight2 : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -138,7 +138,7 @@ Public Class UpdateMultiTagLight3 : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.MultiTag"
+        Dim commandClassName As String = "Revit.GARRILOR.MultiTag"
         Dim sourceFilePath As String = GetType(UpdateMultiTagLight3).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "Light3"
         Dim commonRoutines As New CommonRoutines()
@@ -147,7 +147,7 @@ Public Class UpdateMultiTagLight3 : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -172,7 +172,7 @@ Public Class UpdateMultiTagLightTypeSwitch : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.MultiTag"
+        Dim commandClassName As String = "Revit.GARRILOR.MultiTag"
         Dim sourceFilePath As String = GetType(UpdateMultiTagLightTypeSwitch).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "LightTypeSwitch"
         Dim commonRoutines As New CommonRoutines()
@@ -181,7 +181,7 @@ Public Class UpdateMultiTagLightTypeSwitch : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -206,7 +206,7 @@ Public Class UpdateMultiTagLightCktSwitch : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.MultiTag"
+        Dim commandClassName As String = "Revit.GARRILOR.MultiTag"
         Dim sourceFilePath As String = GetType(UpdateMultiTagLightCktSwitch).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "LightCktSwitch"
         Dim commonRoutines As New CommonRoutines()
@@ -215,7 +215,7 @@ Public Class UpdateMultiTagLightCktSwitch : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -240,7 +240,7 @@ Public Class UpdateMultiTagLightType : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.MultiTag"
+        Dim commandClassName As String = "Revit.GARRILOR.MultiTag"
         Dim sourceFilePath As String = GetType(UpdateMultiTagLightType).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "LightType"
         Dim commonRoutines As New CommonRoutines()
@@ -249,7 +249,7 @@ Public Class UpdateMultiTagLightType : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -275,7 +275,7 @@ Public Class UpdateCreate3DViews : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.Create3DViews"
+        Dim commandClassName As String = "Revit.GARRILOR.Create3DViews"
         Dim sourceFilePath As String = GetType(UpdateCreate3DViews).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         ' Sends an empty task name, while the other Create3DViews commands each name their mode.
         Dim commandName As String = ""
@@ -285,7 +285,7 @@ Public Class UpdateCreate3DViews : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -310,7 +310,7 @@ Public Class UpdateCreate3DViewsLevelOnly : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.Create3DViews"
+        Dim commandClassName As String = "Revit.GARRILOR.Create3DViews"
         Dim sourceFilePath As String = GetType(UpdateCreate3DViewsLevelOnly).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "LevelOnly"
         Dim commonRoutines As New CommonRoutines()
@@ -319,7 +319,7 @@ Public Class UpdateCreate3DViewsLevelOnly : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -344,7 +344,7 @@ Public Class UpdateCreate3DViewsDrawBoxShowCutPlane : Implements IExternalComman
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.Create3DViews"
+        Dim commandClassName As String = "Revit.GARRILOR.Create3DViews"
         Dim sourceFilePath As String = GetType(UpdateCreate3DViewsDrawBoxShowCutPlane).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         ' The target compares this text as written, spaces and hyphen included, so it has to stay
         ' in step with the main library.
@@ -355,7 +355,7 @@ Public Class UpdateCreate3DViewsDrawBoxShowCutPlane : Implements IExternalComman
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -380,7 +380,7 @@ Public Class UpdateCreate3DViewsDrawBox : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.Create3DViews"
+        Dim commandClassName As String = "Revit.GARRILOR.Create3DViews"
         Dim sourceFilePath As String = GetType(UpdateCreate3DViewsDrawBox).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "DrawBox"
         Dim commonRoutines As New CommonRoutines()
@@ -389,7 +389,7 @@ Public Class UpdateCreate3DViewsDrawBox : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -414,7 +414,7 @@ Public Class UpdateCreate3DViewsSelectedItems : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.Create3DViews"
+        Dim commandClassName As String = "Revit.GARRILOR.Create3DViews"
         Dim sourceFilePath As String = GetType(UpdateCreate3DViewsSelectedItems).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "SelectedItems"
         Dim commonRoutines As New CommonRoutines()
@@ -423,7 +423,7 @@ Public Class UpdateCreate3DViewsSelectedItems : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -448,7 +448,7 @@ Public Class UpdateCreate3DViewsCeiling : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.Create3DViews"
+        Dim commandClassName As String = "Revit.GARRILOR.Create3DViews"
         Dim sourceFilePath As String = GetType(UpdateCreate3DViewsCeiling).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "Ceiling"
         Dim commonRoutines As New CommonRoutines()
@@ -457,7 +457,7 @@ Public Class UpdateCreate3DViewsCeiling : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -483,7 +483,7 @@ Public Class UpdateShowSelection : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.ShowSelection"
+        Dim commandClassName As String = "Revit.GARRILOR.ShowSelection"
         Dim sourceFilePath As String = GetType(UpdateShowSelection).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         ' The task name is whatever message holds on entry, not a fixed string, so the mode the
         ' target picks depends on the caller.
@@ -494,7 +494,7 @@ Public Class UpdateShowSelection : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -521,7 +521,7 @@ Public Class UpdateCktNameAndRating : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.CktNameAndRating"
+        Dim commandClassName As String = "Revit.GARRILOR.CktNameAndRating"
         Dim sourceFilePath As String = GetType(UpdateCktNameAndRating).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         ' As in UpdateShowSelection, the task name is taken from message on entry rather than set
         ' here.
@@ -532,7 +532,7 @@ Public Class UpdateCktNameAndRating : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
@@ -559,7 +559,7 @@ Public Class UpdateFamilyParamScheduler : Implements IExternalCommand
         If inquiry = 3 Then Return Nothing
 
         'Declare dynamic vars
-        Dim commandNamespace As String = "Revit.GARRILOR.FamilyParamScheduler"
+        Dim commandClassName As String = "Revit.GARRILOR.FamilyParamScheduler"
         Dim sourceFilePath As String = GetType(UpdateFamilyParamScheduler).Assembly.Location.Replace("2025Bridge.dll", "2025AddIns.dll")
         Dim commandName As String = "RFProjects"
         Dim commonRoutines As New CommonRoutines()
@@ -568,7 +568,7 @@ Public Class UpdateFamilyParamScheduler : Implements IExternalCommand
         FileRoutines.GetFileUpdates(sourceFilePath, targetPath)
 
         Dim assembly As Reflection.Assembly = Reflection.Assembly.LoadFrom(sourceFilePath)
-        Dim instance As Object = assembly.CreateInstance(commandNamespace)
+        Dim instance As Object = assembly.CreateInstance(commandClassName)
         Dim parameters(2) As Object
         parameters(0) = revit
         parameters(1) = commandName
