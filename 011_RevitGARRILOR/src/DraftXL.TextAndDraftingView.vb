@@ -67,7 +67,7 @@ Partial Public Class DraftXL
         If MyAngle = 90 Then
             'FIX BECAUSE THE SETTINGS FOR TEXT ROTATION IN A CELL ARE OFF BY 90 -- BAFFLING AF
             Dim tmpTextStruct As New TextElementToMove
-            Dim TextNewLocation = DirectCast(mNewTextNoteElement, TextNote).Coord
+            Dim TextNewLocation = mNewTextNoteElement.Coord
             tmpTextStruct.TextNewLocation = TextNewLocation
             tmpTextStruct.TextElementID = mNewTextNoteElement.Id
             tmpTextStruct.Justification = Justification
@@ -95,7 +95,7 @@ Partial Public Class DraftXL
             ListOfTextElementsToMove.Add(tmpTextStruct)
         ElseIf MyAngle = -90 Then
             Dim tmpTextStruct As New TextElementToMove
-            Dim TextNewLocation = DirectCast(mNewTextNoteElement, TextNote).Coord
+            Dim TextNewLocation = mNewTextNoteElement.Coord
             tmpTextStruct.TextNewLocation = TextNewLocation
             tmpTextStruct.TextElementID = mNewTextNoteElement.Id
             tmpTextStruct.Justification = Justification
@@ -127,7 +127,7 @@ Partial Public Class DraftXL
             ' At any other angle only codes 4 to 9 are queued, and only Y changes. Codes 1 to 3
             ' and unknown codes stay where TextNote.Create put them.
             If (Justification = 4 Or Justification = 5 Or Justification = 6) Then
-                Dim TextNewLocation = DirectCast(mNewTextNoteElement, TextNote).Coord
+                Dim TextNewLocation = mNewTextNoteElement.Coord
                 Dim tmpTextStruct As New TextElementToMove
                 tmpTextStruct.TextElementID = mNewTextNoteElement.Id
                 tmpTextStruct.TextOriginalLocation = TextNewLocation
@@ -137,7 +137,7 @@ Partial Public Class DraftXL
                 tmpTextStruct.TextAngle = MyAngle
                 ListOfTextElementsToMove.Add(tmpTextStruct)
             ElseIf (Justification = 7 Or Justification = 8 Or Justification = 9) Then
-                Dim TextNewLocation = DirectCast(mNewTextNoteElement, TextNote).Coord
+                Dim TextNewLocation = mNewTextNoteElement.Coord
                 Dim tmpTextStruct As New TextElementToMove
                 tmpTextStruct.TextElementID = mNewTextNoteElement.Id
                 tmpTextStruct.TextOriginalLocation = TextNewLocation

@@ -22,8 +22,8 @@ Partial Public Class DraftXL
                 Dim Y1 = CType(Command.Input2, Double)
                 Dim DeltaX = CType(Command.Input3, Double)
                 Dim DeltaY = CType(Command.Input4, Double)
-                Dim TypeOfLine = CType(Command.Input5, String)
-                Dim LineColor = CType(Command.Input6, String)
+                Dim TypeOfLine = Command.Input5
+                Dim LineColor = Command.Input6
                 Dim Attach1 = CType(Command.Input7, Integer)
                 Dim Attach2 = CType(Command.Input8, Integer)
                 Dim Attach3 = CType(Command.Input9, Integer)
@@ -39,8 +39,8 @@ Partial Public Class DraftXL
                 Dim Y1 = CType(Command.Input2, Double)
                 Dim X2 = CType(Command.Input3, Double)
                 Dim Y2 = CType(Command.Input4, Double)
-                Dim TypeOfLine = CType(Command.Input5, String)
-                Dim LineColor = CType(Command.Input6, String)
+                Dim TypeOfLine = Command.Input5
+                Dim LineColor = Command.Input6
                 Dim LineThickness = CType(Command.Input7, Integer)
                 ' Only thickness 1 or 2 writes a line. Any other value emits nothing and uses no
                 ' handle.
@@ -62,7 +62,7 @@ Partial Public Class DraftXL
                 Dim TextHeight = CType(Command.Input4, Double)
                 Dim MaxWidth = CType(Command.Input5, Integer)
                 Dim RotationAngle = CType(Command.Input6, Double)
-                Dim Text = CType(Command.Input7, String)
+                Dim Text = Command.Input7
                 Dim ReplaceReturnsIndex As Integer = 0
                 Dim Lines() As String
                 ' Two slots exist up front so Lines(0) can be assigned even when the text has no
@@ -110,23 +110,23 @@ HereInside:
                     End If
                 Next
         Dim BOLD As String
-                ' The style flags count as on only when the input converts to exactly "True".
-                If CType(Command.Input8, String) = "True" Then
+                ' The style flags count as on only when the input is exactly "True".
+                If Command.Input8 = "True" Then
                     BOLD = "b1"
                 Else
                     BOLD = "b0"
                 End If
         Dim ITALICS As String
-                If CType(Command.Input9, String) = "True" Then
+                If Command.Input9 = "True" Then
                     ITALICS = "i1"
                 Else
                     ITALICS = "i0"
                 End If
         ' This opens an inline MText font override group. The closing brace is added when Text is
         ' assembled below.
-        Dim FontString As String = "{\f" & CType(Command.Input11, String) & "|" & BOLD & "|" & ITALICS & "|c0|p34;"
+        Dim FontString As String = "{\f" & Command.Input11 & "|" & BOLD & "|" & ITALICS & "|c0|p34;"
         Dim MyUnderLine As String = ""
-                If CType(Command.Input10, String) = "True" Then
+                If Command.Input10 = "True" Then
                     MyUnderLine = "\L"
                 End If
                 Text = FontString & MyUnderLine & Text & "}"

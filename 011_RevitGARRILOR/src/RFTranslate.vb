@@ -62,7 +62,7 @@ Public Class RFTranslate
 
     Private Sub TranslateDataGridView_CellValueChanged(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles TranslateDataGridView.CellValueChanged
         If DoneInitializing = True Then
-            Dim CellBeingEdited As DataGridViewCell = CType(TranslateDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex), DataGridViewCell)
+            Dim CellBeingEdited As DataGridViewCell = TranslateDataGridView.Rows(e.RowIndex).Cells(e.ColumnIndex)
             If CellBeingEdited IsNot Nothing Then
                 CellBeingEdited.Style.ForeColor = Color.Red
                 DiscardChangesButton.BackColor = Color.LightPink
@@ -228,7 +228,7 @@ Public Class RFTranslate
 
     Private Sub SaveChangesRoutine()
         Dim isUpdate As Boolean = False
-        For Each MyRow As DataGridViewRow In CType(TranslateDataGridView.Rows, DataGridViewRowCollection)
+        For Each MyRow As DataGridViewRow In TranslateDataGridView.Rows
             If MyRow.Cells(3).Style.ForeColor = Color.Red Or MyRow.Cells(2).Style.ForeColor = Color.Red Then
                 isUpdate = True
                 Dim MyTranslationMap As New TranslationMap
