@@ -345,7 +345,7 @@ Partial Public Class DraftXL
 
             Dim MyLine As Line = Line.CreateBound(StartPoint, EndPoint)
             Dim Canvas As Autodesk.Revit.Creation.ItemFactoryBase = MyDoc.Create
-            Dim MyDetailLineThick As DetailCurve = Canvas.NewDetailCurve(CurrentView, MyLine)
+            Dim MyDetailLine As DetailCurve = Canvas.NewDetailCurve(CurrentView, MyLine)
             Dim LineStyleToUse As GraphicsStyle
             If LineWeight = "Thick" Then
                 LineStyleToUse = GlobalThickLineStyle
@@ -354,7 +354,7 @@ Partial Public Class DraftXL
             Else 'Thin
                 LineStyleToUse = GlobalThinLineStyle
             End If
-            MyDetailLineThick.LineStyle = LineStyleToUse
+            MyDetailLine.LineStyle = LineStyleToUse
 
         Catch ex As Exception
 

@@ -92,19 +92,19 @@ Public Class RFTranslateNewLanguage
             'If the result is Yes Then
             If (result = DialogResult.Yes) Then
                 Dim Map As TranslationMap
-                Dim MapsToAddList As New List(Of TranslationMap)
+                Dim MapsToRemoveList As New List(Of TranslationMap)
                 For Each Map In GlobalTranslationMaps
                     If Map.Language = ExistingLanguagesComboBox.Text Then
                         Dim newMap As New TranslationMap
                         newMap.Language = Map.Language
                         newMap.Text = Map.Text
-                        MapsToAddList.Add(newMap)
+                        MapsToRemoveList.Add(newMap)
                     End If
                 Next
 
                 ' Removal runs after the scan for the same reason: changing the list during its
                 ' own For Each throws.
-                For Each item In MapsToAddList
+                For Each item In MapsToRemoveList
                     If GlobalTranslationMaps.Contains(item) = True Then
                         GlobalTranslationMaps.Remove(item)
                     Else

@@ -691,7 +691,7 @@ Public Class ReportViewer
                 ' the parameter, 0 is compared with -1 and the item is listed. An item with the
                 ' parameter but no feeding circuit is listed too, with an empty rating cell.
                 If MainAmpsCircuit <> MainAmpsFamily Then
-                    Dim ElecLevel As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecPanelName, MyDoc, "Either", MyDoc)
+                    Dim ElecName As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecPanelName, MyDoc, "Either", MyDoc)
                     Dim ElecAmpDetail As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecAmpage, MyDoc, "Either", MyDoc)
                     Dim DeviceTypeMain As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecType, MyDoc, "Either", MyDoc)
                     Dim DeviceCircuitRating As String
@@ -705,14 +705,14 @@ Public Class ReportViewer
                     If Not TagDataParam Is Nothing Then
                         Dim TagDataString As String = TagDataParam.AsString
                         If Not TagDataString = "" Then
-                            ElecLevel = TagDataString & ": " & ElecLevel
+                            ElecName = TagDataString & ": " & ElecName
                         End If
                     End If
                     HasPrintedAnIssue = True
                     OutputString &= "<tr>"
                     OutputString &= "<td style=""width: " & TableCellWidth & "%; vertical-align: top; border: 1px solid black;"">"
                     OutputString &= "<p style=""padding:0px 0px 0px " & TextSize & "px;font-family:Arial;font-size:9pt;font-weight:normal"">"
-                    OutputString &= HtmlText(ElecLevel) & "</p>"
+                    OutputString &= HtmlText(ElecName) & "</p>"
                     OutputString &= "</td>"
 
                     OutputString &= "<td style=""width: " & TableCellWidth & "%; vertical-align: top; border: 1px solid black;"">"
@@ -1053,7 +1053,7 @@ Public Class ReportViewer
                                     ' "LP1" passes for the load name "lp1 - feeder", and also for
                                     ' "LP10" because "LP1" is contained in it.
                                     If Not CircuitLoadName.ToLower.Contains(FindEquipmentFamily.Name.ToLower) Then
-                                        Dim ElecLevel As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecPanelName, MyDoc, "Either", MyDoc)
+                                        Dim ElecName As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecPanelName, MyDoc, "Either", MyDoc)
                                         Dim ElecSwitchID As String = CircuitLoadName
                                         Dim ElecPanelBoardName As String = EquipmentCircuit.PanelName
                                         Dim ElecCircuitNumber As String = EquipmentCircuit.CircuitNumber
@@ -1061,7 +1061,7 @@ Public Class ReportViewer
                                         OutputString &= "<tr>"
                                         OutputString &= "<td style=""width: " & TableCellWidth & "%; vertical-align: top; border: 1px solid black;"">"
                                         OutputString &= "<p style=""padding:0px 0px 0px " & TextSize & "px;font-family:Arial;font-size:9pt;font-weight:normal"">"
-                                        OutputString &= HtmlText(ElecLevel) & "</p>"
+                                        OutputString &= HtmlText(ElecName) & "</p>"
                                         OutputString &= "</td>"
 
                                         OutputString &= "<td style=""width: " & TableCellWidth & "%; vertical-align: top; border: 1px solid black;"">"
@@ -1514,7 +1514,7 @@ Public Class ReportViewer
                 ' Exact comparison. A connection without the breaker parameter compares 0 with -1
                 ' and is listed with empty cells.
                 If MainAmpsCircuit <> MainAmpsFamily Then
-                    Dim ElecLevel As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecTag, MyDoc, "Either", MyDoc) & "-" & RTObj.GetParameterOrPropertyValue(ThisElement, ElecTagNumber, MyDoc, "Either", MyDoc)
+                    Dim ElecName As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecTag, MyDoc, "Either", MyDoc) & "-" & RTObj.GetParameterOrPropertyValue(ThisElement, ElecTagNumber, MyDoc, "Either", MyDoc)
                     Dim ElecAmpDetail As String = RTObj.GetParameterOrPropertyValue(ThisElement, ElecBreakerSize, MyDoc, "Either", MyDoc)
                     Dim DeviceCircuitRating As String
                     If MainAmpsFamily = -1 Then
@@ -1526,7 +1526,7 @@ Public Class ReportViewer
                     OutputString &= "<tr>"
                     OutputString &= "<td style=""width: " & TableCellWidth & "%; vertical-align: top; border: 1px solid black;"">"
                     OutputString &= "<p style=""padding:0px 0px 0px " & TextSize & "px;font-family:Arial;font-size:9pt;font-weight:normal"">"
-                    OutputString &= HtmlText(ElecLevel) & "</p>"
+                    OutputString &= HtmlText(ElecName) & "</p>"
                     OutputString &= "</td>"
 
                     OutputString &= "<td style=""width: " & TableCellWidth & "%; vertical-align: top; border: 1px solid black;"">"
