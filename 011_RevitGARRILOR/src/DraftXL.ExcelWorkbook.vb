@@ -246,8 +246,7 @@ Partial Public Class DraftXL
             ListOfExcelNamedRanges.Clear() : ListOfExcelSheets.Clear()
             Try
                 If File.Exists(ExcelFileNameTextBox.Text) Then
-                    Dim ExcelWorkbookTemporaryPath As String = ExcelFileNameTextBox.Text
-                    InitializeExcel(ExcelWorkbookTemporaryPath, True, Excel.XlWindowState.xlMinimized, CheckBoxOpenReadOnly.Checked)
+                    InitializeExcel(ExcelFileNameTextBox.Text, True, Excel.XlWindowState.xlMinimized, CheckBoxOpenReadOnly.Checked)
                     If mExcelWorkbook Is Nothing Then Exit Try
 
                     Try

@@ -298,8 +298,7 @@ Partial Public Class DraftXL
                 End If
                 If System.IO.File.Exists(CurrentExcelWorkbookName) Then
                     ' Open Excel Range, using same Excel.Application (mExcelApplication)
-                    Dim ExcelWorkbookFilename As String = CurrentExcelWorkbookName
-                    InitializeExcel(ExcelWorkbookFilename, True, Microsoft.Office.Interop.Excel.XlWindowState.xlMinimized, CheckBoxOpenReadOnly.Checked)
+                    InitializeExcel(CurrentExcelWorkbookName, True, Microsoft.Office.Interop.Excel.XlWindowState.xlMinimized, CheckBoxOpenReadOnly.Checked)
 
                     ' The Excel Names collection is 1-based, and the first exact name match wins.
                     For r As Integer = 1 To mExcelWorkbook.Names.Count

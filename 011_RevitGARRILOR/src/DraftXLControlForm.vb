@@ -31,10 +31,9 @@ Partial Public Class DraftXL
                 ' Only a value containing both "_[" and ":" is read as a sheet plus a cell
                 ' address, as in "Plan_[A1:D20]". Anything else is treated as a named range.
                 If CurrentDraftXLProjectFile.Range.Contains("_[") And CurrentDraftXLProjectFile.Range.Contains(":") Then
-                    Dim FilePath As String = PathAndFile
                     Dim OpenReadOnly As Boolean = CheckBoxOpenReadOnly.Checked
 
-                    InitializeExcel(FilePath, True, Microsoft.Office.Interop.Excel.XlWindowState.xlMinimized, OpenReadOnly)
+                    InitializeExcel(PathAndFile, True, Microsoft.Office.Interop.Excel.XlWindowState.xlMinimized, OpenReadOnly)
 
                     Dim SheetName As String = CurrentDraftXLProjectFile.Range.Substring(0, CurrentDraftXLProjectFile.Range.IndexOf("_["))
                     ' Takes the text between "_[" and the last character. Example: "Plan_[A1:D20]"

@@ -189,8 +189,7 @@ Partial Public Class PSched2
 
                         If foundParam Is Nothing Then
                             Dim path As String = MyApp.Application.SharedParametersFilename
-                            Dim spFilePath As String = path
-                            If (File.Exists(spFilePath)) Then
+                            If (File.Exists(path)) Then
                                 Dim paramasschedparam As SharedParameterElement = thisParamElement
                                 Try
                                     Dim SharedParameterFile As DefinitionFile = MyApp.Application.OpenSharedParameterFile()

@@ -66,8 +66,7 @@ Partial Public Class PSched2
                             ' Replacing a parameter with itself under a new GUID turns the
                             ' existing non-shared parameter into a shared one with the same name.
                             ItemInList.ParamToReplace = strName
-                            Dim NewGUID = GetNewGUIDForParamInfo(ItemInList)
-                            ItemInList.GUID = NewGUID
+                            ItemInList.GUID = GetNewGUIDForParamInfo(ItemInList)
                         End If
                         SelectedParameterList.Add(ItemInList)
                         GoTo NextRow

@@ -10,9 +10,8 @@ Partial Public Class PSched2
     Private Sub TemplateBrowseButton_Click(sender As Object, e As EventArgs) Handles TemplateBrowseButton.Click
 
         My.Computer.FileSystem.CreateDirectory(BradeRiaFilesPath)
-        Dim InitialDirectory As String = BradeRiaFilesPath
         Dim FileBrowser As New OpenFileDialog()
-        FileBrowser.InitialDirectory = InitialDirectory
+        FileBrowser.InitialDirectory = BradeRiaFilesPath
         FileBrowser.AddExtension = True
         FileBrowser.Title = "Open or Create"
         FileBrowser.CheckFileExists = False
