@@ -80,49 +80,49 @@ Partial Public Class ElementTagger
             'First, get elevation of the bottom of the view range...
             Dim curViewRange As Autodesk.Revit.DB.PlanViewRange = MyPlanView.GetViewRange()
             ' The bottom clip plane gives the lower bound and the cut plane gives the upper
-            ' bound, whatever the variable names say. When a plane has no level, the lowest
+            ' bound. When a plane has no level, the lowest
             ' level in ListOfLevels is used and 20 extra units are added below it.
-            Dim topLevelId As ElementId = curViewRange.GetLevelId(PlanViewPlane.BottomClipPlane)
-            Dim topOffset As Double = curViewRange.GetOffset(PlanViewPlane.BottomClipPlane)
-            Dim TopLevel As Autodesk.Revit.DB.Level = MyDoc.GetElement(topLevelId)
-            Dim TopLevelPlaceHolder As Double = 0
-            If TopLevel Is Nothing Then
-                TopLevelPlaceHolder = 1
+            Dim bottomClipLevelId As ElementId = curViewRange.GetLevelId(PlanViewPlane.BottomClipPlane)
+            Dim bottomClipOffset As Double = curViewRange.GetOffset(PlanViewPlane.BottomClipPlane)
+            Dim BottomClipLevel As Autodesk.Revit.DB.Level = MyDoc.GetElement(bottomClipLevelId)
+            Dim BottomClipLevelPlaceHolder As Double = 0
+            If BottomClipLevel Is Nothing Then
+                BottomClipLevelPlaceHolder = 1
                 Dim TempMinimumLevelElevation As Double = -1
                 ' ListOfLevels must be non-empty and hold only Level elements. Otherwise the
                 ' level stays Nothing and reading its elevation throws. A level still Nothing
                 ' marks that no level has been seen yet.
                 For Each MyLevel As Autodesk.Revit.DB.Element In ListOfLevels
                     Dim MyLevel2 As Autodesk.Revit.DB.Level = TryCast(MyLevel, Autodesk.Revit.DB.Level)
-                    If TopLevel Is Nothing OrElse MyLevel2.ProjectElevation < TempMinimumLevelElevation Then
+                    If BottomClipLevel Is Nothing OrElse MyLevel2.ProjectElevation < TempMinimumLevelElevation Then
                         TempMinimumLevelElevation = MyLevel2.ProjectElevation
-                        TopLevel = MyLevel2
+                        BottomClipLevel = MyLevel2
                     End If
                 Next
             End If
             ' With the fallback, a lowest level at 0 and an offset of -1 give 0 - 1 - 20 =
             ' -21. With a real level, the 20 is not applied.
-            Dim MinViewRangeElevation As Double = TopLevel.ProjectElevation + topOffset - TopLevelPlaceHolder * 20
+            Dim MinViewRangeElevation As Double = BottomClipLevel.ProjectElevation + bottomClipOffset - BottomClipLevelPlaceHolder * 20
 
             'Second, get elevation of the top of the view range...
-            Dim bottomLevelId As ElementId = curViewRange.GetLevelId(PlanViewPlane.CutPlane)
-            Dim bottomOffset As Double = curViewRange.GetOffset(PlanViewPlane.CutPlane)
-            Dim BottomLevel As Autodesk.Revit.DB.Level = MyDoc.GetElement(bottomLevelId)
-            Dim BottomLevelPlaceHolder As Double = 0
-            If BottomLevel Is Nothing Then
-                BottomLevelPlaceHolder = 1
+            Dim cutLevelId As ElementId = curViewRange.GetLevelId(PlanViewPlane.CutPlane)
+            Dim cutOffset As Double = curViewRange.GetOffset(PlanViewPlane.CutPlane)
+            Dim CutLevel As Autodesk.Revit.DB.Level = MyDoc.GetElement(cutLevelId)
+            Dim CutLevelPlaceHolder As Double = 0
+            If CutLevel Is Nothing Then
+                CutLevelPlaceHolder = 1
                 Dim TempMaximumLevelElevation As Double = -1
                 For Each MyLevel As Autodesk.Revit.DB.Element In ListOfLevels
                     Dim MyLevel2 As Autodesk.Revit.DB.Level = TryCast(MyLevel, Autodesk.Revit.DB.Level)
-                    If BottomLevel Is Nothing OrElse MyLevel2.ProjectElevation > TempMaximumLevelElevation Then
+                    If CutLevel Is Nothing OrElse MyLevel2.ProjectElevation > TempMaximumLevelElevation Then
                         TempMaximumLevelElevation = MyLevel2.ProjectElevation
-                        BottomLevel = MyLevel2
+                        CutLevel = MyLevel2
                     End If
                 Next
             End If
             ' With the fallback, a highest level at 30 and a cut offset of 4 give 30 + 4 + 20
             ' = 54.
-            Dim MaxViewRangeElevation As Double = BottomLevel.ProjectElevation + bottomOffset + BottomLevelPlaceHolder * 20
+            Dim MaxViewRangeElevation As Double = CutLevel.ProjectElevation + cutOffset + CutLevelPlaceHolder * 20
 
             'Third, make sure the min-max elevations are right.
             If MaxViewRangeElevation < MinViewRangeElevation Then

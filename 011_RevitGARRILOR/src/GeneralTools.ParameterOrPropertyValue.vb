@@ -239,9 +239,9 @@ Partial Public Class GeneralTools
             Return s
         ElseIf ParameterName.ToLower = "family and type" Or ParameterName.ToLower = FamTypeText.ToLower Then
             ' The result is the family name, then ": ", then the type name.
-            Dim fam As String = GetTypeStringFromElement(currentElement, MyDoc)
-            Dim typ As String = GetFamilyStringFromElement(currentElement, MyDoc)
-            Dim s As String = typ & ": " & fam
+            Dim typ As String = GetTypeStringFromElement(currentElement, MyDoc)
+            Dim fam As String = GetFamilyStringFromElement(currentElement, MyDoc)
+            Dim s As String = fam & ": " & typ
             Return s
         ElseIf ParameterName.ToLower = "category" Or ParameterName.ToLower = CategoryText.ToLower() Then
             Dim s As String = GetCategoryString(currentElement, MyDoc)

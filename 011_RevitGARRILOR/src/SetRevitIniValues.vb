@@ -30,16 +30,16 @@ Public Class SetRevitIniValues
             Dim ImportLineweightsValue As String = GetValueFromNetworkIni("ImportLineweightsNameDWG", revit.Application)
 
             '--- Revit.ini
-            Dim RevitIni2024 As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Autodesk\Revit\Autodesk Revit " & revit.Application.Application.VersionNumber & "\Revit.ini"
+            Dim RevitIniPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Autodesk\Revit\Autodesk Revit " & revit.Application.Application.VersionNumber & "\Revit.ini"
             ' An empty network value is not written, so the existing local setting is kept.
             If ImportLineweightsValue <> "" Then
-                WriteValueToRevitIni(RevitIni2024, "ImportLineweightsNameDWG", ImportLineweightsValue)
+                WriteValueToRevitIni(RevitIniPath, "ImportLineweightsNameDWG", ImportLineweightsValue)
             End If
             ' A fixed value, not read from the network file.
-            If WriteValueToRevitIni(RevitIni2024, "WorksharingDisplayFrequency", "61") Then
+            If WriteValueToRevitIni(RevitIniPath, "WorksharingDisplayFrequency", "61") Then
                 MsgBox("Done modifying the Revit.ini files.  Please close Revit and re-open to have the changes take affect in the interface.")
             Else
-                MsgBox("The Revit.ini file was not found at " & RevitIni2024 & ". No changes were made.")
+                MsgBox("The Revit.ini file was not found at " & RevitIniPath & ". No changes were made.")
             End If
         End If
         Return Result.Succeeded
