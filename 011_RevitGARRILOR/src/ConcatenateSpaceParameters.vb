@@ -29,7 +29,7 @@ Public Class ConcatenateSpaceParameters
         ' The True argument inverts the class filter, so element types are excluded and only space
         ' instances remain.
         Dim filterInstance As New ElementClassFilter(GetType(ElementType), True)
-        Dim filterCategoryAndInstance As New LogicalAndFilter(CType(filterCategory, ElementFilter), CType(filterInstance, ElementFilter))
+        Dim filterCategoryAndInstance As New LogicalAndFilter(filterCategory, filterInstance)
         colElements.WherePasses(filterCategoryAndInstance)
         Try
             ' An exception stops the whole loop. Spaces already updated stay changed, because the

@@ -89,7 +89,7 @@ Partial Public Class ElementTagger
             Try
                 Dim LinkInstanceElem As FamilyInstance = TryCast(CurrentElementViewPair.Elem, FamilyInstance)
                 If Not LinkInstanceElem Is Nothing Then
-                    PointOnElement = DirectCast(LinkInstanceElem, Instance).GetTotalTransform.Origin
+                    PointOnElement = LinkInstanceElem.GetTotalTransform.Origin
                 End If
             Catch ex As Exception
 

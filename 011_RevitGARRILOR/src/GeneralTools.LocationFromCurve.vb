@@ -34,15 +34,15 @@ Partial Public Class GeneralTools
             Try
                 ' Assigning a Double sum to a String relies on implicit conversion. The XYZ
                 ' constructor below converts the text back to numbers.
-                x1 = (DirectCast(MyLine, Autodesk.Revit.DB.Curve).GetEndPoint(0).X + IncX)
-                y1 = (DirectCast(MyLine, Autodesk.Revit.DB.Curve).GetEndPoint(0).Y + IncY)
-                z1 = (DirectCast(MyLine, Autodesk.Revit.DB.Curve).GetEndPoint(0).Z + IncZ)
+                x1 = (MyLine.GetEndPoint(0).X + IncX)
+                y1 = (MyLine.GetEndPoint(0).Y + IncY)
+                z1 = (MyLine.GetEndPoint(0).Z + IncZ)
             Catch ex As Exception
             End Try
             Try
-                x2 = (DirectCast(MyLine, Autodesk.Revit.DB.Curve).GetEndPoint(1).X + IncX)
-                y2 = (DirectCast(MyLine, Autodesk.Revit.DB.Curve).GetEndPoint(1).Y + IncY)
-                z2 = (DirectCast(MyLine, Autodesk.Revit.DB.Curve).GetEndPoint(1).Z + IncZ)
+                x2 = (MyLine.GetEndPoint(1).X + IncX)
+                y2 = (MyLine.GetEndPoint(1).Y + IncY)
+                z2 = (MyLine.GetEndPoint(1).Z + IncZ)
             Catch ex As Exception
             End Try
             MyLocationInfoToSend.LocationType = LocationType
@@ -67,18 +67,18 @@ Partial Public Class GeneralTools
 
             ' An unbound arc is a full circle. It has no endpoints, so the Else branch makes up a
             ' start point instead.
-            If DirectCast(MyArc, Autodesk.Revit.DB.Curve).IsBound Then
+            If MyArc.IsBound Then
                 LocationType = "ARC"
                 Try
-                    x1 = (DirectCast(MyArc, Autodesk.Revit.DB.Curve).GetEndPoint(0).X + IncX)
-                    y1 = (DirectCast(MyArc, Autodesk.Revit.DB.Curve).GetEndPoint(0).Y + IncY)
-                    z1 = (DirectCast(MyArc, Autodesk.Revit.DB.Curve).GetEndPoint(0).Z + IncZ)
+                    x1 = (MyArc.GetEndPoint(0).X + IncX)
+                    y1 = (MyArc.GetEndPoint(0).Y + IncY)
+                    z1 = (MyArc.GetEndPoint(0).Z + IncZ)
                 Catch ex As Exception
                 End Try
                 Try
-                    x2 = (DirectCast(MyArc, Autodesk.Revit.DB.Curve).GetEndPoint(1).X + IncX)
-                    y2 = (DirectCast(MyArc, Autodesk.Revit.DB.Curve).GetEndPoint(1).Y + IncY)
-                    z2 = (DirectCast(MyArc, Autodesk.Revit.DB.Curve).GetEndPoint(1).Z + IncZ)
+                    x2 = (MyArc.GetEndPoint(1).X + IncX)
+                    y2 = (MyArc.GetEndPoint(1).Y + IncY)
+                    z2 = (MyArc.GetEndPoint(1).Z + IncZ)
                 Catch ex As Exception
                 End Try
 
@@ -114,7 +114,7 @@ Partial Public Class GeneralTools
             Catch ex As Exception
             End Try
             Try
-                Length = DirectCast(MyArc, Autodesk.Revit.DB.Curve).Length.ToString
+                Length = MyArc.Length.ToString
             Catch ex As Exception
             End Try
             MyLocationInfoToSend.LocationType = LocationType
@@ -143,18 +143,18 @@ Partial Public Class GeneralTools
             RadiusX = "" : RadiusY = ""
             ' A bound ellipse is an elliptical arc with real endpoints. An unbound one is a full
             ' ellipse.
-            If DirectCast(MyEllipse, Autodesk.Revit.DB.Curve).IsBound Then
+            If MyEllipse.IsBound Then
                 LocationType = "ELLIPTICAL ARC"
                 Try
-                    x1 = (DirectCast(MyEllipse, Autodesk.Revit.DB.Curve).GetEndPoint(0).X + IncX)
-                    y1 = (DirectCast(MyEllipse, Autodesk.Revit.DB.Curve).GetEndPoint(0).Y + IncY)
-                    z1 = (DirectCast(MyEllipse, Autodesk.Revit.DB.Curve).GetEndPoint(0).Z + IncZ)
+                    x1 = (MyEllipse.GetEndPoint(0).X + IncX)
+                    y1 = (MyEllipse.GetEndPoint(0).Y + IncY)
+                    z1 = (MyEllipse.GetEndPoint(0).Z + IncZ)
                 Catch ex As Exception
                 End Try
                 Try
-                    x2 = (DirectCast(MyEllipse, Autodesk.Revit.DB.Curve).GetEndPoint(1).X + IncX)
-                    y2 = (DirectCast(MyEllipse, Autodesk.Revit.DB.Curve).GetEndPoint(1).Y + IncY)
-                    z2 = (DirectCast(MyEllipse, Autodesk.Revit.DB.Curve).GetEndPoint(1).Z + IncZ)
+                    x2 = (MyEllipse.GetEndPoint(1).X + IncX)
+                    y2 = (MyEllipse.GetEndPoint(1).Y + IncY)
+                    z2 = (MyEllipse.GetEndPoint(1).Z + IncZ)
                 Catch ex As Exception
                 End Try
                 Try
@@ -180,7 +180,7 @@ Partial Public Class GeneralTools
             End If
 
             Try
-                Length = DirectCast(MyEllipse, Autodesk.Revit.DB.Curve).Length.ToString
+                Length = MyEllipse.Length.ToString
             Catch ex As Exception
             End Try
             ' RadiusX and RadiusY are the two semi-axis lengths, stored as text like Radius.
@@ -220,15 +220,15 @@ Partial Public Class GeneralTools
             ' Splines get only their two endpoints; no centre, radius or length is recorded.
             LocationType = "NURB SPLINE"
             Try
-                x1 = (DirectCast(MyNurbSpline, Autodesk.Revit.DB.Curve).GetEndPoint(0).X + IncX)
-                y1 = (DirectCast(MyNurbSpline, Autodesk.Revit.DB.Curve).GetEndPoint(0).Y + IncY)
-                z1 = (DirectCast(MyNurbSpline, Autodesk.Revit.DB.Curve).GetEndPoint(0).Z + IncZ)
+                x1 = (MyNurbSpline.GetEndPoint(0).X + IncX)
+                y1 = (MyNurbSpline.GetEndPoint(0).Y + IncY)
+                z1 = (MyNurbSpline.GetEndPoint(0).Z + IncZ)
             Catch ex As Exception
             End Try
             Try
-                x2 = (DirectCast(MyNurbSpline, Autodesk.Revit.DB.Curve).GetEndPoint(1).X + IncX)
-                y2 = (DirectCast(MyNurbSpline, Autodesk.Revit.DB.Curve).GetEndPoint(1).Y + IncY)
-                z2 = (DirectCast(MyNurbSpline, Autodesk.Revit.DB.Curve).GetEndPoint(1).Z + IncZ)
+                x2 = (MyNurbSpline.GetEndPoint(1).X + IncX)
+                y2 = (MyNurbSpline.GetEndPoint(1).Y + IncY)
+                z2 = (MyNurbSpline.GetEndPoint(1).Z + IncZ)
             Catch ex As Exception
             End Try
 
@@ -253,15 +253,15 @@ Partial Public Class GeneralTools
 
             LocationType = "HERMITE SPLINE"
             Try
-                x1 = (DirectCast(MyHermiteSpline, Autodesk.Revit.DB.Curve).GetEndPoint(0).X + IncX)
-                y1 = (DirectCast(MyHermiteSpline, Autodesk.Revit.DB.Curve).GetEndPoint(0).Y + IncY)
-                z1 = (DirectCast(MyHermiteSpline, Autodesk.Revit.DB.Curve).GetEndPoint(0).Z + IncZ)
+                x1 = (MyHermiteSpline.GetEndPoint(0).X + IncX)
+                y1 = (MyHermiteSpline.GetEndPoint(0).Y + IncY)
+                z1 = (MyHermiteSpline.GetEndPoint(0).Z + IncZ)
             Catch ex As Exception
             End Try
             Try
-                x2 = (DirectCast(MyHermiteSpline, Autodesk.Revit.DB.Curve).GetEndPoint(1).X + IncX)
-                y2 = (DirectCast(MyHermiteSpline, Autodesk.Revit.DB.Curve).GetEndPoint(1).Y + IncY)
-                z2 = (DirectCast(MyHermiteSpline, Autodesk.Revit.DB.Curve).GetEndPoint(1).Z + IncZ)
+                x2 = (MyHermiteSpline.GetEndPoint(1).X + IncX)
+                y2 = (MyHermiteSpline.GetEndPoint(1).Y + IncY)
+                z2 = (MyHermiteSpline.GetEndPoint(1).Z + IncZ)
             Catch ex As Exception
             End Try
 

@@ -578,7 +578,7 @@ Partial Public Class PLink
                     ' lookup for every later element, so these names come from that one room only.
                     If Not MyRoom Is Nothing Then
 
-                        For Each p As ARDB.Parameter In (CType(MyRoom, ARDB.Element)).Parameters
+                        For Each p As ARDB.Parameter In MyRoom.Parameters
 
                             If Not p.Definition Is Nothing Then
 
@@ -637,7 +637,7 @@ Partial Public Class PLink
                             ' are not checked once the flag is set.
                             If Not MySpace Is Nothing Then
 
-                                For Each p As ARDB.Parameter In (CType(MySpace, ARDB.Element)).Parameters
+                                For Each p As ARDB.Parameter In MySpace.Parameters
 
                                     If Not p.Definition Is Nothing Then
 
@@ -672,7 +672,7 @@ Partial Public Class PLink
             FamilyTypeArrayCounter = FamilyTypeArrayCounter + 1
 
 
-            For Each p As ARDB.Parameter In (CType(CurrentElement, ARDB.Element)).Parameters
+            For Each p As ARDB.Parameter In CurrentElement.Parameters
 
 
                 If Not p.Definition Is Nothing Then

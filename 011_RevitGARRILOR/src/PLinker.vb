@@ -321,24 +321,24 @@ Public Class PLinker
                                 SwA.WriteLine("[ParameterNameToSet]=" & SetParameterstring)
                                 SwA.WriteLine("[ParameterValueToSet]=" & SetValuestring)
                                 SwA.WriteLine("[NumberOfCurrentElements]=" & CStr(MyElementCount))
-                                SwA.WriteLine("[CategoryOfNewElement]=" & CStr(DestCategorystring))
-                                SwA.WriteLine("[FamilyOfNewElement]=" & CStr(DestFamilystring))
+                                SwA.WriteLine("[CategoryOfNewElement]=" & DestCategorystring)
+                                SwA.WriteLine("[FamilyOfNewElement]=" & DestFamilystring)
 
                                 ' data below is from the first listbox or the linker main window
 
-                                SwA.WriteLine("[SourceModelValue]=" & CStr(MyPlinkForm.Model1ComboBox.Text)) ' not needed by app since name is source ID
-                                SwA.WriteLine("[SourceTreeviewNodeName]=" & CStr(MyPlinkForm.TreeView1.SelectedNode.Name)) ' need unique ID
-                                SwA.WriteLine("[SourceParameterValue]=" & CStr(MyPlinkForm.Elem1ParameterComboBox.Text))
+                                SwA.WriteLine("[SourceModelValue]=" & MyPlinkForm.Model1ComboBox.Text) ' not needed by app since name is source ID
+                                SwA.WriteLine("[SourceTreeviewNodeName]=" & MyPlinkForm.TreeView1.SelectedNode.Name) ' need unique ID
+                                SwA.WriteLine("[SourceParameterValue]=" & MyPlinkForm.Elem1ParameterComboBox.Text)
 
 
                                 ' data below is from the second listbox or the linker main window
-                                SwA.WriteLine("[DestinationModelValue]=" & CStr(MyPlinkForm.Model2ComboBox.Text)) ' not needed by app since name is source ID
-                                SwA.WriteLine("[DestinationTreeviewNodeName]=" & CStr(MyPlinkForm.TreeView2.SelectedNode.Name)) ' Destination ID
-                                SwA.WriteLine("[DestinationParameterValue]=" & CStr(MyPlinkForm.Elem2ParameterCombobox.Text))
+                                SwA.WriteLine("[DestinationModelValue]=" & MyPlinkForm.Model2ComboBox.Text) ' not needed by app since name is source ID
+                                SwA.WriteLine("[DestinationTreeviewNodeName]=" & MyPlinkForm.TreeView2.SelectedNode.Name) ' Destination ID
+                                SwA.WriteLine("[DestinationParameterValue]=" & MyPlinkForm.Elem2ParameterCombobox.Text)
 
-                                SwA.WriteLine("[CheckboxShoMismatchValue]=" & CStr(MyPlinkForm.CheckBoxShowMissingMatches.Checked.ToString))
-                                SwA.WriteLine("[CheckboxHideExistingValue]=" & CStr(MyPlinkForm.CheckBoxHideExistingLinks.Checked.ToString))
-                                SwA.WriteLine("[CurrentParametersetValue]=" & CStr(MyPlinkForm.CurrentParamSetComboBox.Text))
+                                SwA.WriteLine("[CheckboxShoMismatchValue]=" & MyPlinkForm.CheckBoxShowMissingMatches.Checked.ToString)
+                                SwA.WriteLine("[CheckboxHideExistingValue]=" & MyPlinkForm.CheckBoxHideExistingLinks.Checked.ToString)
+                                SwA.WriteLine("[CurrentParametersetValue]=" & MyPlinkForm.CurrentParamSetComboBox.Text)
 
 
                                 SwA.Close()

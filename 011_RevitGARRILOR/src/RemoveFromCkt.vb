@@ -54,7 +54,7 @@ Public Class RemoveFromCkt
                         Dim thisWire As Wire = TryCast(wire, Wire)
                         Dim WireoneConnected As Boolean = False
                         If thisWire IsNot Nothing Then
-                           Dim cm As ConnectorManager = DirectCast(thisWire, MEPCurve).ConnectorManager
+                           Dim cm As ConnectorManager = thisWire.ConnectorManager
                            Dim cset As ConnectorSet = Nothing
                            If cm IsNot Nothing Then
                               Try

@@ -57,8 +57,8 @@ Public Class SpaceAndZoneToolsForm
             NewSpace.Number = ThisRoom.Number
             NewSpace.Name = ThisRoom.Name
             ' A room name that holds the number loses as many characters at its end ("Office 101" -> "Office").
-            If InStr(NewSpace.Name, CStr(NewSpace.Number)) <> 0 Then
-                NewSpace.Name = ThisRoom.Name.Substring(0, Len(ThisRoom.Name) - Len(CStr(ThisRoom.Number))).Trim
+            If InStr(NewSpace.Name, NewSpace.Number) <> 0 Then
+                NewSpace.Name = ThisRoom.Name.Substring(0, Len(ThisRoom.Name) - Len(ThisRoom.Number)).Trim
             End If
             Created += 1
         Next
