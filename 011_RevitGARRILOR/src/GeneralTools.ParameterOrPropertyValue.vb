@@ -50,11 +50,9 @@ Partial Public Class GeneralTools
         End If
 
         If ParameterName.ToLower = "element.type" Or ParameterName.ToLower = "type" Or ParameterName.ToLower = TypeText.ToLower Then
-            Dim s As String = GetTypeStringFromElement(currentElement, MyDoc)
-            Return s
+            Return GetTypeStringFromElement(currentElement, MyDoc)
         ElseIf ParameterName.ToLower = "[category]->family-type" Then
-            Dim s As String = GetFamilyNameAndTypeString(currentElement, MyDoc)
-            Return s
+            Return GetFamilyNameAndTypeString(currentElement, MyDoc)
 
         ElseIf bIsCurve = True And ParameterName.ToLower = "centerpoint.x" Then
             Dim s As String = ""
@@ -235,17 +233,14 @@ Partial Public Class GeneralTools
             End Try
 
         ElseIf ParameterName.ToLower = "family" Or ParameterName.ToLower = FamilyText.ToLower Then
-            Dim s As String = GetFamilyStringFromElement(currentElement, MyDoc)
-            Return s
+            Return GetFamilyStringFromElement(currentElement, MyDoc)
         ElseIf ParameterName.ToLower = "family and type" Or ParameterName.ToLower = FamTypeText.ToLower Then
             ' The result is the family name, then ": ", then the type name.
             Dim typ As String = GetTypeStringFromElement(currentElement, MyDoc)
             Dim fam As String = GetFamilyStringFromElement(currentElement, MyDoc)
-            Dim s As String = fam & ": " & typ
-            Return s
+            Return fam & ": " & typ
         ElseIf ParameterName.ToLower = "category" Or ParameterName.ToLower = CategoryText.ToLower() Then
-            Dim s As String = GetCategoryString(currentElement, MyDoc)
-            Return s
+            Return GetCategoryString(currentElement, MyDoc)
         ElseIf ParameterName.ToLower = "wall.width" Then
             Dim s As String = ""
             Dim wallElem As Wall = TryCast(currentElement, Wall)
@@ -957,8 +952,7 @@ Partial Public Class GeneralTools
         ElseIf ParameterName.ToLower() = "guid" Then
             Try
                 ' The unique id is the element's stable string identifier, returned as is.
-                Dim theGUID As String = currentElement.UniqueId.ToString
-                Return theGUID
+                Return currentElement.UniqueId.ToString
             Catch ex As Exception
                 'For some weird reason we get a Null Exception when trying to get value
                 'for a parameter that does not have a value
@@ -1028,8 +1022,7 @@ Partial Public Class GeneralTools
         Else
             ' Every other name goes to the name-based parameter lookup, with InstanceTypeEither
             ' passed on.
-            Dim s As String = GetParameterValuebyName(currentElement, ParameterName, MyDoc, InstanceTypeEither)
-            Return s
+            Return GetParameterValuebyName(currentElement, ParameterName, MyDoc, InstanceTypeEither)
         End If
         ' Any branch that matched a key but found no value ends here with an empty string. A
         ' matched special key never falls back to the general parameter lookup, so an element that

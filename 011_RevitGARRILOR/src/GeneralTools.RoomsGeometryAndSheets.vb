@@ -34,9 +34,7 @@ Partial Public Class GeneralTools
         Dim categoryFilter As New ElementCategoryFilter(CurrentCategory)
         Dim typeFilter = New ElementClassFilter(GetType(ElementType), True)
         Dim newFilter As New LogicalAndFilter(categoryFilter, typeFilter)
-        Dim CollectedElements As ICollection(Of Element) = collector.WherePasses(newFilter).ToElements
-
-        Return CollectedElements
+        Return collector.WherePasses(newFilter).ToElements
     End Function
 
 

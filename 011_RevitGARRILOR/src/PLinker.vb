@@ -307,15 +307,13 @@ Public Class PLinker
                             Try
                                 Dim FilePath As String
                                 Dim FilePathA As String
-                                Dim FilePathB As String
                                 FilePath = MyPlinkForm.GetPLinkFilePath()
                                 ' The transfer file sits beside the maps file. The only difference
                                 ' is that "ParameterLinkerMaps" in the path is replaced, and the
                                 ' idling handler rebuilds the same path to read it.
                                 FilePathA = FilePath.Replace("ParameterLinkerMaps", "ParameterLinkerDataTransfer")
-                                FilePathB = FilePathA
                                 ' IO declared statements
-                                Dim FsA As FileStream = New FileStream(FilePathB, FileMode.Create, FileAccess.Write)
+                                Dim FsA As FileStream = New FileStream(FilePathA, FileMode.Create, FileAccess.Write)
                                 Using SwA As StreamWriter = New StreamWriter(FsA, System.Text.Encoding.Unicode)
                                 ' writing statements in each column
                                 SwA.WriteLine("[ParameterNameToSet]=" & SetParameterstring)

@@ -990,8 +990,7 @@ Public Class PlinkUpdater
         End Try
 
         'STEP 3: Add the actual file name at the end of the path
-        Dim FilePath As String = MyFolder & "ParameterLinkerMaps_" & MyName & ".txt"
-        Return FilePath
+        Return MyFolder & "ParameterLinkerMaps_" & MyName & ".txt"
     End Function
 
     Private Function GetAndStoreUserSelectedProjectFilesPath(ByVal MyDoc As Document) As String

@@ -1295,8 +1295,7 @@ Public Class RayTraceElementCreator
                     Dim mylinetocreate As Autodesk.Revit.DB.Line = Autodesk.Revit.DB.Line.CreateBound(MyP1, MyP2)
                     Dim mycurvetocreate As Autodesk.Revit.DB.Curve = mylinetocreate
                     Dim TempNewElement As Autodesk.Revit.DB.CurveElement = MyDoc.Create.NewDetailCurve(MyDoc.ActiveView, mylinetocreate)
-                    Dim mycurvestyletocreate As Autodesk.Revit.DB.GraphicsStyle = linestyletocreate
-                    TempNewElement.LineStyle = mycurvestyletocreate
+                    TempNewElement.LineStyle = linestyletocreate
                 Catch ex As Exception
                     CreateLinearElementAtLocation = True
                     If ex.Message.Contains("too small") Then
@@ -1750,15 +1749,13 @@ Public Class RayTraceElementCreator
     ''' </summary>
     Public Shared Function IsParallel(ByVal a As Autodesk.Revit.DB.XYZ, ByVal b As Autodesk.Revit.DB.XYZ) As Boolean
         Dim angle As Double = a.AngleTo(b)
-        Dim result As Boolean = _eps > angle OrElse IsEqual(angle, Math.PI)
-        Return result
+        Return _eps > angle OrElse IsEqual(angle, Math.PI)
     End Function
     ''' <summary>
     ''' Absolute difference test with _eps of 1e-9. It does not scale with the size of the values.
     ''' </summary>
     Public Shared Function IsEqual(ByVal a As Double, ByVal b As Double) As Boolean
-        Dim result As Boolean = _eps > Math.Abs(a - b)
-        Return result
+        Return _eps > Math.Abs(a - b)
     End Function
     ''' <summary>
     ''' Returns the planar face, among those parallel to normal in either sense, with the smallest

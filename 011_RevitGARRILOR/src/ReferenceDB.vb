@@ -79,8 +79,7 @@ Public Class ReferenceDB
 
       If Dir(db) <> "" Then
 
-         Dim myApp As String = db
-         Dim startInfo = New ProcessStartInfo() With {.UseShellExecute = True, .FileName = myApp}
+         Dim startInfo = New ProcessStartInfo() With {.UseShellExecute = True, .FileName = db}
          Process.Start(startInfo)
 
          Thread.Sleep(500) ' Adjust the delay as needed
