@@ -16,7 +16,7 @@ Partial Public Class ElementTagger
 
 #End Region
 
-#Region "Form Sub0utines"
+#Region "Form Subroutines"
     Private Sub ElementTagger_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         'Do all initial loading of form information
 PrepareForItemLoading:

@@ -292,13 +292,13 @@ Partial Public Class PLink
             ' Finally, set the Schema name. This name should NOT be localized as it is used internally to identify this Schema.     
             builder.SetSchemaName("RFProjects")
             'Register the schema
-            Dim Schema_Renamed As Autodesk.Revit.DB.ExtensibleStorage.Schema = builder.Finish()
+            Dim MySchema As Autodesk.Revit.DB.ExtensibleStorage.Schema = builder.Finish()
             'Create the data storage instance
-            Dim IdMapStorage As New Autodesk.Revit.DB.ExtensibleStorage.Entity(Schema_Renamed)
+            Dim IdMapStorage As New Autodesk.Revit.DB.ExtensibleStorage.Entity(MySchema)
             'Get the field references to save data
-            Dim fieldPLinkPath As Autodesk.Revit.DB.ExtensibleStorage.Field = Schema_Renamed.GetField("RFSharedFilesPath")
+            Dim fieldPLinkPath As Autodesk.Revit.DB.ExtensibleStorage.Field = MySchema.GetField("RFSharedFilesPath")
             Dim ProjectInformationElement As Element = MyDoc.ProjectInformation
-            Dim EntityProjectPath As Autodesk.Revit.DB.ExtensibleStorage.Entity = ProjectInformationElement.GetEntity(Schema_Renamed)
+            Dim EntityProjectPath As Autodesk.Revit.DB.ExtensibleStorage.Entity = ProjectInformationElement.GetEntity(MySchema)
             If EntityProjectPath Is Nothing = False Then
                 'we have input info
                 Dim TestSchema As Autodesk.Revit.DB.ExtensibleStorage.Schema = EntityProjectPath.Schema
@@ -434,11 +434,11 @@ Partial Public Class PLink
                     ' Finally, set the Schema name. This name should NOT be localized as it is used internally to identify this Schema.     
                     builder.SetSchemaName("RFProjects")
                     'Register the schema
-                    Dim Schema_Renamed As Autodesk.Revit.DB.ExtensibleStorage.Schema = builder.Finish()
+                    Dim MySchema As Autodesk.Revit.DB.ExtensibleStorage.Schema = builder.Finish()
                     'Create the data storage instance
-                    Dim IdMapStorage As New Autodesk.Revit.DB.ExtensibleStorage.Entity(Schema_Renamed)
+                    Dim IdMapStorage As New Autodesk.Revit.DB.ExtensibleStorage.Entity(MySchema)
                     'Get the field references to save data
-                    Dim fieldPLinkPath As Autodesk.Revit.DB.ExtensibleStorage.Field = Schema_Renamed.GetField("RFSharedFilesPath")
+                    Dim fieldPLinkPath As Autodesk.Revit.DB.ExtensibleStorage.Field = MySchema.GetField("RFSharedFilesPath")
                     Dim UserProfileFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.UserProfile)
                     ' The profile prefix is stored as the %UserProfile% token, so other users resolve
                     ' the path to their own profile. For example, "<profile>\Sync\Proj" is stored as

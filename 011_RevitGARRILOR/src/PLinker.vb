@@ -74,8 +74,8 @@ Public Class PLinker
                     ' A blank first column selects the direction. The value comes from column 2,
                     ' the parameter from Elem1ParameterComboBox and the family from TreeView1.
                     ' Otherwise it comes from column 1, Elem2ParameterCombobox and TreeView2.
-                    Dim isRowZero As String = MyPlinkForm.ParameterMatchesDataGridView.Rows(DestIndex).Cells(0).EditedFormattedValue
-                    If isRowZero = "" Then
+                    Dim FirstCellValue As String = MyPlinkForm.ParameterMatchesDataGridView.Rows(DestIndex).Cells(0).EditedFormattedValue
+                    If FirstCellValue = "" Then
                         SetParameterstring = MyPlinkForm.Elem1ParameterComboBox.Text
                         SetValuestring = MyPlinkForm.ParameterMatchesDataGridView.Rows(DestIndex).Cells(2).EditedFormattedValue
 
