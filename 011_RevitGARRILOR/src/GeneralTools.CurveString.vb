@@ -136,7 +136,7 @@ Partial Public Class GeneralTools
             Dim zAxisVector As String = ""
             Dim StartAngleInRadians As String = ""
             Dim EndAngleInRadians As String = ""
-            Dim TotalNumberOfPoints As String = ""
+            Dim CurveLength As String = ""
 
             ' An unbound Arc is a full circle. It has no start or end point, so only the center is
             ' read.
@@ -185,8 +185,7 @@ Partial Public Class GeneralTools
             ' Radius and Length go through ConvertFeetToProjectUnits, so these two columns use
             ' the same project units as the coordinates.
             Try : MyRadius = ConvertFeetToProjectUnits(MyArc.Radius, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
-            ' Despite its name, TotalNumberOfPoints holds the curve length here.
-            Try : TotalNumberOfPoints = ConvertFeetToProjectUnits(MyArc.Length, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
+            Try : CurveLength = ConvertFeetToProjectUnits(MyArc.Length, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
 
             If UseAbbreviated = True Then
                 ' Abbreviated arc row indexes: 0 type, 1-3 start, 4-6 end, 7-9 center, 10 radius,
@@ -202,7 +201,7 @@ Partial Public Class GeneralTools
                                     YCenter & MyDelimiter &
                                     ZCenter & MyDelimiter &
                                     MyRadius & MyDelimiter &
-                                    TotalNumberOfPoints
+                                    CurveLength
             Else
                 ' 17 columns. StartTangentZ and EndTangentZ are never assigned in this branch, so
                 ' the last two are always empty. In this layout the center X sits at index 10.
@@ -220,7 +219,7 @@ Partial Public Class GeneralTools
                                 YCenter & vbTab &
                                 ZCenter & vbTab &
                                 MyRadius & vbTab &
-                                TotalNumberOfPoints & vbTab &
+                                CurveLength & vbTab &
                                 StartTangentZ & vbTab &
                                 EndTangentZ
             End If
@@ -259,7 +258,7 @@ Partial Public Class GeneralTools
             Dim zAxisVector As String = ""
             Dim StartAngleInRadians As String = ""
             Dim EndAngleInRadians As String = ""
-            Dim TotalNumberOfPoints As String = ""
+            Dim CurveLength As String = ""
             Dim RadiusX As String = ""
             Dim RadiusY As String = ""
 
@@ -307,7 +306,7 @@ Partial Public Class GeneralTools
 
             ' Length, RadiusX and RadiusY are converted to project units, the same way as the arc
             ' radius.
-            Try : TotalNumberOfPoints = ConvertFeetToProjectUnits(MyEllipse.Length, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
+            Try : CurveLength = ConvertFeetToProjectUnits(MyEllipse.Length, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
             Try : RadiusX = ConvertFeetToProjectUnits(MyEllipse.RadiusX, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
             Try : RadiusY = ConvertFeetToProjectUnits(MyEllipse.RadiusY, MyDoc) : Catch ex As Exception : Dim stop1 As String = "" : End Try
 
@@ -325,7 +324,7 @@ Partial Public Class GeneralTools
                                     YCenter & MyDelimiter &
                                     ZCenter & MyDelimiter &
                                     MyRadius & MyDelimiter &
-                                    TotalNumberOfPoints & MyDelimiter &
+                                    CurveLength & MyDelimiter &
                                     RadiusX & MyDelimiter &
                                     RadiusY
 
@@ -347,7 +346,7 @@ Partial Public Class GeneralTools
                                 YCenter & vbTab &
                                 ZCenter & vbTab &
                                 MyRadius & vbTab &
-                                TotalNumberOfPoints & vbTab &
+                                CurveLength & vbTab &
                                 RadiusX & vbTab &
                                 RadiusY
             End If
