@@ -116,14 +116,14 @@ Public Class HomeRunCreator
                     End Try
                 End If
 
-                Dim boolWireConnected As Boolean = False
+                Dim boolWireHasFreeEnd As Boolean = False
                 If Not oCSet Is Nothing Then
                     For Each item As Connector In oCSet
-                        ' An unconnected connector marks the wire's free end. boolWireConnected
+                        ' An unconnected connector marks the wire's free end. boolWireHasFreeEnd
                         ' records that the wire has one, and wires without one are deleted below
                         ' in homeruns-only mode.
                         If Not item.IsConnected Then
-                            boolWireConnected = True
+                            boolWireHasFreeEnd = True
 
                             'connected the fixture (connect to another device, not wire)
                             Dim ConnectFixture As Element = Nothing
@@ -325,7 +325,7 @@ Public Class HomeRunCreator
                     ' In homeruns-only mode, wires whose connectors are all connected are deleted,
                     ' leaving only homeruns.
                     If boolHomeRunsOnly Then
-                        If boolWireConnected = False Then
+                        If boolWireHasFreeEnd = False Then
                             rvtdoc.Delete(fixture.Id)
                         End If
                     End If

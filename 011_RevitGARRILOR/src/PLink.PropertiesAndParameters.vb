@@ -269,7 +269,7 @@ Partial Public Class PLink
         ParameterStringArray_Counter = ParameterStringArray_Counter + 1
 
         Dim HasSheetNumber As Boolean = False
-        Dim HasRevitLinkType As Boolean = False
+        Dim HasViewReference As Boolean = False
         Dim HasText As Boolean = False
 
         Dim AddedRoomBoundaryParameters As Boolean = False
@@ -332,15 +332,15 @@ Partial Public Class PLink
             ' here, so it lands after all element parameters.
             If HasSheetNumber = False Then
 
-                Dim MyRevitLinkInstance As Autodesk.Revit.DB.View = TryCast(CurrentElement, Autodesk.Revit.DB.View)
+                Dim MyView As Autodesk.Revit.DB.View = TryCast(CurrentElement, Autodesk.Revit.DB.View)
 
-                If Not MyRevitLinkInstance Is Nothing Then
+                If Not MyView Is Nothing Then
                     HasSheetNumber = True
                 End If
 
             End If
 
-            If HasRevitLinkType = False Then
+            If HasViewReference = False Then
                 Try
                     If CurrentElement.Category Is Nothing = False Then
 
@@ -349,7 +349,7 @@ Partial Public Class PLink
                         ' The test is on the category's name text. "OwnerView" is then added after
                         ' the loop.
                         If tCatName = "View Reference" Then
-                            HasRevitLinkType = True
+                            HasViewReference = True
                         End If
 
 
@@ -730,7 +730,7 @@ Partial Public Class PLink
             ParameterStringArray_Counter = ParameterStringArray_Counter + 1
         End If
 
-        If HasRevitLinkType = True And Array.IndexOf(Of String)(ParameterStringArray, "OwnerView") <= -1 Then
+        If HasViewReference = True And Array.IndexOf(Of String)(ParameterStringArray, "OwnerView") <= -1 Then
             ReDim Preserve ParameterStringArray(ParameterStringArray_Counter)
             ParameterStringArray(ParameterStringArray_Counter) = "OwnerView"
             ParameterStringArray_Counter = ParameterStringArray_Counter + 1

@@ -152,7 +152,7 @@ Public Class PLinker
                     End Try
 
                     Dim MySelectedElement As Element = Nothing
-                    Dim IsDetailItem As Boolean = False
+                    Dim IsPlaceholder As Boolean = False
                     Dim IsLine As Boolean = False
                     Try
                         ' The fallbacks below run only when the category has no element types of
@@ -161,7 +161,7 @@ Public Class PLinker
                         ' name.
                         If RvtSymbolList.Count = 0 Then
                             If DestCategory.Id.IntegerValue = CType(BuiltInCategory.OST_PlaceHolderDucts, Integer) Then
-                                IsDetailItem = True
+                                IsPlaceholder = True
                                 Try
                                     ' get plant 3D category family types
                                     Dim isymbollist As ICollection(Of Element)
@@ -178,7 +178,7 @@ Public Class PLinker
                                     Dim FoundText = "" ' nothing found
                                 End Try
                             ElseIf DestCategory.Id.IntegerValue = CType(BuiltInCategory.OST_PlaceHolderPipes, Integer) Then
-                                IsDetailItem = True
+                                IsPlaceholder = True
                                 Try
                                     ' get plant 3D category family types
                                     Dim isymbollist As ICollection(Of Element)
@@ -210,8 +210,8 @@ Public Class PLinker
                         For Each element As Element In RvtSymbolList
                             ' For placeholder and line-style categories the first entry is taken
                             ' without checking names.
-                            If IsDetailItem Then
-                                ' since it is a detail item the family loaded is the only one in the list so pick it
+                            If IsPlaceholder Then
+                                ' since it is a placeholder the family loaded is the only one in the list so pick it
                                 MySelectedElement = element
                                 Exit For
                             ElseIf IsLine Then
