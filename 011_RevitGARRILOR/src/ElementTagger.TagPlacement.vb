@@ -87,9 +87,9 @@ Partial Public Class ElementTagger
 
         If PointOnElement Is Nothing Then
             Try
-                Dim LinkInstanceElem As FamilyInstance = TryCast(CurrentElementViewPair.Elem, FamilyInstance)
-                If Not LinkInstanceElem Is Nothing Then
-                    PointOnElement = LinkInstanceElem.GetTotalTransform.Origin
+                Dim FamilyInstanceElem As FamilyInstance = TryCast(CurrentElementViewPair.Elem, FamilyInstance)
+                If Not FamilyInstanceElem Is Nothing Then
+                    PointOnElement = FamilyInstanceElem.GetTotalTransform.Origin
                 End If
             Catch ex As Exception
 

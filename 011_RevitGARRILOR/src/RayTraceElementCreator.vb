@@ -2046,18 +2046,18 @@ Public Class RayTraceElementCreator
             Dim myclosestdistance As Double = 2000
             Dim myclosestwallsegment As Autodesk.Revit.DB.BoundarySegment = Nothing
             For Each tempwallsegmentlist As IList(Of Autodesk.Revit.DB.BoundarySegment) In my_loops
-                For Each SubTempWallSegmentlist As Autodesk.Revit.DB.BoundarySegment In tempwallsegmentlist
+                For Each SubTempWallSegment As Autodesk.Revit.DB.BoundarySegment In tempwallsegmentlist
                     ' Boundary curves come from the space in the host document. Subtracting the
                     ' link offset puts them in the same coordinates as PointOnElement, which comes
                     ' from the linked view.
-                    Dim LocalXYZStartPointtree As New Autodesk.Revit.DB.XYZ(SubTempWallSegmentlist.GetCurve.GetEndPoint(0).X - OffsetX, SubTempWallSegmentlist.GetCurve.GetEndPoint(0).Y - OffsetY, SubTempWallSegmentlist.GetCurve.GetEndPoint(0).Z - OffsetZ)
-                    Dim LocalXYZEndPointTree As New Autodesk.Revit.DB.XYZ(SubTempWallSegmentlist.GetCurve.GetEndPoint(1).X - OffsetX, SubTempWallSegmentlist.GetCurve.GetEndPoint(1).Y - OffsetY, SubTempWallSegmentlist.GetCurve.GetEndPoint(1).Z - OffsetZ)
+                    Dim LocalXYZStartPointtree As New Autodesk.Revit.DB.XYZ(SubTempWallSegment.GetCurve.GetEndPoint(0).X - OffsetX, SubTempWallSegment.GetCurve.GetEndPoint(0).Y - OffsetY, SubTempWallSegment.GetCurve.GetEndPoint(0).Z - OffsetZ)
+                    Dim LocalXYZEndPointTree As New Autodesk.Revit.DB.XYZ(SubTempWallSegment.GetCurve.GetEndPoint(1).X - OffsetX, SubTempWallSegment.GetCurve.GetEndPoint(1).Y - OffsetY, SubTempWallSegment.GetCurve.GetEndPoint(1).Z - OffsetZ)
                     Dim InsertProjectDistance As Double = DistanceFromPointToLineSegment(PointOnElement, LocalXYZStartPointtree, LocalXYZEndPointTree)
                     ' The second test makes sure the first segment is taken even when it lies 2000
                     ' ft or more from the hit.
                     If InsertProjectDistance < myclosestdistance Or myclosestdistance = 2000 Then
                         myclosestdistance = InsertProjectDistance
-                        myclosestwallsegment = SubTempWallSegmentlist
+                        myclosestwallsegment = SubTempWallSegment
                     End If
                 Next
             Next
