@@ -464,8 +464,8 @@ PopulateMainForm:
         For Each item In ListOfLinkedModelElements
             Dim MyInstance As Instance = TryCast(item, Instance)
             If Not MyInstance Is Nothing Then
-                Dim MyTypeID As Element = MyDoc.GetElement(MyInstance.GetTypeId)
-                Dim ItemName As String = MyTypeID.Name
+                Dim MyTypeElement As Element = MyDoc.GetElement(MyInstance.GetTypeId)
+                Dim ItemName As String = MyTypeElement.Name
 
                 ' A link is matched when its type name appears anywhere in the document path, and
                 ' the first match wins. A link that matches nothing keeps the identity transform,
