@@ -287,7 +287,7 @@ Partial Public Class ParameterXfmrForm
                                     ' deletes below.
                                     Dim newloc As XYZ = New XYZ
                                     While familiesneeded > 0
-                                        Dim newlocation = MyDoc.Create.NewFamilyInstance(newloc, CType(famer, FamilySymbol), st)
+                                        Dim newlocation = MyDoc.Create.NewFamilyInstance(newloc, famer, st)
                                         ' Spare voltage follows the panel's line-to-ground
                                         ' voltage. With no distribution system, ActualVoltage
                                         ' stays 0.

@@ -159,18 +159,18 @@ Partial Public Class ParameterXfmrForm
 
             LocationType = "LINE"
             Try
-                StartPointX = CStr(CDbl(MyLine.GetEndPoint(0).X) + NewX)
-                StartPointY = CStr(CDbl(MyLine.GetEndPoint(0).Y) + NewY)
-                StartPointZ = CStr(CDbl(MyLine.GetEndPoint(0).Z) + NewZ)
+                StartPointX = CStr(MyLine.GetEndPoint(0).X + NewX)
+                StartPointY = CStr(MyLine.GetEndPoint(0).Y + NewY)
+                StartPointZ = CStr(MyLine.GetEndPoint(0).Z + NewZ)
 
             Catch ex As Exception
 
             End Try
 
             Try
-                EndPointX = CStr(CDbl(MyLine.GetEndPoint(1).X) + NewX)
-                EndPointY = CStr(CDbl(MyLine.GetEndPoint(1).Y) + NewY)
-                EndPointZ = CStr(CDbl(MyLine.GetEndPoint(1).Z) + NewZ)
+                EndPointX = CStr(MyLine.GetEndPoint(1).X + NewX)
+                EndPointY = CStr(MyLine.GetEndPoint(1).Y + NewY)
+                EndPointZ = CStr(MyLine.GetEndPoint(1).Z + NewZ)
 
             Catch ex As Exception
 
@@ -213,9 +213,9 @@ Partial Public Class ParameterXfmrForm
             If MyArc.IsBound Then
                 LocationType = "ARC"
                 Try
-                    StartPointX = CStr(CDbl(MyArc.GetEndPoint(0).X) + NewX)
-                    StartPointY = CStr(CDbl(MyArc.GetEndPoint(0).Y) + NewY)
-                    StartPointZ = CStr(CDbl(MyArc.GetEndPoint(0).Z) + NewZ)
+                    StartPointX = CStr(MyArc.GetEndPoint(0).X + NewX)
+                    StartPointY = CStr(MyArc.GetEndPoint(0).Y + NewY)
+                    StartPointZ = CStr(MyArc.GetEndPoint(0).Z + NewZ)
 
                 Catch ex As Exception
 
@@ -223,18 +223,18 @@ Partial Public Class ParameterXfmrForm
 
 
                 Try
-                    EndPointX = CStr(CDbl(MyArc.GetEndPoint(1).X) + NewX)
-                    EndPointY = CStr(CDbl(MyArc.GetEndPoint(1).Y) + NewY)
-                    EndPointZ = CStr(CDbl(MyArc.GetEndPoint(1).Z) + NewZ)
+                    EndPointX = CStr(MyArc.GetEndPoint(1).X + NewX)
+                    EndPointY = CStr(MyArc.GetEndPoint(1).Y + NewY)
+                    EndPointZ = CStr(MyArc.GetEndPoint(1).Z + NewZ)
 
                 Catch ex As Exception
 
                 End Try
 
                 Try
-                    CenterPointX = CStr(CDbl(MyArc.Center.X) + NewX)
-                    CenterPointY = CStr(CDbl(MyArc.Center.Y) + NewY)
-                    CenterPointZ = CStr(CDbl(MyArc.Center.Z) + NewZ)
+                    CenterPointX = CStr(MyArc.Center.X + NewX)
+                    CenterPointY = CStr(MyArc.Center.Y + NewY)
+                    CenterPointZ = CStr(MyArc.Center.Z + NewZ)
 
 
                 Catch ex As Exception
@@ -249,12 +249,12 @@ Partial Public Class ParameterXfmrForm
                 LocationType = "CIRCLE"
 
                 Try
-                    CenterPointX = CStr(CDbl(MyArc.Center.X) + NewX)
-                    CenterPointY = CStr(CDbl(MyArc.Center.Y) + NewY)
-                    CenterPointZ = CStr(CDbl(MyArc.Center.Z) + NewZ)
-                    StartPointX = CStr(CDbl(MyArc.Center.X) + NewX)
-                    StartPointY = CStr(CDbl(MyArc.Center.Y) + MyArc.Radius + NewY)
-                    StartPointZ = CStr(CDbl(MyArc.Center.Z) + NewZ)
+                    CenterPointX = CStr(MyArc.Center.X + NewX)
+                    CenterPointY = CStr(MyArc.Center.Y + NewY)
+                    CenterPointZ = CStr(MyArc.Center.Z + NewZ)
+                    StartPointX = CStr(MyArc.Center.X + NewX)
+                    StartPointY = CStr(MyArc.Center.Y + MyArc.Radius + NewY)
+                    StartPointZ = CStr(MyArc.Center.Z + NewZ)
                     EndPointX = StartPointX
                     EndPointY = StartPointY
                     EndPointZ = StartPointZ
@@ -324,9 +324,9 @@ Partial Public Class ParameterXfmrForm
             If MyEllipse.IsBound Then
                 LocationType = "ELLIPTICAL ARC"
                 Try
-                    StartPointX = CStr(CDbl(MyEllipse.GetEndPoint(0).X) + NewX)
-                    StartPointY = CStr(CDbl(MyEllipse.GetEndPoint(0).Y) + NewY)
-                    StartPointZ = CStr(CDbl(MyEllipse.GetEndPoint(0).Z) + NewZ)
+                    StartPointX = CStr(MyEllipse.GetEndPoint(0).X + NewX)
+                    StartPointY = CStr(MyEllipse.GetEndPoint(0).Y + NewY)
+                    StartPointZ = CStr(MyEllipse.GetEndPoint(0).Z + NewZ)
 
                 Catch ex As Exception
 
@@ -334,18 +334,18 @@ Partial Public Class ParameterXfmrForm
 
 
                 Try
-                    EndPointX = CStr(CDbl(MyEllipse.GetEndPoint(1).X) + NewX)
-                    EndPointY = CStr(CDbl(MyEllipse.GetEndPoint(1).Y) + NewY)
-                    EndPointZ = CStr(CDbl(MyEllipse.GetEndPoint(1).Z) + NewZ)
+                    EndPointX = CStr(MyEllipse.GetEndPoint(1).X + NewX)
+                    EndPointY = CStr(MyEllipse.GetEndPoint(1).Y + NewY)
+                    EndPointZ = CStr(MyEllipse.GetEndPoint(1).Z + NewZ)
 
                 Catch ex As Exception
 
                 End Try
 
                 Try
-                    CenterPointX = CStr(CDbl(MyEllipse.Center.X) + NewX)
-                    CenterPointY = CStr(CDbl(MyEllipse.Center.Y) + NewY)
-                    CenterPointZ = CStr(CDbl(MyEllipse.Center.Z) + NewZ)
+                    CenterPointX = CStr(MyEllipse.Center.X + NewX)
+                    CenterPointY = CStr(MyEllipse.Center.Y + NewY)
+                    CenterPointZ = CStr(MyEllipse.Center.Z + NewZ)
 
                 Catch ex As Exception
 
@@ -357,12 +357,12 @@ Partial Public Class ParameterXfmrForm
                 ' EndPoint.
                 LocationType = "ELLIPSE"
                 Try
-                    CenterPointX = CStr(CDbl(MyEllipse.Center.X) + NewX)
-                    CenterPointY = CStr(CDbl(MyEllipse.Center.Y) + NewY)
-                    CenterPointZ = CStr(CDbl(MyEllipse.Center.Z) + NewZ)
-                    StartPointX = CStr(CDbl(MyEllipse.Center.X) + NewX)
-                    StartPointY = CStr(CDbl(MyEllipse.Center.Y) + NewY)
-                    StartPointZ = CStr(CDbl(MyEllipse.Center.Z) + NewZ)
+                    CenterPointX = CStr(MyEllipse.Center.X + NewX)
+                    CenterPointY = CStr(MyEllipse.Center.Y + NewY)
+                    CenterPointZ = CStr(MyEllipse.Center.Z + NewZ)
+                    StartPointX = CStr(MyEllipse.Center.X + NewX)
+                    StartPointY = CStr(MyEllipse.Center.Y + NewY)
+                    StartPointZ = CStr(MyEllipse.Center.Z + NewZ)
 
                 Catch ex As Exception
 
@@ -425,9 +425,9 @@ Partial Public Class ParameterXfmrForm
 
             LocationType = "NURB SPLINE"
             Try
-                StartPointX = CStr(CDbl(MyNurbSPline.GetEndPoint(0).X) + NewX)
-                StartPointY = CStr(CDbl(MyNurbSPline.GetEndPoint(0).Y) + NewY)
-                StartPointZ = CStr(CDbl(MyNurbSPline.GetEndPoint(0).Z) + NewZ)
+                StartPointX = CStr(MyNurbSPline.GetEndPoint(0).X + NewX)
+                StartPointY = CStr(MyNurbSPline.GetEndPoint(0).Y + NewY)
+                StartPointZ = CStr(MyNurbSPline.GetEndPoint(0).Z + NewZ)
 
             Catch ex As Exception
 
@@ -435,9 +435,9 @@ Partial Public Class ParameterXfmrForm
 
 
             Try
-                EndPointX = CStr(CDbl(MyNurbSPline.GetEndPoint(1).X) + NewX)
-                EndPointY = CStr(CDbl(MyNurbSPline.GetEndPoint(1).Y) + NewY)
-                EndPointZ = CStr(CDbl(MyNurbSPline.GetEndPoint(1).Z) + NewZ)
+                EndPointX = CStr(MyNurbSPline.GetEndPoint(1).X + NewX)
+                EndPointY = CStr(MyNurbSPline.GetEndPoint(1).Y + NewY)
+                EndPointZ = CStr(MyNurbSPline.GetEndPoint(1).Z + NewZ)
 
             Catch ex As Exception
 
@@ -476,18 +476,18 @@ Partial Public Class ParameterXfmrForm
 
             LocationType = "HERMITE SPLINE"
             Try
-                StartPointX = CStr(CDbl(MyHermiteSpline.GetEndPoint(0).X) + NewX)
-                StartPointY = CStr(CDbl(MyHermiteSpline.GetEndPoint(0).Y) + NewY)
-                StartPointZ = CStr(CDbl(MyHermiteSpline.GetEndPoint(0).Z) + NewZ)
+                StartPointX = CStr(MyHermiteSpline.GetEndPoint(0).X + NewX)
+                StartPointY = CStr(MyHermiteSpline.GetEndPoint(0).Y + NewY)
+                StartPointZ = CStr(MyHermiteSpline.GetEndPoint(0).Z + NewZ)
 
             Catch ex As Exception
 
             End Try
 
             Try
-                EndPointX = CStr(CDbl(MyHermiteSpline.GetEndPoint(1).X) + NewX)
-                EndPointY = CStr(CDbl(MyHermiteSpline.GetEndPoint(1).Y) + NewY)
-                EndPointZ = CStr(CDbl(MyHermiteSpline.GetEndPoint(1).Z) + NewZ)
+                EndPointX = CStr(MyHermiteSpline.GetEndPoint(1).X + NewX)
+                EndPointY = CStr(MyHermiteSpline.GetEndPoint(1).Y + NewY)
+                EndPointZ = CStr(MyHermiteSpline.GetEndPoint(1).Z + NewZ)
 
             Catch ex As Exception
 

@@ -10,7 +10,7 @@ Partial Public Class ParameterXfmrForm
         Dim NewViewName As String = "Coordinate_Elements_" & HTMLShortName & "_" & MyApp.Application.Username.ToString
         ' The view of this name is deleted and rebuilt below, so another open view is made active
         ' first. Only the first other view is tried, and a failed switch is ignored.
-        If CType(MyDoc.ActiveView, View).Name = NewViewName Then
+        If MyDoc.ActiveView.Name = NewViewName Then
             For Each OpenUIView As Autodesk.Revit.UI.UIView In UIDoc.GetOpenUIViews
                 If OpenUIView.ViewId <> MyDoc.ActiveView.Id Then
                     Try

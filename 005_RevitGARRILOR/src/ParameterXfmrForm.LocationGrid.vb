@@ -498,7 +498,7 @@ Partial Public Class ParameterXfmrForm
                     End Try
 
                     'set the angle for rotating the dvector:
-                    Dim angleCos = CDbl(insposition.Rotation - 90)
+                    Dim angleCos = insposition.Rotation - 90
                     'Convert angle into radians
                     angleCos = angleCos * Math.PI / 180
 

@@ -500,7 +500,7 @@ ExitFunction:
                         AnalysisDisplayLegendSettings.NumberOfSteps = 1
                         AnalysisDisplayLegendSettings.ShowLegend = False
 
-                        Dim AnalysisDisplayStyle As DB.Analysis.AnalysisDisplayStyle = DB.Analysis.AnalysisDisplayStyle.CreateAnalysisDisplayStyle(CType(ViewToClash, DB.View).Document, "RFClashDisplay", AnalysisDisplayColoredSurfaceSettings, AnalysisDisplayColorSettings, AnalysisDisplayLegendSettings)
+                        Dim AnalysisDisplayStyle As DB.Analysis.AnalysisDisplayStyle = DB.Analysis.AnalysisDisplayStyle.CreateAnalysisDisplayStyle(ViewToClash.Document, "RFClashDisplay", AnalysisDisplayColoredSurfaceSettings, AnalysisDisplayColorSettings, AnalysisDisplayLegendSettings)
                         CategoryParam.set(AnalysisDisplayStyle.Id)
                     End If
 
