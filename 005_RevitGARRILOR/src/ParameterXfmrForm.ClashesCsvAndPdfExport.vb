@@ -555,9 +555,7 @@ TryAgain:
                 ' The opened program's window is looked up by the file's name and brought to the
                 ' front.
                 Dim MyFile = New FileInfo(MyFilePath)
-                Dim ProcessI0 As IntPtr
-                ProcessI0 = FindWindowByTitle(MyFile.Name)
-                SetForegroundWindow(ProcessI0)
+                SetForegroundWindow(FindWindowByTitle(MyFile.Name))
 
             Catch ex As Exception
                 MsgBox("Failed to write to file: " + MyFilePath + vbCrLf + "Error: " & ex.ToString)

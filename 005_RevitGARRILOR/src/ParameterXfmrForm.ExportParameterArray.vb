@@ -92,8 +92,7 @@ Partial Public Class ParameterXfmrForm
                 If UCase(ParameterNameToMatch1) = "ELEMENTID" Then
                     outArray(i, 0) = oneElement.Id.IntegerValue.ToString
                 Else
-                    Dim MatchOne As String = GetParameterValuebyName(oneElement, ParameterNameToMatch1, oneElement.Document, "Either", True)
-                    outArray(i, 0) = MatchOne
+                    outArray(i, 0) = GetParameterValuebyName(oneElement, ParameterNameToMatch1, oneElement.Document, "Either", True)
                 End If
 
                 '6/12/2024 ADDED ID OPTION TO EXPORT PARAMETER (ACTUALLY STRING BUT WITH THE ONE OF THE TWO MATCH STRINGS AS ELEMENTID IF GOT ELEMENT INSTEAD OF RECORD

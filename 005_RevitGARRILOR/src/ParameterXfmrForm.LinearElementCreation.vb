@@ -240,8 +240,7 @@ Partial Public Class ParameterXfmrForm
                         myNewDetailCurve = CreationFactory.NewDetailCurve(MyDoc.ActiveView, ElementCurve)
 
                         If Not myNewDetailCurve Is Nothing Then
-                            Dim DetailLineStyle As GraphicsStyle = LineStyleElement
-                            myNewDetailCurve.LineStyle = DetailLineStyle
+                            myNewDetailCurve.LineStyle = LineStyleElement
                             ReturnID = myNewDetailCurve.Id
                             ' A connection entry is queued only when at least one end has
                             ' connected GUIDs. The connection itself is made outside this method.
@@ -264,8 +263,7 @@ Partial Public Class ParameterXfmrForm
                         myNewModelCurve = CreationFactory.NewModelCurve(ElementCurve, LineSketchPlane)
 
                         If Not myNewModelCurve Is Nothing Then
-                            Dim ModelLineStyle As GraphicsStyle = LineStyleElement
-                            myNewModelCurve.LineStyle = ModelLineStyle
+                            myNewModelCurve.LineStyle = LineStyleElement
                             ReturnID = myNewModelCurve.Id
                             If CurrentLocationInfo.StartConnectedElementGUIDs IsNot Nothing And CurrentLocationInfo.EndConnectedElementGUIDs IsNot Nothing Then
                                 If CurrentLocationInfo.StartConnectedElementGUIDs.Count > 0 Or CurrentLocationInfo.EndConnectedElementGUIDs.Count > 0 Then

@@ -337,11 +337,9 @@ Partial Public Class ParameterXfmrForm
                     FamilyName = FamilyString
                     ' Family "Desk" and type "1500x750" give "Desk: 1500x750". Both TypeName and
                     ' FamilyName are updated as well.
-                    Dim FamilyTypeString As String = FamilyString & ": " & TypeString
-                    Return FamilyTypeString
+                    Return FamilyString & ": " & TypeString
                 ElseIf ParameterName.ToLower = "category" Or ParameterName.ToLower = categorylabel.ToLower Then
-                    Dim catString As String = GetCategoryString(currentElement, MyDoc)
-                    Return catString
+                    Return GetCategoryString(currentElement, MyDoc)
                 ElseIf ParameterName.ToLower = "wall.width" Then 'get wall thickness
                     Dim WallThicknessString As String = ""
                     Dim ElWall As Autodesk.Revit.DB.Wall = TryCast(currentElement, Autodesk.Revit.DB.Wall)
@@ -476,16 +474,14 @@ Partial Public Class ParameterXfmrForm
                 ElseIf ParameterName.ToLower = "text.horizontalalignment" Then
                     Dim ElTextNote As Autodesk.Revit.DB.TextNote = TryCast(currentElement, Autodesk.Revit.DB.TextNote)
                     If ElTextNote IsNot Nothing Then
-                        Dim TextHorizontalAlignmentValueOfTextNote As String = ElTextNote.HorizontalAlignment.ToString
-                        Return TextHorizontalAlignmentValueOfTextNote
+                        Return ElTextNote.HorizontalAlignment.ToString
                     Else
                         Return ""
                     End If
                 ElseIf ParameterName.ToLower = "text.verticalalignment" Then
                     Dim ElTextNote As Autodesk.Revit.DB.TextNote = TryCast(currentElement, Autodesk.Revit.DB.TextNote)
                     If ElTextNote IsNot Nothing Then
-                        Dim TextVerticalAlignmentValueOfTextNote As String = ElTextNote.VerticalAlignment.ToString
-                        Return TextVerticalAlignmentValueOfTextNote
+                        Return ElTextNote.VerticalAlignment.ToString
                     Else
                         Return ""
                     End If
@@ -494,8 +490,7 @@ Partial Public Class ParameterXfmrForm
                     If ElTextNote IsNot Nothing Then
                         ' Width is written as returned, without ConvertFeetToProjectUnits, unlike
                         ' the location keys.
-                        Dim TextWidthValueOfTextNote As String = ElTextNote.Width.ToString
-                        Return TextWidthValueOfTextNote
+                        Return ElTextNote.Width.ToString
                     Else
                         Return ""
                     End If
@@ -504,8 +499,7 @@ Partial Public Class ParameterXfmrForm
                     If ElTextNote IsNot Nothing Then
                         ' Writes "True" or "False", not the "1" and "0" used by the pinned and
                         ' mirrored keys.
-                        Dim TextWrapValueOfTextNote As String = ElTextNote.IsTextWrappingActive.ToString
-                        Return TextWrapValueOfTextNote
+                        Return ElTextNote.IsTextWrappingActive.ToString
                     Else
                         Return ""
                     End If
@@ -553,8 +547,7 @@ Partial Public Class ParameterXfmrForm
                         End If
                         Return ReturnTagtext
                     Catch ex As Exception
-                        Dim ReturnEmptyTagText As String = ""
-                        Return ReturnEmptyTagText
+                        Return ""
                     End Try
                 ElseIf ParameterName.ToLower = "location.endpointx" Then
                     ' Returns Nothing, not "", when the element has no end point. The same holds
@@ -629,8 +622,7 @@ Partial Public Class ParameterXfmrForm
                             ' recursive call: "To Room: Number" reads "Number" from the room.
                             ' Other elements, and instances with no room, reach the final "".
                             Dim ParameterNameOfNewElement As String = ParameterName.Substring("To Room: ".Length)
-                            Dim ReturnValue = GetParameterOrPropertyValue(GoodRoom, ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
-                            Return ReturnValue
+                            Return GetParameterOrPropertyValue(GoodRoom, ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
                         End If
                     Catch ex As Exception
 
@@ -675,8 +667,7 @@ Partial Public Class ParameterXfmrForm
                     Try
                         If GoodRoom IsNot Nothing Then
                             Dim ParameterNameOfNewElement As String = ParameterName.Substring("From Room: ".Length)
-                            Dim ReturnValue = GetParameterOrPropertyValue(GoodRoom, ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
-                            Return ReturnValue
+                            Return GetParameterOrPropertyValue(GoodRoom, ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
                         End If
                     Catch ex As Exception
 
@@ -836,8 +827,7 @@ Partial Public Class ParameterXfmrForm
                         ' The room's own document is passed, which may be a linked one. The
                         ' apostrophe flag is forced to True here whatever the caller asked,
                         ' whereas the To Room, From Room and Space keys pass the caller's flag on.
-                        Dim ReturnValue = GetParameterOrPropertyValue(GoodRoom, ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, True)
-                        Return ReturnValue
+                        Return GetParameterOrPropertyValue(GoodRoom, ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, True)
                     End If
                 ElseIf ParameterName.ToLower.StartsWith("space: ") Then
                     Dim elFamilyInst As Autodesk.Revit.DB.FamilyInstance = TryCast(currentElement, Autodesk.Revit.DB.FamilyInstance)
@@ -911,8 +901,7 @@ Partial Public Class ParameterXfmrForm
                                     Dim ParameterNameOfNewElement As String = ParameterName.Substring("Space: ".Length)
                                     ' The space is fetched again from MyDoc by its id before the
                                     ' recursive read with the prefix removed.
-                                    Dim ReturnValue = GetParameterOrPropertyValue(MyDoc.GetElement(GoodSpace.Id), ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
-                                    Return ReturnValue
+                                    Return GetParameterOrPropertyValue(MyDoc.GetElement(GoodSpace.Id), ParameterNameOfNewElement, DocOfElement, InstanceTypeEither, AddApostropheToNumberStringStartingWithZero)
                                 End If
                             End If
 

@@ -209,9 +209,7 @@ Partial Public Class ParameterXfmrForm
                     RotateOrigin = CurrentLinkTransform.Origin
                     Dim CurrentRotateTransform = Transform.CreateRotationAtPoint(XYZ.BasisZ, RotationAngle, RotateOrigin)
 
-                    Dim RotatedPoint As XYZ
-                    RotatedPoint = CurrentRotateTransform.OfPoint(ShortestPoint)
-                    ShortestPoint = RotatedPoint
+                    ShortestPoint = CurrentRotateTransform.OfPoint(ShortestPoint)
                 End If
 
                 ThisLocation.StartPoint = ShortestPoint
