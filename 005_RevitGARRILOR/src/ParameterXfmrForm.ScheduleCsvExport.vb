@@ -46,14 +46,14 @@ Partial Public Class ParameterXfmrForm
                 End If
             Else
             End If
-            Dim NoExtensionFilePath As String = MyDoc.PathName 'We set the default to point to the project file location
+            Dim ModelPathName As String = MyDoc.PathName 'We set the default to point to the project file location
             Dim UsePath As String
             ' In VB, comparing a string with Nothing treats Nothing as "", so both a missing
             ' central path and an empty one fall back to PathName.
             If CurrentPath <> Nothing Then
                 UsePath = CurrentPath
             Else
-                UsePath = NoExtensionFilePath
+                UsePath = ModelPathName
             End If
             Dim VIndex As Integer
             ' Finds the last "\" or "/" as a 1-based position. For C:\Proj\Model.rvt it is 8, so
@@ -132,18 +132,18 @@ Partial Public Class ParameterXfmrForm
 
         End Try
 
-        ' This local shadows the MyFilePath field. It holds the chosen folder with a trailing
-        ' backslash, while Me.MyFilePath holds the full .csv path per schedule.
-        Dim MyFilePath As String = ""
+        ' The chosen folder, with a trailing backslash. Me.MyFilePath holds the full .csv path
+        ' per schedule.
+        Dim ExportFolderPath As String = ""
         If Result = DialogResult.OK Then
             'Set the file path with file name
             Dim inf As New IO.FileInfo(diag1.FileName)
             Dim myDir As IO.DirectoryInfo = inf.Directory
-            MyFilePath = myDir.FullName
-            If MyFilePath <> "" Then
+            ExportFolderPath = myDir.FullName
+            If ExportFolderPath <> "" Then
                 ' Ensures the schedule name can be appended directly to form a file path.
-                If Microsoft.VisualBasic.Right(MyFilePath, 1) <> "\" Then
-                    MyFilePath = MyFilePath & "\"
+                If Microsoft.VisualBasic.Right(ExportFolderPath, 1) <> "\" Then
+                    ExportFolderPath = ExportFolderPath & "\"
                 End If
 
             Else
@@ -263,7 +263,7 @@ Partial Public Class ParameterXfmrForm
                     Continue For
                 End If
                 'Now that I have the file path ready, I should run my code.
-                Me.MyFilePath = MyFilePath & ChosenSchedule & ".csv"
+                Me.MyFilePath = ExportFolderPath & ChosenSchedule & ".csv"
                 LastUsedExportFilePath = Me.MyFilePath
 
                 Dim HasLogicFilter As Boolean = False
@@ -442,10 +442,10 @@ NewSave1:
                 Dim MyProcessInfo As New ProcessStartInfo
                 MyProcessInfo.UseShellExecute = True
                 ' This opens the export folder, not a .csv file, through the shell.
-                MyProcessInfo.FileName = MyFilePath
+                MyProcessInfo.FileName = ExportFolderPath
                 Process.Start(MyProcessInfo)
             Catch ex As Exception
-                MsgBox("Cannot open location: " & MyFilePath & vbCrLf & "Error: " & ex.ToString & vbCrLf & vbCrLf & "Try running the tool again while the file is not busy.")
+                MsgBox("Cannot open location: " & ExportFolderPath & vbCrLf & "Error: " & ex.ToString & vbCrLf & vbCrLf & "Try running the tool again while the file is not busy.")
 
             End Try
         End If

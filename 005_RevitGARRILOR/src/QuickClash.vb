@@ -44,7 +44,7 @@ Public Class QuickClash
         Dim PrintTechnique As String = "Raster"
         Dim ViewLinksinBlue As String = "1"
         Dim ExcludeReferencePlanes As String = "1"
-        Dim ExcludeBraces As String = "1"
+        Dim ExcludeUnreferencedViewTags As String = "1"
         Dim MaskLines As String = "0"
         Dim ExcludeScopeBox As String = "1"
         Dim ExcludeCropMarkers As String = "1"
@@ -110,8 +110,7 @@ Public Class QuickClash
             Else
                 U.HideScopeBoxes = True
             End If
-            ' ExcludeBraces controls the hiding of unreferenced view tags.
-            If ExcludeBraces = "0" Then
+            If ExcludeUnreferencedViewTags = "0" Then
                 U.HideUnreferencedViewTags = False
             Else
                 U.HideUnreferencedViewTags = True

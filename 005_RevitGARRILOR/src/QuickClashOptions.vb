@@ -209,8 +209,8 @@ Public Class QuickClashOptions
     Private Function GetListofCategoriesAndSubcategories() As List(Of String)
         Dim ListOfCategories As New List(Of String)
         Dim ListOfCategoriesIDs As New List(Of Integer)
-        Dim UserName As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        Dim RFSettingsFolder As String = UserName & "\BradeRia Files\"
+        Dim DocumentsFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        Dim RFSettingsFolder As String = DocumentsFolder & "\BradeRia Files\"
         Dim SettingsFile As String = RFSettingsFolder & "RFSettings.ini"
         If System.IO.File.Exists(SettingsFile) = True Then
             Dim ReadCategories As String = FileRoutines.ReadValueFromIni("DefaultClashCategoryIDs", SettingsFile)
@@ -1242,8 +1242,8 @@ Public Class QuickClashOptions
             End If
         Next
 
-        Dim UserName As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        Dim RFSettingsFolder As String = UserName & "\BradeRia Files\"
+        Dim DocumentsFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        Dim RFSettingsFolder As String = DocumentsFolder & "\BradeRia Files\"
         Dim SettingsFile As String = RFSettingsFolder & "RFSettings.ini"
         FileRoutines.WriteorCreateValueAndIni(SettingsFile, "DefaultClashCategoryIDs", CategoryIDsString)
         If TemporaryViewTemplateCheckBox.Checked = True Then
@@ -1303,8 +1303,8 @@ Public Class QuickClashOptions
     ''' template.
     ''' </summary>
     Private Sub RestoreDefaultsButton_Click(sender As System.Object, e As System.EventArgs) Handles RestoreDefaultsButton.Click
-        Dim UserName As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-        Dim RFSettingsFolder As String = UserName & "\BradeRia Files\"
+        Dim DocumentsFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+        Dim RFSettingsFolder As String = DocumentsFolder & "\BradeRia Files\"
         Dim SettingsFile As String = RFSettingsFolder & "RFSettings.ini"
         FileRoutines.WriteorCreateValueAndIni(SettingsFile, "DefaultClashCategoryIDs", "")
         FileRoutines.WriteorCreateValueAndIni(SettingsFile, "DefaultClashViewTemplate", "")
@@ -1818,18 +1818,18 @@ Public Class QuickClashOptions
         MyText = MyText & "<tr>"
         MyText = MyText & "<td style=""width: 100%; vertical-align: CENTER;"">"
         MyText = MyText & "<ul>"
-        Dim ViewNameCount As String = ""
+        Dim PreviousViewName As String = ""
         For Each CurrentItem As ClashTypesPerView In CompiledListOfAllClashTypesPerView
             ' Records are sorted by view, so each view opens one nested list, closed when the next
             ' view begins and after the loop.
-            If CurrentItem.ViewName <> ViewNameCount Then
-                If ViewNameCount <> "" Then
+            If CurrentItem.ViewName <> PreviousViewName Then
+                If PreviousViewName <> "" Then
                     MyText = MyText & "</ul></li>"
                 End If
                 MyText = MyText & "<li>" & CurrentItem.ViewName & "<ul>"
             End If
             MyText = MyText & "<li>" & CurrentItem.ClashType & "</li>"
-            ViewNameCount = CurrentItem.ViewName
+            PreviousViewName = CurrentItem.ViewName
         Next
         MyText = MyText & "</ul></li>"
         MyText = MyText & "</ul>"
