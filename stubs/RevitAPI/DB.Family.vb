@@ -454,8 +454,7 @@ Namespace Autodesk.Revit.DB
             mDoc.Touch(mDoc.ProjectInformation) ' the family's data has no element here: so the change counts, and the commit marks the document modified
         End Sub
         Private Shared Function Copy(def As Definition, name As String, group As BuiltInParameterGroup) As Definition
-            Dim d As New Definition(name) With {.mDataType = def.GetDataType(), .mGroup = group}
-            Return d
+            Return New Definition(name) With {.mDataType = def.GetDataType(), .mGroup = group}
         End Function
 
         Public Function AddParameter(familyDefinition As ExternalDefinition, parameterGroup As BuiltInParameterGroup, isInstance As Boolean) As FamilyParameter
