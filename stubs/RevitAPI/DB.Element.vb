@@ -79,7 +79,7 @@ Namespace Autodesk.Revit.DB
                     Dim spe = Element.Document.Elements.Values.OfType(Of SharedParameterElement)().FirstOrDefault(Function(e) e.mGuid = Definition.mGuid)
                     If spe IsNot Nothing Then Return spe.Id
                 End If
-                Return If(bip <> BuiltInParameter.INVALID, New ElementId(bip), New ElementId(-1L))
+                Return If(bip <> BuiltInParameter.INVALID, New ElementId(bip), ElementId.InvalidElementId)
             End Get
         End Property
 

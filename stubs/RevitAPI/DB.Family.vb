@@ -300,7 +300,7 @@ Namespace Autodesk.Revit.DB
                 Return mDefinition
             End Get
         End Property
-        Public ReadOnly Property Id As ElementId = New ElementId(-1L)
+        Public ReadOnly Property Id As ElementId = ElementId.InvalidElementId
         Public ReadOnly Property IsInstance As Boolean
             Get
                 Return mInstance
