@@ -1,5 +1,5 @@
 ' Stand-in for the host API's members that the ParameterXfmr tools (005: the Parameter Transformer's Excel, transform,
-' purge and clash jobs, Display Clashes, RF Automation) call (Autodesk.Revit.DB): connectors and fittings, groups, element
+' purge and clash jobs, Display Clashes, RF Automation) call (Autodesk.Revit.DB): connectors and fittings, element
 ' filters by box and solid, graphic overrides, temporary view modes, revision clouds, worksharing and PDF options.
 Imports System.Runtime.CompilerServices
 Imports Autodesk.Revit.DB
