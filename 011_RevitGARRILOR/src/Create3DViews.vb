@@ -61,14 +61,14 @@ Imports System.Windows.Forms
 
             Dim genFunctions As GeneralTools = New GeneralTools
             Dim elementCollector As ElementSet = genFunctions.GetElementSetFromCategory(doc, BuiltInCategory.OST_RvtLinks)
-            Dim camera As Element
-            Dim boxSection As BoundingBoxXYZ = Nothing
+            Dim linkElement As Element
+            Dim linkBox As BoundingBoxXYZ = Nothing
             ' Only the first element of the set is used, because Exit For runs whether or not
             ' BoundingBox threw. Its box in the active view widens the default extents further
             ' down.
-            For Each camera In elementCollector
+            For Each linkElement In elementCollector
                 Try
-                    boxSection = camera.BoundingBox(doc.ActiveView())
+                    linkBox = linkElement.BoundingBox(doc.ActiveView())
                 Catch ex As Exception
                     MsgBox(ex.Message)
                 End Try
@@ -77,8 +77,8 @@ Imports System.Windows.Forms
 
             Dim referenceCollector As ElementSet = genFunctions.GetElementSetFromCategory(doc, BuiltInCategory.OST_Levels)
 
-            Dim useAllPoints As Boolean = False
-            Dim outOfBuilding As Boolean = False
+            Dim levelOnlyMode As Boolean = False
+            Dim ceilingMode As Boolean = False
             Dim putRoofAbove As Boolean = False
             Dim putItemsInBox As Boolean = False
             Dim putSelectedItemsInBox As Boolean = False
@@ -89,12 +89,12 @@ Imports System.Windows.Forms
             If message.Contains("ShowCutPlane") Then
                 showCutPlane = True
             End If
-            ' Only one mode can be active. "LevelOnly ShowCutPlane" would not set useAllPoints,
+            ' Only one mode can be active. "LevelOnly ShowCutPlane" would not set levelOnlyMode,
             ' because this test needs an exact match.
             If message = "LevelOnly" Then
-                useAllPoints = True
+                levelOnlyMode = True
             ElseIf message = "Ceiling" Then
-                outOfBuilding = True
+                ceilingMode = True
             ElseIf message.Contains("DrawBox") Then
                 putItemsInBox = True
             ElseIf message = "SelectedItems" Then
@@ -307,11 +307,11 @@ Imports System.Windows.Forms
             Dim newX32 As Double = 300
             Dim newY31 As Double = -100
             Dim newY32 As Double = 300
-            Dim adviseString As String = ""
+            Dim activeLevelName As String = ""
 
             If doc.ActiveView.GenLevel IsNot Nothing Then
 
-                adviseString = doc.ActiveView.GenLevel.Name
+                activeLevelName = doc.ActiveView.GenLevel.Name
 
 
                 Dim haveFirst As Boolean = True
@@ -334,18 +334,18 @@ Imports System.Windows.Forms
                                 newX32 = boundingBox.Max.X
                                 newY31 = boundingBox.Min.Y
                                 newY32 = boundingBox.Max.Y
-                                If boxSection IsNot Nothing Then
-                                    If boxSection.Min.X < newX31 Then
-                                        newX31 = boxSection.Min.X
+                                If linkBox IsNot Nothing Then
+                                    If linkBox.Min.X < newX31 Then
+                                        newX31 = linkBox.Min.X
                                     End If
-                                    If boxSection.Min.Y < newY31 Then
-                                        newY31 = boxSection.Min.Y
+                                    If linkBox.Min.Y < newY31 Then
+                                        newY31 = linkBox.Min.Y
                                     End If
-                                    If boxSection.Max.X > newX32 Then
-                                        newX32 = boxSection.Max.X
+                                    If linkBox.Max.X > newX32 Then
+                                        newX32 = linkBox.Max.X
                                     End If
-                                    If boxSection.Max.Y > newY32 Then
-                                        newY32 = boxSection.Max.Y
+                                    If linkBox.Max.Y > newY32 Then
+                                        newY32 = linkBox.Max.Y
                                     End If
                                 End If
                                 haveFirst = False
@@ -385,8 +385,8 @@ Imports System.Windows.Forms
                     ' In the four named modes, only the level named like the active view's level
                     ' gets a view. Without a generated level, every level gets one, even in pick
                     ' mode.
-                    If (useAllPoints Or outOfBuilding Or putItemsInBox Or putSelectedItemsInBox) And Not adviseString = "" Then
-                        If Not referenceLevel.Name = adviseString Then
+                    If (levelOnlyMode Or ceilingMode Or putItemsInBox Or putSelectedItemsInBox) And Not activeLevelName = "" Then
+                        If Not referenceLevel.Name = activeLevelName Then
                             Continue For
                         End If
                     End If
@@ -396,7 +396,7 @@ Imports System.Windows.Forms
                     newTransaction.Start()
                     view3d = View3D.CreateIsometric(doc, drawingType)
 
-                    Dim forceDrag As Boolean = False
+                    Dim restoreCropRegion As Boolean = False
                     Dim camelement As Element = doc.GetElement(view3d.GetTypeId())
 
                     Dim typeId As ICollection(Of ElementId) = New List(Of ElementId)
@@ -428,14 +428,14 @@ Imports System.Windows.Forms
                         If pb IsNot Nothing Then
 
                             ' If the 3D type shows the crop region, it is switched off and the
-                            ' view is recreated, so the new view is made without it. forceDrag
+                            ' view is recreated, so the new view is made without it. restoreCropRegion
                             ' restores the type value to 1 before commit. pb is only read there
-                            ' when forceDrag is set.
+                            ' when restoreCropRegion is set.
                             If pb.AsInteger() = 1 Then
                                 If Not pb.IsReadOnly Then
                                     'Let's try deleting this view camera type and redo
 
-                                    forceDrag = True
+                                    restoreCropRegion = True
                                     pb.[Set](0)
                                     doc.Delete(view3d.Id)
                                     view3d = View3D.CreateIsometric(doc, drawingType)
@@ -458,7 +458,7 @@ Imports System.Windows.Forms
                     Dim viewName As String
                     If putItemsInBox Or putSelectedItemsInBox Then
                         viewName = "Custom_Section Box_" & uiapp.Application.Username.ToString()
-                    ElseIf outOfBuilding Then
+                    ElseIf ceilingMode Then
                         viewName = referenceLevel.Name & "_RCP Section Box_" & uiapp.Application.Username.ToString()
                     Else
                         viewName = referenceLevel.Name & "_Section Box_" & uiapp.Application.Username.ToString()
@@ -480,7 +480,7 @@ Imports System.Windows.Forms
                     ' Ceiling mode starts the box 7.5 ft above the level.
                     Dim lowerZ As Double = referenceLevel.ProjectElevation
 
-                    If outOfBuilding Then
+                    If ceilingMode Then
                         lowerZ = referenceLevel.ProjectElevation + 7.5
                     End If
                     If pickBox IsNot Nothing Then
@@ -519,13 +519,13 @@ Imports System.Windows.Forms
 
                     ' For example, with levels at 0 and 10 ft: LevelOnly gives 0 to 9.5, Ceiling
                     ' gives 7.5 to 9.5, and the default mode gives 0 to 10.
-                    If (outOfBuilding) Or useAllPoints Then
+                    If (ceilingMode) Or levelOnlyMode Then
                         upperZ = upperZ - 0.5
                     End If
 
                     ' Ceiling mode keeps the box from inverting. If the next level is 7 ft up,
                     ' upperZ becomes 6.5, which is below 7.5, so it is replaced by 10.5.
-                    If outOfBuilding Then
+                    If ceilingMode Then
                         If upperZ < lowerZ Then
                             upperZ = lowerZ + 3
                         End If
@@ -623,7 +623,7 @@ Imports System.Windows.Forms
                     Catch exH As Exception
                     End Try
 
-                    If forceDrag Then
+                    If restoreCropRegion Then
                         pb.[Set](1)
 
                     End If
