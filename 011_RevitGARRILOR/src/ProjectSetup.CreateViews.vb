@@ -286,11 +286,11 @@ Partial Public Class ProjectSetup
                         If PlaceViewOnSheetCheckBox.Checked = True Then
                             ' Check and see if the new view should be on a certain sheet already, if so, place it
                             Dim SheetCollector = New FilteredElementCollector(MyDoc)
-                            Dim TitleBlockFilter As ElementCategoryFilter = New ElementCategoryFilter(BuiltInCategory.OST_Sheets)
+                            Dim SheetFilter As ElementCategoryFilter = New ElementCategoryFilter(BuiltInCategory.OST_Sheets)
                             ' The inverted class filter drops element types, leaving sheet
                             ' instances only.
                             Dim CollectorTypeFilter As ElementClassFilter = New ElementClassFilter(GetType(ElementType), True)
-                            Dim LogicAndFilter As LogicalAndFilter = New LogicalAndFilter(TitleBlockFilter, CollectorTypeFilter)
+                            Dim LogicAndFilter As LogicalAndFilter = New LogicalAndFilter(SheetFilter, CollectorTypeFilter)
                             Dim AvailSheets As ICollection(Of Element) = SheetCollector.WherePasses(LogicAndFilter).ToElements()
 
                             For Each s In AvailSheets

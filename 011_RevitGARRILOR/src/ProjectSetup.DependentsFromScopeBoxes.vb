@@ -166,7 +166,7 @@ ViewNameExists_Continue:
 
     Private Sub CopyScopeBoxesFromListOfNames(ListOfScopeBoxNames As List(Of String))
         Dim myMod1Document As Document = GetDocumentFromDocumentName(LinkedModelComboBox.Text)
-        Dim AllViews As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_VolumeOfInterest, myMod1Document)
+        Dim AllScopeBoxes As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_VolumeOfInterest, myMod1Document)
         Dim myCopyFromPoint As New XYZ(0, 0, 0)
         Dim angle As Double = 0.0
         Dim myRotationTransform As Transform
@@ -211,7 +211,7 @@ ViewNameExists_Continue:
         Dim myListIDS As New List(Of ElementId)
         ' Each name takes the first scope box with that name; names with no match are skipped.
         For Each Item As String In ListOfScopeBoxNames
-            For Each element As Element In AllViews
+            For Each element As Element In AllScopeBoxes
                 If element.Name = Item Then
                     myListIDS.Add(element.Id)
                     Exit For

@@ -365,17 +365,17 @@ Partial Public Class ProjectSetup
 
         Dim LinkDoc As Autodesk.Revit.DB.Document = GetDocumentFromDocumentName(LinkedModelComboBox.Text)
         Dim GenTools As New GeneralTools
-        Dim revleafs As ICollection(Of Autodesk.Revit.DB.Element)
+        Dim linkedSheetList As ICollection(Of Autodesk.Revit.DB.Element)
         Dim lscollector As New Autodesk.Revit.DB.FilteredElementCollector(LinkDoc)
         Dim categoryFilter As New Autodesk.Revit.DB.ElementCategoryFilter(BuiltInCategory.OST_Sheets)
-        ' The inverted class filter drops ElementType, so revleafs holds only sheet instances from
+        ' The inverted class filter drops ElementType, so linkedSheetList holds only sheet instances from
         ' the linked model.
         Dim typeFilterExclude As New Autodesk.Revit.DB.ElementClassFilter(GetType(ElementType), True)
         Dim lsFilter As New Autodesk.Revit.DB.LogicalAndFilter(categoryFilter, typeFilterExclude)
 
-        revleafs = lscollector.WherePasses(lsFilter).ToElements()
+        linkedSheetList = lscollector.WherePasses(lsFilter).ToElements()
 
-        Dim MySheetList As System.Collections.Generic.ICollection(Of Autodesk.Revit.DB.Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_Views, LinkDoc)
+        Dim MyViewList As System.Collections.Generic.ICollection(Of Autodesk.Revit.DB.Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_Views, LinkDoc)
         DoneInitializing = False
         LinkedDependentViewsForReferenceDataGridView.Rows.Clear()
         LinkedViewPlansForCreateTabDataGridView.Rows.Clear()
@@ -385,7 +385,7 @@ Partial Public Class ProjectSetup
         ProgressBottomLabel.Text = "Gathering Linked View Data.."
         ' The maximum equals the number of collected views, and Value rises by one per element, so
         ' it reaches the maximum only if the loop completes.
-        ProgressBarBottom.Maximum = MySheetList.Count
+        ProgressBarBottom.Maximum = MyViewList.Count
         ProgressBottomLabel.Visible = True
         ProgressBarBottom.Visible = True
         ProgressBottomLabel.Refresh()
@@ -393,7 +393,7 @@ Partial Public Class ProjectSetup
 
 
         ProgressBarBottom.Value = 0
-        For Each SingleElement In MySheetList
+        For Each SingleElement In MyViewList
             ProgressBarBottom.Value += 1
             ' Every 5 elements the bar repaints and DoEvents lets pending UI messages run. Without
             ' this, the cancel button click would not be processed until the loop ended.
@@ -446,7 +446,7 @@ Partial Public Class ProjectSetup
                         If ComputeViewportLocations = True Then
                             ' The first sheet whose number equals the view's sheet number is used.
                             ' The search is linear and repeated for each placed view.
-                            For Each sh In revleafs
+                            For Each sh In linkedSheetList
                                 Dim vsh As Autodesk.Revit.DB.ViewSheet = TryCast(sh, Autodesk.Revit.DB.ViewSheet)
                                 If vsh.SheetNumber = DisplayName Then
                                     thesheet = vsh

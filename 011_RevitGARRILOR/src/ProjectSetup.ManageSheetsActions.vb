@@ -309,14 +309,14 @@ Partial Public Class ProjectSetup
                                         ' The Site category is hidden in the view and its primary
                                         ' view, and is shown again after the viewport is recreated
                                         ' wherever it was shown before.
-                                        Dim annocropviscatego As Category = progcats(BuiltInCategory.OST_Site)
-                                        If annocropviscatego IsNot Nothing Then
-                                            origSiteHidden = thisView.GetCategoryHidden(annocropviscatego.Id)
-                                            thisView.SetCategoryHidden(annocropviscatego.Id, True)
+                                        Dim siteCategory As Category = progcats(BuiltInCategory.OST_Site)
+                                        If siteCategory IsNot Nothing Then
+                                            origSiteHidden = thisView.GetCategoryHidden(siteCategory.Id)
+                                            thisView.SetCategoryHidden(siteCategory.Id, True)
                                             If origPrimaryViewIfExists <> noneElementId Then
                                                 Dim primaryView As View = MyDoc.GetElement(origPrimaryViewIfExists)
-                                                origPrimarySiteHidden = primaryView.GetCategoryHidden(annocropviscatego.Id)
-                                                primaryView.SetCategoryHidden(annocropviscatego.Id, True)
+                                                origPrimarySiteHidden = primaryView.GetCategoryHidden(siteCategory.Id)
+                                                primaryView.SetCategoryHidden(siteCategory.Id, True)
                                             End If
                                         End If
                                     Catch ex As Exception
@@ -363,12 +363,12 @@ Partial Public Class ProjectSetup
                                         End If
                                     End If
                                     Try
-                                        Dim annocropviscatego As Category = progcats(BuiltInCategory.OST_Site)
-                                        If annocropviscatego IsNot Nothing Then
-                                            If Not origSiteHidden Then thisView.SetCategoryHidden(annocropviscatego.Id, False)
+                                        Dim siteCategory As Category = progcats(BuiltInCategory.OST_Site)
+                                        If siteCategory IsNot Nothing Then
+                                            If Not origSiteHidden Then thisView.SetCategoryHidden(siteCategory.Id, False)
                                             If origPrimaryViewIfExists <> noneElementId AndAlso Not origPrimarySiteHidden Then
                                                 Dim primaryView As View = MyDoc.GetElement(origPrimaryViewIfExists)
-                                                primaryView.SetCategoryHidden(annocropviscatego.Id, False)
+                                                primaryView.SetCategoryHidden(siteCategory.Id, False)
                                             End If
                                         End If
                                     Catch ex As Exception

@@ -88,9 +88,9 @@ Partial Public Class ProjectSetup
             Dim LevelRowCounter As Integer = 0
             Dim GridRowCounter As Integer = 5
 
-            ' ViewColumnStart is used as the first data row number, not a column. Grid row 0 lands
+            ' DataRowStart is the first data row number. Grid row 0 lands
             ' in row 3 and grid row 4 in row 7.
-            Dim ViewColumnStart As Integer = 3
+            Dim DataRowStart As Integer = 3
 
             ' The sheet is activated first because Range.Select works only on the active sheet.
             TargetSheet.Activate()
@@ -107,15 +107,15 @@ Partial Public Class ProjectSetup
             Try
                 RowCounter = 0
                 ' clear ALL views per project
-                Do While CStr(TargetSheet.Range("C" & RowCounter + ViewColumnStart).Value) <> ""
-                    TargetSheet.Range("C" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("D" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("E" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("F" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("G" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("H" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("I" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("J" & RowCounter + ViewColumnStart).Value = ""
+                Do While CStr(TargetSheet.Range("C" & RowCounter + DataRowStart).Value) <> ""
+                    TargetSheet.Range("C" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("D" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("E" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("F" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("G" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("H" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("I" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("J" & RowCounter + DataRowStart).Value = ""
 
                     RowCounter = RowCounter + 1
                 Loop
@@ -129,43 +129,43 @@ Partial Public Class ProjectSetup
                 For rowCount As Integer = 0 To ViewsPerProjectDataGrid.Rows.Count - 2
                     ' View columns take FormattedValue, the text shown in the grid, while the
                     ' sheet columns below take the raw cell Value.
-                    TargetSheet.Range("C" & RowCounter + ViewColumnStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(0).FormattedValue
-                    TargetSheet.Range("D" & RowCounter + ViewColumnStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(1).FormattedValue
-                    TargetSheet.Range("E" & RowCounter + ViewColumnStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(2).FormattedValue
-                    TargetSheet.Range("F" & RowCounter + ViewColumnStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(3).FormattedValue
-                    TargetSheet.Range("G" & RowCounter + ViewColumnStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(4).FormattedValue
-                    TargetSheet.Range("H" & RowCounter + ViewColumnStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(5).FormattedValue
-                    TargetSheet.Range("I" & RowCounter + ViewColumnStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(6).FormattedValue
-                    TargetSheet.Range("J" & RowCounter + ViewColumnStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(7).FormattedValue
+                    TargetSheet.Range("C" & RowCounter + DataRowStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(0).FormattedValue
+                    TargetSheet.Range("D" & RowCounter + DataRowStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(1).FormattedValue
+                    TargetSheet.Range("E" & RowCounter + DataRowStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(2).FormattedValue
+                    TargetSheet.Range("F" & RowCounter + DataRowStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(3).FormattedValue
+                    TargetSheet.Range("G" & RowCounter + DataRowStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(4).FormattedValue
+                    TargetSheet.Range("H" & RowCounter + DataRowStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(5).FormattedValue
+                    TargetSheet.Range("I" & RowCounter + DataRowStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(6).FormattedValue
+                    TargetSheet.Range("J" & RowCounter + DataRowStart).Value = ViewsPerProjectDataGrid.Rows(rowCount).Cells(7).FormattedValue
                     RowCounter = RowCounter + 1
                 Next
 
                 RowCounter = 0
 
                 ' clear ALL views per Level
-                Do While CStr(TargetSheet.Range("K" & RowCounter + ViewColumnStart).Value) <> ""
-                    TargetSheet.Range("K" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("L" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("M" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("N" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("O" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("P" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("Q" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("R" & RowCounter + ViewColumnStart).Value = ""
+                Do While CStr(TargetSheet.Range("K" & RowCounter + DataRowStart).Value) <> ""
+                    TargetSheet.Range("K" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("L" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("M" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("N" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("O" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("P" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("Q" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("R" & RowCounter + DataRowStart).Value = ""
                     RowCounter = RowCounter + 1
                 Loop
 
                 RowCounter = 0
                 ' Write view data back to excel
                 For rowCount As Integer = 0 To ViewsPerLevelDataGrid.Rows.Count - 2
-                    TargetSheet.Range("K" & RowCounter + ViewColumnStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(0).FormattedValue
-                    TargetSheet.Range("L" & RowCounter + ViewColumnStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(1).FormattedValue
-                    TargetSheet.Range("M" & RowCounter + ViewColumnStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(2).FormattedValue
-                    TargetSheet.Range("N" & RowCounter + ViewColumnStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(3).FormattedValue
-                    TargetSheet.Range("O" & RowCounter + ViewColumnStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(4).FormattedValue
-                    TargetSheet.Range("P" & RowCounter + ViewColumnStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(5).FormattedValue
-                    TargetSheet.Range("Q" & RowCounter + ViewColumnStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(6).FormattedValue
-                    TargetSheet.Range("R" & RowCounter + ViewColumnStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(7).FormattedValue
+                    TargetSheet.Range("K" & RowCounter + DataRowStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(0).FormattedValue
+                    TargetSheet.Range("L" & RowCounter + DataRowStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(1).FormattedValue
+                    TargetSheet.Range("M" & RowCounter + DataRowStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(2).FormattedValue
+                    TargetSheet.Range("N" & RowCounter + DataRowStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(3).FormattedValue
+                    TargetSheet.Range("O" & RowCounter + DataRowStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(4).FormattedValue
+                    TargetSheet.Range("P" & RowCounter + DataRowStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(5).FormattedValue
+                    TargetSheet.Range("Q" & RowCounter + DataRowStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(6).FormattedValue
+                    TargetSheet.Range("R" & RowCounter + DataRowStart).Value = ViewsPerLevelDataGrid.Rows(rowCount).Cells(7).FormattedValue
                     RowCounter = RowCounter + 1
                 Next
             Catch ex As Exception
@@ -177,9 +177,9 @@ Partial Public Class ProjectSetup
                 RowCounter = 0
 
                 ' clear all
-                Do While CStr(TargetSheet.Range("S" & RowCounter + ViewColumnStart).Value) <> ""
-                    TargetSheet.Range("S" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("T" & RowCounter + ViewColumnStart).Value = ""
+                Do While CStr(TargetSheet.Range("S" & RowCounter + DataRowStart).Value) <> ""
+                    TargetSheet.Range("S" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("T" & RowCounter + DataRowStart).Value = ""
                     RowCounter = RowCounter + 1
                 Loop
 
@@ -187,25 +187,25 @@ Partial Public Class ProjectSetup
 
                 ' Write sheet data back to excel
                 For rowCount As Integer = 0 To SheetsPerProjectDataGrid.Rows.Count - 2
-                    TargetSheet.Range("S" & RowCounter + ViewColumnStart).Value = SheetsPerProjectDataGrid.Rows(rowCount).Cells(0).Value
-                    TargetSheet.Range("T" & RowCounter + ViewColumnStart).Value = SheetsPerProjectDataGrid.Rows(rowCount).Cells(1).Value
+                    TargetSheet.Range("S" & RowCounter + DataRowStart).Value = SheetsPerProjectDataGrid.Rows(rowCount).Cells(0).Value
+                    TargetSheet.Range("T" & RowCounter + DataRowStart).Value = SheetsPerProjectDataGrid.Rows(rowCount).Cells(1).Value
                     RowCounter = RowCounter + 1
                 Next
 
                 ' repeat for sheets per level
                 RowCounter = 0
                 ' clear all
-                Do While CStr(TargetSheet.Range("V" & RowCounter + ViewColumnStart).Value) <> ""
-                    TargetSheet.Range("V" & RowCounter + ViewColumnStart).Value = ""
-                    TargetSheet.Range("W" & RowCounter + ViewColumnStart).Value = ""
+                Do While CStr(TargetSheet.Range("V" & RowCounter + DataRowStart).Value) <> ""
+                    TargetSheet.Range("V" & RowCounter + DataRowStart).Value = ""
+                    TargetSheet.Range("W" & RowCounter + DataRowStart).Value = ""
                     RowCounter = RowCounter + 1
                 Loop
 
                 RowCounter = 0
                 ' Write sheet data back to excel
                 For rowCount As Integer = 0 To SheetsPerLevelDataGrid.Rows.Count - 2
-                    TargetSheet.Range("V" & RowCounter + ViewColumnStart).Value = SheetsPerLevelDataGrid.Rows(rowCount).Cells(0).Value
-                    TargetSheet.Range("W" & RowCounter + ViewColumnStart).Value = SheetsPerLevelDataGrid.Rows(rowCount).Cells(1).Value
+                    TargetSheet.Range("V" & RowCounter + DataRowStart).Value = SheetsPerLevelDataGrid.Rows(rowCount).Cells(0).Value
+                    TargetSheet.Range("W" & RowCounter + DataRowStart).Value = SheetsPerLevelDataGrid.Rows(rowCount).Cells(1).Value
                     RowCounter = RowCounter + 1
                 Next
 

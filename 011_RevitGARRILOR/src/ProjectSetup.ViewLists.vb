@@ -410,18 +410,18 @@ Partial Public Class ProjectSetup
 
 
                                                     Try
-                                                        Dim SpotBorders = MyDocCategories.Item(BuiltInCategory.OST_ViewportBorders)
+                                                        Dim ViewportBorders = MyDocCategories.Item(BuiltInCategory.OST_ViewportBorders)
 
-                                                        If SpotBorders IsNot Nothing Then
+                                                        If ViewportBorders IsNot Nothing Then
                                                             ' Viewport borders are hidden as well, on the view
                                                             ' and on its primary view. If the category is
                                                             ' missing or hiding fails, the position is still
                                                             ' read.
-                                                            ListedView.SetCategoryHidden(SpotBorders.Id, True)
+                                                            ListedView.SetCategoryHidden(ViewportBorders.Id, True)
 
                                                             If ViewPrimaryID <> ElementIDInvalid Then
                                                                 Dim ViewPrimary = TryCast(MyDoc.GetElement(ViewPrimaryID), View)
-                                                                ViewPrimary.SetCategoryHidden(SpotBorders.Id, True)
+                                                                ViewPrimary.SetCategoryHidden(ViewportBorders.Id, True)
                                                             End If
                                                         End If
 

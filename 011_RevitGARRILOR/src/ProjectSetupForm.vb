@@ -22,10 +22,10 @@ Partial Public Class ProjectSetup
         If DoneInitializing = True Then
             Dim CopiedElements As DocumentSet = New DocumentSet
 
-            Dim fTreesInView As Autodesk.Revit.DB.FilteredElementCollector
-            fTreesInView = New FilteredElementCollector(MyDoc)
-            Dim treesInView As IList(Of Element) = fTreesInView.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkType)).ToElements()
-            For Each element As Element In treesInView
+            Dim linkTypeCollector As Autodesk.Revit.DB.FilteredElementCollector
+            linkTypeCollector = New FilteredElementCollector(MyDoc)
+            Dim linkTypes As IList(Of Element) = linkTypeCollector.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkType)).ToElements()
+            For Each element As Element In linkTypes
                 ' Each link type has its own Try, so a link type that throws does not stop the
                 ' others from being checked.
                 Try
@@ -76,10 +76,10 @@ Partial Public Class ProjectSetup
             DoneInitializing = True
             Dim CopiedElements As DocumentSet = New DocumentSet
 
-            Dim fTreesInView As Autodesk.Revit.DB.FilteredElementCollector
-            fTreesInView = New FilteredElementCollector(MyDoc)
-            Dim treesInView As IList(Of Element) = fTreesInView.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkType)).ToElements()
-            For Each element As Element In treesInView
+            Dim linkTypeCollector As Autodesk.Revit.DB.FilteredElementCollector
+            linkTypeCollector = New FilteredElementCollector(MyDoc)
+            Dim linkTypes As IList(Of Element) = linkTypeCollector.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkType)).ToElements()
+            For Each element As Element In linkTypes
                 Try
                     Dim ril As RevitLinkType = TryCast(element, RevitLinkType)
                     For Each subDoc As Document In MyApp.Application.Documents
@@ -310,15 +310,15 @@ Partial Public Class ProjectSetup
         For Each Row As DataGridViewRow In ScopeBoxDataGrid.Rows
             If Row.Cells(1).Value IsNot Nothing And Row.Cells(0).Value IsNot Nothing Then
                 If Row.Cells(1).Value <> "" And Row.Cells(0).Value <> "" Then
-                    Dim DesiredNewScopeBoxName As String = Row.Cells(0).Value.ToString
-                    Dim DesiredOldScopeBoxName As String = Row.Cells(1).Value.ToString
+                    Dim ExistingScopeBoxName As String = Row.Cells(0).Value.ToString
+                    Dim NewScopeBoxName As String = Row.Cells(1).Value.ToString
 
                     Dim ScopeBoxCollection As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_VolumeOfInterest, MyDoc)
 
                     For Each ScopeBox In ScopeBoxCollection
-                        If ScopeBox.Name = DesiredNewScopeBoxName Then
+                        If ScopeBox.Name = ExistingScopeBoxName Then
                             Dim nameParam As Parameter = ScopeBox.Parameter(BuiltInParameter.DATUM_TEXT)
-                            nameParam.Set(DesiredOldScopeBoxName)
+                            nameParam.Set(NewScopeBoxName)
                             Exit For
                         End If
                     Next
@@ -432,11 +432,11 @@ Partial Public Class ProjectSetup
             Dim MatchLinesLinkedModel As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_MatchLine, LinkedModelDoc)
 
             Dim search As New XYZ(0, 0, 0)
-            Dim _filterTrees As Autodesk.Revit.DB.FilteredElementCollector
-            _filterTrees = New FilteredElementCollector(MyDoc)
-            Dim _treesInView As IList(Of Element) = _filterTrees.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkInstance)).ToElements()
+            Dim _linkCollector As Autodesk.Revit.DB.FilteredElementCollector
+            _linkCollector = New FilteredElementCollector(MyDoc)
+            Dim _linkInstances As IList(Of Element) = _linkCollector.OfCategory(BuiltInCategory.OST_RvtLinks).OfClass(GetType(RevitLinkInstance)).ToElements()
             Dim _Transform As Transform
-            For Each _element As Element In _treesInView
+            For Each _element As Element In _linkInstances
                 Try
                     Dim _ril As RevitLinkInstance = TryCast(_element, RevitLinkInstance)
                     If _ril IsNot Nothing Then
