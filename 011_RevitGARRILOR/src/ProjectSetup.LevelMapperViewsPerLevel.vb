@@ -229,7 +229,7 @@ Partial Public Class ProjectSetup
             ' and that is what the check below relies on.
             ReDim Preserve blockTypeArray(blockTypeCount)
             ' Each entry reads "Family: Type".
-            blockTypeArray(blockTypeCount) = CStr(TB.Family.Name & ": " & TB.Name)
+            blockTypeArray(blockTypeCount) = TB.Family.Name & ": " & TB.Name
             blockTypeCount += 1
         Next
 

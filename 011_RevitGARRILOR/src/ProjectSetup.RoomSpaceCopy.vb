@@ -329,13 +329,13 @@ Partial Public Class ProjectSetup
 
                     areaNoEndString = "S21"
                     newSpace.Number = linkedSpace.Number
-                    newSpace.Name = CStr(linkedSpace.Name)
+                    newSpace.Name = linkedSpace.Name
                     areaNoEndString = "S22"
                     ' When the name contains the number, as many characters as the number has are
                     ' cut from the end of the room name, wherever the number appears. Example:
                     ' "Office 101" with number "101" becomes "Office".
-                    If InStr(newSpace.Name, CStr(newSpace.Number)) <> 0 Then
-                        newSpace.Name = linkedSpace.Name.Substring(0, Len(linkedSpace.Name) - Len(CStr(linkedSpace.Number))).Trim
+                    If InStr(newSpace.Name, newSpace.Number) <> 0 Then
+                        newSpace.Name = linkedSpace.Name.Substring(0, Len(linkedSpace.Name) - Len(linkedSpace.Number)).Trim
                     End If
 
                     areaNoEndString = "S23"
@@ -514,10 +514,10 @@ jumpNext:
                     errorLine = "E6"
                     newSpace2.Number = oldSpace.Number
                     errorLine = "E7"
-                    newSpace2.Name = CStr(oldSpace.Name)
+                    newSpace2.Name = oldSpace.Name
                     errorLine = "E8"
-                    If InStr(newSpace2.Name, CStr(newSpace2.Number)) <> 0 Then
-                        newSpace2.Name = oldSpace.Name.Substring(0, Len(oldSpace.Name) - Len(CStr(oldSpace.Number))).Trim
+                    If InStr(newSpace2.Name, newSpace2.Number) <> 0 Then
+                        newSpace2.Name = oldSpace.Name.Substring(0, Len(oldSpace.Name) - Len(oldSpace.Number)).Trim
                     End If
 
                     errorLine = "E9"
