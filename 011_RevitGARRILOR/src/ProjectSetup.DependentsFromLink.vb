@@ -254,7 +254,7 @@ Partial Public Class ProjectSetup
                 Dim CurrentView As View = CType(MyDoc.GetElement(CurrentViewElementId), View)
                 ' The grid's name must still equal the view's current name, so a row whose view
                 ' was renamed since the grid was filled is skipped without creating dependents.
-                If Selectedrow.Cells(0).Value.ToString = CType(CurrentView, Element).Name Then
+                If Selectedrow.Cells(0).Value.ToString = CurrentView.Name Then
                     For Each row As System.Windows.Forms.DataGridViewRow In DependentNamesDataGridView.Rows
                         If row.Cells(0).Value Is Nothing Then
                             Continue For
@@ -270,11 +270,11 @@ Partial Public Class ProjectSetup
                             ' The name is "<parent name> - <suffix>". If the name is rejected, the
                             ' new dependent is deleted, a warning is recorded, and the next name
                             ' row is tried, so no unnamed duplicate is left in the transaction.
-                            CType(DependentView, Element).Name = CType(CurrentView, Element).Name & " - " & row.Cells(0).Value.ToString
+                            DependentView.Name = CurrentView.Name & " - " & row.Cells(0).Value.ToString
                         Catch ex As Exception
                             'dependent view name already exists for some elements
                             'lets just delete this view and go to next dependent view name
-                            MyDoc.Delete(CType(DependentView, Element).Id)
+                            MyDoc.Delete(DependentView.Id)
                             WarningMessage = "Dependent view name already exists for some elements.  Duplicate views were not created."
                             Continue For
                         End Try
@@ -322,7 +322,7 @@ Partial Public Class ProjectSetup
                                             End If
 
                                             Try
-                                                If CType(CurrentLinkedDocCastView, Element).Name = CurrentViewName Then
+                                                If CurrentLinkedDocCastView.Name = CurrentViewName Then
                                                     'found it.  set the crop region
                                                     Try
                                                         Dim LinkedCropBox As BoundingBoxXYZ = CurrentLinkedDocCastView.CropBox
@@ -348,12 +348,12 @@ Partial Public Class ProjectSetup
                                                                             ' The first match supplies the transform, and later
                                                                             ' instances of the same link are ignored.
                                                                             If (linkedDoc.WorksharingCentralGUID <> System.Guid.Empty AndAlso linkedDoc.WorksharingCentralGUID = CurrentLinkedDoc.WorksharingCentralGUID) OrElse (linkedDoc.WorksharingCentralGUID = System.Guid.Empty AndAlso linkedDoc.Title = CurrentLinkedDoc.Title) Then
-                                                                                TransformationMatrix = CType(linkedModel, Instance).GetTotalTransform
+                                                                                TransformationMatrix = linkedModel.GetTotalTransform
                                                                                 Exit For
                                                                             End If
                                                                         Catch ex As Exception
                                                                             If linkedDoc.Title = CurrentLinkedDoc.Title Then
-                                                                                TransformationMatrix = CType(linkedModel, Instance).GetTotalTransform
+                                                                                TransformationMatrix = linkedModel.GetTotalTransform
                                                                                 Exit For
                                                                             End If
                                                                         End Try
@@ -410,7 +410,7 @@ Partial Public Class ProjectSetup
                                             End If
 
                                             Try
-                                                If CType(CurrentLinkedDocCastView, Element).Name = CurrentViewName Then
+                                                If CurrentLinkedDocCastView.Name = CurrentViewName Then
                                                     'found it.  set the crop region
                                                     Try
                                                         Dim CropManager As ViewCropRegionShapeManager = CurrentLinkedDocCastView.GetCropRegionShapeManager()
@@ -436,12 +436,12 @@ Partial Public Class ProjectSetup
                                                                         If linkedDoc IsNot Nothing Then
                                                                             Try
                                                                                 If (linkedDoc.WorksharingCentralGUID <> System.Guid.Empty AndAlso linkedDoc.WorksharingCentralGUID = CurrentLinkedDoc.WorksharingCentralGUID) OrElse (linkedDoc.WorksharingCentralGUID = System.Guid.Empty AndAlso linkedDoc.Title = CurrentLinkedDoc.Title) Then
-                                                                                    TransformationMatrix = CType(linkedModel, Instance).GetTotalTransform
+                                                                                    TransformationMatrix = linkedModel.GetTotalTransform
                                                                                     Exit For
                                                                                 End If
                                                                             Catch ex As Exception
                                                                                 If linkedDoc.Title = CurrentLinkedDoc.Title Then
-                                                                                    TransformationMatrix = CType(linkedModel, Instance).GetTotalTransform
+                                                                                    TransformationMatrix = linkedModel.GetTotalTransform
                                                                                     Exit For
                                                                                 End If
                                                                             End Try

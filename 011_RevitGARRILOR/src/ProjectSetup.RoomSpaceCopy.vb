@@ -44,7 +44,7 @@ Partial Public Class ProjectSetup
             Dim app As Autodesk.Revit.Creation.Document = MyApp.ActiveUIDocument.Document.Create
             ' The active view parameter, read by numeric id, is used as a Phase element id. A view
             ' without it gets only the message below and no spaces.
-            Dim tryPhases As Parameter = (CType(MyDoc.ActiveView, Element)).Parameter(CType(-1012102, BuiltInParameter))
+            Dim tryPhases As Parameter = MyDoc.ActiveView.Parameter(CType(-1012102, BuiltInParameter))
             If tryPhases Is Nothing = False Then
                 Dim p As Phase = MyDoc.GetElement(tryPhases.AsElementId)
                 Dim levelsList As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_Levels, MyDoc)
@@ -197,7 +197,7 @@ Partial Public Class ProjectSetup
                     ' myPhase2 keeps the active view's phase for the whole iteration, while
                     ' myPhase may be replaced by the mapped phase below. Comparing the two tells
                     ' whether the room's phase maps to the view phase.
-                    myView = MyDoc.GetElement(CType(MyDoc.ActiveView, Element).Parameter(CType(-1012102, BuiltInParameter)).AsElementId)
+                    myView = MyDoc.GetElement(MyDoc.ActiveView.Parameter(CType(-1012102, BuiltInParameter)).AsElementId)
                     myPhase = TryCast(myView, Phase)
                     myPhase2 = myPhase
                 Catch ex As Exception

@@ -448,12 +448,12 @@ Partial Public Class ProjectSetup
                                 ' instead. Models that are not workshared have an empty GUID and
                                 ' must also match by title. The first match wins.
                                 If _subDoc.WorksharingCentralGUID = LinkedModelDoc.WorksharingCentralGUID AndAlso (LinkedModelDoc.WorksharingCentralGUID <> System.Guid.Empty OrElse _subDoc.Title = LinkedModelDoc.Title) Then
-                                    _Transform = DirectCast(_ril, Instance).GetTotalTransform()
+                                    _Transform = _ril.GetTotalTransform()
                                     Exit For
                                 End If
                             Catch ex As Exception
                                 If _subDoc.Title = LinkedModelDoc.Title Then
-                                    _Transform = DirectCast(_ril, Instance).GetTotalTransform()
+                                    _Transform = _ril.GetTotalTransform()
                                     Exit For
 
                                 End If
