@@ -100,10 +100,10 @@ Partial Public Class ProjectSetup
 
       Dim myFilterElements2 As FilteredElementCollector = New FilteredElementCollector(MyDoc)
       Dim myElements2 As System.Collections.Generic.IList(Of Element) = myFilterElements2.OfCategory(BuiltInCategory.OST_ProjectBasePoint).WhereElementIsNotElementType.ToElements
-      For Each tmpSurveyPoint As Element In myElements2
-        Dim tmpSurveyPoint2 As BasePoint = TryCast(tmpSurveyPoint, BasePoint)
-        If Not (tmpSurveyPoint2 Is Nothing) Then
-          gluProjectBasePoint = gluSharedCoords + New XYZ(tmpSurveyPoint2.Parameter(BuiltInParameter.BASEPOINT_EASTWEST_PARAM).AsDouble, tmpSurveyPoint2.Parameter(BuiltInParameter.BASEPOINT_NORTHSOUTH_PARAM).AsDouble, tmpSurveyPoint2.Parameter(BuiltInParameter.BASEPOINT_ELEVATION_PARAM).AsDouble)
+      For Each tmpProjectBasePoint As Element In myElements2
+        Dim tmpProjectBasePoint2 As BasePoint = TryCast(tmpProjectBasePoint, BasePoint)
+        If Not (tmpProjectBasePoint2 Is Nothing) Then
+          gluProjectBasePoint = gluSharedCoords + New XYZ(tmpProjectBasePoint2.Parameter(BuiltInParameter.BASEPOINT_EASTWEST_PARAM).AsDouble, tmpProjectBasePoint2.Parameter(BuiltInParameter.BASEPOINT_NORTHSOUTH_PARAM).AsDouble, tmpProjectBasePoint2.Parameter(BuiltInParameter.BASEPOINT_ELEVATION_PARAM).AsDouble)
           Exit For 'in case there are too many elements
         End If
       Next
@@ -199,13 +199,13 @@ Partial Public Class ProjectSetup
 
               Dim myFilterElements2Link As FilteredElementCollector = New FilteredElementCollector(gluDoc)
               Dim myElements2Link As System.Collections.Generic.IList(Of Element) = myFilterElements2Link.OfCategory(BuiltInCategory.OST_ProjectBasePoint).WhereElementIsNotElementType.ToElements
-              For Each tmpSurveyPoint As Element In myElements2Link
-                Dim tmpSurveyPoint2 As BasePoint = TryCast(tmpSurveyPoint, BasePoint)
-                If Not (tmpSurveyPoint2 Is Nothing) Then
+              For Each tmpProjectBasePoint As Element In myElements2Link
+                Dim tmpProjectBasePoint2 As BasePoint = TryCast(tmpProjectBasePoint, BasePoint)
+                If Not (tmpProjectBasePoint2 Is Nothing) Then
                   ' For the link, the project base point is built from SharedPosition rather than
                   ' the east/west, north/south and elevation parameters used for the current
                   ' model.
-                  gluModelProjectBasePoint = gluModelSharedCoords + tmpSurveyPoint2.SharedPosition
+                  gluModelProjectBasePoint = gluModelSharedCoords + tmpProjectBasePoint2.SharedPosition
                   Exit For 'in case there are too many elements
                 End If
               Next
@@ -342,22 +342,22 @@ Partial Public Class ProjectSetup
       For Each RevId As ElementId In AllRevisionList2
         Dim myRevision As Revision = CType(MyDoc.GetElement(RevId), Revision)
         If Not (myRevision Is Nothing) Then
-          Dim ThisRevisionNumberingType As String
+          Dim ThisRevisionString As String
           ' Entries take the form "SequenceNumber: Description". Text already in the list is not
           ' added a second time.
           Dim settings As RevisionSettings = RevisionSettings.GetRevisionSettings(MyDoc)
           If settings.RevisionNumbering = RevisionNumbering.PerProject Then
-            ThisRevisionNumberingType = myRevision.SequenceNumber & ": " & myRevision.Description
+            ThisRevisionString = myRevision.SequenceNumber & ": " & myRevision.Description
           Else
-            ThisRevisionNumberingType = myRevision.SequenceNumber & ": " & myRevision.Description
+            ThisRevisionString = myRevision.SequenceNumber & ": " & myRevision.Description
           End If
 
-          If Not (RevisionToManageComboBox.Items.Contains(ThisRevisionNumberingType)) Then
-            RevisionToManageComboBox.Items.Add(ThisRevisionNumberingType)
+          If Not (RevisionToManageComboBox.Items.Contains(ThisRevisionString)) Then
+            RevisionToManageComboBox.Items.Add(ThisRevisionString)
             DoneInitializing = False
             ' Setting Text on every add leaves the last added revision shown. The flag keeps its
             ' change handler from acting on each step.
-            RevisionToManageComboBox.Text = ThisRevisionNumberingType 'should be selected
+            RevisionToManageComboBox.Text = ThisRevisionString 'should be selected
             DoneInitializing = True
           End If
         End If

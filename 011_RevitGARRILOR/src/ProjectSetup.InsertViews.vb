@@ -40,10 +40,10 @@ Partial Public Class ProjectSetup
 
         Dim NumRows As Integer = DataGridViewInsertViewsSelected.Rows.Count 'Get a count of the Number of Rows
         If Not (NumRows = 0) Then
-            For RowXmlNoDesign As Integer = 0 To NumRows - 1
+            For RowNumber As Integer = 0 To NumRows - 1
                 Dim MyDocFound As Document = Nothing
                 Dim ViewFoundFromDocument As View = Nothing
-                Dim CurrentRow As DataGridViewRow = DataGridViewInsertViewsSelected.Rows(RowXmlNoDesign)
+                Dim CurrentRow As DataGridViewRow = DataGridViewInsertViewsSelected.Rows(RowNumber)
                 Dim ViewName As String = CurrentRow.Cells(0).Value
                 Dim ViewTypeName As String = CurrentRow.Cells(1).Value
                 Dim DocumentPathName As String = CurrentRow.Cells(2).Value

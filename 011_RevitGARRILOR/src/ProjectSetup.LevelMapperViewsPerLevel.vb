@@ -127,17 +127,17 @@ Partial Public Class ProjectSetup
             For rowindex = 0 To ViewsPerProjectDataGrid.Rows.Count - 2 'last line is always blank
                 ' By-project rows read FormattedValue, the text the cell displays. By-level rows
                 ' below read Value.
-                Dim by_Type As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(0).FormattedValue
+                Dim by_Name As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(0).FormattedValue
                 Dim by_Level As String = thisLevel.Name
-                Dim by_Option As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(1).FormattedValue
-                Dim by_IfScope As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(2).FormattedValue
-                Dim bv_Keynote As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(3).FormattedValue
-                Dim by_DLRviewtemplate As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(4).FormattedValue
-                Dim by_ScheduleTemplate As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(5).FormattedValue
-                Dim by_ViewScale As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(6).FormattedValue
-                Dim by_DetailDir As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(7).FormattedValue
+                Dim by_SubDiscipline As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(1).FormattedValue
+                Dim by_Template1 As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(2).FormattedValue
+                Dim by_Template2 As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(3).FormattedValue
+                Dim by_Template3 As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(4).FormattedValue
+                Dim by_Template4 As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(5).FormattedValue
+                Dim by_ViewType As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(6).FormattedValue
+                Dim by_Sheet As String = ViewsPerProjectDataGrid.Rows(rowindex).Cells(7).FormattedValue
 
-                ViewsToCreateDataGrid.Rows.Add(by_Type, by_Level, by_Option, by_IfScope, bv_Keynote, by_DLRviewtemplate, by_ScheduleTemplate, by_ViewScale, by_DetailDir)
+                ViewsToCreateDataGrid.Rows.Add(by_Name, by_Level, by_SubDiscipline, by_Template1, by_Template2, by_Template3, by_Template4, by_ViewType, by_Sheet)
             Next
 
             'Process "By Level"
@@ -157,26 +157,26 @@ Partial Public Class ProjectSetup
 
                     If AlreadyExistsInDG = True Then
                         For rowindex = 0 To ViewsPerLevelDataGrid.Rows.Count - 2 'last line is always blank
-                            Dim by_Type As String
+                            Dim by_Name As String
                             If LevelNameToComeAfterCheckBox.Checked Then
-                                by_Type = ViewsPerLevelDataGrid.Rows(rowindex).Cells(0).Value & " - " & thisLevel_2.Name
+                                by_Name = ViewsPerLevelDataGrid.Rows(rowindex).Cells(0).Value & " - " & thisLevel_2.Name
                             Else
-                                by_Type = thisLevel_2.Name & " - " & ViewsPerLevelDataGrid.Rows(rowindex).Cells(0).Value
+                                by_Name = thisLevel_2.Name & " - " & ViewsPerLevelDataGrid.Rows(rowindex).Cells(0).Value
                             End If
 
 
                             Dim by_Level As String = thisLevel_2.Name
-                            Dim by_Option As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(1).Value
-                            Dim by_IfScope As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(2).Value
-                            Dim bv_Keynote As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(3).Value
-                            Dim by_DLRviewtemplate As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(4).Value
-                            Dim by_ScheduleTemplate As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(5).Value
-                            Dim by_ViewScale As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(6).Value
-                            Dim by_DetailDir As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(7).Value
+                            Dim by_SubDiscipline As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(1).Value
+                            Dim by_Template1 As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(2).Value
+                            Dim by_Template2 As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(3).Value
+                            Dim by_Template3 As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(4).Value
+                            Dim by_Template4 As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(5).Value
+                            Dim by_ViewType As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(6).Value
+                            Dim by_Sheet As String = ViewsPerLevelDataGrid.Rows(rowindex).Cells(7).Value
                             Dim by_LevelNumber As String = ""
                             ' In VB an empty cell (Nothing) compares equal to "", so the
                             ' level-number lookup runs only when a detail directory is given.
-                            If by_DetailDir <> "" Then
+                            If by_Sheet <> "" Then
                                 For rowindex_template = 0 To LevelDataGrid.Rows.Count - 1
                                     If LevelName = LevelDataGrid.Rows(rowindex_template).Cells(0).Value Then
                                         by_LevelNumber = LevelDataGrid.Rows(rowindex_template).Cells(1).Value
@@ -189,11 +189,11 @@ Partial Public Class ProjectSetup
                             ' This guards Replace against an empty cell. A "#" in the directory
                             ' takes the level number. For example, "Details\L#" gives "Details\L3"
                             ' for level "3".
-                            If by_DetailDir IsNot Nothing Then
-                                by_DetailDir = by_DetailDir.Replace("#", by_LevelNumber)
+                            If by_Sheet IsNot Nothing Then
+                                by_Sheet = by_Sheet.Replace("#", by_LevelNumber)
                             End If
 
-                            ViewsToCreateDataGrid.Rows.Add(by_Type, by_Level, by_Option, by_IfScope, bv_Keynote, by_DLRviewtemplate, by_ScheduleTemplate, by_ViewScale, by_DetailDir)
+                            ViewsToCreateDataGrid.Rows.Add(by_Name, by_Level, by_SubDiscipline, by_Template1, by_Template2, by_Template3, by_Template4, by_ViewType, by_Sheet)
 
                         Next
                     End If

@@ -175,7 +175,7 @@ Partial Public Class ProjectSetup
         Dim Filter2 As New ElementClassFilter(GetType(ElementType), True) 'inverted, so element types are excluded
         Dim Filter3 As New LogicalAndFilter(Filter1, Filter2)
         Filter = Filter3
-        Dim vptyps As ICollection(Of Element) = Collector.WherePasses(Filter).ToElements
+        Dim sheetElements As ICollection(Of Element) = Collector.WherePasses(Filter).ToElements
 
         Try
             Dim selectedListOfViewTitles As New List(Of ElementId)
@@ -219,19 +219,19 @@ Partial Public Class ProjectSetup
                         Dim origPrimarySiteHidden As Boolean = True
 
                         ' get all viewport titles from the view if a matching sheet number exists
-                        Dim vTitleName As String = ""
+                        Dim vSheetNumber As String = ""
                         Dim v1 As Parameter = thisView.Parameter(BuiltInParameter.VIEWPORT_SHEET_NUMBER)
-                        If v1 IsNot Nothing Then vTitleName = v1.AsString
+                        If v1 IsNot Nothing Then vSheetNumber = v1.AsString
                         Dim OldSheetNum As String = ""
                         Dim NewSheetNum As String = ""
                         Dim OldSheetName As String = ""
                         Dim sheet As ViewSheet
                         ' Views whose sheet number parameter is empty or "---" are skipped.
-                        If vTitleName <> "" And vTitleName <> "---" Then
+                        If vSheetNumber <> "" And vSheetNumber <> "---" Then
                             sheet = Nothing
-                            For Each sheetelem As Element In vptyps
+                            For Each sheetelem As Element In sheetElements
                                 Dim sheettocheck As ViewSheet = TryCast(sheetelem, ViewSheet)
-                                If sheettocheck.SheetNumber = vTitleName Then
+                                If sheettocheck.SheetNumber = vSheetNumber Then
                                     sheet = sheettocheck
                                     Exit For
                                 End If
@@ -243,9 +243,9 @@ Partial Public Class ProjectSetup
                                     Dim vport As Viewport = MyDoc.GetElement(thisviewportid)
                                     ' The viewport is matched by comparing its view name parameter
                                     ' with the view's name, and the first match wins.
-                                    Dim viewportviewnumberparam As Parameter = vport.Parameter(BuiltInParameter.VIEWPORT_VIEW_NAME)
-                                    If viewportviewnumberparam IsNot Nothing Then
-                                        If viewportviewnumberparam.AsString = thisView.Name Then
+                                    Dim viewportviewnameparam As Parameter = vport.Parameter(BuiltInParameter.VIEWPORT_VIEW_NAME)
+                                    If viewportviewnameparam IsNot Nothing Then
+                                        If viewportviewnameparam.AsString = thisView.Name Then
                                             origVP = vport
                                             Exit For
                                         End If
@@ -435,13 +435,13 @@ Partial Public Class ProjectSetup
             End If
         Next
 
-        Dim modeselectformwindow As New ViewTemplateSelectorForm
-        modeselectformwindow.ViewTemplateListBox.Items.Clear()
-        modeselectformwindow.ViewTemplateListBox.Items.AddRange(CurrentListOfViewTemplates.ToArray)
-        modeselectformwindow.ShowDialog()
+        Dim viewtemplateform As New ViewTemplateSelectorForm
+        viewtemplateform.ViewTemplateListBox.Items.Clear()
+        viewtemplateform.ViewTemplateListBox.Items.AddRange(CurrentListOfViewTemplates.ToArray)
+        viewtemplateform.ShowDialog()
 
         ' Nothing changes in the model when the dialog is cancelled.
-        If modeselectformwindow.StatusCancel = False Then
+        If viewtemplateform.StatusCancel = False Then
             Dim MyTransaction As New Transaction(MyDoc, "Apply View Template Properties")
             MyTransaction.Start()
             Dim totalfails As Integer = 0
@@ -478,7 +478,7 @@ Partial Public Class ProjectSetup
                             ' Each selected template name is applied in turn. If one fails, the
                             ' remaining names for this view are skipped, but the next view is
                             ' still processed.
-                            For Each viewtemplate As String In modeselectformwindow.ViewTemplateListBox.SelectedItems
+                            For Each viewtemplate As String In viewtemplateform.ViewTemplateListBox.SelectedItems
                                 ApplyViewTemplateToView(viewitem, viewtemplate, False)
                             Next
                         Catch ex As Exception

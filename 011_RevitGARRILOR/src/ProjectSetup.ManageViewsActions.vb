@@ -72,7 +72,7 @@ Partial Public Class ProjectSetup
                 ' a gap are ignored.
                 While (mExcelWorksheet.Range("A" & iRn + xRowOffset).Value IsNot Nothing)
                     Dim temp As String = ""
-                    Dim rowChar As String
+                    Dim colChar As String
                     Try
                         temp = mExcelWorksheet.Range("A" & iRn + xRowOffset).Value.ToString()
                     Catch ex As Exception
@@ -114,35 +114,35 @@ Partial Public Class ProjectSetup
 
                                 Select Case xColIndex
                                     Case 1
-                                        rowChar = "B"
+                                        colChar = "B"
                                     Case 2
-                                        rowChar = "C"
+                                        colChar = "C"
                                     Case 3
-                                        rowChar = "D"
+                                        colChar = "D"
                                     Case 4
-                                        rowChar = "E"
+                                        colChar = "E"
                                     Case 5
                                         Continue For
                                     Case 6
                                         Continue For
                                     Case 7
-                                        rowChar = "H"
+                                        colChar = "H"
                                     Case 8
-                                        rowChar = "I"
+                                        colChar = "I"
                                     Case 9
-                                        rowChar = "J"
+                                        colChar = "J"
                                     Case 10
-                                        rowChar = "K"
+                                        colChar = "K"
                                     Case 11
-                                        rowChar = "L"
+                                        colChar = "L"
                                     Case 12
-                                        rowChar = "M"
+                                        colChar = "M"
                                     Case 13
-                                        rowChar = "N"
+                                        colChar = "N"
                                     Case 14
-                                        rowChar = "O"
+                                        colChar = "O"
                                     Case 15
-                                        rowChar = "P"
+                                        colChar = "P"
                                 End Select
 
                                 Dim theCell As DataGridViewCell
@@ -150,8 +150,8 @@ Partial Public Class ProjectSetup
                                 Dim myValue As String
                                 myValue = theCell.EditedFormattedValue
                                 Dim excelValue As String
-                                If mExcelWorksheet.Range(rowChar & iRn + xRowOffset).Value IsNot Nothing Then
-                                    excelValue = mExcelWorksheet.Range(rowChar & iRn + xRowOffset).Value.ToString
+                                If mExcelWorksheet.Range(colChar & iRn + xRowOffset).Value IsNot Nothing Then
+                                    excelValue = mExcelWorksheet.Range(colChar & iRn + xRowOffset).Value.ToString
                                 Else
                                     excelValue = ""
                                 End If
@@ -414,7 +414,7 @@ Partial Public Class ProjectSetup
 
         Dim SomeParamChangedTriggersViewListUpdate As Boolean = False
         ' look at each row
-        Dim targetRastId As ElementId
+        Dim targetRevId As ElementId
         Dim bHasDeclaredRevisionID As Boolean = False
 
         Try
@@ -426,7 +426,7 @@ Partial Public Class ProjectSetup
             ProgressBarBottom.Visible = True
             ProgressBottomLabel.Refresh()
             ' Matches the combo box text, built as "SequenceNumber: Description" (for example "3:
-            ' For Review"). If nothing matches, targetRastId stays Nothing and revision edits are
+            ' For Review"). If nothing matches, targetRevId stays Nothing and revision edits are
             ' not applied.
             Dim ids As IList(Of ElementId) = Revision.GetAllRevisionIds(MyDoc)
             For Each id As ElementId In ids
@@ -442,7 +442,7 @@ Partial Public Class ProjectSetup
                     End If
 
                     If RevisionToManageComboBox.Text = description Then
-                        targetRastId = rev.Id
+                        targetRevId = rev.Id
                     End If
                 End If
 
@@ -547,21 +547,21 @@ Partial Public Class ProjectSetup
 
                                         'Additional Revisions
 
-                                        If targetRastId Is Nothing = False Then
+                                        If targetRevId Is Nothing = False Then
                                             ' Adds or removes the chosen revision in the sheet's
                                             ' additional revisions. Failures are ignored and the
                                             ' cell is then refilled from the model.
                                             Dim listProjectRevs As IList(Of ElementId) = currentSheet.GetAdditionalRevisionIds
                                             If ccString = "True" Then
                                                 Try
-                                                    listProjectRevs.Add(targetRastId)
+                                                    listProjectRevs.Add(targetRevId)
                                                     currentSheet.SetAdditionalRevisionIds(listProjectRevs)
                                                 Catch ex As Exception
                                                     Dim strex As String = ""
                                                 End Try
                                             Else
                                                 Try
-                                                    listProjectRevs.Remove(targetRastId)
+                                                    listProjectRevs.Remove(targetRevId)
                                                     currentSheet.SetAdditionalRevisionIds(listProjectRevs)
                                                 Catch ex As Exception
                                                     Dim strex As String = ""
@@ -573,7 +573,7 @@ Partial Public Class ProjectSetup
 
                                         ' When the revision is not present afterwards, the sheet
                                         ' lists are rebuilt after the commit.
-                                        If currentSheet.GetAdditionalRevisionIds.Contains(targetRastId) Then
+                                        If currentSheet.GetAdditionalRevisionIds.Contains(targetRevId) Then
                                             cellWithUpdate.Value = "True"
                                             row.Cells(5).Value = "True"
                                         Else

@@ -30,23 +30,23 @@ Partial Public Class ProjectSetup
       End Try
       Dim row As Integer = 0
       ' Data starts at row 5, so the offset maps loop index 0 to A5.
-      Dim applyToMultipleRows As Integer = 5
+      Dim firstDataRow As Integer = 5
       Dim NUM_SHEETS_IN_TEMPLATE As Integer = 3
       Try
         row = 0
 
         ' Clearing stops at the first row whose column A is empty. Rows after a gap in column A
         ' are left as they are and can follow the rewritten list.
-        While CStr(mExcelWorksheet.Range("A" & (row + applyToMultipleRows)).Value) <> ""
-          mExcelWorksheet.Range("A" & (row + applyToMultipleRows)).Value = ""
-          mExcelWorksheet.Range("B" & (row + applyToMultipleRows)).Value = ""
-          mExcelWorksheet.Range("C" & (row + applyToMultipleRows)).Value = ""
-          mExcelWorksheet.Range("D" & (row + applyToMultipleRows)).Value = ""
-          mExcelWorksheet.Range("E" & (row + applyToMultipleRows)).Value = ""
-          mExcelWorksheet.Range("F" & (row + applyToMultipleRows)).Value = ""
-          mExcelWorksheet.Range("G" & (row + applyToMultipleRows)).Value = ""
-          mExcelWorksheet.Range("H" & (row + applyToMultipleRows)).Value = ""
-          mExcelWorksheet.Range("I" & (row + applyToMultipleRows)).Value = ""
+        While CStr(mExcelWorksheet.Range("A" & (row + firstDataRow)).Value) <> ""
+          mExcelWorksheet.Range("A" & (row + firstDataRow)).Value = ""
+          mExcelWorksheet.Range("B" & (row + firstDataRow)).Value = ""
+          mExcelWorksheet.Range("C" & (row + firstDataRow)).Value = ""
+          mExcelWorksheet.Range("D" & (row + firstDataRow)).Value = ""
+          mExcelWorksheet.Range("E" & (row + firstDataRow)).Value = ""
+          mExcelWorksheet.Range("F" & (row + firstDataRow)).Value = ""
+          mExcelWorksheet.Range("G" & (row + firstDataRow)).Value = ""
+          mExcelWorksheet.Range("H" & (row + firstDataRow)).Value = ""
+          mExcelWorksheet.Range("I" & (row + firstDataRow)).Value = ""
           row += 1
         End While
 
@@ -59,15 +59,15 @@ Partial Public Class ProjectSetup
         While i < ViewsToCreateDataGrid.Rows.Count - 1
           ' FormattedValue writes the text shown in the grid, not the underlying cell value. Grid
           ' columns 0 to 8 go to sheet columns A to I.
-          mExcelWorksheet.Range("A" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(0).FormattedValue
-          mExcelWorksheet.Range("B" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(1).FormattedValue
-          mExcelWorksheet.Range("C" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(2).FormattedValue
-          mExcelWorksheet.Range("D" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(3).FormattedValue
-          mExcelWorksheet.Range("E" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(4).FormattedValue
-          mExcelWorksheet.Range("F" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(5).FormattedValue
-          mExcelWorksheet.Range("G" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(6).FormattedValue
-          mExcelWorksheet.Range("H" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(7).FormattedValue
-          mExcelWorksheet.Range("I" & (row + applyToMultipleRows)).Value = ViewsToCreateDataGrid.Rows(i).Cells(8).FormattedValue
+          mExcelWorksheet.Range("A" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(0).FormattedValue
+          mExcelWorksheet.Range("B" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(1).FormattedValue
+          mExcelWorksheet.Range("C" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(2).FormattedValue
+          mExcelWorksheet.Range("D" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(3).FormattedValue
+          mExcelWorksheet.Range("E" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(4).FormattedValue
+          mExcelWorksheet.Range("F" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(5).FormattedValue
+          mExcelWorksheet.Range("G" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(6).FormattedValue
+          mExcelWorksheet.Range("H" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(7).FormattedValue
+          mExcelWorksheet.Range("I" & (row + firstDataRow)).Value = ViewsToCreateDataGrid.Rows(i).Cells(8).FormattedValue
           i += 1
           row += 1
         End While
@@ -123,20 +123,20 @@ Partial Public Class ProjectSetup
         Next
       End If
       Dim row As Integer = 0
-      Dim applyToMultipleRows As Integer = 5
+      Dim firstDataRow As Integer = 5
       Dim NUM_SHEETS_IN_TEMPLATE As Integer = 3
       Try
         row = 0
         'Gets the values of each view to be created at the start of the sheet
-        While CStr(mExcelWorksheet.Range("A" & (row + applyToMultipleRows)).Value) <> ""
-          newViewToCreate.Name = mExcelWorksheet.Range("A" & (row + applyToMultipleRows)).Value
-          newViewToCreate.LevelName = mExcelWorksheet.Range("B" & (row + applyToMultipleRows)).Value
-          newViewToCreate.SubDisciplineOverride = mExcelWorksheet.Range("C" & (row + applyToMultipleRows)).Value
-          newViewToCreate.ViewTemplateName1 = mExcelWorksheet.Range("D" & (row + applyToMultipleRows)).Value
-          newViewToCreate.ViewTemplateName2 = mExcelWorksheet.Range("E" & (row + applyToMultipleRows)).Value
-          newViewToCreate.ViewTemplateName3 = mExcelWorksheet.Range("F" & (row + applyToMultipleRows)).Value
-          newViewToCreate.ViewTemplateName4 = mExcelWorksheet.Range("G" & (row + applyToMultipleRows)).Value
-          newViewToCreate.ViewType = mExcelWorksheet.Range("H" & (row + applyToMultipleRows)).Value
+        While CStr(mExcelWorksheet.Range("A" & (row + firstDataRow)).Value) <> ""
+          newViewToCreate.Name = mExcelWorksheet.Range("A" & (row + firstDataRow)).Value
+          newViewToCreate.LevelName = mExcelWorksheet.Range("B" & (row + firstDataRow)).Value
+          newViewToCreate.SubDisciplineOverride = mExcelWorksheet.Range("C" & (row + firstDataRow)).Value
+          newViewToCreate.ViewTemplateName1 = mExcelWorksheet.Range("D" & (row + firstDataRow)).Value
+          newViewToCreate.ViewTemplateName2 = mExcelWorksheet.Range("E" & (row + firstDataRow)).Value
+          newViewToCreate.ViewTemplateName3 = mExcelWorksheet.Range("F" & (row + firstDataRow)).Value
+          newViewToCreate.ViewTemplateName4 = mExcelWorksheet.Range("G" & (row + firstDataRow)).Value
+          newViewToCreate.ViewType = mExcelWorksheet.Range("H" & (row + firstDataRow)).Value
           ' Only these exact lowercase spellings are capitalised. Any other casing, such as
           ' "PLAN", is kept as typed.
           If newViewToCreate.ViewType = "plan" Then
@@ -150,7 +150,7 @@ Partial Public Class ProjectSetup
           ElseIf newViewToCreate.ViewType = "structural" Then
             newViewToCreate.ViewType = "Structural"
           End If
-          newViewToCreate.PlaceOnSheetNum = mExcelWorksheet.Range("I" & (row + applyToMultipleRows)).Value
+          newViewToCreate.PlaceOnSheetNum = mExcelWorksheet.Range("I" & (row + firstDataRow)).Value
           NewViewsToCreate.Add(newViewToCreate)
           ' Argument order must match the grid's column order, the same order written to Excel.
           ViewsToCreateDataGrid.Rows.Add(newViewToCreate.Name, newViewToCreate.LevelName,
