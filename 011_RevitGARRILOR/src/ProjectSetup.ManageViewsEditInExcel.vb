@@ -195,7 +195,7 @@ Partial Public Class ProjectSetup
         'Replace the manage views file w the resource
         Try
 
-            Dim openFileDialog1 As New SaveFileDialog()
+            Dim saveFileDialog1 As New SaveFileDialog()
 
             Dim personalDir As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
             Dim FolderDir As String = personalDir & "\BradeRia Files\"
@@ -213,20 +213,20 @@ Partial Public Class ProjectSetup
                 ExcelExportFileDir = FolderDir
             End If
             If LastUsedViewFilePath <> "" Then
-                openFileDialog1.FileName = ExtractFilename(LastUsedViewFilePath)
+                saveFileDialog1.FileName = ExtractFilename(LastUsedViewFilePath)
             Else
-                openFileDialog1.FileName = "ManageViews.xlsx"
+                saveFileDialog1.FileName = "ManageViews.xlsx"
             End If
-            openFileDialog1.InitialDirectory = ExcelExportFileDir
-            openFileDialog1.Filter = "Excel files|*.xls;*.xlsx;*.xlsm|All files (*.*)|*.*"
+            saveFileDialog1.InitialDirectory = ExcelExportFileDir
+            saveFileDialog1.Filter = "Excel files|*.xls;*.xlsx;*.xlsm|All files (*.*)|*.*"
 
-            Dim result1 As DialogResult = openFileDialog1.ShowDialog()
+            Dim result1 As DialogResult = saveFileDialog1.ShowDialog()
 
             Dim filePath As String
             If result1 = DialogResult.OK Then
 
-                filePath = openFileDialog1.FileName
-                LastUsedViewFilePath = openFileDialog1.FileName
+                filePath = saveFileDialog1.FileName
+                LastUsedViewFilePath = saveFileDialog1.FileName
 
                 Try
                     ' The chosen file is overwritten with the embedded ManageViews template. If
