@@ -244,12 +244,9 @@ Partial Public Class ProjectSetup
             End Try
         End If
 
-        'Get To File Location
-        Dim sFilePath As String = sFileFolder
-
         'Create the Open Dialog Object
         Dim fd As OpenFileDialog = New OpenFileDialog
-        fd.InitialDirectory = sFilePath
+        fd.InitialDirectory = sFileFolder
         fd.FileName = "View And Sheet Creator Data.xlsx"
         If (System.Environment.UserDomainName.ToUpper.Contains("GARNETRA")) Or (System.Environment.UserDomainName.ToUpper = "TT") Then
             fd.FileName = "View And Sheet Creator Data-GARNETRA.xlsx"

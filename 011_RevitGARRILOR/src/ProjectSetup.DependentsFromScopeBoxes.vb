@@ -354,8 +354,7 @@ myPoint1 As XYZ, myPoint2 As XYZ) As Boolean
                         If AllDependentViewIDS.Count = 0 Then
                             'also add to the list the view itself's scope box
                             Dim theName As String = element.Name
-                            Dim myCurrentElement As Element = element
-                            Dim myParameter As Parameter = myCurrentElement.Parameter(BuiltInParameter.VIEWER_VOLUME_OF_INTEREST_CROP)
+                            Dim myParameter As Parameter = element.Parameter(BuiltInParameter.VIEWER_VOLUME_OF_INTEREST_CROP)
                             Dim TheID As ElementId = Nothing
                             If myParameter IsNot Nothing Then
                                 TheID = myParameter.AsElementId()

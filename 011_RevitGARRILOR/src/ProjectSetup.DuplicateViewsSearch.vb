@@ -239,11 +239,9 @@ Partial Public Class ProjectSetup
 
                 Try
                     'write the built-in embedded template file to disk
-                    Dim MySheetData() As Byte = My.Resources.ManageViews
-
                     ' This overwrites any existing file at the chosen path with the template. If
                     ' the write fails, Excel opens whatever file is already there.
-                    File.WriteAllBytes(MySheetFilePath, MySheetData) 'creates new file if it doesn't exist
+                    File.WriteAllBytes(MySheetFilePath, My.Resources.ManageViews) 'creates new file if it doesn't exist
                 Catch ex As Exception
                 End Try
 

@@ -114,13 +114,11 @@ Partial Public Class ProjectSetup
 
             ' get a titleblock family from the model
             Dim Collector As New FilteredElementCollector(MyDoc)
-            Dim Filter As ElementFilter
             Dim Filter1 As New ElementCategoryFilter(BuiltInCategory.OST_TitleBlocks) '-2000280 titleblocks
             Dim Filter2 As New ElementClassFilter(GetType(FamilySymbol))
             Dim Filter3 As New LogicalAndFilter(Filter1, Filter2)
-            Filter = Filter3
             Dim undeftype As ElementId
-            Dim elements As ICollection(Of Element) = Collector.WherePasses(Filter).ToElements
+            Dim elements As ICollection(Of Element) = Collector.WherePasses(Filter3).ToElements
             ' The first title block type the collector returns is used for every sheet. If the
             ' model has none, undeftype is never assigned.
             For Each ele As FamilySymbol In elements
@@ -170,12 +168,10 @@ Partial Public Class ProjectSetup
         Dim Collector As New FilteredElementCollector(MyDoc)
         ' Sheets are collected once, before the loop, and the same list is searched for every
         ' view.
-        Dim Filter As ElementFilter
         Dim Filter1 As New ElementCategoryFilter(BuiltInCategory.OST_Sheets) '-2003100 sheets
         Dim Filter2 As New ElementClassFilter(GetType(ElementType), True) 'inverted, so element types are excluded
         Dim Filter3 As New LogicalAndFilter(Filter1, Filter2)
-        Filter = Filter3
-        Dim sheetElements As ICollection(Of Element) = Collector.WherePasses(Filter).ToElements
+        Dim sheetElements As ICollection(Of Element) = Collector.WherePasses(Filter3).ToElements
 
         Try
             Dim selectedListOfViewTitles As New List(Of ElementId)
