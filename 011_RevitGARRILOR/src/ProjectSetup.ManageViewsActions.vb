@@ -22,9 +22,9 @@ Partial Public Class ProjectSetup
         Try
 
             Dim MyDocumentsFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
-            Dim MyInventoryFiles As String = MyDocumentsFolder & "\BradeRia Files\"
-            My.Computer.FileSystem.CreateDirectory(MyInventoryFiles)
-            Dim ExcelFilePath As String = MyInventoryFiles & "ManageViews.xlsx"
+            Dim MyBradeRiaFolder As String = MyDocumentsFolder & "\BradeRia Files\"
+            My.Computer.FileSystem.CreateDirectory(MyBradeRiaFolder)
+            Dim ExcelFilePath As String = MyBradeRiaFolder & "ManageViews.xlsx"
             ' A previously used file takes priority over the default ManageViews.xlsx in the
             ' documents folder.
             If LastUsedViewFilePath <> "" Then

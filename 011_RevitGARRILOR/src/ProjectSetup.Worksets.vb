@@ -20,8 +20,8 @@ Partial Public Class ProjectSetup
     Private Sub WorksetsApplyChangesButton_Click(sender As Object, e As EventArgs) Handles WorksetsApplyChangesButton.Click
         Dim listOfErrors As New List(Of String)()
         Dim theseTools As New GeneralTools()
-        Dim TransactionGroup1 As New Transaction(MyDoc, "Modify Worksets")
-        TransactionGroup1.Start()
+        Dim worksetsTransaction As New Transaction(MyDoc, "Modify Worksets")
+        worksetsTransaction.Start()
         Try
             ProgressBottomLabel.Text = "Applying changes.."
             ' The bar is raised once per row, so it reaches Maximum at the last row.
@@ -125,14 +125,14 @@ Partial Public Class ProjectSetup
 
         ' The commit runs even after the catch has recorded an error, so rows handled before the
         ' failure stay applied and only later rows are skipped.
-        TransactionGroup1.Commit()
+        worksetsTransaction.Commit()
         Try
             If listOfErrors.Count > 0 Then
-                Dim errMsg As New ErrorViewer()
+                Dim errorForm As New ErrorViewer()
                 For Each errorMessage As String In listOfErrors
-                    errMsg.CircuitsListBox.Items.Add(errorMessage)
+                    errorForm.CircuitsListBox.Items.Add(errorMessage)
                 Next
-                errMsg.ShowDialog()
+                errorForm.ShowDialog()
             End If
         Catch ex As Exception
             MsgBox("Unable to display list of errors.")
@@ -177,16 +177,16 @@ Partial Public Class ProjectSetup
             'Handle opening file
             Dim mySaveFileDialog As New SaveFileDialog()
             ' SpecialFolder.Personal is the user's Documents folder.
-            Dim progFilesX86Folder As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
-            Dim revitAddInsFolder As String = progFilesX86Folder + "\BradeRia Files\"
+            Dim documentsFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+            Dim bradeRiaFolder As String = documentsFolder + "\BradeRia Files\"
             ' CreateDirectory does nothing if the folder already exists.
-            My.Computer.FileSystem.CreateDirectory(revitAddInsFolder)
+            My.Computer.FileSystem.CreateDirectory(bradeRiaFolder)
 
             Dim initialSaveFolder As String
             If Not LastUsedWorksetsFilePath = "" Then
                 initialSaveFolder = ExtractFolderFromPath(LastUsedWorksetsFilePath)
             Else
-                initialSaveFolder = revitAddInsFolder
+                initialSaveFolder = bradeRiaFolder
             End If
 
             If Not LastUsedWorksetsFilePath = "" Then
@@ -329,10 +329,10 @@ Partial Public Class ProjectSetup
 
 
                 Dim excelFileInfo = New IO.FileInfo(fullPath)
-                Dim revitPtr As IntPtr
+                Dim excelPtr As IntPtr
                 ' The window is looked up by the file name alone, without its folder.
-                revitPtr = FindWindowByTitle(excelFileInfo.Name)
-                SetForegroundWindow(revitPtr)
+                excelPtr = FindWindowByTitle(excelFileInfo.Name)
+                SetForegroundWindow(excelPtr)
             End If
 
         Catch ex As Exception
