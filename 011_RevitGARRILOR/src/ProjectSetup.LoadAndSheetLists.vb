@@ -217,17 +217,17 @@ Partial Public Class ProjectSetup
                 Try
                     Dim thissheetnum As String = ThisSheet.SheetNumber
                     Dim thissheetname As String = ThisSheet.Name
-                    Dim IsPlaceholder As String = ""
+                    Dim InSheetListText As String = ""
                     ' "Appears In Sheet List" is read as an integer. 1 shows "True" and
                     ' any other value shows "False". A sheet without the parameter keeps "" in
                     ' that column.
-                    Dim DisciplineParam As Parameter = ThisSheet.Parameter(BuiltInParameter.SHEET_SCHEDULED)
-                    If IsNothing(DisciplineParam) = False Then
-                        Select Case DisciplineParam.AsInteger
+                    Dim ScheduledParam As Parameter = ThisSheet.Parameter(BuiltInParameter.SHEET_SCHEDULED)
+                    If IsNothing(ScheduledParam) = False Then
+                        Select Case ScheduledParam.AsInteger
                             Case = 1
-                                IsPlaceholder = "True"
+                                InSheetListText = "True"
                             Case Else
-                                IsPlaceholder = "False"
+                                InSheetListText = "False"
                         End Select
                     End If
 
@@ -282,7 +282,7 @@ Partial Public Class ProjectSetup
                         ' Column order: Id, number, name, Revit placeholder flag, custom-parameter
                         ' flag, revision-on-sheet flag, additional-revision flag. The sort below
                         ' relies on the number being column 1.
-                        ManageSheetsDataGridView.Rows.Add(ThisSheet.Id, thissheetnum, thissheetname, ThisSheet.IsPlaceholder.ToString, IsPlaceholder, RevOnSheetThisrev, AddedRevOnSheetThisRev)
+                        ManageSheetsDataGridView.Rows.Add(ThisSheet.Id, thissheetnum, thissheetname, ThisSheet.IsPlaceholder.ToString, InSheetListText, RevOnSheetThisrev, AddedRevOnSheetThisRev)
                     End If
                 Catch ex As Exception
                     Dim justthetext As String = ""

@@ -10,10 +10,10 @@ Partial Public Class ProjectSetup
     Private Sub ReloadRoomsFromExcelButton_Click(sender As Object, e As EventArgs) Handles ReloadRoomsFromExcelButton.Click
         Dim ExcelIsOpen As Boolean = False
         Try
-            Dim appdatafolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
+            Dim docsfolder As String = Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments)
             ' CreateDirectory leaves an existing folder as it is, so this is safe to repeat on
             ' every reload.
-            Dim myfolder As String = appdatafolder & "\BradeRia Files\"
+            Dim myfolder As String = docsfolder & "\BradeRia Files\"
             My.Computer.FileSystem.CreateDirectory(myfolder)
             Dim myfile As String = myfolder & "RoomsToCreate.xlsx"
             Dim ws As Excel.Worksheet

@@ -25,8 +25,8 @@ Partial Public Class ProjectSetup
             saveFileDialog.InitialDirectory = folderPath
             saveFileDialog.FileName = xlFile.Name
             saveFileDialog.Filter = "Excel files|*.xls;*.xlsx;*.xlsm|All files (*.*)|*.*"
-            Dim newName As DialogResult = saveFileDialog.ShowDialog
-            If newName = DialogResult.OK Then
+            Dim saveResult As DialogResult = saveFileDialog.ShowDialog
+            If saveResult = DialogResult.OK Then
                 Try
                     ' An existing file is kept and filled in place. Only a new path gets a fresh
                     ' copy of the embedded template.
