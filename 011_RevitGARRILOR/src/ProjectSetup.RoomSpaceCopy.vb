@@ -170,23 +170,23 @@ Partial Public Class ProjectSetup
 
             areaNoEndString = "S5"
             Dim linkedCollector As FilteredElementCollector = New FilteredElementCollector(doc)
-            Dim linkedSpaces As ICollection(Of Element)
-            Dim linkedSpaceFilter As ElementCategoryFilter
-            linkedSpaceFilter = New ElementCategoryFilter(BuiltInCategory.OST_Rooms)
+            Dim linkedRooms As ICollection(Of Element)
+            Dim linkedRoomFilter As ElementCategoryFilter
+            linkedRoomFilter = New ElementCategoryFilter(BuiltInCategory.OST_Rooms)
             areaNoEndString = "S6"
-            linkedSpaces = linkedCollector.WherePasses(linkedSpaceFilter).ToElements
+            linkedRooms = linkedCollector.WherePasses(linkedRoomFilter).ToElements
 
             Dim levelsList As ICollection(Of Element) = ReturnElementCollectionFromCategory(BuiltInCategory.OST_Levels, MyDoc)
 
             areaNoEndString = "S7"
-            If linkedSpaces Is Nothing = False Then
-                SpaceProgressBar.Maximum = linkedSpaces.Count
+            If linkedRooms Is Nothing = False Then
+                SpaceProgressBar.Maximum = linkedRooms.Count
             End If
 
             areaNoEndString = "S8"
             Dim validatingPhase As Boolean = OnlyRoomsOfSamePhaseCheckBox.Checked
 
-            For Each ele As Element In linkedSpaces
+            For Each ele As Element In linkedRooms
 
                 Dim myView As Element = Nothing
                 Dim myPhase As Phase = Nothing
@@ -223,14 +223,14 @@ Partial Public Class ProjectSetup
                 ' Every room is counted, including skipped ones, so the bar ends at its maximum.
                 counter += 1
                 SpaceProgressBar.Value = counter
-                ProgressLabel.Text = "Processing Room/Space " & counter & "/" & linkedSpaces.Count
+                ProgressLabel.Text = "Processing Room/Space " & counter & "/" & linkedRooms.Count
 
                 SpaceProgressBar.Refresh()
                 ProgressLabel.Refresh()
                 Windows.Forms.Application.DoEvents()
-                Dim linkedSpace As Room = TryCast(ele, Room)
+                Dim linkedRoom As Room = TryCast(ele, Room)
                 areaNoEndString = "S9"
-                Dim myLoc As LocationPoint = TryCast(linkedSpace.Location, LocationPoint)
+                Dim myLoc As LocationPoint = TryCast(linkedRoom.Location, LocationPoint)
                 areaNoEndString = "S10"
                 If myLoc Is Nothing Then
                     ' Rooms whose location is not a point are skipped without an error.
@@ -251,7 +251,7 @@ Partial Public Class ProjectSetup
                     ' wins.
                     For Each levelEle In levelsList
                         Dim lev As Level = TryCast(levelEle, Level)
-                        Dim dist As Double = Math.Abs(lev.ProjectElevation - (linkedSpace.Level.ProjectElevation + bottomLeft.Z))
+                        Dim dist As Double = Math.Abs(lev.ProjectElevation - (linkedRoom.Level.ProjectElevation + bottomLeft.Z))
                         If levelDef = -1 Or dist < levelDef Then
                             myLevel = lev
                             levelDef = dist
@@ -328,14 +328,14 @@ Partial Public Class ProjectSetup
                     End If
 
                     areaNoEndString = "S21"
-                    newSpace.Number = linkedSpace.Number
-                    newSpace.Name = linkedSpace.Name
+                    newSpace.Number = linkedRoom.Number
+                    newSpace.Name = linkedRoom.Name
                     areaNoEndString = "S22"
                     ' When the name contains the number, as many characters as the number has are
                     ' cut from the end of the room name, wherever the number appears. Example:
                     ' "Office 101" with number "101" becomes "Office".
                     If InStr(newSpace.Name, newSpace.Number) <> 0 Then
-                        newSpace.Name = linkedSpace.Name.Substring(0, Len(linkedSpace.Name) - Len(linkedSpace.Number)).Trim
+                        newSpace.Name = linkedRoom.Name.Substring(0, Len(linkedRoom.Name) - Len(linkedRoom.Number)).Trim
                     End If
 
                     areaNoEndString = "S23"
@@ -346,11 +346,11 @@ Partial Public Class ProjectSetup
                     ' base level.
                     For Each levelEle In levelsList
                         Dim lev As Level = TryCast(levelEle, Level)
-                        If linkedSpace.UpperLimit Is Nothing Then
+                        If linkedRoom.UpperLimit Is Nothing Then
                             upperLimitLevel = newSpace.Level
                             Exit For
                         End If
-                        Dim dist As Double = Math.Abs(lev.ProjectElevation - (linkedSpace.UpperLimit.ProjectElevation + bottomLeft.Z))
+                        Dim dist As Double = Math.Abs(lev.ProjectElevation - (linkedRoom.UpperLimit.ProjectElevation + bottomLeft.Z))
                         If levelDef = -1 Or dist < levelDef Then
                             upperLimitLevel = lev
                             levelDef = dist
@@ -365,14 +365,14 @@ Partial Public Class ProjectSetup
 
 
                     areaNoEndString = "S24"
-                    newSpace.BaseOffset = linkedSpace.BaseOffset
+                    newSpace.BaseOffset = linkedRoom.BaseOffset
 
 
                     areaNoEndString = "S25"
 
                     Try
                         ' A failure here is ignored and not counted as an error.
-                        newSpace.LimitOffset = linkedSpace.LimitOffset
+                        newSpace.LimitOffset = linkedRoom.LimitOffset
                     Catch ex As Exception
                         Dim myText As String = ""
                     End Try
