@@ -17,8 +17,8 @@ Public Class CreateViewsAndSheets : Implements Autodesk.Revit.UI.IExternalComman
         ' domain contains or equals one of the names checked. The uppercasing makes the domain
         ' check case-insensitive.
         If message = "DLRUD" Or Environment.UserDomainName.ToUpper.Contains("GARNETRA") Or Environment.UserDomainName.ToUpper = "TT" Then
-            Dim view As New ProjectSetup(revit, message)
-            view.ShowDialog()
+            Dim setupForm As New ProjectSetup(revit, message)
+            setupForm.ShowDialog()
         Else
             MsgBox("Unable to load components.  Verify that you have the latest version, or contact support for more information.", , "Missing Components")
         End If
