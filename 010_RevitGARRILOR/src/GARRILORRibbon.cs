@@ -220,9 +220,8 @@ namespace Revit.GARRILOR
 
             Autodesk.Revit.ApplicationServices.Application MyApp = obj as Autodesk.Revit.ApplicationServices.Application;
             UIApplication mdoc = new UIApplication(MyApp);
-            // ActiveUIDocument is read before the try, so a failure here is not caught by the
-            // handlers below.
-            UIDocument UIDoc = mdoc.ActiveUIDocument;
+            // The opened document, which need not be the active one (a background or API open).
+            UIDocument UIDoc = new UIDocument(args.Document);
             Document MyDoc = UIDoc.Document;
 
             try

@@ -75,6 +75,22 @@ public class JobTests
         Assert.Equal(new[] { "Tower.xml", model, "2025", "", "", "", "25.0.0.0", Environment.MachineName, Environment.UserName, Environment.UserName }, line.Skip(1));
     }
 
+    // A model opened through the API while another is active is the one logged.
+    [Fact]
+    public void AModelOpenedInTheBackgroundIsLoggedNotTheActiveOne()
+    {
+        var history = Path.Combine(RFAutomationFolder, "ModelOpenHistory.txt");
+        var host = Suite.StartInstalled();
+        host.OpenDocument(NewModel());
+        File.Delete(history);
+        var annex = Path.Combine(NewFolder(), "Annex.xml");
+        File.WriteAllText(annex, "<Model title=\"Annex\"/>");
+
+        host.Application.OpenDocumentFile(annex);
+
+        Assert.Equal(new[] { "Annex.xml", annex }, File.ReadAllLines(history, Encoding.Unicode).Single().Split('\t').Skip(1).Take(2));
+    }
+
     [Fact]
     public void DraftXLNoticeForAMissingExcelFileOpensDraftXLOnTheModel()
     {
