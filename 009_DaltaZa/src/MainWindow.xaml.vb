@@ -170,37 +170,37 @@ UpdateFiles:
         ReDim Preserve myFiles(0)
 
         Dim myFilesIndex As Integer = 0
-        If WebVersion_ParameterXfmr > CurrentVersion_ParameterXfmr Or PerformForceUpdate Or UpdateFilesChecked Then
+        If IsNewerVersion(WebVersion_ParameterXfmr, CurrentVersion_ParameterXfmr) Or PerformForceUpdate Or UpdateFilesChecked Then
             ReDim Preserve myFiles(myFilesIndex)
             myFiles(myFilesIndex) = VersionYear & "ParameterXfmr.dll"
             myFilesIndex += 1
         End If
 
-        If WebVersion_AddIns > CurrentVersion_AddIns Or PerformForceUpdate Or UpdateFilesChecked Then
+        If IsNewerVersion(WebVersion_AddIns, CurrentVersion_AddIns) Or PerformForceUpdate Or UpdateFilesChecked Then
             ReDim Preserve myFiles(myFilesIndex)
             myFiles(myFilesIndex) = VersionYear & "AddIns.dll"
             myFilesIndex += 1
         End If
 
-        If WebVersion_Bridge > CurrentVersion_Bridge Or PerformForceUpdate Or UpdateFilesChecked Then
+        If IsNewerVersion(WebVersion_Bridge, CurrentVersion_Bridge) Or PerformForceUpdate Or UpdateFilesChecked Then
             ReDim Preserve myFiles(myFilesIndex)
             myFiles(myFilesIndex) = VersionYear & "Bridge.dll"
             myFilesIndex += 1
         End If
 
-        If WebVersion_Ribbon > CurrentVersion_Ribbon Or PerformForceUpdate Then
+        If IsNewerVersion(WebVersion_Ribbon, CurrentVersion_Ribbon) Or PerformForceUpdate Then
             ReDim Preserve myFiles(myFilesIndex)
             myFiles(myFilesIndex) = VersionYear & "Ribbon.dll"
             myFilesIndex += 1
         End If
 
-        If WebVersion_CodeAnalysis_CSharp > CurrentVersion_CodeAnalysis_CSharp Or PerformForceUpdate Then
+        If IsNewerVersion(WebVersion_CodeAnalysis_CSharp, CurrentVersion_CodeAnalysis_CSharp) Or PerformForceUpdate Then
             ReDim Preserve myFiles(myFilesIndex)
             myFiles(myFilesIndex) = "Microsoft.CodeAnalysis.CSharp.dll"
             myFilesIndex += 1
         End If
 
-        If WebVersion_CodeAnalysis > CurrentVersion_CodeAnalysis Or PerformForceUpdate Then
+        If IsNewerVersion(WebVersion_CodeAnalysis, CurrentVersion_CodeAnalysis) Or PerformForceUpdate Then
             ReDim Preserve myFiles(myFilesIndex)
             myFiles(myFilesIndex) = "Microsoft.CodeAnalysis.dll"
             myFilesIndex += 1
@@ -484,4 +484,13 @@ CheckQuietInstall:
         Dim oForm As New ProxySettings
         oForm.ShowDialog()
     End Sub
+
+    ' Versions are compared part by part as numbers, so 1.0.0.10 is newer than 1.0.0.9; a value that is
+    ' empty or not a version counts as the lowest.
+    Private Shared Function IsNewerVersion(WebVersion As String, CurrentVersion As String) As Boolean
+        Dim Web As Version = Nothing, Current As Version = Nothing
+        If Not Version.TryParse(WebVersion, Web) Then Web = New Version()
+        If Not Version.TryParse(CurrentVersion, Current) Then Current = New Version()
+        Return Web > Current
+    End Function
 End Class

@@ -704,21 +704,20 @@ namespace Revit.GARRILOR
                 int acceptedValuesCounter = 0;
                 acceptedValuesCounter = 0;
 
-                // Versions are compared as strings, not parsed as version numbers. A component is
-                // listed only when the web value sorts after the local one.
-                if (string.Compare(WebParXfmrDLLVersion, ParXfmrDLLVersion) > 0)
+                // A component is listed only when the web version is newer than the local one.
+                if (IsNewerVersion(WebParXfmrDLLVersion, ParXfmrDLLVersion))
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = VersionYear + "ParameterXfmr.dll";
                     acceptedValuesCounter++;
                 }
-                if (string.Compare(WebAddInsDLLVersion, AddInsDLLVersion) > 0)
+                if (IsNewerVersion(WebAddInsDLLVersion, AddInsDLLVersion))
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = VersionYear + "AddIns.dll";
                     acceptedValuesCounter++;
                 }
-                if (string.Compare(WebBridgeDLLVersion, BridgeDLLVersion) > 0)
+                if (IsNewerVersion(WebBridgeDLLVersion, BridgeDLLVersion))
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = VersionYear + "Bridge.dll";
@@ -726,7 +725,7 @@ namespace Revit.GARRILOR
                 }
 
                 bool RibbonUpdate = false;
-                if (string.Compare(WebRibbonDLLVersion, RibbonDLLVersion) > 0)
+                if (IsNewerVersion(WebRibbonDLLVersion, RibbonDLLVersion))
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = VersionYear + "Ribbon.dll";
@@ -734,21 +733,21 @@ namespace Revit.GARRILOR
                     RibbonUpdate = true;
                 }
 
-                if (string.Compare(WebCodeAnalysisCSharpDLLVersion, CodeAnalysisCSharpDLLVersion) > 0)
+                if (IsNewerVersion(WebCodeAnalysisCSharpDLLVersion, CodeAnalysisCSharpDLLVersion))
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = "Microsoft.CodeAnalysis.CSharp.dll";
                     acceptedValuesCounter++;
                 }
 
-                if (string.Compare(WebCodeAnalysisDLLVersion, CodeAnalysisDLLVersion) > 0)
+                if (IsNewerVersion(WebCodeAnalysisDLLVersion, CodeAnalysisDLLVersion))
                 {
                     System.Array.Resize(ref acceptedValues, acceptedValuesCounter + 1);
                     acceptedValues[acceptedValuesCounter] = "Microsoft.CodeAnalysis.dll";
                     acceptedValuesCounter++;
                 }
 
-                // Nothing sorted newer, so the user is not prompted.
+                // Nothing is newer, so the user is not prompted.
                 if (acceptedValuesCounter == 0)
                 {
                     return Result.Succeeded;
@@ -848,6 +847,15 @@ namespace Revit.GARRILOR
             }
             return Result.Succeeded;
 
+        }
+
+        // Versions are compared part by part as numbers, so 1.0.0.10 is newer than 1.0.0.9; a value
+        // that is empty or not a version counts as the lowest.
+        private static bool IsNewerVersion(string WebVersion, string LocalVersion)
+        {
+            System.Version.TryParse(WebVersion, out System.Version Web);
+            System.Version.TryParse(LocalVersion, out System.Version Local);
+            return (Web ?? new System.Version()) > (Local ?? new System.Version());
         }
 
         /// <summary>

@@ -181,6 +181,20 @@ public class JobTests
         File.Delete(Suite.Settings);
     }
 
+    [Fact]
+    public void ExitAsksWhenAVersionPartGrowsFromNineToTen()
+    {
+        var web = NewFolder();
+        File.WriteAllLines(Path.Combine(web, "WebUpdates2025.ini"), new[] { "[2025ParameterXfmr]=1.0.0.00", "[2025AddIns]=1.0.0.00", "[2025Bridge]=1.0.0.10", "[2025Ribbon]=1.0.0.00", "[CodeAnalysis_CSharp]=1.0.0.00", "[CodeAnalysis]=1.0.0.00" });
+        PointUpdatesAt(web);
+        Directory.CreateDirectory(Path.GetDirectoryName(UpdatesIni));
+        File.WriteAllLines(UpdatesIni, new[] { "[2025ParameterXfmr]=1.0.0.00", "[2025AddIns]=1.0.0.00", "[2025Bridge]=1.0.0.9", "[2025Ribbon]=1.0.0.00", "[CodeAnalysis_CSharp]=1.0.0.00", "[CodeAnalysis]=1.0.0.00" });
+
+        Assert.Equal(new[] { "BradeRia Update", "BradeRia Update" }, Answering(Suite.StartInstalled().Shutdown, DialogResult.No, DialogResult.No));
+        File.Delete(UpdatesIni);
+        File.Delete(Suite.Settings);
+    }
+
     // The versions file that the check writes on a new machine holds every version it reads, so with nothing
     // newer to be had no exit asks.
     [Fact]
