@@ -639,14 +639,29 @@ Public Class QuickClashOptions
                     Dim BBXYZFilter As BoundingBoxIntersectsFilter = New BoundingBoxIntersectsFilter(AOutline)
 
                     For Each Docu In ListOfDocsToClash
+                        ' A linked document is searched in its own coordinates, so the solid and its
+                        ' box are first taken back through the transform of the (first) link
+                        ' instance that shows it.
+                        Dim DocuTransform As Transform = Transform.Identity
+                        Dim DocuSolid As Solid = CurrentSolid
+                        Dim DocuBBXYZFilter As BoundingBoxIntersectsFilter = BBXYZFilter
+                        For Each DocuLink As RevitLinkInstance In New FilteredElementCollector(MyDoc).OfClass(GetType(RevitLinkInstance))
+                            If DocuLink.GetLinkDocument() Is Docu Then
+                                DocuTransform = DocuLink.GetTotalTransform
+                                DocuSolid = SolidUtils.CreateTransformed(CurrentSolid, DocuTransform.Inverse)
+                                Dim DocuBox As BoundingBoxXYZ = DocuSolid.GetBoundingBox
+                                DocuBBXYZFilter = New BoundingBoxIntersectsFilter(New Outline(DocuBox.Min + DocuBox.Transform.Origin, DocuBox.Max + DocuBox.Transform.Origin))
+                                Exit For
+                            End If
+                        Next
                         ' The category and bounding-box filters run before the solid filter, so
                         ' the cheaper tests narrow the set before the solid test.
-                        Dim SolidFilter As ElementIntersectsSolidFilter = New ElementIntersectsSolidFilter(CurrentSolid)
+                        Dim SolidFilter As ElementIntersectsSolidFilter = New ElementIntersectsSolidFilter(DocuSolid)
                         Dim IntersectedElementCollector As FilteredElementCollector =
                             New FilteredElementCollector(Docu). _
                             WhereElementIsNotElementType. _
                             WherePasses(MyMultiCategoryFilter). _
-                            WherePasses(BBXYZFilter). _
+                            WherePasses(DocuBBXYZFilter). _
                             WherePasses(SolidFilter)
 
                         For Each IntersectingSolidElement In IntersectedElementCollector
@@ -916,7 +931,7 @@ Public Class QuickClashOptions
                                 End If
                             Else
                                 If SolidOfClashingElement IsNot Nothing Then
-                                    SolidOfClashingElement = SolidUtils.CreateTransformed(SolidOfClashingElement, TransformSolidDirection)
+                                    SolidOfClashingElement = SolidUtils.CreateTransformed(SolidOfClashingElement, TransformSolidDirection.Multiply(DocuTransform))
                                     ListOfClashingSolidsInViewInLinks.Add(SolidOfClashingElement)
                                 End If
                             End If

@@ -82,6 +82,28 @@ Public Class ClashTests
         Assert.Equal({20, 21, 31}, Selected(host))
     End Sub
 
+    ' A link placed 100 feet along X: its beam at link X -85 crosses the upper duct and the one at link X 5
+    ' would cross the lower duct only if the link stood at the origin, so only the first is reported.
+    <Fact>
+    Public Sub LinkPlacedAwayFromTheOriginIsClashedWhereItStands()
+        Dim linked = Path.Combine(NewFolder(), "Moved.xml")
+        File.WriteAllText(linked, "<Model title=""Moved""><Element id=""7"" class=""FamilyInstance"" category=""OST_StructuralFraming"" name=""W12x26""><BoundingBox min=""-85.5 0 8.5"" max=""-84.5 20 9.5""/></Element>" &
+                          "<Element id=""8"" class=""FamilyInstance"" category=""OST_StructuralFraming"" name=""W12x26""><BoundingBox min=""4.5 10 0.5"" max=""5.5 20 1.5""/></Element></Model>")
+        Dim host = OpenPlant(ClashModel.Replace("</Model>", "<Element id=""40"" class=""RevitLinkType"" category=""OST_RvtLinks"" name=""Moved"" path=""" & linked & """/>" &
+                                                 "<Element id=""41"" class=""RevitLinkInstance"" category=""OST_RvtLinks"" name=""Moved"" type=""40""><Location point=""100 0 0""/></Element></Model>"))
+        Dim report As String = Nothing
+        RunClash(host, Sub(f)
+                           If f.Name = "ReportViewer" Then
+                               report = CStr(f.GetType().GetField("StringToWrite", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
+                           ElseIf f.Name = "QuickClashOptions" Then
+                               ClashCategories(f, "Duct Curves", "Structural Framing")
+                               Click(f, "RunQuickClashButton")
+                           End If
+                       End Sub)
+
+        Assert.Contains("In Current Model: 20; 31  [Linked ElementIDs: 7]<br>", report)
+    End Sub
+
     ' Set As Defaults writes the checked categories' ids and the template to RFSettings.ini; the next run starts
     ' with them; Restore Defaults empties both values and checks the built-in list (of these categories, ducts,
     ' lighting fixtures and structural framing) without a template.
