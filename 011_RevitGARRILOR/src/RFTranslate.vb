@@ -402,7 +402,9 @@ Public Class RFTranslate
             Client.Proxy = WebRequest.DefaultWebProxy
             Client.Proxy.Credentials = CredentialCache.DefaultCredentials
 
-            Client.Credentials = New NetworkCredential("<FTP_USER>", "<FTP_PASSWORD>")
+            ' The upload account is [TranslationsUploadUser] and [TranslationsUploadPassword] in RFSettings.ini.
+            Client.Credentials = New NetworkCredential(FileRoutines.GetValueFromUpdateIni("TranslationsUploadUser", FolderFromFileName(TranslationsFilePath) & "RFSettings.ini"),
+                                                       FileRoutines.GetValueFromUpdateIni("TranslationsUploadPassword", FolderFromFileName(TranslationsFilePath) & "RFSettings.ini"))
             Client.Encoding = Encoding.Unicode
 
             ' The upload folder's address is [TranslationsUploadAddress] in RFSettings.ini, by default the vendor's.
