@@ -375,8 +375,9 @@ Namespace Autodesk.Revit.DB
             End Get
         End Property
 
-        ''' <summary>The shown name made from the enum name: OST_ElectricalFixtures gives "Electrical Fixtures".</summary>
+        ''' <summary>The shown name made from the enum name: OST_ElectricalFixtures gives "Electrical Fixtures"; detail components take Revit's name, "Detail Items".</summary>
         Friend Shared Function ShownName(bic As BuiltInCategory) As String
+            If bic = BuiltInCategory.OST_DetailComponents Then Return "Detail Items"
             Dim s = bic.ToString()
             If s.StartsWith("OST_") Then s = s.Substring(4)
             Return Text.RegularExpressions.Regex.Replace(s, "(?<=[a-z])(?=[A-Z])", " ")
