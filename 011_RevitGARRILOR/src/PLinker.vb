@@ -289,6 +289,9 @@ Public Class PLinker
                             Catch ex As Exception
                                 Dim FoundText = "" ' nothing found
                             End Try
+                            ' A prompt ended before anything was placed never raised the handler, so it is
+                            ' taken off here.
+                            RemoveHandler MyApp.Application.DocumentChanged, AddressOf PressEscTwice
 
                             ' now we need to get the new placed detail item
                             Dim MyElementList1 As List(Of Element) = GetElementsAfterIndex(MyElementCount, MyDoc)

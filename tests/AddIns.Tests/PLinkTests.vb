@@ -297,6 +297,37 @@ Public Class PLinkTests
         Assert.True(reopened)
     End Sub
 
+    ' A Detail Items placement cancelled before anything is placed leaves nothing waiting: a later box placed by
+    ' hand does not get the value of the transfer file an earlier placement left.
+    <Fact>
+    Public Sub CancelledDetailItemPlacementLeavesLaterPlacementsAlone()
+        Dim host = Model("<Element id=""30"" class=""FamilySymbol"" category=""OST_DetailComponents"" name=""Det-1"" family=""Det""/>" & Instance(31, 30, "OST_DetailComponents", "T1"))
+        WriteMaps(host)
+        File.WriteAllLines(MapsFile(host).Replace("ParameterLinkerMaps", "ParameterLinkerDataTransfer"), {"[ParameterNameToSet]=Tag", "[ParameterValueToSet]=T9",
+            "[NumberOfCurrentElements]=0", "[CategoryOfNewElement]=Generic Model", "[FamilyOfNewElement]=Box"}, Text.Encoding.Unicode)
+        host.PickAnswers.Enqueue(Nothing)
+        RunLinker(host, Sub(f)
+                            SelectNode(f, "TreeView1", "[Detail Items] Det")
+                            CType(Ctl(f, "Elem1ParameterComboBox"), ComboBox).SelectedItem = "Tag"
+                            SelectNode(f, "TreeView2", "Generic Model")
+                            CType(Ctl(f, "Elem2ParameterCombobox"), ComboBox).SelectedItem = "Tag"
+                            CType(Ctl(f, "CheckBoxShowMissingMatches"), CheckBox).Checked = True
+                            Dim grid = CType(Ctl(f, "ParameterMatchesDataGridView"), DataGridView)
+                            ClickCell(grid, grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(0).Value) = "").Index, 2)
+                            Click(f, "ButtonCreateMatchElement")
+                        End Sub)
+        Assert.Equal(1, New FilteredElementCollector(host.ActiveDocument).OfCategory(BuiltInCategory.OST_DetailComponents).WhereElementIsNotElementType().ToElements().Count)
+
+        Using t As New Transaction(host.ActiveDocument, "Place Box")
+            t.Start()
+            host.ActiveDocument.Create.NewFamilyInstance(New XYZ(9, 9, 0), DirectCast(host.ActiveDocument.GetElement(New ElementId(22)), FamilySymbol), Autodesk.Revit.DB.Structure.StructuralType.NonStructural)
+            t.Commit()
+        End Using
+        Answering(Sub() host.RaiseIdling())
+
+        Assert.Equal("T1", Tag(host, 23))
+    End Sub
+
     ' Expand Discrepancies shows the parameter rows of links whose values differ; Swap turns a link round;
     ' Remove Selected Links drops it; the maps file follows each change.
     <Fact>
