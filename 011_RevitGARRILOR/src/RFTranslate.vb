@@ -403,12 +403,13 @@ Public Class RFTranslate
             Client.Proxy.Credentials = CredentialCache.DefaultCredentials
 
             ' The upload account is [TranslationsUploadUser] and [TranslationsUploadPassword] in RFSettings.ini.
-            Client.Credentials = New NetworkCredential(FileRoutines.GetValueFromUpdateIni("TranslationsUploadUser", FolderFromFileName(TranslationsFilePath) & "RFSettings.ini"),
-                                                       FileRoutines.GetValueFromUpdateIni("TranslationsUploadPassword", FolderFromFileName(TranslationsFilePath) & "RFSettings.ini"))
+            Dim SettingsFile As String = FolderFromFileName(TranslationsFilePath) & "RFSettings.ini"
+            Client.Credentials = New NetworkCredential(FileRoutines.GetValueFromUpdateIni("TranslationsUploadUser", SettingsFile),
+                                                       FileRoutines.GetValueFromUpdateIni("TranslationsUploadPassword", SettingsFile))
             Client.Encoding = Encoding.Unicode
 
             ' The upload folder's address is [TranslationsUploadAddress] in RFSettings.ini, by default the vendor's.
-            Dim UploadAddress As String = FileRoutines.GetValueFromUpdateIni("TranslationsUploadAddress", FolderFromFileName(TranslationsFilePath) & "RFSettings.ini")
+            Dim UploadAddress As String = FileRoutines.GetValueFromUpdateIni("TranslationsUploadAddress", SettingsFile)
             If UploadAddress = "" Then UploadAddress = "ftp://uploads.example/"
             Client.UploadFile(UploadAddress & URL, "STOR", Location)
 
