@@ -303,9 +303,9 @@ Partial Public Class ParameterXfmrForm
                                         ' instance, so every spare of this type gets the same
                                         ' voltage and a pole count of 1.
                                         Dim voltageparam = newlocation.Symbol.get_Parameter(voltagegt)
-                                        ' The value is converted to internal units using the
-                                        ' parameter's own unit type before it is stored.
-                                        Dim nvp As Double = UnitUtils.ConvertToInternalUnits(ActualVoltage, voltageparam.GetUnitTypeId)
+                                        ' ActualValue is already in internal units, so it is
+                                        ' stored as it is.
+                                        Dim nvp As Double = ActualVoltage
                                         voltageparam.Set(nvp)
                                         Dim numpolesgt = New Guid("cec2e9cb-9151-4b72-a3a6-2ebda7e2b2d4")
                                         Dim numpolesparam = newlocation.Symbol.get_Parameter(numpolesgt)
