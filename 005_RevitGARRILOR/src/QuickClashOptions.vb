@@ -368,9 +368,12 @@ Public Class QuickClashOptions
         ListOfDocsToClash.Add(MyDoc)
 
         ' One transaction covers every view, so the whole run commits as a single undo step.
+        ' An exception on the way rolls it back before it is passed on, so no transaction is
+        ' left open.
         Dim TransactionMP As New Transaction(MyDoc, "Show Clashes In View")
         TransactionMP.Start()
 
+        Try
         If CurrentViewRadioButton.Checked Then
             Dim ViewFound As View = MyDoc.ActiveView
             Dim CheckSheet As ViewSheet = TryCast(ViewFound, ViewSheet)
@@ -550,6 +553,11 @@ Public Class QuickClashOptions
                 ProgressLabel.Visible = False
             End If
         End If
+        Catch
+            TransactionMP.RollBack()
+            TransactionMP.Dispose()
+            Throw
+        End Try
         TransactionMP.Commit()
         ProgressBar1.Visible = False
         ExcelCancelButton.Visible = False

@@ -104,6 +104,27 @@ Public Class ClashTests
         Assert.Contains("In Current Model: 20; 31  [Linked ElementIDs: 7]<br>", report)
     End Sub
 
+    ' The view's display style is its template's (read-only), so colouring its clashes fails; the failure leaves no
+    ' transaction open, and Clear Clash Results In Current View then runs.
+    <Fact>
+    Public Sub FailedClashOfTheCurrentViewLeavesNoTransactionOpen()
+        Dim host = OpenPlant(ClashModel.Replace("storage=""ElementId"">-1", "storage=""ElementId"" readOnly=""true"">-1"))
+        Dim failed As Exception = Nothing
+        Dim dialogs = RunClash(host, Sub(f)
+                                         If f.Name <> "QuickClashOptions" Then Return
+                                         ClashCategories(f, "Duct Curves", "Structural Framing")
+                                         Try
+                                             Click(f, "RunQuickClashButton")
+                                         Catch ex As Exception
+                                             failed = ex
+                                         End Try
+                                         Click(f, "ClearClashesCurrentViewButton")
+                                     End Sub)
+
+        Assert.Contains("read-only", failed.Message)
+        Assert.Equal("Clear Clash Results: Finished clearing clash results in current view", dialogs.Last())
+    End Sub
+
     ' Set As Defaults writes the checked categories' ids and the template to RFSettings.ini; the next run starts
     ' with them; Restore Defaults empties both values and checks the built-in list (of these categories, ducts,
     ' lighting fixtures and structural framing) without a template.
