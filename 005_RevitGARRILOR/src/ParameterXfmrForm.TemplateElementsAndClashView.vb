@@ -340,14 +340,26 @@ ExitFunction:
 
                 For Each myDocument In ListOfAllDocuments 'From the list of documents submitted, filter for and list intersecting elements
 
-                    Dim innerElementFilter As ElementFilter = New ElementIntersectsSolidFilter(CurrentElementSolid)
-                    modifiedFilteredElementCollector = (New FilteredElementCollector(myDocument)).WhereElementIsNotElementType.WherePasses(multiCategoryFilter).WherePasses(bbFilter).WherePasses(innerElementFilter)
+                    ' A linked document is searched in its own coordinates, so the solid and its
+                    ' box are first taken back through the link's transform.
+                    DocTransform = Autodesk.Revit.DB.Transform.Identity
+                    Dim DocSolid As Solid = CurrentElementSolid
+                    Dim DocBBFilter As BoundingBoxIntersectsFilter = bbFilter
+                    If myDocument.PathName <> MyDoc.PathName Then
+                        DocTransform = GetLinkTransform(myDocument)
+                        DocSolid = SolidUtils.CreateTransformed(CurrentElementSolid, DocTransform.Inverse)
+                        Dim DocBBox As DB.BoundingBoxXYZ = DocSolid.GetBoundingBox
+                        DocBBFilter = New BoundingBoxIntersectsFilter(New Outline(cleanPoint(DocBBox.Min + DocBBox.Transform.Origin), cleanPoint(DocBBox.Max + DocBBox.Transform.Origin)))
+                    End If
+                    Dim innerElementFilter As ElementFilter = New ElementIntersectsSolidFilter(DocSolid)
+                    modifiedFilteredElementCollector = (New FilteredElementCollector(myDocument)).WhereElementIsNotElementType.WherePasses(multiCategoryFilter).WherePasses(DocBBFilter).WherePasses(innerElementFilter)
                     Dim SecondarySolid As Solid
                     For Each innerElement7 As Element In modifiedFilteredElementCollector
 
                         ' An element always intersects its own solid. Without this skip, every
-                        ' element would report itself as a clash.
-                        If innerElement7.Id = CurrentElement.Id Then
+                        ' element would report itself as a clash. A linked element with the same
+                        ' id number is another element and is not skipped.
+                        If innerElement7.Id = CurrentElement.Id AndAlso innerElement7.Document.Equals(CurrentElement.Document) Then
                             'segments do clash sometimes
                             Continue For
                         End If
@@ -371,13 +383,14 @@ ExitFunction:
                                 FinalListOfIntersectingElementIDs.Add(CurrentElement.Id)
                             End If
                         End If
-                        ' Each clashing solid is lifted 0.01 feet. CurrentElementSolid is lifted
-                        ' again for every partner found, so three partners raise it 0.03 and add
-                        ' three copies to FinalListOfSolids.
+                        ' Each clashing solid is lifted 0.01 feet, a linked one after being moved
+                        ' to where its link stands. CurrentElementSolid is lifted again for every
+                        ' partner found, so three partners raise it 0.03 and add three copies to
+                        ' FinalListOfSolids.
                         Dim MyTransform As Autodesk.Revit.DB.Transform = Autodesk.Revit.DB.Transform.CreateTranslation(New XYZ(0, 0, 0.01))
 
                         If SecondarySolid IsNot Nothing Then
-                            SecondarySolid = SolidUtils.CreateTransformed(SecondarySolid, MyTransform)
+                            SecondarySolid = SolidUtils.CreateTransformed(SecondarySolid, MyTransform.Multiply(DocTransform))
                             FinalListOfSolids.Add(SecondarySolid)
                         End If
 

@@ -135,6 +135,31 @@ Public Class PurgeTests
         Assert.True(Analysis.SpatialFieldManager.GetSpatialFieldManager(host.ActiveDocument.ActiveView).PrimitiveCount > 0)
     End Sub
 
+    ' A link placed 100 feet along X: its light 82 (the id of the host's second unit) stands on that unit and is a
+    ' clash; its light 7 would stand on a third unit, 83, only if the link stood at the origin, so 83 is no clash.
+    <Fact>
+    Public Sub ClashesOfTheCurrentViewWithALinkAreFoundWhereItStands()
+        Dim linked = Path.Combine(NewFolder(), "Moved.xml")
+        File.WriteAllText(linked, "<Model title=""Moved""><Element id=""82"" class=""FamilyInstance"" category=""OST_LightingFixtures"" name=""x""><BoundingBox min=""-95 5 8"" max=""-94 6 9""/></Element>" &
+                          "<Element id=""7"" class=""FamilyInstance"" category=""OST_LightingFixtures"" name=""x""><BoundingBox min=""10 10 8"" max=""11 11 9""/></Element></Model>")
+        Dim host = OpenPlant(Model.Replace("</Model>",
+            Clashing & "<Element id=""83"" class=""FamilyInstance"" category=""OST_MechanicalEquipment"" name=""x"" type=""30"" level=""1""><BoundingBox min=""10 10 8"" max=""11 11 9""/></Element>" &
+            "<Element id=""40"" class=""RevitLinkType"" category=""OST_RvtLinks"" name=""Moved"" path=""" & linked & """/>" &
+            "<Element id=""41"" class=""RevitLinkInstance"" category=""OST_RvtLinks"" name=""Moved"" type=""40""><Location point=""100 0 0""/></Element></Model>"))
+        RunForm(host, Sub(f)
+                          If f.Name = "ParameterXfmrForm" Then
+                              OpenPurge(f)
+                              Click(f, "ClashViewButton")
+                          ElseIf f.Name = "CategorySelector2" Then
+                              Dim list = C(Of CheckedListBox)(f, "CategoryCheckedListBox")
+                              list.SetItemChecked(list.Items.IndexOf("Lighting Fixtures"), True)
+                              list.SetItemChecked(list.Items.IndexOf("Mechanical Equipment"), True)
+                              Click(f, "OKButton")
+                          End If
+                      End Sub)
+        Assert.Equal({80, 81, 82}, Selected(host))
+    End Sub
+
     ' The working set's clashes found, and shown in a new 3D view boxed around them (SetBoundingBoxSelector).
     <Fact>
     Public Sub ClashingElementsFoundAndCoordinatedInA3DView()
