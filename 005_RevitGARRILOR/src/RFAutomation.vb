@@ -680,7 +680,6 @@ Public Class RFAutomation
                             End With
                         End Using
                     ElseIf CurrentRFAutomationTask.Tool = "Open Project Folder" Then
-                        MsgBox("Got To open folder Function")
                         Dim ThisDoc = uiapp.ActiveUIDocument.Document
                         Dim centralFolderPath As String
                         Dim GeneralToolSet As New GeneralTools

@@ -63,6 +63,36 @@ Public Class AutomationTests
         Assert.Equal({Header, clash, other}, File.ReadAllLines(tasks, Text.Encoding.Unicode))
     End Sub
 
+    ' An Open Project Folder task runs without stopping for a message, so the run goes on to its end and ends the host
+    ' (here, with no Windows explorer to start, the task's error is logged).
+    <Fact>
+    Public Sub RFAutomationOpenProjectFolderTaskDoesNotWaitForAUser()
+        Dim home = NewFolder(), models = NewFolder()
+        Dim tower = Path.Combine(models, "Tower.xml")
+        File.WriteAllText(tower, Model("Tower", "E-101"))
+        Dim folder = Task(tower, "2025", "Open Project Folder", "", "0")
+        Dim tasks = Path.Combine(home, "BradeRia Files", "RFAutomation", "RFAutomationTaskList.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(tasks))
+        File.WriteAllLines(tasks, {Header, folder}, Text.Encoding.Unicode)
+        Dim addins = Path.Combine(home, ".config", "Autodesk", "Revit", "Addins", "2025")
+        Directory.CreateDirectory(addins)
+        File.WriteAllText(Path.Combine(addins, "PressStartRFAutomation.addin"), "<RevitAddIns><AddIn Type=""Application""><Assembly>" & GetType(PressStartRFAutomation).Assembly.Location &
+                          "</Assembly><FullClassName>" & GetType(PressStartRFAutomation).FullName & "</FullClassName></AddIn></RevitAddIns>")
+        Dim output = Path.Combine(home, "host.txt")
+        Dim start As New ProcessStartInfo("bash", "-c ""exec ./start > '" & output & "' 2>&1""") With {.UseShellExecute = False, .WorkingDirectory = Root}
+        start.EnvironmentVariables("HOME") = home
+        start.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
+
+        Using host = Process.Start(start)
+            Dim ended = host.WaitForExit(120000)
+            If Not ended Then host.Kill()
+            Assert.True(ended AndAlso host.ExitCode = 137, "The host was not killed: " & File.ReadAllText(output))
+        End Using
+
+        Dim log = File.ReadAllLines(Path.Combine(home, "BradeRia Files", "RFAutomation", "Logs", Date.Now.Year & "-" & Date.Now.Month & "_RFAutomationLog.txt")).Select(Function(l) l.Substring(l.IndexOf(vbTab) + 1))
+        Assert.Equal("[Revit 2025: STARTING TASK]" & vbTab & folder & vbTab & vbTab, log.First())
+    End Sub
+
     ' Without the program in the add-ins network folder (BradeRia.ini) the user is told; with it, it is copied into
     ' Documents\BradeRia Files\RFAutomation and started from there.
     <Fact>
