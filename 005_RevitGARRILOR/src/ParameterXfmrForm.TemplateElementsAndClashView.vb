@@ -440,8 +440,11 @@ ExitFunction:
                 SolidOverrideGraphicSettings.SetCutForegroundPatternColor(RedColor)
 
                 Dim uidoc As UIDocument = MyApp.ActiveUIDocument
+                ' An exception on the way rolls the transaction back before it is passed on, so no
+                ' transaction is left open.
                 Dim t As Transaction = New Transaction(MyDoc, "Show Clashes In View")
                 t.Start()
+                Try
 
 
                 ' Each view holds one SpatialFieldManager. When one is created here, it gets one
@@ -536,6 +539,11 @@ ExitFunction:
                 ' The selection is set inside the transaction, with host-model elements only.
                 uidoc.Selection.SetElementIds(FinalListOfIntersectingElementIDs)
 
+                Catch
+                    t.RollBack()
+                    t.Dispose()
+                    Throw
+                End Try
                 t.Commit()
             Else
                 MsgBox("0 Clashing Elements Found in Current Model to Highlight.", , "No Elements to Highlight")

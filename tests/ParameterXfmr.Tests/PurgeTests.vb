@@ -160,6 +160,33 @@ Public Class PurgeTests
         Assert.Equal({80, 81, 82}, Selected(host))
     End Sub
 
+    ' The view's display style is its template's (read-only), so colouring its clashes fails; the failure leaves no
+    ' transaction open, so a second try fails the same way and not for an open transaction.
+    <Fact>
+    Public Sub FailedClashOfTheCurrentViewLeavesNoTransactionOpen()
+        Dim host = OpenPlant(Model.Replace("viewType=""FloorPlan""/>", "viewType=""FloorPlan""><Parameter bip=""VIS_GRAPHICS_ANALYSIS_DISPLAY_STYLE"" name=""Display Style"" storage=""ElementId"" readOnly=""true"">-1</Parameter></Element>").Replace("</Model>",
+            Clashing & "</Model>"))
+        Dim failures As New List(Of String)
+        RunForm(host, Sub(f)
+                          If f.Name = "ParameterXfmrForm" Then
+                              OpenPurge(f)
+                              For i = 1 To 2
+                                  Try
+                                      Click(f, "ClashViewButton")
+                                  Catch ex As Exception
+                                      failures.Add(ex.Message)
+                                  End Try
+                              Next
+                          ElseIf f.Name = "CategorySelector2" Then
+                              Dim list = C(Of CheckedListBox)(f, "CategoryCheckedListBox")
+                              list.SetItemChecked(list.Items.IndexOf("Lighting Fixtures"), True)
+                              list.SetItemChecked(list.Items.IndexOf("Mechanical Equipment"), True)
+                              Click(f, "OKButton")
+                          End If
+                      End Sub)
+        Assert.Equal({"The parameter is read-only.", "The parameter is read-only."}, failures)
+    End Sub
+
     ' The working set's clashes found, and shown in a new 3D view boxed around them (SetBoundingBoxSelector).
     <Fact>
     Public Sub ClashingElementsFoundAndCoordinatedInA3DView()
