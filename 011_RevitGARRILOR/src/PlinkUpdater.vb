@@ -449,6 +449,10 @@ Public Class PlinkUpdater
                                     ' Element1, so both copies of the literal must stay identical.
                                     ' It replaces the family-type sort key set above.
                                     NewElementMap.SortingParameter = "TEMPORARY LINK WILL BE UNI-DIRECTIONAL ONLY"
+                                Else
+                                    ' No set: both ends name the empty set, which the pushes read as text.
+                                    NewElementMap.SourceParameterSet = ""
+                                    NewElementMap.DestinationParameterSet = ""
                                 End If
 
                                 ' Contains uses ElementMap.Equals, which compares the two unique

@@ -404,6 +404,30 @@ Public Class PLinkTests
         Assert.Empty(MapLines(host))
     End Sub
 
+    ' A rule saved with no parameter set still links by Tag (21 to 23, nothing to push); with auto-sync on, a Note
+    ' change of the air handler reaches the generic model of its saved Notes link (25), with no error.
+    <Fact>
+    Public Sub AutoSyncPushesSavedLinksBesideARuleWithNoParameterSet()
+        Dim host = Model()
+        WriteMaps(host)
+        File.AppendAllLines(MapsFile(host), {String.Join(vbTab, "ElementMap", "u21", "21", "Tower.xml", "Notes-[Element1]", "u25", "25", "Tower.xml", "Notes-[Element2]")}, Text.Encoding.Unicode)
+        Inputs.Enqueue("By Tag")
+        RunLinker(host, Sub(f)
+                            SelectNode(f, "TreeView1", "Mechanical Equipment")
+                            CType(Ctl(f, "Elem1ParameterComboBox"), ComboBox).SelectedItem = "Tag"
+                            SelectNode(f, "TreeView2", "Generic Model")
+                            CType(Ctl(f, "Elem2ParameterCombobox"), ComboBox).SelectedItem = "Tag"
+                            Ctl(f, "CurrentParamSetComboBox2").Text = ""
+                            Click(f, "ApplyRuleButton")
+                            EnableAutoSync(f)
+                        End Sub)
+
+        Dim shown = Answering(Sub() SetTag(host, 21, "hello", "Note"))
+
+        Assert.Empty(shown)
+        Assert.Equal({"n23", "hello"}, {Tag(host, 23, "Note"), Tag(host, 25, "Note")})
+    End Sub
+
     ' After a rule is saved, another user adds a link to the maps file; the next save merges that link and
     ' keeps the rule once.
     <Fact>
