@@ -458,6 +458,10 @@ Partial Public Class PLink
                                 ' reverse map swaps them.
                                 NewMatchPair.SourceParameterSet = CurrentParamSetComboBox.Text & "-[Element1]"
                                 NewMatchPair.DestinationParameterSet = CurrentParamSetComboBox.Text & "-[Element2]"
+                            Else
+                                ' No set: both ends name the empty set, as the maps file reads it back.
+                                NewMatchPair.SourceParameterSet = ""
+                                NewMatchPair.DestinationParameterSet = ""
                             End If
                             ' A pair already stored in either direction is not added again. Only
                             ' added links are counted.

@@ -180,6 +180,26 @@ Public Class PLinkTests
         Assert.Contains(File.ReadAllLines(MapsFile(host)), Function(l) l.StartsWith("ElementMap" & vbTab & "u21" & vbTab & "21" & vbTab & "Tower.xml" & vbTab & "Default-[Element1]" & vbTab & "u23"))
     End Sub
 
+    ' Matches accepted with the parameter set box left empty link with no set: Update All then pushes the
+    ' saved link (21 to 25, set Default) and nothing through the new one.
+    <Fact>
+    Public Sub UpdateAllAfterAcceptingMatchesWithNoParameterSet()
+        Dim host = Model()
+        WriteMaps(host, 21, 25)
+        Dim dialogs = RunLinker(host, Sub(f)
+                                          SelectNode(f, "TreeView1", "Mechanical Equipment")
+                                          CType(Ctl(f, "Elem1ParameterComboBox"), ComboBox).SelectedItem = "Tag"
+                                          SelectNode(f, "TreeView2", "Generic Model")
+                                          CType(Ctl(f, "Elem2ParameterCombobox"), ComboBox).SelectedItem = "Tag"
+                                          Ctl(f, "CurrentParamSetComboBox").Text = ""
+                                          Click(f, "AcceptPairsAndParamSetButton")
+                                          Click(f, "UpdateAllElementMapsButton")
+                                      End Sub)
+
+        Assert.Equal({"Element Links Created: 1 New Element Links Created.", "Parameter Linker: Done Updating Values"}, dialogs)
+        Assert.Equal({"T1", "T1"}, {Tag(host, 23), Tag(host, 25)})
+    End Sub
+
     <Fact>
     Public Sub UpdateAllWritesEachSourceValueToItsDestination()
         Dim host = Model()
