@@ -647,7 +647,12 @@ Public Class RayTraceElementCreator
             ' Subtracting the same offset recovers the raw hit, which is compared with the
             ' boundary point the ray was aimed at. A distance over 0.5 ft means the ray stopped on
             ' something other than that stretch of wall, and the location is dropped.
-            Dim TempOffsetVector As Autodesk.Revit.DB.XYZ = CDbl(HorizOffsetBox.Text) * MyPerpendicular
+            Dim TempOffsetVector As Autodesk.Revit.DB.XYZ = Autodesk.Revit.DB.XYZ.Zero
+            Try
+                TempOffsetVector = CDbl(HorizOffsetBox.Text) * MyPerpendicular
+            Catch ex As Exception
+                'Unreadable text did not move the point above, so nothing is taken back
+            End Try
             Dim AdjustedOriginPoint As New Autodesk.Revit.DB.XYZ(NearestIntersection.X - TempOffsetVector.X, NearestIntersection.Y - TempOffsetVector.Y, NearestIntersection.Z)
             Dim DistanceFromWallAndVerticalElementCentrally As Double = RayToSend.BoundaryPoint.DistanceTo(AdjustedOriginPoint)
             If DistanceFromWallAndVerticalElementCentrally > 0.5 Then
@@ -1635,7 +1640,12 @@ Public Class RayTraceElementCreator
 
         'Sanity check: If the perimeter trace is ripping on doors or other elements in the wall alignment, then delete the point.  Likely an issue with this is when a point is placed too close to the plank of a flat panel, causing a reversal of the face normal.
         If RayToSend.IsPerimeterTrace Then
-            Dim TempOffsetVector As Autodesk.Revit.DB.XYZ = CDbl(HorizOffsetBox.Text) * MyPerpendicular
+            Dim TempOffsetVector As Autodesk.Revit.DB.XYZ = Autodesk.Revit.DB.XYZ.Zero
+            Try
+                TempOffsetVector = CDbl(HorizOffsetBox.Text) * MyPerpendicular
+            Catch ex As Exception
+                'Unreadable text did not move the point above, so nothing is taken back
+            End Try
             Dim AdjustedOriginPoint As New Autodesk.Revit.DB.XYZ(NearestIntersection.X - TempOffsetVector.X, NearestIntersection.Y - TempOffsetVector.Y, NearestIntersection.Z)
             Dim DistanceFromWallAndVerticalElementCentrally As Double = RayToSend.BoundaryPoint.DistanceTo(AdjustedOriginPoint)
             If DistanceFromWallAndVerticalElementCentrally > 0.5 Then

@@ -76,6 +76,20 @@ Public Class RayCastTests
         Assert.Equal(Points({6, 0, 1.5}, {12, 0, 1.5}, {18, 0, 1.5}, {20, 4, 1.5}, {14, 10, 1.5}, {8, 10, 1.5}, {2, 10, 1.5}, {0, 6, 1.5}), Made(host.ActiveDocument, BuiltInCategory.OST_ElectricalFixtures))
     End Sub
 
+    ' An empty horizontal offset box moves no point: the devices stand on the walls' faces as with an offset of 0.
+    <Fact>
+    Public Sub ElementCreatorWithAnEmptyOffsetPlacesDevicesOnTheWalls()
+        Dim host = OpenModel(ModelXml(Room))
+
+        Dim dialogs = Answering(Sub() Run(host, "UpdateRaytraceElementCreatorSub"), Drive("RayTraceElementCreator", "SelectDocButton", Sub(f)
+                                                                                                                                        Receptacles(f)
+                                                                                                                                        Control(Of TextBox)(f, "HorizOffsetBox").Text = ""
+                                                                                                                                    End Sub))
+
+        Assert.Equal("Raytrace Element Creator: Done creating elements.  Verify new element locations in a Floor plan View." & vbCrLf & vbCrLf & "Used 3D view named '{3D}' for raytracing.", dialogs.Last())
+        Assert.Equal(Points({6, 0, 1.5}, {12, 0, 1.5}, {18, 0, 1.5}, {20, 4, 1.5}, {14, 10, 1.5}, {8, 10, 1.5}, {2, 10, 1.5}, {0, 6, 1.5}), Made(host.ActiveDocument, BuiltInCategory.OST_ElectricalFixtures))
+    End Sub
+
     ' The spacing is read as a number from the start of its text ("12 ft": 12); directional placement casts one
     ' ray per checked direction from the space's point and places a device on each wall it meets.
     <Fact>
