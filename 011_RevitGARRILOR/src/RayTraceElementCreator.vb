@@ -2071,6 +2071,10 @@ Public Class RayTraceElementCreator
                     End If
                 Next
             Next
+            If myclosestwallsegment Is Nothing Then
+                MsgBox("Unable to find the boundaries of space " & X.Name & ".  Verify that the space is enclosed.", , "Space Not Enclosed")
+                Continue For
+            End If
 
             ' Only X and Y of this vector are used below. Its Z is the start Z, not a difference.
             Dim ZModWallVectorSegment As New Autodesk.Revit.DB.XYZ(myclosestwallsegment.GetCurve.GetEndPoint(1).X - myclosestwallsegment.GetCurve.GetEndPoint(0).X, myclosestwallsegment.GetCurve.GetEndPoint(1).Y - myclosestwallsegment.GetCurve.GetEndPoint(0).Y, myclosestwallsegment.GetCurve.GetEndPoint(0).Z)

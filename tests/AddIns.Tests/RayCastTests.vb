@@ -90,6 +90,18 @@ Public Class RayCastTests
         Assert.Equal(Points({6, 0, 1.5}, {12, 0, 1.5}, {18, 0, 1.5}, {20, 4, 1.5}, {14, 10, 1.5}, {8, 10, 1.5}, {2, 10, 1.5}, {0, 6, 1.5}), Made(host.ActiveDocument, BuiltInCategory.OST_ElectricalFixtures))
     End Sub
 
+    ' A second space standing in the room without boundaries (not enclosed) gets nothing and is named; the room's space gets its devices.
+    <Fact>
+    Public Sub ElementCreatorSkipsASpaceThatIsNotEnclosed()
+        Dim host = OpenModel(ModelXml(Room & "<Element id=""27"" class=""Space"" category=""OST_MEPSpaces"" name=""Open Space"" level=""1""><Location point=""15 5 0""/></Element>"))
+
+        Dim dialogs = Answering(Sub() Run(host, "UpdateRaytraceElementCreatorSub"), Drive("RayTraceElementCreator", "SelectDocButton", Receptacles))
+
+        Assert.Contains("Space Not Enclosed: Unable to find the boundaries of space Open Space.  Verify that the space is enclosed.", dialogs)
+        Assert.Equal("Raytrace Element Creator: Done creating elements.  Verify new element locations in a Floor plan View." & vbCrLf & vbCrLf & "Used 3D view named '{3D}' for raytracing.", dialogs.Last())
+        Assert.Equal(Points({6, 0, 1.5}, {12, 0, 1.5}, {18, 0, 1.5}, {20, 4, 1.5}, {14, 10, 1.5}, {8, 10, 1.5}, {2, 10, 1.5}, {0, 6, 1.5}), Made(host.ActiveDocument, BuiltInCategory.OST_ElectricalFixtures))
+    End Sub
+
     ' The spacing is read as a number from the start of its text ("12 ft": 12); directional placement casts one
     ' ray per checked direction from the space's point and places a device on each wall it meets.
     <Fact>
