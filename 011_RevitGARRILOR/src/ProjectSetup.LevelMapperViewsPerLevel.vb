@@ -63,8 +63,9 @@ Partial Public Class ProjectSetup
 
                         Dim a_number_before As String = SheetsPerLevelDataGrid.Rows(rowindex).Cells(0).Value
                         ' Every "#" in the template number becomes the level's number. For
-                        ' example, "A-#01" on a level numbered "2" gives "A-201".
-                        Dim a_number As String = a_number_before.Replace("#", levelnumber)
+                        ' example, "A-#01" on a level numbered "2" gives "A-201". An empty number
+                        ' cell stays empty, as a by-project row's does.
+                        Dim a_number As String = If(a_number_before, "").Replace("#", levelnumber)
                         Dim a_name As String
                         ' The checkbox sets the order of name and level. For example, "FLOOR PLAN
                         ' - LEVEL 2" versus "LEVEL 2 - FLOOR PLAN". Sheet names upper-case the

@@ -367,6 +367,30 @@ Public Class ProjectSetupTests
         Assert.Equal({"E101 LEVEL 1 - Power", "E201 SECOND FLOOR - Power", "G001 Cover"}, built)
     End Sub
 
+    ' A per-level sheet row with no number yet is listed once per level with an empty number, as a by-project
+    ' row is; the rest of the list is still built and the grids are sized to their rows again.
+    <Fact>
+    Public Sub PerLevelSheetWithNoNumberIsListedForEachLevel()
+        Dim host = OpenModel(Model)
+        Dim built As New List(Of String)
+        Dim sizing As DataGridViewAutoSizeColumnsMode
+        Dim dialogs = Open(host, Sub(f)
+                                     Tab(f, 1)
+                                     C(Of RadioButton)(f, "BuildSheetListRadioButton").Checked = True
+                                     For Each g In {Tuple.Create("SheetsPerProjectDataGrid", "G001", "Cover"), Tuple.Create("SheetsPerLevelDataGrid", CStr(Nothing), "Power")}
+                                         Dim grid = C(Of DataGridView)(f, g.Item1)
+                                         Dim row = grid.Rows(grid.Rows.Add())
+                                         row.Cells(0).Value = g.Item2
+                                         row.Cells(1).Value = g.Item3
+                                     Next
+                                     built.AddRange(C(Of DataGridView)(f, "SheetsToCreateDataGrid").Rows.Cast(Of DataGridViewRow)().Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(0).Value) & " " & CStr(r.Cells(1).Value)))
+                                     sizing = C(Of DataGridView)(f, "SheetsToCreateDataGrid").AutoSizeColumnsMode
+                                 End Sub)
+
+        Assert.Equal({" LEVEL 1 - Power", " LEVEL 2 - Power", "G001 Cover"}, built.OrderBy(Function(s) s, StringComparer.Ordinal))
+        Assert.Equal(DataGridViewAutoSizeColumnsMode.AllCells, sizing)
+    End Sub
+
     ' Project setup: spaces are made from the model's rooms, with their numbers and names, on their level.
     <Fact>
     Public Sub SpacesAreCreatedFromRooms()
