@@ -17,6 +17,31 @@ Public Class AutomationTests
         Return String.Join(vbTab, {Path.GetFileNameWithoutExtension(model), model, version, "", "", tool, tool, parameters, "", "tester", "0", "", sync, "0"})
     End Function
 
+    ''' <summary>
+    ''' Writes the task list as RFAutomationTaskTemplate writes it and starts the host (./start) in <paramref name="home"/>
+    ''' with the add-in that runs it at start-up; the run ends the host. Returns the run's log lines without their times.
+    ''' </summary>
+    Private Shared Function RunAtHostStart(home As String, ParamArray rows As String()) As IEnumerable(Of String)
+        Dim tasks = Path.Combine(home, "BradeRia Files", "RFAutomation", "RFAutomationTaskList.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(tasks))
+        File.WriteAllLines(tasks, {Header}.Concat(rows), Text.Encoding.Unicode)
+        Dim addins = Path.Combine(home, ".config", "Autodesk", "Revit", "Addins", "2025")
+        Directory.CreateDirectory(addins)
+        File.WriteAllText(Path.Combine(addins, "PressStartRFAutomation.addin"), "<RevitAddIns><AddIn Type=""Application""><Assembly>" & GetType(PressStartRFAutomation).Assembly.Location &
+                          "</Assembly><FullClassName>" & GetType(PressStartRFAutomation).FullName & "</FullClassName></AddIn></RevitAddIns>")
+        Dim output = Path.Combine(home, "host.txt")
+        Dim start As New ProcessStartInfo("bash", "-c ""exec ./start > '" & output & "' 2>&1""") With {.UseShellExecute = False, .WorkingDirectory = Root}
+        start.EnvironmentVariables("HOME") = home
+        start.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
+
+        Using host = Process.Start(start)
+            Dim ended = host.WaitForExit(120000)
+            If Not ended Then host.Kill()
+            Assert.True(ended AndAlso host.ExitCode = 137, "The host was not killed: " & File.ReadAllText(output))
+        End Using
+        Return File.ReadAllLines(Path.Combine(home, "BradeRia Files", "RFAutomation", "Logs", Date.Now.Year & "-" & Date.Now.Month & "_RFAutomationLog.txt")).Select(Function(l) l.Substring(l.IndexOf(vbTab) + 1))
+    End Function
+
     ' Two models with a task each (the RVT/NWC export; the sheets printed to one PDF, then synced), a task for another
     ' version and one whose model is missing: at the host's next start the notice is pressed, each model is opened and
     ' its task run, only the synced model is saved, the month's log tells each step, the done lines leave the list,
@@ -36,26 +61,12 @@ Public Class AutomationTests
         Dim tasks = Path.Combine(home, "BradeRia Files", "RFAutomation", "RFAutomationTaskList.txt")
         Directory.CreateDirectory(Path.GetDirectoryName(tasks))
         File.WriteAllLines(Path.Combine(home, "BradeRia Files", "RFSettings.ini"), {"[DefaultClashCategoryIDs]=-1"})
-        File.WriteAllLines(tasks, {Header, export, clash, print, other, gone}, Text.Encoding.Unicode) ' as RFAutomationTaskTemplate writes it
-        Dim addins = Path.Combine(home, ".config", "Autodesk", "Revit", "Addins", "2025")
-        Directory.CreateDirectory(addins)
-        File.WriteAllText(Path.Combine(addins, "PressStartRFAutomation.addin"), "<RevitAddIns><AddIn Type=""Application""><Assembly>" & GetType(PressStartRFAutomation).Assembly.Location &
-                          "</Assembly><FullClassName>" & GetType(PressStartRFAutomation).FullName & "</FullClassName></AddIn></RevitAddIns>")
-        Dim output = Path.Combine(home, "host.txt")
-        Dim start As New ProcessStartInfo("bash", "-c ""exec ./start > '" & output & "' 2>&1""") With {.UseShellExecute = False, .WorkingDirectory = Root}
-        start.EnvironmentVariables("HOME") = home
-        start.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
-
-        Using host = Process.Start(start)
-            If Not host.WaitForExit(120000) Then host.Kill()
-            Assert.True(host.HasExited AndAlso host.ExitCode = 137, "The host was not killed: " & File.ReadAllText(output))
-        End Using
+        Dim log = RunAtHostStart(home, export, clash, print, other, gone)
 
         Assert.True({"Tower.rvt", "Tower.nwc", "Set.pdf"}.All(Function(f) File.Exists(Path.Combine(out, f))))
         Assert.Equal(Model("Tower", "E-101"), File.ReadAllText(tower))
         Assert.Contains("E-201", File.ReadAllText(annex))
         Assert.NotEqual(Model("Annex", "E-201"), File.ReadAllText(annex))
-        Dim log = File.ReadAllLines(Path.Combine(home, "BradeRia Files", "RFAutomation", "Logs", Date.Now.Year & "-" & Date.Now.Month & "_RFAutomationLog.txt")).Select(Function(l) l.Substring(l.IndexOf(vbTab) + 1))
         Dim logged = Function(what As String, row As String) "[Revit 2025: " & what & "]" & vbTab & row & vbTab & vbTab
         Assert.Equal({logged("STARTING TASK", export), logged("COMPLETED TASK", export), logged("STARTING TASK", clash), "[Revit 2025: STARTING CLASH OPERATIONS]",
                       "[Revit 2025: NO CATEGORIES TO CLASH AGAINST ARE SELECTED IN YOUR DEFAULTS.  OPEN THE DISPLAY CLASHES TOOL TO SET DEFAULTS.]", logged("STARTING TASK", print), "[Revit 2025: FINISHED PRINTING PDF TO FILE: " & out & "\Set.pdf]", logged("COMPLETED TASK", print),
@@ -71,25 +82,7 @@ Public Class AutomationTests
         Dim tower = Path.Combine(models, "Tower.xml")
         File.WriteAllText(tower, Model("Tower", "E-101"))
         Dim folder = Task(tower, "2025", "Open Project Folder", "", "0")
-        Dim tasks = Path.Combine(home, "BradeRia Files", "RFAutomation", "RFAutomationTaskList.txt")
-        Directory.CreateDirectory(Path.GetDirectoryName(tasks))
-        File.WriteAllLines(tasks, {Header, folder}, Text.Encoding.Unicode)
-        Dim addins = Path.Combine(home, ".config", "Autodesk", "Revit", "Addins", "2025")
-        Directory.CreateDirectory(addins)
-        File.WriteAllText(Path.Combine(addins, "PressStartRFAutomation.addin"), "<RevitAddIns><AddIn Type=""Application""><Assembly>" & GetType(PressStartRFAutomation).Assembly.Location &
-                          "</Assembly><FullClassName>" & GetType(PressStartRFAutomation).FullName & "</FullClassName></AddIn></RevitAddIns>")
-        Dim output = Path.Combine(home, "host.txt")
-        Dim start As New ProcessStartInfo("bash", "-c ""exec ./start > '" & output & "' 2>&1""") With {.UseShellExecute = False, .WorkingDirectory = Root}
-        start.EnvironmentVariables("HOME") = home
-        start.EnvironmentVariables.Remove("XDG_CONFIG_HOME")
-
-        Using host = Process.Start(start)
-            Dim ended = host.WaitForExit(120000)
-            If Not ended Then host.Kill()
-            Assert.True(ended AndAlso host.ExitCode = 137, "The host was not killed: " & File.ReadAllText(output))
-        End Using
-
-        Dim log = File.ReadAllLines(Path.Combine(home, "BradeRia Files", "RFAutomation", "Logs", Date.Now.Year & "-" & Date.Now.Month & "_RFAutomationLog.txt")).Select(Function(l) l.Substring(l.IndexOf(vbTab) + 1))
+        Dim log = RunAtHostStart(home, folder)
         Assert.Equal("[Revit 2025: STARTING TASK]" & vbTab & folder & vbTab & vbTab, log.First())
     End Sub
 

@@ -113,6 +113,14 @@ Public Class PurgeTests
         "<Element id=""82"" class=""FamilyInstance"" category=""OST_MechanicalEquipment"" name=""x"" type=""30"" level=""1""><BoundingBox min=""5 5 8"" max=""6 6 9""/></Element>" &
         "<Element id=""90"" class=""FillPatternElement"" name=""Solid fill""/>"
 
+    ''' <summary>Clashes between lights and mechanical equipment, chosen in the category selector.</summary>
+    Private Shared Sub ChooseLightsAndEquipment(f As Form)
+        Dim list = C(Of CheckedListBox)(f, "CategoryCheckedListBox")
+        list.SetItemChecked(list.Items.IndexOf("Lighting Fixtures"), True)
+        list.SetItemChecked(list.Items.IndexOf("Mechanical Equipment"), True)
+        Click(f, "OKButton")
+    End Sub
+
     ' The current view's clashes between the chosen categories: the clashing elements selected and their faces
     ' coloured in the view.
     <Fact>
@@ -124,10 +132,7 @@ Public Class PurgeTests
                                             OpenPurge(f)
                                             Click(f, "ClashViewButton")
                                         ElseIf f.Name = "CategorySelector2" Then
-                                            Dim list = C(Of CheckedListBox)(f, "CategoryCheckedListBox")
-                                            list.SetItemChecked(list.Items.IndexOf("Lighting Fixtures"), True)
-                                            list.SetItemChecked(list.Items.IndexOf("Mechanical Equipment"), True)
-                                            Click(f, "OKButton")
+                                            ChooseLightsAndEquipment(f)
                                         End If
                                     End Sub)
         Assert.Equal(2, dialogs.Count)
@@ -151,10 +156,7 @@ Public Class PurgeTests
                               OpenPurge(f)
                               Click(f, "ClashViewButton")
                           ElseIf f.Name = "CategorySelector2" Then
-                              Dim list = C(Of CheckedListBox)(f, "CategoryCheckedListBox")
-                              list.SetItemChecked(list.Items.IndexOf("Lighting Fixtures"), True)
-                              list.SetItemChecked(list.Items.IndexOf("Mechanical Equipment"), True)
-                              Click(f, "OKButton")
+                              ChooseLightsAndEquipment(f)
                           End If
                       End Sub)
         Assert.Equal({80, 81, 82}, Selected(host))
@@ -178,10 +180,7 @@ Public Class PurgeTests
                                   End Try
                               Next
                           ElseIf f.Name = "CategorySelector2" Then
-                              Dim list = C(Of CheckedListBox)(f, "CategoryCheckedListBox")
-                              list.SetItemChecked(list.Items.IndexOf("Lighting Fixtures"), True)
-                              list.SetItemChecked(list.Items.IndexOf("Mechanical Equipment"), True)
-                              Click(f, "OKButton")
+                              ChooseLightsAndEquipment(f)
                           End If
                       End Sub)
         Assert.Equal({"The parameter is read-only.", "The parameter is read-only."}, failures)
