@@ -3,7 +3,9 @@ Imports Autodesk.Revit.UI
 Imports System.IO
 Imports System.Windows.Forms
 
-Public Class FileRoutines
+' Named apart from the FileRoutines module (FileRoutines.Module.vb), whose GetInquiry is the licence gate
+' that the commands call as FileRoutines.GetInquiry or GetInquiry.
+Public Class AddInsFileRoutines
 
 
     Shared Function CheckRevitRibbonItem(ByVal tabToCheck As String, ByVal panelName As String, ByVal buttonName As String) As Boolean
